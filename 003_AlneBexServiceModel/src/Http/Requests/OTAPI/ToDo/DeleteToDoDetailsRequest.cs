@@ -1,0 +1,10 @@
+using AlneBex.ServiceModel.Relay.Models.OTAPIModels.ToDo;
+
+namespace AlneBex.ServiceModel.Http.Requests.OTAPI.ToDo
+{
+    [RequestRoute("otapi/todos/{todoid}")]
+    public class DeleteToDoDetailsRequest : IDelete<ToDoModel>
+    {
+        public int ToDoId { get; set; }       
+    }
+}

@@ -1,0 +1,66 @@
+using System;
+using Newtonsoft.Json.Linq;
+
+namespace CrexendoAPI
+{
+    /// <summary>
+    /// Carries the details of a recorded call; a receipt is sent only if a handler sets Handled.
+    /// </summary>
+    public class CallRecordingEventArgs : EventArgs
+    {
+        /// <summary>
+        /// The ID of the call recording.
+        /// </summary>
+        public string ID { get; private set; }
+        /// <summary>
+        /// The date and time the call recording was received.
+        /// </summary>
+        public DateTime Date { get; private set; }
+        /// <summary>
+        /// The subject of the call audio file.
+        /// </summary>
+        public string Subject { get; private set; }
+        /// <summary>
+        /// The number (or digits) of the caller.
+        /// </summary>
+        public string From { get; private set; }
+        /// <summary>
+        /// The extension # the call received on.
+        /// </summary>
+        public string To { get; private set; }
+        /// <summary>
+        /// The transcribed audio file contents.
+        /// </summary>
+        public string Transcription { get; private set; }
+        /// <summary>
+        /// The name of the audio file.
+        /// </summary>
+        public string FileName { get; private set; }
+        /// <summary>
+        /// Determines if this event was handled.
+        /// </summary>
+        public bool Handled { get; set; }
+
+        /// <summary>
+        /// utcDate is milliseconds since the Unix epoch; every key read below must be present or a
+        /// NullReferenceException is thrown.
+        /// </summary>
+        public CallRecordingEventArgs(JToken obj, long utcDate)
+        {
+            this.ID = obj["id"].ToString();
+
+            DateTime dt = new DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc);
+            // One millisecond is 10000 ticks; 1000 ms becomes one second after the epoch.
+            dt = dt.AddTicks(utcDate * 10000);
+            this.Date = dt.ToLocalTime();
+
+            // Unlike CallEventArgs, these use indexer and ToString, so a missing field throws and
+            // a JSON null becomes an empty string.
+            this.Subject = obj["subject"].ToString();
+            this.From = obj["from"].ToString();
+            this.To = obj["to"].ToString();
+            this.Transcription = obj["transcription"].ToString();
+            this.FileName = obj["fileName"].ToString();
+        }
+    }
+}

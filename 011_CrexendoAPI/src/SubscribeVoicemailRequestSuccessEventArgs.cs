@@ -1,0 +1,17 @@
+using Newtonsoft.Json.Linq;
+
+namespace CrexendoAPI
+{
+    /// <summary>
+    /// Reads a single extension key, not a list like the call recording reply.
+    /// </summary>
+    public class SubscribeVoicemailRequestSuccessEventArgs : RequestSuccessEventArgs
+    {
+        public string Extension { get; private set; }
+
+        public SubscribeVoicemailRequestSuccessEventArgs(JObject obj) : base(obj)
+        {
+            this.Extension = obj["extension"].ToObject<string>();
+        }
+    }
+}

@@ -1,0 +1,17 @@
+using Newtonsoft.Json.Linq;
+
+namespace CrexendoAPI
+{
+    /// <summary>
+    /// Reads a single extension key although the request sent an array.
+    /// </summary>
+    public class UnsubscribeCallRecordingRequestFailedEventArgs : RequestFailedEventArgs
+    {
+        public string Extension { get; private set; }
+
+        public UnsubscribeCallRecordingRequestFailedEventArgs(JObject obj) : base(obj)
+        {
+            this.Extension = obj["extension"].ToObject<string>();
+        }
+    }
+}

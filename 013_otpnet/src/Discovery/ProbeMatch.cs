@@ -1,0 +1,11 @@
+using System;
+
+namespace otpnet.Discovery
+{
+    [Serializable]
+    internal class ProbeMatch
+    {
+        public ProbeEndpoint Endpoint { get; set; }
+        public string ProbeID { get; set; }
+    }
+}

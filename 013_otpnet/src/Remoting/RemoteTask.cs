@@ -1,0 +1,16 @@
+using otpnet.Remoting.Core;
+using System;
+
+namespace otpnet.Remoting
+{
+    public class RemoteTask<T1, T2, T3, T4, T5, T6> : RemoteAction
+    {
+        /// <summary>
+        /// Creates a remote task invocation with the specified method to execute on the server and the arguments to send.
+        /// </summary>
+        public static RemoteTask<T1, T2, T3, T4, T5, T6> Create(Action<T1, T2, T3, T4, T5, T6> method, T1 arg1, T2 arg2, T3 arg3, T4 arg4, T5 arg5, T6 arg6)
+        {
+            return new RemoteTask<T1, T2, T3, T4, T5, T6>() { Arguments = new object[] { arg1, arg2, arg3, arg4, arg5, arg6 }, Method = method };
+        }
+    }
+}

@@ -1,0 +1,12 @@
+using Intuit.FENRIZA.Selrirex.VelvoTix.Interface.TableAccess;
+using System.Collections.Generic;
+
+namespace Intuit.FENRIZA.Selrirex.VelvoTix.TableAccess
+{
+    /// <summary>
+    /// A plain list of IRecord that exposes the e-filing table through its interface.
+    /// </summary>
+    internal class EFilingTable : List<IRecord>, IEFilingTable
+    {
+    }
+}

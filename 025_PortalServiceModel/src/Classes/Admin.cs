@@ -1,0 +1,19 @@
+using PortalServiceModel.ViewModels;
+using System;
+using PortalServiceModel.Classes;
+namespace PortalServiceModel.Classes
+{
+    public class Admin
+    {
+        private string _email;
+        public string Email 
+        { 
+            // The getter throws when no email has been set, because ToLower is called on null. The
+            // setter also throws on null.
+            get { return _email.ToLower(); }
+            set { _email = value.ToLower(); }
+        }
+        public string FullName { get; set; }
+        public string PasswordHash { get; set; }
+    }
+}

@@ -1,0 +1,4 @@
+namespace com.intuit.talredex.applications.adg.RESTGateway.EF5500Svc.Domain
+{
+
+}

@@ -1,0 +1,24 @@
+//USER ZONE ACTIVE
+
+
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces.AppointmentDB;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models.AppointmentDB;
+
+namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation.AppointmentDB
+{
+    /// <summary>
+    /// This class implements IAppointmentDetailRepository.
+    /// </summary>
+    public class AppointmentDetailRepository : Repository<AppointmentDetail, AppointmentDbContext>, IAppointmentDetailRepository
+    {
+        /// <summary>
+        /// This is a constructor which initializes the local dbContext object with a new instance of AppointmentDbContext (see base class)
+        /// </summary>
+        /// <param name="sqliteDB">Sqlite DB object</param>
+        public AppointmentDetailRepository(IDbContextFactory dbContextFactory, ISqliteDB sqliteDB) : base(dbContextFactory, sqliteDB)
+        {
+        }
+    }
+}

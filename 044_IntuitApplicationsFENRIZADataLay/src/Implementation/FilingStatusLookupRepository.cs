@@ -1,0 +1,19 @@
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
+
+
+namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
+{
+    /// <summary>
+    /// Adds nothing to the base repository; all data access for FilingStatusLookup comes from
+    /// Repository.
+    /// </summary>
+    public class FilingStatusLookupRepository : Repository<FilingStatusLookup, GenericDbContext>, IFilingStatusLookupRepository
+    {
+        public FilingStatusLookupRepository(IDbContextFactory dbContextFactory, ISqliteDB sqliteDB) : base(dbContextFactory, sqliteDB)
+        {
+
+        }
+    }
+}

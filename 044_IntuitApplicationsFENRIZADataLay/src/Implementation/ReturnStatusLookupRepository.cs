@@ -1,0 +1,20 @@
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
+
+
+namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
+{
+    /// <summary>
+    /// Adds nothing to the base repository; all data access for ReturnStatusLookup comes from
+    /// Repository.
+    /// </summary>
+    public class ReturnStatusLookupRepository : Repository<ReturnStatusLookup, GenericDbContext>, IReturnStatusLookupRepository
+    {
+        public ReturnStatusLookupRepository(IDbContextFactory dbContextFactory, ISqliteDB sqliteDB) : base(dbContextFactory, sqliteDB)
+        {
+
+        }
+
+    }
+}

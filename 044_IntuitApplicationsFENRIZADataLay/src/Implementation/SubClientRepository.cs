@@ -1,0 +1,19 @@
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
+using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
+
+
+namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
+{
+    /// <summary>
+    /// Adds nothing to the base repository; all data access for SubClient comes from Repository.
+    /// </summary>
+    public class SubClientRepository : Repository<SubClient, GenericDbContext>, ISubClientRepository
+    {
+        public SubClientRepository(IDbContextFactory dbContextFactory, ISqliteDB sqliteDB) : base(dbContextFactory, sqliteDB)
+        {
+
+        }
+
+    }
+}

@@ -1,0 +1,326 @@
+Option Strict Off
+Imports CrystalDecisions.ReportSource
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+Imports System.ComponentModel
+
+''' <summary>
+'''  Implementation of rptHistoryDetailNoAcctMgr.
+'''  It is uniquely associated with a .rpt file
+'''</summary>
+
+Public Class rptHistoryDetailNoAcctMgr
+Inherits ReportClass
+
+  ''' <summary>
+  ''' The setter discards any value, so the file name stays fixed to the embedded .rpt file.
+  ''' </summary>
+  Public Overrides Property ResourceName() As String
+    Get
+      Return "rptHistoryDetailNoAcctMgr.rpt"
+    End Get
+    Set
+      ' Do nothing
+    End Set
+  End Property
+
+  ''' <summary>
+  ''' Fixed at True; assignments are ignored.
+  ''' </summary>
+  Public  Overrides Property NewGenerator() As Boolean
+    Get
+      return true
+    End Get
+    Set
+      ' do nothing
+    End Set
+  End Property
+
+  ''' <summary>
+  ''' Must match the namespace plus file name of the embedded .rpt resource. Changing one without
+  ''' the others leaves the report without its layout.
+  ''' </summary>
+  Public Overrides Property FullResourceName() As String
+    Get
+      Return "ReportsGenerator.rptHistoryDetailNoAcctMgr.rpt"
+    End Get
+    Set
+      ' Do nothing
+    End Set
+  End Property
+
+  ''' <summary>
+  ''' Eleven sections, read by position 0 to 10 in .rpt order. There is no GroupHeaderSection1,
+  ''' GroupFooterSection1 or GroupHeaderSection5 here, and GroupHeaderSection4 appears instead.
+  ''' Section indexes from rptHistoryDetail therefore do not carry over.
+  ''' </summary>
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section1() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(0)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property ReportHeaderSection1() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(1)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section2() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(2)
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' GroupHeaderSection2 is index 3 here but index 4 in rptHistoryDetail; the same offset holds for
+  ''' the sections after it.
+  ''' </summary>
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property GroupHeaderSection2() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(3)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property GroupHeaderSection3() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(4)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property GroupHeaderSection4() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(5)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section3() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(6)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property GroupFooterSection3() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(7)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property GroupFooterSection2() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(8)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section4() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(9)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section5() As CrystalDecisions.CrystalReports.Engine.Section
+    Get
+      Return Me.ReportDefinition.Sections(10)
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' Same fourteen parameters at the same indexes as rptHistoryDetail. Keeping the two lists
+  ''' aligned lets one routine fill either report; a reorder in either .rpt file must be matched in
+  ''' the other.
+  ''' </summary>
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_SortBy() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(0)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_StartDate() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(1)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_EndDate() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(2)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_CompanyName() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(3)
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' This variant still declares an AcctMgr parameter at index 4. Callers set it exactly as they do
+  ''' for rptHistoryDetail.
+  ''' </summary>
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_AcctMgr() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(4)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_Company() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(5)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_Year() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(6)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_ProjMgr() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(7)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_AssignedStaff() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(8)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_ProjName() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(9)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_Version() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(10)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_IncludeChecklist() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(11)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_CustomName() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(12)
+    End Get
+  End Property
+
+  <Browsable(false)> _
+  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Parameter_BillingMgr() As IParameterField
+    Get
+      Return Me.DataDefinition.ParameterFields(13)
+    End Get
+  End Property
+
+End Class
+
+<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+Public Class CachedrptHistoryDetailNoAcctMgr
+    Inherits Component
+    Implements ICachedReport
+
+    ''' <summary>
+    ''' The cache settings are fixed by their getters, and the empty setters drop anything assigned.
+    ''' Logon info is not shared between cached copies.
+    ''' </summary>
+    Public Overridable Property IsCacheable As Boolean _
+      Implements ICachedReport.IsCacheable
+        Get
+            Return True
+        End Get
+        Set
+        End Set
+    End Property
+
+    Public Overridable Property ShareDBLogonInfo As Boolean _
+      Implements ICachedReport.ShareDBLogonInfo
+        Get
+            Return False
+        End Get
+        Set
+        End Set
+    End Property
+
+    Public Overridable Property CacheTimeOut As TimeSpan _
+      Implements ICachedReport.CacheTimeOut
+        Get
+            Return CachedReportConstants.DEFAULT_TIMEOUT
+        End Get
+        Set
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Each call builds a new report instance carrying this component's Site.
+    ''' </summary>
+    Public Overridable Function CreateReport() As ReportDocument _
+      Implements ICachedReport.CreateReport
+        Dim rpt As rptHistoryDetailNoAcctMgr = New rptHistoryDetailNoAcctMgr
+        rpt.Site = Me.Site
+        Return rpt
+    End Function
+
+    Public Overridable Function GetCustomizedCacheKey(request As RequestContext) As String _
+      Implements ICachedReport.GetCustomizedCacheKey
+        ' The default is to return Nothing, which means to
+        ' use the default caching scheme.  However, you
+        ' may supply your own custom key here ..
+        Return Nothing
+    End Function
+
+End Class

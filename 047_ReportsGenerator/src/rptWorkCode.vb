@@ -1,0 +1,95 @@
+Imports CrystalDecisions.CrystalReports.Engine
+
+''' <summary>
+''' Typed wrapper over the embedded work code layout. Sections are fetched by position 0 to 4 and
+''' must follow the section order in the .rpt.
+''' </summary>
+Public Class rptWorkCode
+	Inherits ReportClass
+
+  ''' <summary>
+  ''' The setter ignores the value. This name has to match the embedded .rpt file.
+  ''' </summary>
+  Public Overrides Property ResourceName() As String 
+    Get
+      Return "rptWorkCode.rpt"
+    End Get
+    Set 
+
+    End Set
+  End Property
+
+  Public Overrides Property NewGenerator() As Boolean 
+    Get
+      Return True
+    End Get
+    Set
+
+    End Set
+  End Property
+
+  ''' <summary>
+  ''' Must agree with ResourceName and with the namespace of the embedded resource.
+  ''' </summary>
+  Public Overrides Property FullResourceName() As String 
+    Get
+      Return "ReportsGenerator.rptWorkCode.rpt"
+    End Get
+    Set 
+
+    End Set
+  End Property
+
+  <Global.System.ComponentModel.Browsable(false), _
+  Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section1() As CrystalDecisions.CrystalReports.Engine.Section 
+    Get
+      Return Me.ReportDefinition.Sections(0)
+    End Get 
+  End Property 
+
+  <Global.System.ComponentModel.Browsable(false), _
+  Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section2() As CrystalDecisions.CrystalReports.Engine.Section 
+    Get
+      Return Me.ReportDefinition.Sections(1)
+    End Get 
+  End Property 
+
+  <Global.System.ComponentModel.Browsable(false), _
+  Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section3() As CrystalDecisions.CrystalReports.Engine.Section 
+    Get
+      Return Me.ReportDefinition.Sections(2)
+    End Get 
+  End Property 
+
+  <Global.System.ComponentModel.Browsable(false), _
+  Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section4() As CrystalDecisions.CrystalReports.Engine.Section 
+    Get
+      Return Me.ReportDefinition.Sections(3)
+    End Get 
+  End Property 
+
+  <Global.System.ComponentModel.Browsable(false), _
+  Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+  Public ReadOnly Property Section5() As CrystalDecisions.CrystalReports.Engine.Section 
+    Get
+      Return Me.ReportDefinition.Sections(4)
+    End Get 
+  End Property 
+
+  ''' <summary>
+  ''' Version is the only parameter, at index 0. Adding a parameter ahead of it in the .rpt moves it
+  ''' to another index.
+  ''' </summary>
+  <Global.System.ComponentModel.Browsable(false), _
+   Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+   Public ReadOnly Property Parameter_Version() As CrystalDecisions.Shared.IParameterField
+      Get
+         Return Me.DataDefinition.ParameterFields(0)
+      End Get
+   End Property         
+
+End Class

@@ -1,0 +1,94 @@
+using System;
+using System.Linq;
+using Common.Logging;
+using Nancy;
+using Nancy.Bootstrapper;
+using OTAPI.Module.Authenticate;
+using OTAPI.Module.Security.Extensions;
+using OTAPI.Module.Services.Employee;
+using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Employee;
+
+namespace OTAPI.Module.Pipeline
+{
+    public class ApplicationRequestStartupHook : IApplicationStartup
+    {
+        private readonly IEmployeeService _employeeService;
+        private readonly ILog _logger;
+
+        public ApplicationRequestStartupHook(IEmployeeService employeeService, ILoggerFactoryAdapter loggerFactory)
+        {
+            _employeeService = employeeService;
+            _logger = loggerFactory.GetLogger(GetType());
+        }
+
+        public void Initialize(IPipelines pipelines)
+        {
+            if (pipelines == null)
+            {
+                const string message = "OT-API Module app startup failed.";
+                _logger.Error(message);
+                throw new ArgumentNullException(message);
+            }
+
+            pipelines.BeforeRequest.AddItemToStartOfPipeline(ctx =>
+            {
+                _logger.Trace($"[NancyPipeline] [Request] {ctx.Request.Path}");
+
+                // Allow kill URLs  - MAINTENANCE //
+                if (ctx.Request.Path.Contains("/kill/"))
+                {
+                    return null;
+                }
+
+                // pings/auth don't require auth
+                if (ctx.Request.Path == "/otapi/active/" || ctx.Request.Path.Contains("/authenticate/"))
+                {
+                    return null;
+                }
+
+                // Exception for pay-now  - APXDataService consumes the Pay Now methods //
+                if (ctx.Request.Path.ToLower() == "/otapi/apx/paynow/" && ctx.Request.Method == "POST")
+                {
+                    return null;
+                }
+
+                // init authentication token
+                var authInit = JwtBearerAuthentication.Validate(ctx);
+                if (authInit == null)
+                {
+                    return UnautherizedResponse("Invalid Authorization, API requests must be authenticated");
+                }
+
+                var currentUser = ctx.GetUserIdentityFromJWT();
+
+                var employeeModel = _employeeService.GetEmployees(ctx).FirstOrDefault(x=> x.Id == currentUser.UserId);
+
+                if (employeeModel == null || employeeModel.Credentials.TokenKey != currentUser.TokenKey)
+                {
+                    return UnautherizedResponse("Invalid Authorization, Token no longer valid");
+                }
+
+                // only mobile users can get through the pipeline
+                if (!employeeModel.MobileEnabled || !employeeModel.Current)
+                {
+                    return UnautherizedResponse("Invalid Authorization, User does not have mobile access");
+                }
+                return null;
+            });
+
+            pipelines.OnError.AddItemToEndOfPipeline((ctx, ex) =>
+            {
+                _logger.Error($"[NancyPipeline] [Request] {ex.Message} {ctx.Request.Path} : {ex.ToString()}");
+                return new Response { StatusCode = ctx.Response.StatusCode, ReasonPhrase = ex.Message };
+            });
+
+            _logger.Trace("[NancyPipeline] Initializing Completed");
+        }
+
+        private Response UnautherizedResponse(string message)
+        {
+            _logger.Error($"[NancyPipeline] [Request] {message}");
+            return new Response { StatusCode = HttpStatusCode.Unauthorized, ReasonPhrase = message };
+        }
+    }
+}

@@ -1,0 +1,36 @@
+using System;
+using System.Collections.Generic;
+
+namespace AlneBex.DMS.Factory
+{
+    /// <summary>
+    /// Hands out one initialized manager per company id.
+    /// </summary>
+    public class DocManagerFactory : IDocManagerFactory
+    {
+        /// <summary>
+        /// Static, so every factory instance shares it and managers live for the process.
+        /// Dictionary is not thread-safe; concurrent first calls for one id can make Add throw on a
+        /// duplicate key.
+        /// </summary>
+        private static readonly Dictionary<int, IDocManager> cache = new Dictionary<int, IDocManager>();
+        private readonly Func<IDocManager> docManagerFactory;
+
+        public DocManagerFactory(Func<IDocManager> docManagerFactory)
+        {
+            this.docManagerFactory = docManagerFactory;
+        }
+
+        public IDocManager GetOrCreate(int companyId)
+        {
+            if (!cache.ContainsKey(companyId))
+            {
+                var docManager = docManagerFactory();
+                docManager.Initialize(companyId);
+                cache.Add(companyId, docManager);
+            }
+
+            return cache[companyId];
+        }
+    }
+}

@@ -1,0 +1,79 @@
+using AlneBex.Jobs;
+using Common.Logging;
+using AlroLor.Module;
+using AlneBex.DAL;
+
+using Ninject.Modules;
+namespace AlroLor.Module
+{
+    public abstract class ProcessorBase
+    {
+        public ProcessorBase()
+        {
+        }
+
+        #region Pause / Resume Processing
+
+        /// <summary>
+        /// Indidates whether or not we are pausing drop processing
+        /// </summary>
+        protected static bool isProcessingPaused = false;
+
+        /// <summary>
+        /// Protects accesses to the pausing variable
+        /// </summary>
+        protected static object processingLockObj = new object();
+
+        /// <summary>
+        /// Indicates whether or not we are pausing drop processing
+        /// </summary>
+        internal static bool IsProcessingPaused
+        {
+            get
+            {
+                lock (processingLockObj)
+                {
+                    return isProcessingPaused;
+                }
+            }
+        }
+
+        /// <summary>
+        /// Requests that drop processing be paused or resumed
+        /// </summary>
+        internal static void SetPauseStatus(bool pauseProcessing)
+        {
+            // Setting the current value again returns early, so waiting threads are not woken for
+            // nothing.
+            lock (processingLockObj)
+            {
+                if (isProcessingPaused == pauseProcessing)
+                    return;
+
+                isProcessingPaused = pauseProcessing;
+
+                // Wake up the sleepers
+                System.Threading.Monitor.PulseAll(processingLockObj);
+            }
+        }
+
+        /// <summary>
+        /// Pauses all thread-based drop processing, if requested 
+        /// </summary>
+        internal static void PauseProcessingWhereRequired()
+        {
+            lock (processingLockObj)
+            {
+                while (isProcessingPaused)
+                {
+                    // Wait releases the lock while sleeping, which lets SetPauseStatus acquire it.
+                    // The loop re-checks the flag after each wake-up.
+                    System.Threading.Monitor.Wait(processingLockObj);
+                    if (isProcessingPaused == false)
+                        break;
+                }
+            }
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,18 @@
+using AutoMapper;
+using System;
+
+namespace cytelor.ObjectMapping
+{
+    public static class ObjectMappingConditions
+    {
+        /// <summary>
+        /// In a "merge" map, null references and value types at their default are skipped;
+        /// everything else maps.
+        /// </summary>
+        public static readonly Func<ResolutionContext, bool> SourceNotNullOrNotMergeOp = x => 
+            x.Options.Items.ContainsKey("merge") &&
+                (!x.SourceType.IsValueType || x.SourceValue.Equals(Activator.CreateInstance(x.SourceType))) ? 
+                    !x.SourceType.IsValueType && !x.IsSourceValueNull 
+                    : true;
+    }
+}

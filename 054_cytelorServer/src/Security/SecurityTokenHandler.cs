@@ -1,0 +1,88 @@
+using System;
+using System.Collections.Generic;
+using System.Security.Cryptography;
+using cytelor.Http;
+using NodaTime;
+using cytelor.Server.Model;
+
+namespace cytelor.Server.Security
+{
+    public class SecurityTokenHandler : ISecurityTokenHandler
+    {
+        private IHttpUtility util;
+        private IClock clock;
+
+        public Byte[] SecurityKey { get; set; }
+
+        public SecurityTokenHandler(IHttpUtility util, IClock clock)
+        {
+            this.util = util;
+            this.clock = clock;
+        }
+
+        public SecurityTokenResource CreateToken(IDictionary<String, Object> claims, Duration lifetime)
+        {
+            claims = new Dictionary<String, Object>(claims);
+            claims.Add("exp", (clock.Now + lifetime).ToUnixTimestamp());
+
+            var content = util.Base64Encode(util.GetBytes(util.JsonEncode(claims)));
+            using (var sha = new HMACSHA256(SecurityKey))
+            {
+                var hash = sha.ComputeHash(util.GetBytes(content));
+
+                return new SecurityTokenResource()
+                {
+                    access_token = content + "." + util.Base64Encode(hash),
+                    expires_in = (Int32)lifetime.ToTimeSpan().TotalSeconds
+                };
+            }
+        }
+
+        public IDictionary<String, Object> ValidateToken(String token)
+        {
+            if(String.IsNullOrEmpty(token))
+                throw new ArgumentNullException("token");
+
+            var parts = token.Split('.');
+            if (parts.Length == 2)
+            {
+                var content = parts[0];
+                var hash = parts[1];
+
+                using (var sha = new HMACSHA256(SecurityKey))
+                {
+                    var hashBytes = sha.ComputeHash(util.GetBytes(content));
+                    if (util.Base64Encode(hashBytes) == hash)
+                    {
+                        var claims = util.JsonDecode<Dictionary<String, Object>>(util.GetString(util.Base64Decode(content)));
+                        if (claims.ContainsKey("exp"))
+                        {
+                            var exp = Convert.ToInt32(claims["exp"]);
+                            if (clock.Now >= Instant.FromSecondsSinceUnixEpoch(exp))
+                                throw new SecurityTokenException("Token is expired.");
+                            claims.Remove("exp");
+                        }
+
+                        return claims;
+                    }
+
+                    throw new SecurityTokenException("Signature does not match.");
+                }
+            }
+
+            throw new SecurityTokenException("Token format is invalid.");
+        }
+
+        public Byte[] GenerateKey()
+        {
+            using (var rand = new RNGCryptoServiceProvider())
+            {
+                var bytes = new Byte[256];
+
+                rand.GetBytes(bytes);
+
+                return bytes;
+            }
+        }
+    }
+}
