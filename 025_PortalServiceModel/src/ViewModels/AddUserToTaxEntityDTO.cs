@@ -1,0 +1,8 @@
+namespace PortalServiceModel.ViewModels
+{
+    public class AddUserToTaxEntityDTO
+    {
+        public string Email { get; set; }
+        public int TaxEntityID { get; set; }
+    }
+}
