@@ -27,6 +27,11 @@ namespace BribeBex.SharedInterfaces
         /// </summary>
         Hashtable data = new Hashtable();
         const String CLSTelemetryURL = "https://cls.api.vendor.example/cloud-logging-service/MilestoneLoggerServlet";
+        /// <summary>
+        /// Like BribeBexDebugLevel, an environment variable may point the posts elsewhere (a local
+        /// sink); unset, they go to CLSTelemetryURL.
+        /// </summary>
+        const String TelemetryUrlVariable = "BribeBexTelemetryUrl";
 
         public string TaxYear { get; set; }
         public void RecordData(Hashtable dataTelemetry)
@@ -65,7 +70,7 @@ namespace BribeBex.SharedInterfaces
                 var content = new FormUrlEncodedContent(dictionary);
 
                 //NOTE: the Task returned from this method is not Awaited so even if it fails nothing happens.
-            var taskPost=client.PostAsync(CLSTelemetryURL, content);
+            var taskPost=client.PostAsync(Environment.GetEnvironmentVariable(TelemetryUrlVariable) ?? CLSTelemetryURL, content);
 
         }
         catch (Exception e)

@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Text;
@@ -75,6 +76,13 @@ namespace BribeBex.LibAccess
         private readonly string functionEncryptStream = "EncryptStream";
         private readonly string functionDecryptStream = "DecryptStream";
         private int libHandle = 0;
+
+        /// <summary>
+        /// kernel32 and shlwapi exist only on Windows. Elsewhere the key library is a managed
+        /// assembly of the same file name whose public static methods are its exports.
+        /// </summary>
+        private static readonly bool IsWindows = Environment.OSVersion.Platform == PlatformID.Win32NT;
+        private Assembly keyLibrary;
 
         /// <summary>
         /// Compared case-insensitively in CreateInstance to decide which decryptor applies.
@@ -153,7 +161,7 @@ namespace BribeBex.LibAccess
             dllName = Path.Combine(inDllFolderPath, dllName);
 
             // Load the library
-            libHandle = LibAccessor.LoadLibrary(dllName);
+            libHandle = LoadKeyLibrary(dllName);
 
             if (libHandle == 0)
             {
@@ -161,7 +169,7 @@ namespace BribeBex.LibAccess
                 dllName = System.Environment.Is64BitProcess ? "KeyManager64.dll" : "KeyManager32.dll";
                 // A bare file name lets Windows apply its normal DLL search order, which includes
                 // the PATH variable.
-                libHandle = LibAccessor.LoadLibrary(dllName);
+                libHandle = LoadKeyLibrary(dllName);
             }
 
             // Read straight after the LoadLibrary calls so no other API call overwrites the error.
@@ -185,6 +193,58 @@ namespace BribeBex.LibAccess
         }
 
         /// <summary>
+        /// LoadLibrary on Windows. Elsewhere the managed key library is loaded from the given path,
+        /// or found by name as PathFindOnPath would find it; the handle is then 1.
+        /// </summary>
+        private int LoadKeyLibrary(string libFileName)
+        {
+            if (IsWindows)
+                return LibAccessor.LoadLibrary(libFileName);
+            StringBuilder path = new StringBuilder(libFileName, MaxPath);
+            if (!FindOnPath(path, new string[] { null }))
+                return 0;
+            keyLibrary = Assembly.LoadFrom(path.ToString());
+            return 1;
+        }
+
+        /// <summary>
+        /// PathFindOnPath on Windows. Elsewhere the given folders, the application's folder and
+        /// PATH are searched; on success the buffer holds the full path.
+        /// </summary>
+        private static bool FindOnPath(StringBuilder file, string[] otherDirs)
+        {
+            if (IsWindows)
+                return LibAccessor.PathFindOnPath(file, otherDirs);
+            string[] pathDirs = (Environment.GetEnvironmentVariable("PATH") ?? string.Empty).Split(Path.PathSeparator);
+            foreach (string dir in otherDirs.Concat(new[] { AppDomain.CurrentDomain.BaseDirectory }).Concat(pathDirs))
+            {
+                string candidate = string.IsNullOrEmpty(dir) ? null : Path.Combine(dir, file.ToString());
+                if (candidate != null && File.Exists(candidate))
+                {
+                    file.Clear().Append(Path.GetFullPath(candidate));
+                    return true;
+                }
+            }
+            return false;
+        }
+
+        /// <summary>
+        /// The export as a delegate of the given type, or null when the key library lacks it.
+        /// </summary>
+        private Delegate GetFunction(string functionName, Type delegateType)
+        {
+            if (keyLibrary != null)
+            {
+                MethodInfo method = keyLibrary.GetExportedTypes()
+                    .Select(t => t.GetMethod(functionName, BindingFlags.Public | BindingFlags.Static))
+                    .FirstOrDefault(m => m != null);
+                return method == null ? null : Delegate.CreateDelegate(delegateType, method);
+            }
+            IntPtr pFunction = LibAccessor.GetProcAddress(libHandle, functionName);
+            return pFunction == IntPtr.Zero ? null : Marshal.GetDelegateForFunctionPointer(pFunction, delegateType);
+        }
+
+        /// <summary>
         /// Free the library
         /// </summary>
         /// <returns>Whether release the library successfully</returns>
@@ -196,7 +256,7 @@ namespace BribeBex.LibAccess
             // release, does not free the library twice.
             if (libHandle != 0)
             {
-                retValue = LibAccessor.FreeLibrary(libHandle);
+                retValue = keyLibrary != null || LibAccessor.FreeLibrary(libHandle);
                 libHandle = 0;
             }
 
@@ -211,14 +271,14 @@ namespace BribeBex.LibAccess
         {
             // Looked up on every call rather than cached. A missing export shows up as an
             // exception here, not at load time.
-            IntPtr pFunction = LibAccessor.GetProcAddress(libHandle, functionGetKey);
+            Delegate function = GetFunction(functionGetKey, typeof(GetKey));
 
             // If can't find the function, throw an exception
-            if (pFunction == IntPtr.Zero)
+            if (function == null)
                 throw new Exception(String.Format("Can't find function \"{0}\" in library \"{1}\"", functionGetKey, dllName));
 
             // Invoke the function
-            GetKey getKey = (GetKey)Marshal.GetDelegateForFunctionPointer(pFunction, typeof(GetKey));
+            GetKey getKey = (GetKey)function;
             string keyValue = string.Empty;
             // The key comes back as a BSTR. The marshaler converts it into a managed string and
             // frees the native copy.
@@ -229,14 +289,14 @@ namespace BribeBex.LibAccess
 
         private Stream DoEncryptStream(Stream stream)
         {
-            IntPtr pFunction = LibAccessor.GetProcAddress(libHandle, functionEncryptStream);
+            Delegate function = GetFunction(functionEncryptStream, typeof(EncryptStream));
 
             // If can't find the function, throw an exception
-            if (pFunction == IntPtr.Zero)
+            if (function == null)
                 throw new Exception(String.Format("Can't find function \"{0}\" in library \"{1}\"", functionEncryptStream, dllName));
 
             // Invoke the function
-            EncryptStream encryptStream = (EncryptStream)Marshal.GetDelegateForFunctionPointer(pFunction, typeof(EncryptStream));
+            EncryptStream encryptStream = (EncryptStream)function;
 
             MemoryStream newStream = new MemoryStream();
             stream.CopyTo(newStream);
@@ -312,14 +372,14 @@ namespace BribeBex.LibAccess
 
         private Stream DoDecryptStream(Stream stream)
         {
-            IntPtr pFunction = LibAccessor.GetProcAddress(libHandle, functionDecryptStream);
+            Delegate function = GetFunction(functionDecryptStream, typeof(DecryptStream));
 
             // If can't find the function, throw an exception
-            if (pFunction == IntPtr.Zero)
+            if (function == null)
                 throw new Exception(String.Format("Can't find function \"{0}\" in library \"{1}\"", functionDecryptStream, dllName));
 
             // Invoke the function
-            DecryptStream decryptStream = (DecryptStream)Marshal.GetDelegateForFunctionPointer(pFunction, typeof(DecryptStream));
+            DecryptStream decryptStream = (DecryptStream)function;
 
             MemoryStream newStream = new MemoryStream();
             stream.CopyTo(newStream);
@@ -349,7 +409,7 @@ namespace BribeBex.LibAccess
             // Searches the executable's folder and both Common Files locations, whatever the
             // process bitness, before the system path. The array must end with null. On success
             // the buffer holds the full path, which must fit in MaxPath characters.
-            bool retValue = LibAccessor.PathFindOnPath(sbDLLName, new string[] { inDllFilePath, inDllFolderPath, inDllFolderPathX86, null });
+            bool retValue = FindOnPath(sbDLLName, new string[] { inDllFilePath, inDllFolderPath, inDllFolderPathX86, null });
             if (!retValue)
             {
                 throw new Exception(String.Format("Can't find library dll: {0}", dllName));
