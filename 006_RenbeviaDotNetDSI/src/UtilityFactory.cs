@@ -1,5 +1,5 @@
 using Renbevia.DotNetDSI.DataEngine;
-using Renbevia.DotNetDSI.LogUtilities;
+using static Renbevia.DotNetDSI.LogUtilities;
 
 namespace Renbevia.DotNetDSI
 {

@@ -24,7 +24,7 @@ namespace Renbevia.DotNetDSIExt
             get
             {
                 // Fixed, because every subclass is a row-producing result set.
-                return ResultType.RESULTTYPE_RESULTSET;
+                return ResultType.ResultSet;
             }
         }
         #endregion IResult Methods

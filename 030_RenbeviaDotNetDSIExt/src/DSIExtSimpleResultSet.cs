@@ -106,7 +106,7 @@ namespace Renbevia.DotNetDSIExt
             LogUtilities.LogFunctionEntrance(Log, cursorType);
 
             // Only forward-only cursors are accepted, which matches Move only stepping forward.
-            if (cursorType != CursorType.CURSORTYPE_FORWARD_ONLY)
+            if (cursorType != CursorType.ForwardOnly)
             {
                 // The cursor type's name is passed in to fill the message text.
                 throw ExceptionBuilder.CreateException(

@@ -251,12 +251,12 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             if (isDayOrHourSpecified && 59 < minute)
             {
-                throw ExceptionBuilder.CreateException(Resources.INVALID_DAYSECOND_HOUR_INTERVAL_VALUE);
+                throw ExceptionBuilder.CreateException(Resources.INVALID_DAYSECOND_MINUTE_INTERVAL_VALUE);
             }
             // Seconds alone are unbounded: (0, 0, 0, 90) passes, (0, 0, 1, 60) throws.
             if (isDayOrHourOrMinuteSpecified && 59 < second)
             {
-                throw ExceptionBuilder.CreateException(Resources.INVALID_DAYSECOND_HOUR_INTERVAL_VALUE);
+                throw ExceptionBuilder.CreateException(Resources.INVALID_DAYSECOND_SECOND_INTERVAL_VALUE);
             }
         }
 

@@ -1,6 +1,5 @@
 using System;
 using Renbevia.DotNetDSI.DataEngine;
-using Renbevia.DotNetDSI.Diagnostics;
 using Renbevia.DotNetDSI.Properties;
 using System.Globalization;
 using System.Data.SqlTypes;
@@ -23,7 +22,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -35,7 +34,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             // Convert.ToUInt64 throws OverflowException for values that are negative after
             // truncation. Values from -1 to 0, exclusive, truncate to zero and succeed with a
             // warning.
-            object returnValue = Convert.ToUInt64(truncated);
+            object returnValue = System.Convert.ToUInt64(truncated);
             if (value != truncated)
             {
                 ExceptionBuilder.PostWarning(warningListener, WarningCode.FRACTIONAL_TRUNC, Resources.FRACTIONAL_TRUNC, source, returnValue.GetType().ToString());
@@ -50,7 +49,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             try
             {
-                object returnValue = Convert.ToInt64(truncated);
+                object returnValue = System.Convert.ToInt64(truncated);
                 if (sourceValue != truncated)
                 {
                     ExceptionBuilder.PostWarning(warningListener, WarningCode.FRACTIONAL_TRUNC, Resources.FRACTIONAL_TRUNC, source, returnValue.GetType().ToString());
@@ -70,7 +69,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             try
             {
-                object returnValue = Convert.ToUInt64(truncated);
+                object returnValue = System.Convert.ToUInt64(truncated);
                 if (sourceValue != truncated)
                 {
                     ExceptionBuilder.PostWarning(warningListener, WarningCode.FRACTIONAL_TRUNC, Resources.FRACTIONAL_TRUNC, source, returnValue.GetType().ToString());
@@ -92,7 +91,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToInt64 on a float rounds the value. That is harmless here only because
                 // the value has already been truncated.
-                object returnValue = Convert.ToInt64(truncated);
+                object returnValue = System.Convert.ToInt64(truncated);
                 if (sourceValue != truncated)
                 {
                     ExceptionBuilder.PostWarning(warningListener, WarningCode.FRACTIONAL_TRUNC, Resources.FRACTIONAL_TRUNC, source, returnValue.GetType().ToString());
@@ -112,7 +111,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             try
             {
-                object returnValue = Convert.ToUInt64(truncated);
+                object returnValue = System.Convert.ToUInt64(truncated);
                 if (sourceValue != truncated)
                 {
                     ExceptionBuilder.PostWarning(warningListener, WarningCode.FRACTIONAL_TRUNC, Resources.FRACTIONAL_TRUNC, source, returnValue.GetType().ToString());
@@ -165,7 +164,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 					// A difference after the round trip through long means fractional digits were
 					// dropped, for example "12.7" becomes 12. PostWarningOrError decides whether
 					// that is a warning or a right-truncation error.
-					if (Convert.ToDouble(returnValueAsLong) != returnValue) //conversion got truncated
+					if (System.Convert.ToDouble(returnValueAsLong) != returnValue) //conversion got truncated
 					{
 						PostWarningOrError(WarningCode.FRACTIONAL_TRUNC, ErrorCode.DIAG_STR_RIGHT_TRUNC_ERR,
 							sourceMetadata, targetMetadata, warningListener, Resources.FRACTIONAL_TRUNC, source, Resources.TYPE_INT64);
@@ -198,7 +197,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 				{
 					ulong returnValueAsULong = 0;
 					returnValueAsULong = (ulong)returnValue;
-					if (Convert.ToDouble(returnValueAsULong) != returnValue) //conversion got truncated
+					if (System.Convert.ToDouble(returnValueAsULong) != returnValue) //conversion got truncated
 					{
 						// The range and special-value tests sit inside the truncation branch.
 						// Negative values, NaN, infinities and values too large for ulong rethrow
@@ -220,23 +219,23 @@ namespace Renbevia.DotNetDSI.DataEngine
 
         private static object ToSInt64<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
-            return Convert.ToInt64((SourceT)source);
+            return System.Convert.ToInt64((SourceT)source);
         }
 
         private static object ToUInt64<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
-            return Convert.ToUInt64((SourceT)source);
+            return System.Convert.ToUInt64((SourceT)source);
         }
 
         private static object ToIntervalDay<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
                 // Math.Abs on long.MinValue and Convert.ToUInt32 on a magnitude above
                 // UInt32.MaxValue both throw OverflowException. The catch below reports either one
                 // as interval field overflow for the target type.
-                DSITimeSpan returnValue = new DSITimeSpan(Convert.ToUInt32(Math.Abs(sourceValue)), 0);
+                DSITimeSpan returnValue = new DSITimeSpan(System.Convert.ToUInt32(Math.Abs(sourceValue)), 0);
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -258,8 +257,8 @@ namespace Renbevia.DotNetDSI.DataEngine
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
-                DSITimeSpan returnValue = new DSITimeSpan(0, Convert.ToUInt32(Math.Abs(sourceValue)));
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
+                DSITimeSpan returnValue = new DSITimeSpan(0, System.Convert.ToUInt32(Math.Abs(sourceValue)));
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -278,8 +277,8 @@ namespace Renbevia.DotNetDSI.DataEngine
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
-                DSITimeSpan returnValue = new DSITimeSpan(0, Convert.ToUInt32(Math.Abs(sourceValue)), 0, 0);
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
+                DSITimeSpan returnValue = new DSITimeSpan(0, System.Convert.ToUInt32(Math.Abs(sourceValue)), 0, 0);
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -298,8 +297,8 @@ namespace Renbevia.DotNetDSI.DataEngine
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
-                DSITimeSpan returnValue = new DSITimeSpan(0, 0, Convert.ToUInt32(Math.Abs(sourceValue)), 0);
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
+                DSITimeSpan returnValue = new DSITimeSpan(0, 0, System.Convert.ToUInt32(Math.Abs(sourceValue)), 0);
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -318,8 +317,8 @@ namespace Renbevia.DotNetDSI.DataEngine
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
-                DSIMonthSpan returnValue = new DSIMonthSpan(0, Convert.ToUInt32(Math.Abs(sourceValue)));
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
+                DSIMonthSpan returnValue = new DSIMonthSpan(0, System.Convert.ToUInt32(Math.Abs(sourceValue)));
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -338,8 +337,8 @@ namespace Renbevia.DotNetDSI.DataEngine
         {
             try
             {
-                long sourceValue = Convert.ToInt64((SourceT)source);
-                DSIMonthSpan returnValue = new DSIMonthSpan(Convert.ToUInt32(Math.Abs(sourceValue)), 0);
+                long sourceValue = System.Convert.ToInt64((SourceT)source);
+                DSIMonthSpan returnValue = new DSIMonthSpan(System.Convert.ToUInt32(Math.Abs(sourceValue)), 0);
                 if (sourceValue < 0)
                 {
                     returnValue.IsNegative = true;
@@ -382,7 +381,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -407,8 +406,8 @@ namespace Renbevia.DotNetDSI.DataEngine
                 decimal scaledDecimal = (value - truncated) * (decimal)System.Math.Pow(10, targetMetadata.Precision);
                 decimal fraction = decimal.Truncate(scaledDecimal);
 
-                returnValue.Second = Convert.ToUInt32(truncated);
-                returnValue.Fraction = Convert.ToUInt32(fraction);
+                returnValue.Second = System.Convert.ToUInt32(truncated);
+                returnValue.Fraction = System.Convert.ToUInt32(fraction);
 
                 // The leading-field check runs before the truncation warning. An overflowing value
                 // therefore raises only the interval overflow error and posts no warning.
@@ -439,7 +438,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -449,7 +448,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal truncated = decimal.Truncate(value);
             try
             {
-                DSITimeSpan returnValue = new DSITimeSpan(0, Convert.ToUInt32(Math.Abs(truncated)), 0, 0);
+                DSITimeSpan returnValue = new DSITimeSpan(0, System.Convert.ToUInt32(Math.Abs(truncated)), 0, 0);
                 if (truncated < 0)
                 {
                     returnValue.IsNegative = true;
@@ -480,7 +479,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -490,7 +489,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal truncated = decimal.Truncate(value);
             try
             {
-                DSITimeSpan returnValue = new DSITimeSpan(Convert.ToUInt32(Math.Abs(truncated)), 0, 0, 0);
+                DSITimeSpan returnValue = new DSITimeSpan(System.Convert.ToUInt32(Math.Abs(truncated)), 0, 0, 0);
                 if (truncated < 0)
                 {
                     returnValue.IsNegative = true;
@@ -521,7 +520,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -539,7 +538,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             try
             {
-                DSITimeSpan returnValue = new DSITimeSpan(Convert.ToUInt32(Math.Abs(truncated)), 0);
+                DSITimeSpan returnValue = new DSITimeSpan(System.Convert.ToUInt32(Math.Abs(truncated)), 0);
                 if (truncated < 0)
                 {
                     returnValue.IsNegative = true;
@@ -565,7 +564,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -580,7 +579,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             try
             {
-                DSIMonthSpan returnValue = new DSIMonthSpan(0, Convert.ToUInt32(Math.Abs(truncated)));
+                DSIMonthSpan returnValue = new DSIMonthSpan(0, System.Convert.ToUInt32(Math.Abs(truncated)));
                 if (truncated < 0)
                 {
                     returnValue.IsNegative = true;
@@ -606,7 +605,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             decimal value;
             if (source is string)
             {
-                value = Convert.ToDecimal((string)source);
+                value = System.Convert.ToDecimal((string)source);
             }
             else
             {
@@ -621,7 +620,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             try
             {
-                DSIMonthSpan returnValue = new DSIMonthSpan(Convert.ToUInt32(Math.Abs(truncated)), 0);
+                DSIMonthSpan returnValue = new DSIMonthSpan(System.Convert.ToUInt32(Math.Abs(truncated)), 0);
                 if (truncated < 0)
                 {
                     returnValue.IsNegative = true;
@@ -667,7 +666,7 @@ namespace Renbevia.DotNetDSI.DataEngine
 
         private static object ToSingle<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
-            return Convert.ToSingle((SourceT)source);
+            return System.Convert.ToSingle((SourceT)source);
         }
 
         private static object DecimalToDouble(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener)
@@ -678,7 +677,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             else if (source is string)
             {
-                return Convert.ToDouble((string)source);
+                return System.Convert.ToDouble((string)source);
             }
             else
             {
@@ -716,18 +715,18 @@ namespace Renbevia.DotNetDSI.DataEngine
 
         private static object ToDouble<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
-            return Convert.ToDouble((SourceT)source);
+            return System.Convert.ToDouble((SourceT)source);
         }
 
         private static object ToDecimal<SourceT>(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener) where SourceT : IConvertible
         {
-            return Convert.ToDecimal((SourceT)source);
+            return System.Convert.ToDecimal((SourceT)source);
         }
 
         private static object ToDecimalSingle(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener)
         {
             float sourceValue = (float)source;
-            decimal returnValue = Convert.ToDecimal(sourceValue);
+            decimal returnValue = System.Convert.ToDecimal(sourceValue);
             bool truncated = false;
 
             // The scale check reads the decimal that Convert.ToDecimal produced from the float,
@@ -761,7 +760,7 @@ namespace Renbevia.DotNetDSI.DataEngine
         private static object ToDecimalDouble(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener)
         {
             double sourceValue = (double)source;
-            decimal returnValue = Convert.ToDecimal(sourceValue);
+            decimal returnValue = System.Convert.ToDecimal(sourceValue);
             bool truncated = false;
 
             if ((long)(decimal.GetBits(returnValue)[3] >> 16 & 0x1f) > targetMetadata.Scale)
@@ -797,7 +796,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
             else if (source is string)
             {
-                return DecimalToDecimalHelper(Convert.ToDecimal((string)source), sourceMetadata, targetMetadata, warningListener);
+                return DecimalToDecimalHelper(System.Convert.ToDecimal((string)source), sourceMetadata, targetMetadata, warningListener);
             }
             else
             {

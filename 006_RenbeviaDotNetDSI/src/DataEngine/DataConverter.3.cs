@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data.SqlTypes;
 using System.Globalization;
 using System.Text;
-using Renbevia.DotNetDSI.LogEngine;
 
 namespace Renbevia.DotNetDSI.DataEngine
 {

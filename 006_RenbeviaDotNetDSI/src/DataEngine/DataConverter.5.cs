@@ -1,8 +1,7 @@
 using System;
 using System.Text;
 using System.Globalization;
-using Renbevia.DotNetDSI.Diagnostics;
-using Renbevia.DotNetDSI.Utilities;
+using static Renbevia.DotNetDSI.Utilities;
 using Renbevia.DotNetDSI.Properties;
 
 
@@ -298,7 +297,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 }
 
                 int resultValue;
-                if (fractionalTruncateStr.Length > 0 && !int.TryParse(fractionalTruncateStr, out resultValue))
+                if (fractionalTruncateStr.Length > 0 && (!int.TryParse(fractionalTruncateStr, out resultValue) || 0 != resultValue))
                 {
                     PostWarningOrError(WarningCode.FRACTIONAL_TRUNC,
                             ErrorCode.DIAG_INTERVAL_OVERFLOW,
@@ -460,7 +459,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 }
 
                 int resultValue;
-                if (fractionalTruncateStr.Length > 0 && !int.TryParse(fractionalTruncateStr, out resultValue))
+                if (fractionalTruncateStr.Length > 0 && (!int.TryParse(fractionalTruncateStr, out resultValue) || 0 != resultValue))
                 {
                     PostWarningOrError(WarningCode.FRACTIONAL_TRUNC,
                             ErrorCode.DIAG_INTERVAL_OVERFLOW,
@@ -569,7 +568,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 }
 
                 int resultValue;
-                if (fractionalTruncateStr.Length > 0 && !int.TryParse(fractionalTruncateStr, out resultValue))
+                if (fractionalTruncateStr.Length > 0 && (!int.TryParse(fractionalTruncateStr, out resultValue) || 0 != resultValue))
                 {
                     PostWarningOrError(WarningCode.FRACTIONAL_TRUNC,
                             ErrorCode.DIAG_INTERVAL_OVERFLOW,
@@ -661,7 +660,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 }
 
                 int resultValue;
-                if (fractionalTruncateStr.Length > 0 && !int.TryParse(fractionalTruncateStr, out resultValue))
+                if (fractionalTruncateStr.Length > 0 && (!int.TryParse(fractionalTruncateStr, out resultValue) || 0 != resultValue))
                 {
                     PostWarningOrError(WarningCode.FRACTIONAL_TRUNC,
                             ErrorCode.DIAG_INTERVAL_OVERFLOW,

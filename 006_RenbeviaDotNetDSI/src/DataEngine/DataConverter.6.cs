@@ -1,7 +1,6 @@
 using System;
 using System.Linq;
 using System.Text;
-using Renbevia.DotNetDSI.Reader;
 
 namespace Renbevia.DotNetDSI.DataEngine
 {
@@ -56,11 +55,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             // turns a negative span of 5 years into -5.
             if (span.IsNegative)
             {
-                return Convert.ToDecimal(-span.Year);
+                return System.Convert.ToDecimal(-span.Year);
             }
             else
             {
-                return Convert.ToDecimal(span.Year);
+                return System.Convert.ToDecimal(span.Year);
             }
         }
 
@@ -71,11 +70,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToSByte throws OverflowException when the signed year falls outside
                 // -128..127.
-                return Convert.ToSByte(-span.Year);
+                return System.Convert.ToSByte(-span.Year);
             }
             else
             {
-                return Convert.ToSByte(span.Year);
+                return System.Convert.ToSByte(span.Year);
             }
         }
 
@@ -86,11 +85,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToByte throws OverflowException for any value outside 0..255, and that
                 // includes every negative interval other than zero.
-                return Convert.ToByte(-span.Year);
+                return System.Convert.ToByte(-span.Year);
             }
             else
             {
-                return Convert.ToByte(span.Year);
+                return System.Convert.ToByte(span.Year);
             }
         }
 
@@ -99,11 +98,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt16(-span.Year);
+                return System.Convert.ToInt16(-span.Year);
             }
             else
             {
-                return Convert.ToInt16(span.Year);
+                return System.Convert.ToInt16(span.Year);
             }
         }
 
@@ -114,11 +113,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToUInt16 throws OverflowException when the value is below zero, so a
                 // negative year interval cannot be converted to this type.
-                return Convert.ToUInt16(-span.Year);
+                return System.Convert.ToUInt16(-span.Year);
             }
             else
             {
-                return Convert.ToUInt16(span.Year);
+                return System.Convert.ToUInt16(span.Year);
             }
         }
 
@@ -127,11 +126,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt32(-span.Year);
+                return System.Convert.ToInt32(-span.Year);
             }
             else
             {
-                return Convert.ToInt32(span.Year);
+                return System.Convert.ToInt32(span.Year);
             }
         }
 
@@ -141,11 +140,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt32 throws OverflowException when the value is below zero.
-                return Convert.ToUInt32(-span.Year);
+                return System.Convert.ToUInt32(-span.Year);
             }
             else
             {
-                return Convert.ToUInt32(span.Year);
+                return System.Convert.ToUInt32(span.Year);
             }
         }
 
@@ -154,11 +153,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt64(-span.Year);
+                return System.Convert.ToInt64(-span.Year);
             }
             else
             {
-                return Convert.ToInt64(span.Year);
+                return System.Convert.ToInt64(span.Year);
             }
         }
 
@@ -168,11 +167,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt64 throws OverflowException when the value is below zero.
-                return Convert.ToUInt64(-span.Year);
+                return System.Convert.ToUInt64(-span.Year);
             }
             else
             {
-                return Convert.ToUInt64(span.Year);
+                return System.Convert.ToUInt64(span.Year);
             }
         }
 
@@ -279,11 +278,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // The month magnitude gets its sign from IsNegative. For example, a negative 14
                 // months becomes -14.
-                return Convert.ToDecimal(-span.Month);
+                return System.Convert.ToDecimal(-span.Month);
             }
             else
             {
-                return Convert.ToDecimal(span.Month);
+                return System.Convert.ToDecimal(span.Month);
             }
         }
 
@@ -292,11 +291,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToSByte(-span.Month);
+                return System.Convert.ToSByte(-span.Month);
             }
             else
             {
-                return Convert.ToSByte(span.Month);
+                return System.Convert.ToSByte(span.Month);
             }
         }
 
@@ -307,11 +306,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToByte throws OverflowException for negative values or for values above
                 // 255.
-                return Convert.ToByte(-span.Month);
+                return System.Convert.ToByte(-span.Month);
             }
             else
             {
-                return Convert.ToByte(span.Month);
+                return System.Convert.ToByte(span.Month);
             }
         }
 
@@ -320,11 +319,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt16(-span.Month);
+                return System.Convert.ToInt16(-span.Month);
             }
             else
             {
-                return Convert.ToInt16(span.Month);
+                return System.Convert.ToInt16(span.Month);
             }
         }
 
@@ -334,11 +333,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt16 throws OverflowException when the value is below zero.
-                return Convert.ToUInt16(-span.Month);
+                return System.Convert.ToUInt16(-span.Month);
             }
             else
             {
-                return Convert.ToUInt16(span.Month);
+                return System.Convert.ToUInt16(span.Month);
             }
         }
 
@@ -347,11 +346,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt32(-span.Month);
+                return System.Convert.ToInt32(-span.Month);
             }
             else
             {
-                return Convert.ToInt32(span.Month);
+                return System.Convert.ToInt32(span.Month);
             }
         }
 
@@ -361,11 +360,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt32 throws OverflowException when the value is below zero.
-                return Convert.ToUInt32(-span.Month);
+                return System.Convert.ToUInt32(-span.Month);
             }
             else
             {
-                return Convert.ToUInt32(span.Month);
+                return System.Convert.ToUInt32(span.Month);
             }
         }
 
@@ -374,11 +373,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt64(-span.Month);
+                return System.Convert.ToInt64(-span.Month);
             }
             else
             {
-                return Convert.ToInt64(span.Month);
+                return System.Convert.ToInt64(span.Month);
             }
         }
 
@@ -388,11 +387,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt64 throws OverflowException when the value is below zero.
-                return Convert.ToUInt64(-span.Month);
+                return System.Convert.ToUInt64(-span.Month);
             }
             else
             {
-                return Convert.ToUInt64(span.Month);
+                return System.Convert.ToUInt64(span.Month);
             }
         }
 
@@ -448,11 +447,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // The day magnitude gets its sign from IsNegative.
-                return Convert.ToDecimal(-span.Day);
+                return System.Convert.ToDecimal(-span.Day);
             }
             else
             {
-                return Convert.ToDecimal(span.Day);
+                return System.Convert.ToDecimal(span.Day);
             }
         }
 
@@ -462,11 +461,11 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             if (span.IsNegative)
             {
-                return Convert.ToSByte(-span.Day);
+                return System.Convert.ToSByte(-span.Day);
             }
             else
             {
-                return Convert.ToSByte(span.Day);
+                return System.Convert.ToSByte(span.Day);
             }
         }
 
@@ -478,11 +477,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToByte throws OverflowException for negative values or for values above
                 // 255.
-                return Convert.ToByte(-span.Day);
+                return System.Convert.ToByte(-span.Day);
             }
             else
             {
-                return Convert.ToByte(span.Day);
+                return System.Convert.ToByte(span.Day);
             }
         }
 
@@ -491,11 +490,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSITimeSpan span = (DSITimeSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt16(-span.Day);
+                return System.Convert.ToInt16(-span.Day);
             }
             else
             {
-                return Convert.ToInt16(span.Day);
+                return System.Convert.ToInt16(span.Day);
             }
         }
 
@@ -505,11 +504,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt16 throws OverflowException when the value is below zero.
-                return Convert.ToUInt16(-span.Day);
+                return System.Convert.ToUInt16(-span.Day);
             }
             else
             {
-                return Convert.ToUInt16(span.Day);
+                return System.Convert.ToUInt16(span.Day);
             }
         }
 
@@ -518,11 +517,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSITimeSpan span = (DSITimeSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt32(-span.Day);
+                return System.Convert.ToInt32(-span.Day);
             }
             else
             {
-                return Convert.ToInt32(span.Day);
+                return System.Convert.ToInt32(span.Day);
             }
         }
 
@@ -532,11 +531,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt32 throws OverflowException when the value is below zero.
-                return Convert.ToUInt32(-span.Day);
+                return System.Convert.ToUInt32(-span.Day);
             }
             else
             {
-                return Convert.ToUInt32(span.Day);
+                return System.Convert.ToUInt32(span.Day);
             }
         }
 
@@ -545,11 +544,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSITimeSpan span = (DSITimeSpan)source;
             if (span.IsNegative)
             {
-                return Convert.ToInt64(-span.Day);
+                return System.Convert.ToInt64(-span.Day);
             }
             else
             {
-                return Convert.ToInt64(span.Day);
+                return System.Convert.ToInt64(span.Day);
             }
         }
 
@@ -559,11 +558,11 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (span.IsNegative)
             {
                 // Convert.ToUInt64 throws OverflowException when the value is below zero.
-                return Convert.ToUInt64(-span.Day);
+                return System.Convert.ToUInt64(-span.Day);
             }
             else
             {
-                return Convert.ToUInt64(span.Day);
+                return System.Convert.ToUInt64(span.Day);
             }
         }
 

@@ -105,9 +105,9 @@ namespace Renbevia.DotNetDSI.DataEngine
                 // The sign lives only in IsNegative, so it is applied here by negating the hour
                 // count. Widening to Int64 first keeps the negation in a signed 64-bit value, and
                 // Decimal holds any Int64, so this branch cannot overflow.
-                return Convert.ToDecimal(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToDecimal(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToDecimal(sourceInterval.Hour);
+            return System.Convert.ToDecimal(sourceInterval.Hour);
         }
 
         private static object HourIntervalToSInt8(
@@ -122,9 +122,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToSByte throws OverflowException outside -128..127, so minus 128 hours
                 // converts but plus 128 hours throws.
-                return Convert.ToSByte(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToSByte(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToSByte(sourceInterval.Hour);
+            return System.Convert.ToSByte(sourceInterval.Hour);
         }
 
         private static object HourIntervalToUInt8(
@@ -139,9 +139,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // For an unsigned target, any non-zero negative count makes Convert.ToByte throw
                 // OverflowException. A negative zero still converts to 0.
-                return Convert.ToByte(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToByte(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToByte(sourceInterval.Hour);
+            return System.Convert.ToByte(sourceInterval.Hour);
         }
 
         private static object HourIntervalToSInt16(
@@ -156,9 +156,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToInt16 throws OverflowException outside -32768..32767, whichever branch
                 // is taken.
-                return Convert.ToInt16(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToInt16(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToInt16(sourceInterval.Hour);
+            return System.Convert.ToInt16(sourceInterval.Hour);
         }
 
         private static object HourIntervalToUInt16(
@@ -173,9 +173,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToUInt16 throws OverflowException for any non-zero negative count, as
                 // well as for counts above 65535.
-                return Convert.ToUInt16(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToUInt16(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToUInt16(sourceInterval.Hour);
+            return System.Convert.ToUInt16(sourceInterval.Hour);
         }
 
         private static object HourIntervalToSInt32(
@@ -190,9 +190,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToInt32 throws OverflowException when the signed count leaves the Int32
                 // range.
-                return Convert.ToInt32(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToInt32(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToInt32(sourceInterval.Hour);
+            return System.Convert.ToInt32(sourceInterval.Hour);
         }
 
         private static object HourIntervalToUInt32(
@@ -206,9 +206,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             if(sourceInterval.IsNegative)
             {
                 // Convert.ToUInt32 throws OverflowException for any non-zero negative count.
-                return Convert.ToUInt32(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToUInt32(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToUInt32(sourceInterval.Hour);
+            return System.Convert.ToUInt32(sourceInterval.Hour);
         }
 
         private static object HourIntervalToSInt64(
@@ -223,9 +223,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // The negated value is already an Int64, so Convert adds no range check on this
                 // branch.
-                return Convert.ToInt64(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToInt64(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToInt64(sourceInterval.Hour);
+            return System.Convert.ToInt64(sourceInterval.Hour);
         }
 
         private static object HourIntervalToUInt64(
@@ -240,9 +240,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToUInt64 throws OverflowException for any non-zero negative count. Only
                 // minus zero passes this branch.
-                return Convert.ToUInt64(-(Int64)sourceInterval.Hour);
+                return System.Convert.ToUInt64(-(Int64)sourceInterval.Hour);
             }
-            return Convert.ToUInt64(sourceInterval.Hour);
+            return System.Convert.ToUInt64(sourceInterval.Hour);
         }
 
         private static object HourIntervalToDayInterval(
@@ -716,9 +716,9 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             if(sourceInterval.IsNegative)
             {
-                return Convert.ToDecimal(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToDecimal(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToDecimal(sourceInterval.Minute);
+            return System.Convert.ToDecimal(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToSInt8(
@@ -732,9 +732,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             if(sourceInterval.IsNegative)
             {
                 // Minus 128 minutes fits an SByte, but plus 128 minutes throws.
-                return Convert.ToSByte(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToSByte(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToSByte(sourceInterval.Minute);
+            return System.Convert.ToSByte(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToUInt8(
@@ -748,9 +748,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             if(sourceInterval.IsNegative)
             {
                 // Any non-zero negative minute count throws here, because a byte has no sign.
-                return Convert.ToByte(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToByte(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToByte(sourceInterval.Minute);
+            return System.Convert.ToByte(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToSInt16(
@@ -763,9 +763,9 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             if(sourceInterval.IsNegative)
             {
-                return Convert.ToInt16(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToInt16(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToInt16(sourceInterval.Minute);
+            return System.Convert.ToInt16(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToUInt16(
@@ -780,9 +780,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Any non-zero negative minute count throws OverflowException for this unsigned
                 // target.
-                return Convert.ToUInt16(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToUInt16(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToUInt16(sourceInterval.Minute);
+            return System.Convert.ToUInt16(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToSInt32(
@@ -795,9 +795,9 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             if(sourceInterval.IsNegative)
             {
-                return Convert.ToInt32(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToInt32(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToInt32(sourceInterval.Minute);
+            return System.Convert.ToInt32(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToUInt32(
@@ -812,9 +812,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Any non-zero negative minute count throws OverflowException for this unsigned
                 // target.
-                return Convert.ToUInt32(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToUInt32(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToUInt32(sourceInterval.Minute);
+            return System.Convert.ToUInt32(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToSInt64(
@@ -827,9 +827,9 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             if(sourceInterval.IsNegative)
             {
-                return Convert.ToInt64(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToInt64(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToInt64(sourceInterval.Minute);
+            return System.Convert.ToInt64(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToUInt64(
@@ -844,9 +844,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Any non-zero negative minute count throws OverflowException for this unsigned
                 // target.
-                return Convert.ToUInt64(-(Int64)sourceInterval.Minute);
+                return System.Convert.ToUInt64(-(Int64)sourceInterval.Minute);
             }
-            return Convert.ToUInt64(sourceInterval.Minute);
+            return System.Convert.ToUInt64(sourceInterval.Minute);
         }
 
         private static object MinuteIntervalToDayInterval(

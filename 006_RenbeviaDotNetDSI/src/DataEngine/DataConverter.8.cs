@@ -87,8 +87,8 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSITimeSpan interval = (DSITimeSpan)source;
             // Fraction is stored as an integer count at the source precision, so it must be scaled
             // down to a decimal part.
-            decimal wholeSeconds = Convert.ToDecimal(interval.Second);
-            decimal fractionOfSeconds = Convert.ToDecimal(interval.Fraction);
+            decimal wholeSeconds = System.Convert.ToDecimal(interval.Second);
+            decimal fractionOfSeconds = System.Convert.ToDecimal(interval.Fraction);
 
             if (fractionOfSeconds != 0)
             {
@@ -133,9 +133,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Convert.ToSByte throws OverflowException when the seconds fall outside -128 to
                 // 127.
-                return Convert.ToSByte(-interval.Second);
+                return System.Convert.ToSByte(-interval.Second);
             }
-            return Convert.ToSByte(interval.Second);
+            return System.Convert.ToSByte(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a unsigned 8-bit integer;
@@ -178,7 +178,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             }
 
             // Convert.ToByte throws OverflowException above 255.
-            return Convert.ToByte(interval.Second);
+            return System.Convert.ToByte(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a 16-bit signed integer;
@@ -202,9 +202,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (interval.IsNegative)
             {
                 // Convert.ToInt16 throws OverflowException outside the 16-bit signed range.
-                return Convert.ToInt16(-interval.Second);
+                return System.Convert.ToInt16(-interval.Second);
             }
-            return Convert.ToInt16(interval.Second);
+            return System.Convert.ToInt16(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a unsigned 16-bit integer;
@@ -243,7 +243,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 );
             }
 
-            return Convert.ToUInt16(interval.Second);
+            return System.Convert.ToUInt16(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a 32-bit signed integer;
@@ -267,9 +267,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (interval.IsNegative)
             {
                 // Convert.ToInt32 throws OverflowException outside the 32-bit signed range.
-                return Convert.ToInt32(-interval.Second);
+                return System.Convert.ToInt32(-interval.Second);
             }
-            return Convert.ToInt32(interval.Second);
+            return System.Convert.ToInt32(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a unsigned 32-bit integer;
@@ -308,7 +308,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 );
             }
 
-            return Convert.ToUInt32(interval.Second);
+            return System.Convert.ToUInt32(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a 64-bit signed integer;
@@ -333,9 +333,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // Here the value is widened to 64 bits before negating, unlike the narrower signed
                 // conversions, which negate first.
-                return -Convert.ToInt64(interval.Second);
+                return -System.Convert.ToInt64(interval.Second);
             }
-            return Convert.ToInt64(interval.Second);
+            return System.Convert.ToInt64(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a unsigned 64-bit integer;
@@ -374,7 +374,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 );
             }
 
-            return Convert.ToUInt64(interval.Second);
+            return System.Convert.ToUInt64(interval.Second);
         }
 
         //This function converts a SQL_TYPE_INTERVAL_SECOND type value to a SQL_TYPE_INTERVAL_DAY value;

@@ -83,9 +83,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             {
                 // A defined user type on either side with no custom delegate is an error. It is
                 // not routed to the standard table, whose TDW entries know nothing of user types.
-                if (sourceMetadata.UserDataType != TypeMetadata.DataType.UNDEFINED)
+                if (sourceMetadata.UserDataType != 0)
                     throw ExceptionBuilder.CreateException(string.Format(Resources.INVALID_CONVERSION_FROM_CUSTOM_TYPE, sourceMetadata.UserDataType));
-                if (targetMetadata.UserDataType != TypeMetadata.DataType.UNDEFINED)
+                if (targetMetadata.UserDataType != 0)
                     throw ExceptionBuilder.CreateException(string.Format(Resources.INVALID_CONVERSION_TO_CUSTOM_TYPE, targetMetadata.UserDataType));
 
                 // The lookup happens before the null check, so an unsupported pair throws even
@@ -115,7 +115,7 @@ namespace Renbevia.DotNetDSI.DataEngine
             if (conversion == null)
             {
                 // Standard Query Error 07006 - Restricted Data Type Attribute
-                if ((sourceMetadata.Source == TypeMetadata.SourceType.Driver) && (TypeMetadata.SourceType.Application == targetMetadata.Source) && (SqlType.Type_Timestamp == targetMetadata.Type))
+                if ((sourceMetadata.Source == TypeMetadata.SourceType.DSII) && (TypeMetadata.SourceType.Application == targetMetadata.Source) && (SqlType.Type_Timestamp == targetMetadata.Type))
                     throw ExceptionBuilder.CreateException(string.Format(Resources.INVALID_CONVERSION, sourceMetadata.Type, SqlType.DateTime));
                 else
                     throw ExceptionBuilder.CreateException(string.Format(Resources.INVALID_CONVERSION, sourceMetadata.Type, targetMetadata.Type));
@@ -155,7 +155,7 @@ namespace Renbevia.DotNetDSI.DataEngine
         /// </summary>
         private static void PostWarningOrError(WarningCode warningCode, ErrorCode errorCode, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener, string message, params object[] args)
         {
-            if (TypeMetadata.SourceType.Application == sourceMetadata.Source && TypeMetadata.SourceType.Driver == targetMetadata.Source)
+            if (TypeMetadata.SourceType.Application == sourceMetadata.Source && TypeMetadata.SourceType.DSII == targetMetadata.Source)
             {
                 throw ExceptionBuilder.CreateException(errorCode, message, args);
             }

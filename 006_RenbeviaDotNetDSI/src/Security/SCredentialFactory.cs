@@ -1,4 +1,4 @@
-using Renbevia.DotNetDSI.LogUtilities;
+using static Renbevia.DotNetDSI.LogUtilities;
 
 namespace Renbevia.DotNetDSI.Security
 {
