@@ -72,6 +72,7 @@ namespace com.intuit.talredex.applications.adg.OIIGateway.Implementation
                 args[0] = _gatewayConfigFile;
             }
             _overrideConfigFile = args[0].ToString();
+            GatewayConfiguration.OverrideConfigFile = _overrideConfigFile;
         }
     }
 }

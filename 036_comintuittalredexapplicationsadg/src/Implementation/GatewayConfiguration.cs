@@ -39,8 +39,23 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
         private static int MaxPath = 260; // Win32 MAX_PATH
         
        
-        [DllImport("shlwapi.dll", CharSet = CharSet.Auto)]
-        private static extern bool PathFindOnPath([In, Out] StringBuilder pszFile, [In] string[] ppszOtherDirs);
+        /// <summary>
+        /// Looks for the file in each directory of the null-terminated list, in order, and on a find
+        /// puts its full path into the buffer: a managed form of shlwapi's PathFindOnPath.
+        /// </summary>
+        private static bool PathFindOnPath(StringBuilder pszFile, string[] ppszOtherDirs)
+        {
+            foreach (string directory in ppszOtherDirs.TakeWhile(d => d != null).Where(d => d.Length > 0))
+            {
+                string path = Path.Combine(directory, pszFile.ToString());
+                if (File.Exists(path))
+                {
+                    pszFile.Clear().Append(path);
+                    return true;
+                }
+            }
+            return false;
+        }
         
         static GatewayConfiguration()
         {
@@ -229,7 +244,7 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
 
 
 
-        private string GetConfigValue(Configuration configuration, string configItemSection, string configItemName)
+        private string GetConfigValue(System.Configuration.Configuration configuration, string configItemSection, string configItemName)
         {
             AppSettingsSection appSettings = configuration.GetSection(configItemSection) as AppSettingsSection;
 
@@ -253,8 +268,9 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
 
             foreach (string configfile in _configFileList)
             {
-                configFilemap.ExeConfigFilename = configfile;
-                Configuration configuration = ConfigurationManager.OpenMappedExeConfiguration(configFilemap, ConfigurationUserLevel.None);
+                // A relative path is taken from this library's directory, as GatewayFactory takes it.
+                configFilemap.ExeConfigFilename = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), configfile);
+                System.Configuration.Configuration configuration = ConfigurationManager.OpenMappedExeConfiguration(configFilemap, ConfigurationUserLevel.None);
 
                 string springObj = GetConfigValue(configuration,  "SpringConfiguration", "context");
                 if(!string.IsNullOrEmpty(springObj))

@@ -17,9 +17,9 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
 
         public bool IsAuthenticated(AuthenticationModeType authModeType)
         {
-            // App-secret and no-token modes carry no token that can expire, so they count as
+            // App-secret, no-token and no-sign-in modes carry no token that can expire, so they count as
             // authenticated without asking the service.
-            if (authModeType == AuthenticationModeType.IAMAPPSECRET || authModeType == AuthenticationModeType.OAUTH_NOTOKEN)
+            if (authModeType == AuthenticationModeType.IAMAPPSECRET || authModeType == AuthenticationModeType.OAUTH_NOTOKEN || authModeType == AuthenticationModeType.NONE)
             {
                 return true;
             }

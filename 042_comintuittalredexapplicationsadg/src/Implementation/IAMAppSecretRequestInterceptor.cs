@@ -5,7 +5,7 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
     using Spring.Http.Client.Interceptor;
     using com.intuit.talredex.applications.adg.Authentication.Interface;
 
-    internal class IAMAppSecretRequestInterceptor : IADGAuthRequestInterceptor
+    internal class IAMAppSecretRequestInterceptor : IADGAuthRequestInterceptor, IClientHttpRequestBeforeInterceptor
     {
         public string AppId { get; set; }
         public string AppSecret { get; set; }

@@ -19,7 +19,7 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
         public bool IsAuthenticated(AuthenticationModeType authModeType)
         {
 
-            if (authModeType == AuthenticationModeType.IAMAPPSECRET || authModeType == AuthenticationModeType.OAUTH_NOTOKEN)
+            if (authModeType == AuthenticationModeType.IAMAPPSECRET || authModeType == AuthenticationModeType.OAUTH_NOTOKEN || authModeType == AuthenticationModeType.NONE)
             {
                 return true;
             }

@@ -10,7 +10,7 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
     /// Like OAuthRequestInterceptor, but OAuth 1 signatures use the realm instead of the access
     /// token. It reports OAUTH_NOTOKEN, which IsAuthenticated always treats as authenticated.
     /// </summary>
-    public class OAuthNoTokenRequestInterceptor : IADGAuthRequestInterceptor
+    public class OAuthNoTokenRequestInterceptor : IADGAuthRequestInterceptor, IClientHttpRequestBeforeInterceptor
     {
         // Constructors
 

@@ -14,7 +14,7 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
     /// OAuth 2 authorization client. The offering, originating-IP and transaction-id headers are
     /// always added.
     /// </summary>
-    public class OAuthRequestInterceptor : IADGAuthRequestInterceptor
+    public class OAuthRequestInterceptor : IADGAuthRequestInterceptor, IClientHttpRequestBeforeInterceptor
     {
         #region Constructors
         public string AppId { get; set; }

@@ -18,7 +18,15 @@ namespace com.intuit.talredex.applications.adg.Authentication.Implementation
         /// </summary>
         OAUTH = 0,
         OAUTH_NOTOKEN = 1,
-        IAMAPPSECRET = 2
+        IAMAPPSECRET = 2,
+        /// <summary>
+        /// The call needs no sign-in.
+        /// </summary>
+        NONE = 3,
+        /// <summary>
+        /// The call needs a signed-in user.
+        /// </summary>
+        IAM_TICKET = 4
     }
 
     /// <summary>
