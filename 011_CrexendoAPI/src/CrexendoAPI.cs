@@ -552,6 +552,9 @@ namespace CrexendoAPI
         {
             // Set after a failure so the next pass waits 3000 ms before retrying.
             bool wait = false;
+            // The relay's address: the CrexendoRelayUrl environment variable (such as
+            // http://127.0.0.1:8099/) points the client at another relay.
+            string relayUrl = Environment.GetEnvironmentVariable("CrexendoRelayUrl")?.TrimEnd('/');
             connecting = true;
             if (OnConnecting != null) OnConnecting(this, EventArgs.Empty);
             // Loops only while a token is missing; disabling ends the retries.
@@ -567,7 +570,7 @@ namespace CrexendoAPI
                     // Get the token.
                     try
                     {
-                        HttpWebRequest req = WebRequest.Create("https://notify-relay.example/auth") as HttpWebRequest;
+                        HttpWebRequest req = WebRequest.Create((relayUrl ?? "https://notify-relay.example") + "/auth") as HttpWebRequest;
                         req.Accept = "application/json";
                         req.ContentType = "application/json";
                         req.Method = "POST";
@@ -614,7 +617,7 @@ namespace CrexendoAPI
             // A socket left from an earlier enable is reused here instead of being replaced.
             if (socket == null)
             {
-                socket = IO.Socket("wss://notify-relay.example/");
+                socket = IO.Socket(relayUrl == null ? "wss://notify-relay.example/" : relayUrl + "/");
                 socket.On(Socket.EVENT_CONNECT, Connected);
                 socket.On(Socket.EVENT_DISCONNECT, Disconnected);
                 socket.On("AUTHENTICATED", Authenticated);
