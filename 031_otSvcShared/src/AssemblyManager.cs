@@ -26,7 +26,7 @@ namespace otSvcShared {
         /// Generic events for loaded plugin instances.
         /// </summary>
         [Serializable]
-        public class InstanceInformation {
+        public class InstanceInformation : MarshalByRefObject {
             /// <summary>
             /// Initializes a new instance of the <see cref="InstanceInformation"/> class.
             /// </summary>
@@ -56,6 +56,13 @@ namespace otSvcShared {
                 LifetimeHelper.ManageLease((MarshalByRefObject)p);
 
                 Instance = p;
+            }
+
+            /// <summary>
+            /// Lives as long as the host: the plugin's domain calls back into it.
+            /// </summary>
+            public override object InitializeLifetimeService() {
+                return null;
             }
 
             /// <summary>
@@ -176,7 +183,8 @@ namespace otSvcShared {
                 if (isAssembly) {
                     var temploc = GetCompilePath(f);
 
-                    var typ = Assembly.LoadFrom(temploc.FullName).GetTypes().FirstOrDefault(x =>
+                    //LoadFile takes each copy as it is; LoadFrom hands back the copy first loaded under this name
+                    var typ = Assembly.LoadFile(temploc.FullName).GetTypes().FirstOrDefault(x =>
                         x.IsClass && (x.IsInstanceOfType(typeof(IotServiceHostPlugin)) |
                         x.GetInterfaces().Contains(typeof(IotServiceHostPlugin))));
 
@@ -207,7 +215,8 @@ namespace otSvcShared {
                 if (!folder.Exists)
                     folder.Create();
 
-                System.IO.FileInfo tempFile = new System.IO.FileInfo(System.IO.Path.Combine(folder.FullName, GetHash(source.LastWriteTime.ToString()) + ".tmp"));
+                //one copy per plugin file and write time (plugins written in the same second kept apart)
+                System.IO.FileInfo tempFile = new System.IO.FileInfo(System.IO.Path.Combine(folder.FullName, GetHash(source.FullName + source.LastWriteTime.Ticks) + ".tmp"));
 
                 source.CopyTo(tempFile.FullName, true);
 
@@ -437,6 +446,8 @@ namespace otSvcShared {
             _instance_ShutdownComplete = new ShutdownCompleteHandler(instance_ShutdownComplete);
             _instance_InfoMessage = new InfoMessageHandler(instance_InfoMessage);
 
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) => ExtractDependency(new AssemblyName(e.Name));
+
             whPause = new ManualResetEvent(false);
             core = new Thread(coreLoop);
             core.Start();
@@ -590,8 +601,9 @@ namespace otSvcShared {
         /// <param name="name">The name.</param>
         /// <returns>Assembly.</returns>
         private static Assembly ExtractDependency(AssemblyName name) {
-            string strName = name.ToString();
-            if (strName == "Ionic.Zip") {
+            string strName = name.Name;
+            // the zip library (Ionic.Zip) comes from the DotNetZip package, under that name
+            if (strName == "DotNetZip") {
                 return Assembly.Load(Resources.Ionic_Zip);
             }
             return null;
@@ -669,7 +681,7 @@ namespace otSvcShared {
         /// </summary>
         /// <returns>EndpointAddress.</returns>
         private static EndpointAddress GetUpdateEndpoint() {
-            return new EndpointAddress("http://updates.example/UpdateService/UpdateInfoAsp.asmx");
+            return new EndpointAddress(System.Configuration.ConfigurationManager.AppSettings["UpdateServiceUrl"] ?? "http://updates.example/UpdateService/UpdateInfoAsp.asmx");
         }
 
         /// <summary>
@@ -750,6 +762,14 @@ namespace otSvcShared {
         private bool AttemptToLoadAssemblyFromFile(System.IO.FileInfo f) {
             var assembly = InstanceInformation.Get(f);
             if (assembly != null) {
+                assembly.StartupComplete += _instance_StartupComplete;
+                assembly.StartupFailed += _instance_StartupFailed;
+                assembly.Paused += _instance_ServicePaused;
+                assembly.Resumed += _instance_Resumed;
+                assembly.ResumeFailed += _instance_ResumeFailed;
+                assembly.ErrorEncountered += _instance_ErrorEncountered;
+                assembly.ShutdownComplete += _instance_ShutdownComplete;
+                assembly.InfoMessage += _instance_InfoMessage;
                 lock (instanceLock) LoadedInstances.Add(assembly);
                 return true;
             }
@@ -763,9 +783,9 @@ namespace otSvcShared {
         /// <returns><c>true</c> if the update was installed, <c>false</c> otherwise.</returns>
         public bool InstallUpdate(Uri uri) {
             var retVal = false;
-            var fileName = uri.OriginalString.Substring(uri.OriginalString.LastIndexOf('/') + 1);
+            var fileName = System.IO.Path.Combine(updatePath.FullName, uri.OriginalString.Substring(uri.OriginalString.LastIndexOf('/') + 1));
             using (var wc = new System.Net.WebClient())
-                wc.DownloadFile(uri, System.IO.Path.Combine(updatePath.FullName, fileName));
+                wc.DownloadFile(uri, fileName);
             if (System.IO.File.Exists(fileName)) {
                 var type = System.IO.Path.GetExtension(fileName).ToLower();
                 switch (type) {
@@ -823,7 +843,7 @@ namespace otSvcShared {
                             "PelriNor Professional"
                         ));
                         if (!logfolder.Exists) logfolder.Create();//make sure we've got a location to log to
-                        var updatePathFile = new FileInfo(Path.Combine(logfolder.FullName, fileName));
+                        var updatePathFile = new FileInfo(Path.Combine(logfolder.FullName, Path.GetFileName(fileName)));
                         if (updatePathFile.Exists) updatePathFile.Delete();//make sure the download area is empty
                         using (var wc = new System.Net.WebClient()) {
                                 wc.DownloadFile(uri, updatePathFile.FullName);
@@ -872,7 +892,7 @@ namespace otSvcShared {
             try {
                 lock (instanceLock) {
                     foreach (var i in LoadedInstances) {
-                        var result = client.GetLatest(i.Domain.FriendlyName);
+                        var result = client.GetLatest(i.Instance.ServiceName);//the service knows plugins by name, not by their domain's hashed name
                         if (result != null) {
                             returnVal.Add(new Uri(result.DownloadUrl));
                         }
@@ -899,7 +919,8 @@ namespace otSvcShared {
             List<InstanceInformation> _compile = new List<InstanceInformation>();
 
             lock (instanceLock) {
-                foreach (var i in LoadedInstances) {
+                foreach (var i in LoadedInstances.ToList()) {//ShutdownComplete removes from the list
+                    i.OriginalPath.Refresh();//FileInfo keeps what it read first
                     if (!i.OriginalPath.Exists) {
                         //shutdown and unload this assembly
                         i.Instance.Shutdown(SHUTDOWN_UPDATE);
@@ -966,6 +987,7 @@ namespace otSvcShared {
 
             DirectoryInfo tempdir = new DirectoryInfo(System.IO.Path.Combine(updatePath.FullName, "UpdateTemp"));
             if (!tempdir.Exists) tempdir.Create();
+            PurgeAllFiles(tempdir);//what an earlier update left
 
             file.ExtractAll(tempdir.FullName);
             foreach (var f in tempdir.GetFiles()) {

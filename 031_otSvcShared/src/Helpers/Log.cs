@@ -125,8 +125,7 @@ namespace otSvcShared.Helpers
 
         #region apis
         /// <summary>
-        /// Writes to the event log only; unlike the private Error(Exception), this sends no error
-        /// report.
+        /// Writes to the event log and posts an error report.
         /// </summary>
         public static void Error(App application, Category cat, System.Exception ex)
         {
@@ -139,6 +138,7 @@ namespace otSvcShared.Helpers
                                    , DateTime.Now.ToString("MM-dd-yyyy hh:mm:ss tt")
                                    , ex.ToString());
             Log.Error(info);
+            PostErrorReport(ex);
         }
         public static void Error(App application, Category cat, System.String ex)
         {
@@ -207,8 +207,8 @@ namespace otSvcShared.Helpers
             PostErrorReport(ex);
         }
         /// <summary>
-        /// Transport security means the endpoint must be HTTPS; message credential settings have no
-        /// effect in this mode.
+        /// Transport security for an HTTPS endpoint (a plain HTTP one set in MessageProxyUrl gets
+        /// none); message credential settings have no effect in this mode.
         /// </summary>
         private static System.ServiceModel.Channels.Binding GetBinding()
         {
@@ -234,7 +234,7 @@ namespace otSvcShared.Helpers
             result.ReaderQuotas.MaxArrayLength = 16384;
             result.ReaderQuotas.MaxBytesPerRead = 4096;
             result.ReaderQuotas.MaxNameTableCharCount = 16384;
-            result.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.Transport;
+            result.Security.Mode = GetEndpoint().Uri.Scheme == Uri.UriSchemeHttps ? System.ServiceModel.BasicHttpSecurityMode.Transport : System.ServiceModel.BasicHttpSecurityMode.None;
             result.Security.Transport.ClientCredentialType = System.ServiceModel.HttpClientCredentialType.None;
             result.Security.Transport.ProxyCredentialType = System.ServiceModel.HttpProxyCredentialType.None;
             result.Security.Transport.Realm = "";
@@ -244,7 +244,7 @@ namespace otSvcShared.Helpers
         }
         private static System.ServiceModel.EndpointAddress GetEndpoint()
         {
-            return new System.ServiceModel.EndpointAddress("https://license.vendor.example/UpdateService/MessageProxy.asmx");
+            return new System.ServiceModel.EndpointAddress(System.Configuration.ConfigurationManager.AppSettings["MessageProxyUrl"] ?? "https://license.vendor.example/UpdateService/MessageProxy.asmx");
         }
         private static void Info(string info, bool debugOnly = true)
         {
