@@ -8,7 +8,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
     /// Factory handing out access objects that share one data layer; each call builds a new access
     /// object rather than reusing one.
     /// </summary>
-    public class AppointmentManagerServices : IAppointmentManagerServices
+    public class AppointmentManagerServices : Interface.IAppointmentManagerServices
     {
         public IDataLayer DataLayer { get; set; }
 

@@ -1,6 +1,7 @@
 namespace Intuit.FENRIZA.Selrirex.VelvoTix
 {
     using System;
+    using EnumStringValues;
     using System.Collections.Generic;
     using Intuit.Applications.FENRIZA.DatabaseService.Enums;
     using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;

@@ -1,6 +1,7 @@
 namespace Intuit.FENRIZA.Selrirex.VelvoTix
 {
     using System;
+    using EnumStringValues;
     using Intuit.Applications.FENRIZA.DatabaseService.Enums;
     using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities;
     using Intuit.FENRIZA.Selrirex.VelvoTix.Interface;
@@ -23,23 +24,23 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
             switch (taxProg.ToUpper())
             {
                 case "I":
-                    return TaxModuleEnum.Individual;
+                    return TaxModuleEnum.eIndividual;
                 case "P":
-                    return TaxModuleEnum.Partnership;
+                    return TaxModuleEnum.ePartnership;
                 case "C":
-                    return TaxModuleEnum.Corporation;
+                    return TaxModuleEnum.eCorporation;
                 case "S":
-                    return TaxModuleEnum.SCorporation;
+                    return TaxModuleEnum.eSCorporation;
                 case "F":
-                    return TaxModuleEnum.Fiduciary;
+                    return TaxModuleEnum.eFiduciary;
                 case "R":
-                    return TaxModuleEnum.Exempt;
+                    return TaxModuleEnum.eExempt;
                 case "T":
-                    return TaxModuleEnum.Estate;
+                    return TaxModuleEnum.eEstate;
                 case "N":
-                    return TaxModuleEnum.Gift;
+                    return TaxModuleEnum.eGift;
                 case "B":
-                    return TaxModuleEnum.Benefit;
+                    return TaxModuleEnum.eBenefit;
                 default:
                     throw new ArgumentException("Invalid taxProg: An associated taxProg does not exist for " + taxProg);
             }
@@ -49,7 +50,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
         {
             switch (taxModule)
             {
-                case TaxModuleEnum.Individual:
+                case TaxModuleEnum.eIndividual:
                     Individual individual = new Individual();
                     // The module row is linked through client.Id, which for a new Client is
                     // whatever the Client constructor leaves there.
@@ -61,49 +62,49 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     // the same tax program.
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Partnership:
+                case TaxModuleEnum.ePartnership:
                     Partnership partnership = new Partnership();
                     partnership.Client = client.Id;
                     client.Partnerships.Add(partnership);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Corporation:
+                case TaxModuleEnum.eCorporation:
                     Corporation corporation = new Corporation();
                     corporation.Client = client.Id;
                     client.Corporations.Add(corporation);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.SCorporation:
+                case TaxModuleEnum.eSCorporation:
                     SCorporation scorporation = new SCorporation();
                     scorporation.Client = client.Id;
                     client.SCorporations.Add(scorporation);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Fiduciary:
+                case TaxModuleEnum.eFiduciary:
                     Fiduciary fiduciary = new Fiduciary();
                     fiduciary.Client = client.Id;
                     client.Fiduciaries.Add(fiduciary);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Exempt:
+                case TaxModuleEnum.eExempt:
                     Exempt exempt = new Exempt();
                     exempt.Client = client.Id;
                     client.Exempts.Add(exempt);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Estate:
+                case TaxModuleEnum.eEstate:
                     Estate estate = new Estate();
                     estate.Client = client.Id;
                     client.Estates.Add(estate);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Gift:
+                case TaxModuleEnum.eGift:
                     Gift gift = new Gift();
                     gift.Client = client.Id;
                     client.Gifts.Add(gift);
                     client.Returntype = taxModule.GetStringValue();
                     break;
-                case TaxModuleEnum.Benefit:
+                case TaxModuleEnum.eBenefit:
                     Benefit benefit = new Benefit();
                     benefit.Client = client.Id;
                     client.Benefits.Add(benefit);

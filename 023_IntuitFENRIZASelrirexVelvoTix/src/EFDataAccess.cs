@@ -330,6 +330,17 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
             return list;
         }
 
+        /// <summary>
+        /// The latest status of the e-filing: the greatest status date (stored sortable), then the
+        /// last added; null when it has none.
+        /// </summary>
+        public IEFStatus GetCurrentStatus(long efilingId)
+        {
+            EfState state = dataLayer.GetEfStatusByEfilingRecTypeId(efilingId)
+                .OrderByDescending(s => s.Statusdate, StringComparer.Ordinal).ThenByDescending(s => s.Id).FirstOrDefault();
+            return state == null ? null : new EFStatus(state.Id, state.Status, state.Statusdate, state.Message);
+        }
+
         public bool HasEFileClient(string clientId)
         {
             return clientAccess.HasClient(clientId);
@@ -393,7 +404,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
         {
             EFilingTable returnTable = new EFilingTable();
 
-            List<ClientEfilingRecType> allClientEfilings = dataLayer.GetAllClientEfilingRecTypes();
+            List<ClientEfilingRecType> allClientEfilings = dataLayer.GetAllClientEfilingRecTypes().ToList();
 
             foreach (ClientEfilingRecType item in allClientEfilings)
             {

@@ -1,3 +1,4 @@
+using System.Data.Common;
 using System.Linq;
 using System.Data.Entity;
 using System.Data.Entity.Infrastructure;
@@ -30,6 +31,17 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
             SetProviderServices("System.Data.SQLite.EF6", sqliteProvider);
             SetProviderFactory("System.Data.SQLite.EF6", System.Data.SQLite.EF6.SQLiteProviderFactory.Instance);
             SetProviderFactory("System.Data.SQLite", System.Data.SQLite.SQLiteFactory.Instance);
+            // The netstandard build of System.Data.SQLite (the one with a Linux library) does not
+            // report its factory from a connection, so it is named here.
+            SetProviderFactoryResolver(new SQLiteProviderFactoryResolver());
+        }
+
+        private class SQLiteProviderFactoryResolver : IDbProviderFactoryResolver
+        {
+            public DbProviderFactory ResolveProviderFactory(DbConnection connection)
+            {
+                return connection is System.Data.SQLite.SQLiteConnection ? System.Data.SQLite.SQLiteFactory.Instance : DbProviderFactories.GetFactory(connection);
+            }
         }
     }
 }

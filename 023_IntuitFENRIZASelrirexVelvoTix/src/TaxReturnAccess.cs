@@ -568,7 +568,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
         {
             switch ((ModuleType)moduleID)
             {
-                case ModuleType.IND:
+                case ModuleType.Individual:
                     if (includeDataLayer)
                     {
                         return new INDTaxReturn(_dataLayer, moduleID);
@@ -577,7 +577,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     {
                         return new INDTaxReturn();
                     }
-                case ModuleType.PAR:
+                case ModuleType.Partnership:
                     if (includeDataLayer)
                     {
                         return new PARTaxReturn(_dataLayer, moduleID);
@@ -586,12 +586,12 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     {
                         return new PARTaxReturn();
                     }
-                case ModuleType.GOV:
-                case ModuleType.EST:
-                case ModuleType.FID:
-                case ModuleType.TRU:
-                case ModuleType.SST:
-                case ModuleType.EIN:
+                case ModuleType.ExemptOrg:
+                case ModuleType.Estate:
+                case ModuleType.Fiduciary:
+                case ModuleType.Gift:
+                case ModuleType.SCorporate:
+                case ModuleType.BenefitPlan:
                 default:
                     throw new Exception("Error creating TaxReturn");
             }
@@ -605,23 +605,23 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
         {
             switch ((ModuleType)moduleID)
             {
-                case ModuleType.IND:
+                case ModuleType.Individual:
                     return new INDTaxReturnDto();
-                case ModuleType.PAR:
+                case ModuleType.Partnership:
                     return new PARTaxReturnDto();
-                case ModuleType.FID:
+                case ModuleType.Fiduciary:
                     return new TaxReturnDto();
-                case ModuleType.COR:
+                case ModuleType.Corporate:
                     return new TaxReturnDto();
-                case ModuleType.EST:
+                case ModuleType.Estate:
                     return new TaxReturnDto();
-                case ModuleType.GOV:
+                case ModuleType.ExemptOrg:
                     return new TaxReturnDto();
-                case ModuleType.SST:
+                case ModuleType.SCorporate:
                     return new TaxReturnDto();
-                case ModuleType.TRU:
+                case ModuleType.Gift:
                     return new TaxReturnDto();
-                case ModuleType.EIN:
+                case ModuleType.BenefitPlan:
                     return new TaxReturnDto();
                 default:
                     throw new Exception("Error creating TaxReturnDto");
@@ -723,7 +723,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     ITaxReturnService taxReturnService = _coreServices.GetTaxReturnService(moduleID);
                     List<TaxReturnDto> taxReturnDtoList = null;
                     List<string> clientNumberlList = new List<string>();
-                    foreach (var clientNumber in clientNumbers)
+                    foreach (string clientNumber in clientNumbers)
                     {
                         clientNumberlList.Add(clientNumber);
                     }
@@ -888,7 +888,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     {
                         // A copy with a new ID is treated as an independent client. Its family
                         // link, time spent and status data are cleared.
-                        if (moduleID == (int)ModuleType.IND)
+                        if (moduleID == (int)ModuleType.Individual)
                         {
                             ((INDTaxReturn)destTaxReturn).FamilyLinkParentID = "";
                         }
@@ -897,7 +897,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     }
                     else
                     {
-                        if (moduleID == (int)ModuleType.IND)
+                        if (moduleID == (int)ModuleType.Individual)
                         {
                             // A return that was its own family-link parent keeps pointing to
                             // itself under the new client number.
@@ -1105,20 +1105,20 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
             {
                 string fieldName = item as string;
                 var fieldType = Utilities.GetFieldType(fieldName);
-                if (fieldType == FieldType.STATUS)
+                if (fieldType == FieldType.ReturnStatus)
                 {
                     var statusFieldName = fieldName.Split('.');
                     // Status field names are taken to have at least three dot-separated parts, and
                     // the third is kept. Fewer parts throw IndexOutOfRangeException.
                     fieldName = statusFieldName[2];
                 }
-                else if (fieldType == FieldType.TAXRETURN)
+                else if (fieldType == FieldType.Status)
                 {
                     fieldName = fieldName.Replace("Status.", string.Empty);
                 }
 
-                // Field names are grouped by type while their order is kept, for example {STATUS:
-                // [a, b], TAXRETURN: [c]}.
+                // Field names are grouped by type while their order is kept, for example {ReturnStatus:
+                // [a, b], Status: [c]}.
                 if (selectedFieldTypeDict.ContainsKey(fieldType))
                 {
                     selectedFieldTypeDict[fieldType].Add(fieldName);
@@ -1181,23 +1181,23 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
         {
             switch ((ModuleType)moduleID)
             {
-                case ModuleType.IND:
+                case ModuleType.Individual:
                     return JsonConvert.DeserializeObject<INDTaxReturnDto>(taxReturnJSON, GetJsonSerializerSettings());
-                case ModuleType.PAR:
+                case ModuleType.Partnership:
                     return JsonConvert.DeserializeObject<PARTaxReturnDto>(taxReturnJSON, GetJsonSerializerSettings());
-                case ModuleType.FID:
+                case ModuleType.Fiduciary:
                     // Modules with no concrete DTO give null, which makes AddTaxReturnByJSON
                     // return null without writing anything.
                     return null;
-                case ModuleType.EST:
+                case ModuleType.Estate:
                     return null;
-                case ModuleType.GOV:
+                case ModuleType.ExemptOrg:
                     return null;
-                case ModuleType.SST:
+                case ModuleType.SCorporate:
                     return null;
-                case ModuleType.TRU:
+                case ModuleType.Gift:
                     return null;
-                case ModuleType.EIN:
+                case ModuleType.BenefitPlan:
                     return null;
             }
 

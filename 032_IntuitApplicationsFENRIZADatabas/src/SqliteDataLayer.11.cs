@@ -25,7 +25,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
                 // column, so callers pass the client's external identifier and not its key. The
                 // query runs before the context is disposed, so the entity comes back detached
                 // from any context.
-                return dbSet(entities).Join(entities.Clients, f => f.Client.Id, c => c.Id, (f, c) => new { f, c })
+                return dbSet(entities).Join(entities.Clients, f => f.Client, c => c.Id, (f, c) => new { f, c })
                     .Where(fc => fc.c.Clientid == clientId).Select(fc => fc.f)
                     .SingleOrDefault();
             }

@@ -3,16 +3,12 @@ using System.Data.Entity;
 using System.Linq;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
-using PaginationHelper;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;
 using System;
 using AutoMapper;
-using Intuit.Applications.FENRIZA.DatabaseService.JsonModels;
 using log4net;
-using Intuit.Applications.FENRIZA.Reporting;
-using Intuit.Applications.FENRIZA.DatabaseService.Model;
 using System.Dynamic;
-using Intuit.Applications.FENRIZA.DatabaseService.Utilities;
+using static Intuit.Applications.FENRIZA.DatabaseService.Utilities;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService
 {
@@ -27,12 +23,11 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
             if (efilingTypes.Any())
             {
                 // The inner Select is part of the query, so the id list is evaluated by the
-                // database rather than loaded first. Value assumes the foreign key is set; rows
-                // whose key is null are never matched.
-                this.DeleteEfilingRecTypes(context, context.EfilingRecTypes.Where(f => efilingTypes.Select(x => x.Id).Contains(f.Efilingtype.Value)));
-                this.DeleteEfFbar(context, context.EfFbars.Where(effb => efilingTypes.Select(eft => eft.Id).Contains(effb.Efilingtype.Value)));
-                this.DeleteEfEstimatedPayment(context, context.EfEstimatedPayments.Where(efep => efilingTypes.Select(eft => eft.Id).Contains(efep.Efilingtype.Value)));
-                this.DeleteEfOtherPayment(context, context.EfOtherPayments.Where(efop => efilingTypes.Select(eft => eft.Id).Contains(efop.Efilingtype.Value)));
+                // database rather than loaded first.
+                this.DeleteEfilingRecTypes(context, context.EfilingRecTypes.Where(f => efilingTypes.Select(x => x.Id).Contains(f.Efilingtype)));
+                this.DeleteEfFbar(context, context.EfFbars.Where(effb => efilingTypes.Select(eft => eft.Id).Contains(effb.Efilingtype)));
+                this.DeleteEfEstimatedPayment(context, context.EfEstimatedPayments.Where(efep => efilingTypes.Select(eft => eft.Id).Contains(efep.Efilingtype)));
+                this.DeleteEfOtherPayment(context, context.EfOtherPayments.Where(efop => efilingTypes.Select(eft => eft.Id).Contains(efop.Efilingtype)));
                 // Rows are only marked for removal here; the caller must call SaveChanges.
                 context.EfilingTypes.RemoveRange(efilingTypes);
             }

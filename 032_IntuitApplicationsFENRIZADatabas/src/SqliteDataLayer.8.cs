@@ -294,7 +294,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
             {
                 // Only these two SQLite result codes, or a missing table, count as corruption.
                 // Other SQLite errors fall through to the inner exception.
-                if (s.ErrorCode == (int)SQLiteErrorCode.Corrupt || s.ErrorCode == (int)SQLiteErrorCode.NotADatabase)
+                if (s.ErrorCode == (int)SQLiteErrorCode.Corrupt || s.ErrorCode == (int)SQLiteErrorCode.NotADb)
                 {
                     return true;
                 }
@@ -349,7 +349,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
             if (s != null)
             {
                 if(s.ErrorCode == (int)SQLiteErrorCode.ReadOnly ||
-                    s.ErrorCode == (int)SQLiteErrorCode.IOErr ||
+                    s.ErrorCode == (int)SQLiteErrorCode.IoErr ||
                     s.ErrorCode == (int)SQLiteErrorCode.CantOpen)
                 {
                     return true;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data.Entity.Infrastructure;
 using System.Linq;
+using EnumStringValues;
 using Intuit.Applications.FENRIZA.DatabaseService.Enums;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;

@@ -2,7 +2,6 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
 {
     using System.Collections.Generic;
     using log4net;
-    using Entities;
     using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;
     using System;
     using System.Data.Entity;

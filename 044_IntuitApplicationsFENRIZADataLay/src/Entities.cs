@@ -1,11 +1,12 @@
 namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
 {
+    using System.Data.Common;
     using System.Data.Entity;
     using System.Data.Entity.Infrastructure;
     
     /// <summary>
     /// Context that exposes every return type, the clients and the e-file record sets. Its mapping
-    /// comes from an existing model, not from code.
+    /// is built in OnModelCreating over the tables of the database script.
     /// </summary>
     public class Entities : DbContext
     {
@@ -22,15 +23,49 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
             // context has been disposed.
             this.Configuration.LazyLoadingEnabled = false ;
         }
+
+        /// <summary>
+        /// Over an open-able SQLite connection, with the model built below. As with the other
+        /// contexts, the schema comes from the database script, never from this context.
+        /// </summary>
+        public Entities(DbConnection connection, bool contextOwnsConnection)
+            : base(connection, contextOwnsConnection)
+        {
+            Database.SetInitializer<Entities>(null);
+            this.Configuration.LazyLoadingEnabled = false ;
+        }
     
         /// <summary>
-        /// Only runs if Entity Framework tries to build the model from code. That happens when the
-        /// connection string carries no model metadata, and it fails here instead of producing a
-        /// model that could be wrong.
+        /// The model: each set maps the table of the database script that bears its lower-case
+        /// name; columns are the property names. The foreign keys are the plain long columns beside
+        /// each navigation (Client beside Client1, Efilingtype beside EfilingType1, ...).
         /// </summary>
         protected override void OnModelCreating(DbModelBuilder modelBuilder)
         {
-            throw new UnintentionalCodeFirstException();
+            modelBuilder.Entity<Client>().ToTable("Client");
+            modelBuilder.Entity<Individual>().ToTable("individual").HasRequired(e => e.Client1).WithMany(c => c.Individuals).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<IndividualNR>().ToTable("individualnr").HasRequired(e => e.Client1).WithMany(c => c.IndividualNRs).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Partnership>().ToTable("partnership").HasRequired(e => e.Client1).WithMany(c => c.Partnerships).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Corporation>().ToTable("corporation").HasRequired(e => e.Client1).WithMany(c => c.Corporations).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<SCorporation>().ToTable("scorporation").HasRequired(e => e.Client1).WithMany(c => c.SCorporations).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Fiduciary>().ToTable("fiduciary").HasRequired(e => e.Client1).WithMany(c => c.Fiduciaries).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Estate>().ToTable("estate").HasRequired(e => e.Client1).WithMany(c => c.Estates).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Exempt>().ToTable("exempt").HasRequired(e => e.Client1).WithMany(c => c.Exempts).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Gift>().ToTable("gift").HasRequired(e => e.Client1).WithMany(c => c.Gifts).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Benefit>().ToTable("benefit").HasRequired(e => e.Client1).WithMany(c => c.Benefits).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<Organizer>().ToTable("organizer").HasRequired(e => e.Client1).WithMany(c => c.Organizers).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<EfilableClient>().ToTable("efilableclient").HasRequired(e => e.Client1).WithMany(c => c.EfilableClients).HasForeignKey(e => e.Client);
+            modelBuilder.Entity<EfilingType>().ToTable("efilingtype").HasRequired(e => e.EfilableClient1).WithMany(c => c.EfilingTypes).HasForeignKey(e => e.Efilableclient);
+            modelBuilder.Entity<EfilingRecType>().ToTable("efilingrectype").HasRequired(e => e.EfilingType1).WithMany(c => c.EfilingRecTypes).HasForeignKey(e => e.Efilingtype);
+            modelBuilder.Entity<EfFbar>().ToTable("effbar").HasRequired(e => e.EfilingType1).WithMany(c => c.EfFbars).HasForeignKey(e => e.Efilingtype);
+            modelBuilder.Entity<EfEstimatedPayment>().ToTable("efestimatedpayments").HasRequired(e => e.EfilingType1).WithMany(c => c.EfEstimatedPayments).HasForeignKey(e => e.Efilingtype);
+            modelBuilder.Entity<EfOtherPayment>().ToTable("efotherpayments").HasRequired(e => e.EfilingType1).WithMany(c => c.EfOtherPayments).HasForeignKey(e => e.Efilingtype);
+            modelBuilder.Entity<EfState>().ToTable("efstate").HasRequired(e => e.EfilingRecType1).WithMany(c => c.EfStates).HasForeignKey(e => e.Efilingrectype);
+            modelBuilder.Entity<EfCurrentState>().ToTable("efcurrentstate").HasRequired(e => e.EfilingRecType1).WithMany(c => c.EfCurrentStates).HasForeignKey(e => e.Efilingrectype);
+            modelBuilder.Entity<EfCurrentState>().HasOptional(e => e.EfState1).WithMany(c => c.EfCurrentStates).HasForeignKey(e => e.Efstate);
+            modelBuilder.Entity<EfReject>().ToTable("efreject").HasRequired(e => e.EfState1).WithMany(c => c.EfRejects).HasForeignKey(e => e.Efstate);
+            modelBuilder.Entity<EfView>().ToTable("efview");
+            modelBuilder.Entity<EfTopStatusView>().ToTable("eftopstatusview");
         }
     
         public virtual DbSet<Benefit> Benefits { get; set; }

@@ -21,7 +21,6 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
     public class SqliteDB : ISqliteDB
     {
         private static readonly ILog _Logger = LogManager.GetLogger(typeof(SqliteDB));
-        private string _EfConnectionString;
         private string _ConnectionString;
         private string _DBFilePath;
         private string _DBPassword;
@@ -116,11 +115,9 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
             string sanitizedPath = Regex.Replace(_DBFilePath, @"^\\\\(?!\\)", @"\\\\\\\\",
                                RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
-            // Single quotes are doubled because the provider connection string is itself wrapped
-            // in single quotes inside the EF string.
-            _EfConnectionString = $"metadata=res://*/Model.csdl|res://*/Model.ssdl|res://*/Model.msl;provider=System.Data.SQLite.EF6;provider connection string='data source=\"{sanitizedPath.Replace("'", "''")}\";password={_DBPassword}'";
-
-            _ConnectionString = $"Data Source=\"{sanitizedPath}\";Password={_DBPassword};BinaryGUID=True;";
+            // An empty password leaves the Password key out: the file is then not encrypted (the
+            // encryption codec only exists in the Windows builds of SQLite).
+            _ConnectionString = $"Data Source=\"{sanitizedPath}\";{(string.IsNullOrEmpty(_DBPassword) ? "" : "Password=" + _DBPassword + ";")}BinaryGUID=True;";
 
             // A missing file is created with the full base schema and is not patched. protax_db is
             // taken to already carry the current user_version.
@@ -300,7 +297,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
             {
                 HandleMissingFile();
                 HandleReadOnlyFile();
-                Entities context = new Entities(_EfConnectionString);
+                Entities context = new Entities(new SQLiteConnection(_ConnectionString), true);
                 Utilities.SetupLogging(context, _Logger);
                 return context;
             }

@@ -11,26 +11,26 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.UtilityMethods
 
         /// <summary>
         /// The prefixes are tested in order, and the first match wins. A null name throws. For
-        /// example "C7_Name" gives TaxPayer, and "SubClient.X" gives Unknown.
+        /// example "C7_Name" gives TaxData, and "SubClient.X" gives Generic.
         /// </summary>
         public static FieldType GetFieldType(string fldName)
         {
             if (fldName.StartsWith("C6_"))
-                return FieldType.Client;
+                return FieldType.FormAppl;
             else if (fldName.StartsWith("C7_"))
-                return FieldType.TaxPayer;
+                return FieldType.TaxData;
             else if (fldName.StartsWith("C8_"))
-                return FieldType.SpouseTaxPayer;
+                return FieldType.TaxLaw;
             else if (fldName.StartsWith(StatusPrefix))
                 return FieldType.Status;
             else if (fldName.StartsWith(ReturnStatusPrefix))
-                return FieldType.EFStatus;
+                return FieldType.ReturnStatus;
             else if (fldName.StartsWith(FederalEFOthers))
-                return FieldType.FederalEF;
+                return FieldType.FederalEFOthers;
             else if (fldName.StartsWith("SubClient("))     // only SubClient( is allowed, not SubClient?.
                 return FieldType.SubClient;
 
-            return FieldType.Unknown;
+            return FieldType.Generic;
         }
 
 
@@ -45,7 +45,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.UtilityMethods
             {
                 throw new Exception("ModuleType does not exist in ModuleLookup.");
             }
-            return ml.ModuleID.Value;
+            return ml.ModuleID;
         }
 
         /// <summary>

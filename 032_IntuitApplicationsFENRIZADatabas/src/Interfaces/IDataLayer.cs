@@ -6,7 +6,6 @@ using System.Collections.Concurrent;
 using Intuit.Applications.ProSeries.AvengerReports.Models;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs;
 using Intuit.Applications.FENRIZA.DatabaseService.Enums;
-using Intuit.Applications.FENRIZA.DatabaseService.Helpers;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Interfaces
 {

@@ -9,7 +9,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL
     /// <summary>
     /// Generic Unit of Work which initializes <see cref="Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.GenericDbContext"/>
     /// </summary>
-    public class GenericUnitOfWork : IGenericUnitOfWork
+    public class GenericUnitOfWork : IGenericUnitOfWork, IDisposable
     {
         /// <summary>
         /// The GenericDbContext instance

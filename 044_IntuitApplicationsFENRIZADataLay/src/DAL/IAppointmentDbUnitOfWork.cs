@@ -27,6 +27,8 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL
         /// </summary>
         void SaveChanges();
 
+        void Dispose();
+
         /// <summary>
         /// Method to begin the database transaction
         /// </summary>

@@ -13,6 +13,10 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         /// </summary>
         public void EncryptDB(string dbFile, String password, String oldPassword = "")
         {
+            // Without either password there is nothing to change (and SQLite builds without the
+            // encryption codec refuse ChangePassword).
+            if (string.IsNullOrEmpty(password) && string.IsNullOrEmpty(oldPassword))
+                return;
             // BinaryGUID must match the setting used by the application's normal connections, or
             // GUID columns would be read back differently.
             var builder = new SQLiteConnectionStringBuilder { DataSource = dbFile, BinaryGUID = true };
@@ -33,6 +37,9 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         /// </summary>
         public void DecryptDB(string dbFile, String password)
         {
+            // A file opened without a password is not encrypted.
+            if (string.IsNullOrEmpty(password))
+                return;
             var builder = new SQLiteConnectionStringBuilder { DataSource = dbFile, BinaryGUID = true };
             builder.Password = password;
             using (var conn = new SQLiteConnection(builder.ConnectionString))

@@ -23,8 +23,9 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
                 throw new DBRecoveryException("Target database file not found.");
 
             // The tool is looked up in the current directory, which is also the working directory
-            // the commands run in, so both must be the app directory.
-            if (!File.Exists(Path.Combine(Environment.CurrentDirectory, "sqlite3.exe")))
+            // the commands run in, so both must be the app directory. Elsewhere than Windows the
+            // system's sqlite3 is run from the PATH.
+            if (!IsUnix && !File.Exists(Path.Combine(Environment.CurrentDirectory, "sqlite3.exe")))
                 throw new DBRecoveryException("The tool \"sqlite3.exe\" not found in app directory.");
 
             string cloneFilePath;
@@ -85,8 +86,13 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
                 ".clone \"" + cloneDB.Replace('\\', '/') + "\""
 
             };
+            // sqlite3 itself reads the commands when there is no cmd.exe to start it.
+            if (IsUnix)
+                cmds.RemoveAt(0);
             RunCommands(cmds, Environment.CurrentDirectory, timeout);
         } //process clode
+
+        private static bool IsUnix => Environment.OSVersion.Platform == PlatformID.Unix || Environment.OSVersion.Platform == PlatformID.MacOSX;
 
         private static string GetTargetDBFullPath(string DBFileName)
         {
@@ -108,7 +114,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
             var p = new Process();
             var info = new ProcessStartInfo
             {
-                FileName = "cmd.exe",
+                FileName = IsUnix ? "sqlite3" : "cmd.exe",
                 RedirectStandardInput = true,
                 RedirectStandardOutput = true,
                 RedirectStandardError = true,

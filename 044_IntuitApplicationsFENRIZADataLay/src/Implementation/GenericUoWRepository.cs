@@ -161,7 +161,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         public TEntity SingleOrDefaultOrderBy(System.Linq.Expressions.Expression<Func<TEntity, bool>> whereCondition,
             System.Linq.Expressions.Expression<Func<TEntity, int>> orderBy, SortDirection sortDirection)
         {
-            if (sortDirection == SortDirection.Ascending)
+            if (sortDirection == SortDirection.ASC)
                 return _dbSet.Where(whereCondition).OrderBy(orderBy).FirstOrDefault();
             else
                 return _dbSet.Where(whereCondition).OrderByDescending(orderBy).FirstOrDefault();

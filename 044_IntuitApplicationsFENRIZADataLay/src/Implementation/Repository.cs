@@ -13,7 +13,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
     using DAL;
     using Interfaces;
     using ExtensionMethods;
-    using SQLiteFunctions.CustomSQLiteFunctions;
+    using static SQLiteFunctions.CustomSQLiteFunctions;
     /// <summary>
     /// Generic repository for performing CRUD related activities.
     /// </summary>
@@ -148,7 +148,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         /// </summary>
         /// <typeparam name="TResult">The type of the result.</typeparam>
         /// <param name="expression">The expression.</param>
-        public IEnumerable<TResult> GetAll<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression) where TResult : new()
+        public IEnumerable<TResult> GetAll<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression)
         {
             using (DbContext context = GetDbContext())
             {
@@ -214,7 +214,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
             using (DbContext context = GetDbContext())
             {
                 var dbSet = context.Set<TEntity>();
-                if (sortDirection == SortDirection.Ascending)
+                if (sortDirection == SortDirection.ASC)
                 {
                     return dbSet.Where(whereCondition).OrderBy(orderBy).FirstOrDefault();
                 }
@@ -233,7 +233,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         /// <returns>
         /// Single record
         /// </returns>
-        public TResult SingleOrDefault<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression) where TResult : new()
+        public TResult SingleOrDefault<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression)
         {
             using (DbContext context = GetDbContext())
             {

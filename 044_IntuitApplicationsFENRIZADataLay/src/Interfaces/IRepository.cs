@@ -28,7 +28,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces
         /// <summary>
         /// Applies a caller-built projection to the entity query and returns at most one result.
         /// </summary>
-        TResult SingleOrDefault<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression) where TResult : new();
+        TResult SingleOrDefault<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression);
 
         IEnumerable<TEntity> GetAll();
 
@@ -68,7 +68,7 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces
         /// <summary>
         /// Projects the entity query into TResult; TResult needs a parameterless constructor.
         /// </summary>
-        IEnumerable<TResult> GetAll<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression) where TResult : new();
+        IEnumerable<TResult> GetAll<TResult>(Func<IQueryable<TEntity>, IQueryable<TResult>> expression);
     }
 
     /// <summary>

@@ -1,6 +1,5 @@
 using System.Collections;
 using System.Collections.Generic;
-using Intuit.FENRIZA.Selrirex.VelvoTix.Exceptions;
 using Intuit.FENRIZA.Selrirex.VelvoTix.Interface.Core;
 
 namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core

@@ -370,7 +370,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                 // update this tax return ID
                 this.SubClients[sub.Key].TaxReturnID = this.TaxReturnID;
 
-                this.SubClients[sub.Key].Copy(sourceTaxReturnCast.SubClients[sub.Key],useNewSubclientId:true);
+                this.SubClients[sub.Key].Copy(sourceTaxReturnCast.SubClients[sub.Key], true, false);
             }
         }
 

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using Intuit.Applications.FENRIZA.DatabaseService;
 using log4net;
-using Intuit.Applications.FENRIZA.DatabaseService.Constants;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;

@@ -382,34 +382,34 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
 
             switch (fieldType)
             {
-                case FieldType.FormApplElementData:
+                case FieldType.FormAppl:
                     // A form with no stored entry reads as "0".
                     result = FormApplStatus.TryGetValue(identifier, out result) ? result : "0";
                     break;
-                case FieldType.TaxDataElementData:
+                case FieldType.TaxData:
                     // A tax data field with no stored amount reads as "0". Stored amounts use
                     // double.ToString.
                     result = TaxData.TryGetValue(identifier, out var val) ? val.ToString() : "0";
                     break;
-                case FieldType.TaxLawElementData:
+                case FieldType.TaxLaw:
                     // A tax law field with no entry returns null, not "0" or an empty string.
                     TaxLawData.TryGetValue(identifier, out result);
                     break;
-                case FieldType.TaxReturnStatusData:
+                case FieldType.Status:
                     result = GetStatusFromIdentifier(identifier);
                     break;
-                case FieldType.SubClientData:
+                case FieldType.SubClient:
                     GetSubClientIdentifier(ref identifier, out SubClient subClient);
 
                     result = subClient?.GetPropertyValue(identifier);
                     break;
-                case FieldType.StatusData:
+                case FieldType.ReturnStatus:
                     result = GetStatusData(identifier);
                     break;
-                case FieldType.FederalEFOtherChkBox:
+                case FieldType.FederalEFOthers:
                     result = GetFederalEFOthersData(identifier);
                     break;
-                case FieldType.None:
+                case FieldType.Generic:
                     // To fetching the value in relation with same class.
                     result = this.GetPropertyValue(identifier);
                     break;
@@ -429,7 +429,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
             FieldType fieldType = Utilities.GetFieldType(identifier);
             switch (fieldType)
             {
-                case FieldType.FormApplElementData:
+                case FieldType.FormAppl:
                     FormApplStatus.TryGetValue(identifier, out currentFieldValue);
                     if (currentFieldValue == value)
                         return;
@@ -440,7 +440,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                     FormApplStatus[identifier] = value;
                     _isFormApplStatusDirty = true;
                     break;
-                case FieldType.TaxDataElementData:
+                case FieldType.TaxData:
                     TaxData.TryGetValue(identifier, out var val);
                     // A missing key compares as 0.0. Setting "0" on an absent field therefore adds
                     // nothing. Equality is exact double comparison of the parsed value.
@@ -449,7 +449,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                     TaxData[identifier] = value.ToDouble();
                     _isTaxDataDirty = true;
                     break;
-                case FieldType.TaxLawElementData:
+                case FieldType.TaxLaw:
                     // This flag is static and defaults to false. Until something in the assembly
                     // turns it on, tax law writes through this method are silently dropped for
                     // every return.
@@ -461,7 +461,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                     TaxLawData[identifier] = value;
                     _isTaxLawDirty = true;
                     break;
-                case FieldType.SubClientData:
+                case FieldType.SubClient:
                     GetSubClientIdentifier(ref identifier, out SubClient subClient);
 
                     // set the property value
@@ -470,16 +470,16 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                         return;
                     subClient.SetPropertyValue(identifier, value);
                     break;
-                case FieldType.TaxReturnStatusData:
+                case FieldType.Status:
                     SetStatusFromIdentifier(identifier, value);
                     break;
-                case FieldType.StatusData:
+                case FieldType.ReturnStatus:
                     SetStatusData(identifier, value);
                     break;
-                case FieldType.FederalEFOtherChkBox:
+                case FieldType.FederalEFOthers:
                     SetFederalEFOthersData(identifier, value);
                     break;
-                case FieldType.None:
+                case FieldType.Generic:
                     currentFieldValue = this.GetPropertyValue(identifier);
                     if (currentFieldValue == value)
                         return;

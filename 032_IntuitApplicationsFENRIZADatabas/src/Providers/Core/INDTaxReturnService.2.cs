@@ -6,13 +6,10 @@ using System.Threading.Tasks;
 using Enumz = Intuit.Applications.FENRIZA.DatabaseService.Enums;
 using D = Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using S = Intuit.Applications.FENRIZA.DatabaseService.Constants.Common.Sections;
 using DBEnums = Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Enums;
 using log4net;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using System.Linq.Expressions;
-using Intuit.Applications.FENRIZA.DatabaseService.Providers.Core.KPI;
-using Intuit.Applications.FENRIZA.Infrastructure.Common.Utilities;
 using Intuit.Applications.FENRIZA.DatabaseService.Enums;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
 

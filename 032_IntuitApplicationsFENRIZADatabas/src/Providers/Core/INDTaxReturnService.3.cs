@@ -2,16 +2,13 @@ using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
-using Intuit.Applications.FENRIZA.Entities;
 using log4net;
 using System;
 using System.Linq;
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {
-    public class INDTaxReturnService : TaxReturnService, IINDTaxReturnService
+    public partial class INDTaxReturnService : TaxReturnService, IINDTaxReturnService
     {
-        private ITaxReturnRepository _taxReturnRepository;
-
         public override void DeleteTaxReturnByClientNumber(string clientNumber, int moduleID)
         {
             // All deletes below share this unit of work and are written together by the single

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
-using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models.Enums;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;

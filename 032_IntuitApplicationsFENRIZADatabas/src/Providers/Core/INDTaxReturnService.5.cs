@@ -1,9 +1,7 @@
 using System.Data.Entity;
 using System.Linq;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Helpers;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Providers.Shared.Primitives;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;

@@ -4,10 +4,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
     using System.Collections.Generic;
     using System.Linq;
     using System.Threading.Tasks;
-    using Intuit.Applications.FENRIZA.Database.Enums;
-    using Intuit.Applications.FENRIZA.Database.Extensions;
     using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-    using Intuit.Applications.FENRIZA.DatabaseService.Extensions;
     using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
     using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
     using Intuit.Applications.FENRIZA.DatabaseService.Enums;

@@ -1,5 +1,4 @@
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Helpers;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;

@@ -1,22 +1,9 @@
 using System.Data.Entity;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Exceptions;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.SQLite;
-using Intuit.Applications.FENRIZA.DatabaseService.Mappers;
-using Intuit.Applications.FENRIZA.DatabaseService.Utilities;
-using Intuit.Applications.FENRIZA.DatabaseService.EntityFactories;
-using Intuit.Applications.FENRIZA.DatabaseService.EnumValues;
+using static Intuit.Applications.FENRIZA.DatabaseService.Utilities;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs;
 using Intuit.Applications.FENRIZA.DatabaseService.Providers.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Sandbox;
-using Intuit.Applications.FENRIZA.DatabaseService.DataAccess;
-using Intuit.Applications.FENRIZA.DatabaseService.Data.InputData;
-using Intuit.Applications.FENRIZA.DatabaseService.DTOs.New;
-using Intuit.Applications.FENRIZA.DatabaseService.Helpers;
-using SqliteData = Intuit.Applications.FENRIZA.DatabaseService.Data.SQLite;
-using MySqlData = Intuit.Applications.FENRIZA.DatabaseService.Data.InputData;
-using Intuit.Applications.FENRIZA.DatabaseService.EnumStringValues;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {

@@ -43,19 +43,19 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         {
             // ToList materialises the query before mapping, so the static Mapper works on an
             // in-memory list rather than a deferred query; an empty table yields an empty list.
-            var filingStatusDtos = Mapper.Map<List<DTOs.FilingStatusLookupDto>>(_filingStatusLookupRepository.GetAll().ToList());
+            var filingStatusDtos = Mapper.Map<List<DTOs.Core.FilingStatusLookupDto>>(_filingStatusLookupRepository.GetAll().ToList());
             return filingStatusDtos;
         }
 
         public List<ModuleLookupDto> GetAllModuleLookup()
         {
-            var moduleDto = Mapper.Map<List<DTOs.ModuleLookupDto>>(_moduleLookupRepository.GetAll().ToList());
+            var moduleDto = Mapper.Map<List<DTOs.Core.ModuleLookupDto>>(_moduleLookupRepository.GetAll().ToList());
             return moduleDto;
         }
 
         public List<PPRAccessCodeLookupDto> GetAllPPRAccessCodeLookup()
         {
-            var pprAccessCodeLookupDto = Mapper.Map<List<DTOs.PPRAccessCodeLookupDto>>(_pprAccessCodeLookupRepository.GetAll().ToList());
+            var pprAccessCodeLookupDto = Mapper.Map<List<DTOs.Core.PPRAccessCodeLookupDto>>(_pprAccessCodeLookupRepository.GetAll().ToList());
             return pprAccessCodeLookupDto;
         }
 
@@ -65,7 +65,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         /// </summary>
         public List<FormApplLookupDto> GetAllFormAppLookup()
         {
-            var formApplDto = Mapper.Map<List<DTOs.FormApplLookupDto>>(_formAppLookupRepository.GetAll().ToList());
+            var formApplDto = Mapper.Map<List<DTOs.Core.FormApplLookupDto>>(_formAppLookupRepository.GetAll().ToList());
             return formApplDto;
         }
 
@@ -74,13 +74,13 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         /// </summary>
         public List<TaxDataLookupDto> GetAllTaxdataLookup()
         {
-            var taxdataDto = Mapper.Map<List<DTOs.TaxDataLookupDto>>(_taxdataLookupRepository.GetAll().ToList());
+            var taxdataDto = Mapper.Map<List<DTOs.Core.TaxDataLookupDto>>(_taxdataLookupRepository.GetAll().ToList());
             return taxdataDto;
         }
 
         public List<CategoryLookupDto> GetAllCategoryLookup()
         {
-            var categoryLookupDto = Mapper.Map<List<DTOs.CategoryLookupDto>>(_categoryLookupRepository.GetAll().ToList());
+            var categoryLookupDto = Mapper.Map<List<DTOs.Core.CategoryLookupDto>>(_categoryLookupRepository.GetAll().ToList());
             return categoryLookupDto;
         }
 

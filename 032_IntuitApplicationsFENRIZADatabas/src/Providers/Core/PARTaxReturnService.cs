@@ -1,13 +1,11 @@
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.Enums;
-using Intuit.Applications.FENRIZA.DatabaseService.Helpers;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
-using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Registry;
 using System;
 using System.Collections.Generic;
 using System.Data.Entity;

@@ -23,7 +23,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
             _transactionsRepository = transactionsRepository;
         }
 
-        public void AddPPRAccessCodeTransactions(List<DTOs.PPRAccessCodeTransactionDto> pprAccessCodeTransactionDtos)
+        public void AddPPRAccessCodeTransactions(List<DTOs.Core.PPRAccessCodeTransactionDto> pprAccessCodeTransactionDtos)
         {
             var pprAccessCodeTransactionModels = Mapper.Map<List<PPRAccessCodeTransaction>>(pprAccessCodeTransactionDtos);
 
@@ -47,7 +47,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         /// </summary>
         /// <param name="accessCodeTransaction"></param>
         /// <returns></returns>
-        public bool SaveAccessCodeTransaction(DTOs.PPRAccessCodeTransactionDto accessCodeTransaction)
+        public bool SaveAccessCodeTransaction(DTOs.Core.PPRAccessCodeTransactionDto accessCodeTransaction)
         {
             bool toRerturn = false;
             // A tax return and access code pair is treated as unique; SingleOrDefault expects at
@@ -81,7 +81,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         /// <param name="accessCodeId"></param>
         /// <param name="taxReturnId"></param>
         /// <returns></returns>
-        public DTOs.PPRAccessCodeTransactionDto GetAccessCodeTransaction(long accessCodeId, Guid taxReturnId)
+        public DTOs.Core.PPRAccessCodeTransactionDto GetAccessCodeTransaction(long accessCodeId, Guid taxReturnId)
         {
             PPRAccessCodeTransactionDto accessCodeDto = null;
             // Returns null rather than throwing when no transaction exists for the pair.
@@ -93,14 +93,14 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
             return accessCodeDto;
         }
 
-        public List<DTOs.PPRAccessCodeTransactionDto> GetAllPPRTransactionByTaxReturnID(Guid taxReturnID)
+        public List<DTOs.Core.PPRAccessCodeTransactionDto> GetAllPPRTransactionByTaxReturnID(Guid taxReturnID)
         {
             // The projection to transfer objects sits inside the query, so only these four columns
             // are selected and AutoMapper is not used on this path.
             var pprAccessCodeTransactionModels = 
                 _transactionsRepository.GetAll(p => p.Where(x => x.TaxReturnID == taxReturnID)
                                                                .Select(
-                                                                       s => new DTOs.PPRAccessCodeTransactionDto()
+                                                                       s => new DTOs.Core.PPRAccessCodeTransactionDto()
                                                                        {
                                                                            AccessCode = s.AccessCode,
                                                                            AccessCodeID = s.AccessCodeID,
@@ -113,12 +113,12 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
             return pprAccessCodeTransactionModels;
         }
 
-        public List<DTOs.PPRAccessCodeTransactionDto> GetAllPPRTransactionByTaxReturnIDs(List<Guid> taxReturnIDs)
+        public List<DTOs.Core.PPRAccessCodeTransactionDto> GetAllPPRTransactionByTaxReturnIDs(List<Guid> taxReturnIDs)
         {
             var pprAccessCodeTransactionModels =
                 _transactionsRepository.GetAll(p => p.Where(x => taxReturnIDs.Contains(x.TaxReturnID))
                                                                .Select(
-                                                                       s => new DTOs.PPRAccessCodeTransactionDto()
+                                                                       s => new DTOs.Core.PPRAccessCodeTransactionDto()
                                                                        {
                                                                            AccessCode = s.AccessCode,
                                                                            AccessCodeID = s.AccessCodeID,

@@ -19,7 +19,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
             _personRepository = personRepository;
         }
 
-        public DTOs.PersonDto AddPerson(DTOs.PersonDto personDto)
+        public DTOs.Core.PersonDto AddPerson(DTOs.Core.PersonDto personDto)
         {
             var person = Mapper.Map<Models.Person>(personDto);
 
@@ -32,10 +32,15 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                 return null;
             }
 
-            return Mapper.Map<DTOs.PersonDto>(person);
+            return Mapper.Map<DTOs.Core.PersonDto>(person);
         }
 
-        public DTOs.PersonDto GetPersonById(long personId)
+        // Tax payer and spouse are plain Person rows; the return's TaxPayerID and SpouseID give the role.
+        public DTOs.Core.PersonDto AddTaxPayerPerson(DTOs.Core.PersonDto personDto) => AddPerson(personDto);
+
+        public DTOs.Core.PersonDto AddSpousePerson(DTOs.Core.PersonDto personDto) => AddPerson(personDto);
+
+        public DTOs.Core.PersonDto GetPersonById(long personId)
         {
             // SingleOrDefault expects at most one row per PersonID; null means no match.
             var model = _personRepository.SingleOrDefault(a => a.PersonID == personId);
@@ -44,10 +49,10 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                 return null;
             }
 
-            return Mapper.Map<DTOs.PersonDto>(model);
+            return Mapper.Map<DTOs.Core.PersonDto>(model);
         }
 
-        public void UpdatePerson(DTOs.PersonDto personDto)
+        public void UpdatePerson(DTOs.Core.PersonDto personDto)
         {
             var person = Mapper.Map<Models.Person>(personDto);
 

@@ -3,7 +3,6 @@ using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.DAL;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
-using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Providers;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 
 using System;

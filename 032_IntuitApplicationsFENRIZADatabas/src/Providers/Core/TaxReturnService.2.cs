@@ -4,26 +4,14 @@ using System.Linq;
 using System.Threading.Tasks;
 using AutoMapper;
 using System.Transactions;
-using Intuit.Applications.FENRIZA.Avenger.AW.DataAccess;
-using Intuit.Applications.FENRIZA.Avenger.AW.DTOs;
 
 using IsolationLevel = System.Data.IsolationLevel;
-using Intuit.Applications.FENRIZA.DatabaseService.Entities;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Exceptions;
-using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.AppStorage;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using DomainObjects = Intuit.Applications.FENRIZA.Avenger.AW.DomainObjects;
-using DomainObjects_Enums = Intuit.Applications.FENRIZA.Avenger.AW.DomainObjects.Enums;
-using DomainObjects_QueryModel = Intuit.Applications.FENRIZA.Avenger.AW.DomainObjects.QueryModel;
-using DomainObjects_Dto = Intuit.Applications.FENRIZA.Avenger.AW.DomainObjects.Dto;
 
 using DSO = Intuit.Applications.FENRIZA.DatabaseService.Enums;
-using Intuit.Applications.FENRIZA.DatabaseService.Exceptions.Core.TaxReturn;
-using Intuit.Applications.FENRIZA.DatabaseService.Entities.Enums;
 using System.Linq.Dynamic.Core;
-using Intuit.Applications.FENRIZA.Avenger.AW.Common.Extensions;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {

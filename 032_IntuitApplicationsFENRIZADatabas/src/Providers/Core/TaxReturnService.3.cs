@@ -1,13 +1,8 @@
 using AutoMapper;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using Intuit.Applications.FENRIZA.EntityFramework.Core;
 using System;
 using System.Linq.Dynamic.Core;
-using Intuit.Applications.FENRIZA.LoggingFramework.CoreLogger;
-using Intuit.Applications.FENRIZA.DatabaseService.Providers.Data;
-using Intuit.Applications.FENRIZA.AvengerReport;
-using Intuit.Applications.FENRIZA.CommFramework.EFileNotification.EventDescription;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {

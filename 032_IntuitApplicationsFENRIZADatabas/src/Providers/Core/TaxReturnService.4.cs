@@ -1,13 +1,9 @@
 using System;
 using System.Security;
 using AutoMapper;
-using Intuit.Applications.FENRIZA.DatabaseService.Defaults.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.Extensions.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.DAOs.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.AutoMapper.Core;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {

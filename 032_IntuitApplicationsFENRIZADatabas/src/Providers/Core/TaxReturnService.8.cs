@@ -50,12 +50,10 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                 }
                 catch (Exception) {}
             }
-            // Rows must match both the parsed IDs and moduleID. The returned TaxReturnID is the
-            // GUID's default string form, so it may not equal the caller's input text exactly, for
-            // example in case or braces.
+            // Rows must match both the parsed IDs and moduleID.
             return _taxReturnRepository.GetAll(t => t.Where(a => guids.Contains(a.TaxReturnID)
                                                                    && a.ModuleID == moduleID)
-                                                     .Select(s => new TaxReturnIDMappingDto { TaxReturnID = s.TaxReturnID.ToString(),
+                                                     .Select(s => new TaxReturnIDMappingDto { TaxReturnID = s.TaxReturnID,
                                                                                               ClientNumber = s.ClientNumber })).ToList();
         }
 

@@ -7,9 +7,7 @@ using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Interfaces;
 using Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Models;
 using Intuit.Applications.FENRIZA.DatabaseService.DTOs.Core;
 using Intuit.Applications.FENRIZA.DatabaseService.Enums;
-using Intuit.Applications.FENRIZA.DatabaseService.Extensions;
 using Intuit.Applications.FENRIZA.DatabaseService.Interfaces.Core;
-using Intuit.Applications.FENRIZA.DatabaseService.SmallMem.DTOs;
 
 namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 {

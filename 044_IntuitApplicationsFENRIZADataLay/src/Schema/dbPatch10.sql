@@ -1,0 +1,2 @@
+PRAGMA tax_year = 2019;
+PRAGMA user_version = 10;
