@@ -1,7 +1,9 @@
 namespace StaticDependencies
 {
     using System;
+    using System.Collections;
     using System.Collections.Generic;
+    using System.Globalization;
     using System.Reflection;
     using StaticDependencies.Properties;
 
@@ -25,86 +27,86 @@ namespace StaticDependencies
                 case "extendedrichtextbox":
                     // Each call loads the bytes again and returns a new Assembly instance; nothing
                     // here keeps or reuses an earlier load.
-                    return Assembly.Load(Resources.ExtendedRichTextBox);
+                    return Load(Resources.ExtendedRichTextBox);
 
                 case "ionic.zip":
-                    return Assembly.Load(Resources.Ionic_Zip);
+                    return Load(Resources.Ionic_Zip);
 
                 case "richtexteditor":
-                    return Assembly.Load(Resources.RichTextEditor);
+                    return Load(Resources.RichTextEditor);
 
                 case "hardcodet.wpf.taskbarnotification":
                 // Two simple names map to the same embedded bytes, so either request yields the
                 // same assembly.
                 case "notifyicon":
-                    return Assembly.Load(Resources.NotifyIcon);
+                    return Load(Resources.NotifyIcon);
 
                 case "mysql.data":
-                    return Assembly.Load(Resources.MySql_Data);
+                    return Load(Resources.MySql_Data);
 
                 case "nhunspell":
-                    return Assembly.Load(Resources.NHunspell);
+                    return Load(Resources.NHunspell);
 
                 case "hunspellx86":
-                    return Assembly.Load(Resources.Hunspellx86);
+                    return Load(Resources.Hunspellx86);
 
                 case "otcryptoprovider":
-                    return Assembly.Load(Resources.otCryptoProvider);
+                    return Load(Resources.otCryptoProvider);
 
                 case "telerikdata":
-                    return Assembly.Load(Resources.TelerikData);
+                    return Load(Resources.TelerikData);
 
                 case "telerikcommon":
-                    return Assembly.Load(Resources.TelerikCommon);
+                    return Load(Resources.TelerikCommon);
 
                 case "telerik.wincontrols":
-                    return Assembly.Load(Resources.Telerik_WinControls);
+                    return Load(Resources.Telerik_WinControls);
 
                 case "telerik.wincontrols.ui":
-                    return Assembly.Load(Resources.Telerik_WinControls_UI);
+                    return Load(Resources.Telerik_WinControls_UI);
 
                 case "telerik.wincontrols.ui.design":
-                    return Assembly.Load(Resources.Telerik_WinControls_UI_Design);
+                    return Load(Resources.Telerik_WinControls_UI_Design);
 
                 case "telerik.wincontrols.themes.office2010":
-                    return Assembly.Load(Resources.Telerik_WinControls_Themes_Office2010);
+                    return Load(Resources.Telerik_WinControls_Themes_Office2010);
 
                 case "telerik.wincontrols.scheduler":
-                    return Assembly.Load(Resources.Telerik_WinControls_Scheduler);
+                    return Load(Resources.Telerik_WinControls_Scheduler);
 
                 case "telerik.wincontrols.radchart":
-                    return Assembly.Load(Resources.Telerik_WinControls_RadChart);
+                    return Load(Resources.Telerik_WinControls_RadChart);
 
                 case "telerik.wincontrols.gridview":
-                    return Assembly.Load(Resources.Telerik_WinControls_GridView);
+                    return Load(Resources.Telerik_WinControls_GridView);
 
                 case "dymo.common":
-                    return Assembly.Load(Resources.DYMO_Common);
+                    return Load(Resources.DYMO_Common);
 
                 case "dymo.dls.runtime":
-                    return Assembly.Load(Resources.DYMO_DLS_Runtime);
+                    return Load(Resources.DYMO_DLS_Runtime);
 
                 case "dymo.label.framework":
-                    return Assembly.Load(Resources.DYMO_Label_Framework);
+                    return Load(Resources.DYMO_Label_Framework);
 
                 case "interop.dymobarcodelib":
-                    return Assembly.Load(Resources.Interop_DYMOBarcodeLib);
+                    return Load(Resources.Interop_DYMOBarcodeLib);
 
                 case "interop.dymoprintingsupportlib":
-                    return Assembly.Load(Resources.Interop_DYMOPrintingSupportLib);
+                    return Load(Resources.Interop_DYMOPrintingSupportLib);
 
                 case "wpftoolkit":
-                    return Assembly.Load(Resources.WPFToolkit);
+                    return Load(Resources.WPFToolkit);
 
                 case "pdfsharp":
-                    return Assembly.Load(Resources.PdfSharp);
+                    return Load(Resources.PdfSharp);
 
                 case "liveswitch.textcontrol":
-                    return Assembly.Load(Resources.LiveSwitch_TextControl);
+                    return Load(Resources.LiveSwitch_TextControl);
 
                 case "profile":
                 case "interop.profile":
-                    return Assembly.Load(Resources.Interop_profile);
+                    return Load(Resources.Interop_profile);
             }
             // Unknown names return null, which lets the runtime go on to other resolvers or report
             // the load failure.
@@ -129,9 +131,25 @@ namespace StaticDependencies
 
         public static void PopulateCache()
         {
-            // Replaces any existing cache with an empty one, so every lookup after this returns
-            // null until entries are added elsewhere.
+            // Replaces any existing cache with one holding every embedded DLL, keyed by its full
+            // display name.
             Cached = new Dictionary<string, Assembly>();
+            foreach (DictionaryEntry entry in Resources.ResourceManager.GetResourceSet(CultureInfo.InvariantCulture, true, true))
+            {
+                if (entry.Value is byte[] bytes)
+                {
+                    Assembly assembly = Assembly.Load(bytes);
+                    Cached[assembly.FullName] = assembly;
+                }
+            }
+        }
+
+        /// <summary>
+        /// A DLL that is not embedded reads as null and resolves to nothing, as an unknown name does.
+        /// </summary>
+        private static Assembly Load(byte[] rawAssembly)
+        {
+            return rawAssembly == null ? null : Assembly.Load(rawAssembly);
         }
     }
 }

@@ -26,9 +26,7 @@ namespace SSO.Classes
 
 
         /// <summary>
-        /// An unset attribute reads as MaxValue. The value's ToString output must fit "M/d/yyyy
-        /// h:mm:ss tt" in the current culture, e.g. "3/7/2015 4:05:09 PM"; any other form throws
-        /// FormatException.
+        /// An unset attribute reads as MaxValue; the directory gives the date as a DateTime.
         /// </summary>
         [DirectoryProperty("WhenCreated")]
         public DateTime WhenCreated
@@ -37,7 +35,7 @@ namespace SSO.Classes
             {
                 return ExtensionGet("WhenCreated").Length != 1
                     ? DateTime.MaxValue
-                    : DateTime.ParseExact(ExtensionGet("whenCreated")[0].ToString(), "M/d/yyyy h:mm:ss tt", null);
+                    : (DateTime)ExtensionGet("whenCreated")[0];
             }
         }
 
@@ -46,10 +44,10 @@ namespace SSO.Classes
         {
             get
             {
-                // Same parsing rule as WhenCreated. MaxValue marks an absent value.
+                // As WhenCreated. MaxValue marks an absent value.
                 return ExtensionGet("WhenChanged").Length < 1
                     ? DateTime.MaxValue
-                    : DateTime.ParseExact(ExtensionGet("WhenChanged")[0].ToString(), "M/d/yyyy h:mm:ss tt", null);
+                    : (DateTime)ExtensionGet("WhenChanged")[0];
             }
         }
 

@@ -4,7 +4,7 @@ using System.DirectoryServices.AccountManagement;
 namespace SSO.Classes
 {
     [DirectoryRdnPrefix("CN")]
-    [DirectoryObjectClass("top")]
+    [DirectoryObjectClass("user")]
     public class UserPrincipalExtended : UserPrincipal, IComparable
     {
 
@@ -56,8 +56,7 @@ namespace SSO.Classes
         }
 
         /// <summary>
-        /// Same parsing rule as the group type: MaxValue when absent, FormatException on any other
-        /// text form.
+        /// As for the group type: MaxValue when absent, else the directory's DateTime.
         /// </summary>
         [DirectoryProperty("WhenCreated")]
         public DateTime WhenCreated
@@ -66,7 +65,7 @@ namespace SSO.Classes
             {
                 return ExtensionGet("WhenCreated").Length < 1
                     ? DateTime.MaxValue
-                    : DateTime.ParseExact(ExtensionGet("whenCreated")[0].ToString(), "M/d/yyyy h:mm:ss tt", null);
+                    : (DateTime)ExtensionGet("whenCreated")[0];
             }
         }
 
@@ -77,7 +76,7 @@ namespace SSO.Classes
             {
                 return ExtensionGet("WhenChanged").Length < 1
                     ? DateTime.MaxValue
-                    : DateTime.ParseExact(ExtensionGet("WhenChanged")[0].ToString(), "M/d/yyyy h:mm:ss tt", null);
+                    : (DateTime)ExtensionGet("WhenChanged")[0];
             }
         }
 

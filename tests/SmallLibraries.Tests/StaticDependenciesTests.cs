@@ -1,0 +1,20 @@
+using System;
+using StaticDependencies;
+using Xunit;
+
+public class StaticDependenciesTests
+{
+    [Fact]
+    public void ResolvesAnEmbeddedAssemblyByNameAndLeavesOthers()
+    {
+        var pdfSharp = Dependencies.GetAssembly(new ResolveEventArgs("PdfSharp, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null"));
+        Assert.Equal("PdfSharp", pdfSharp.GetName().Name);
+        Assert.NotNull(Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")).GetType("Ionic.Zip.ZipFile"));
+        Assert.Same(Dependencies.GetEmbedded(pdfSharp.GetName()), Dependencies.GetEmbedded(pdfSharp.GetName()));
+        Assert.Equal(pdfSharp.FullName, Dependencies.GetEmbedded(pdfSharp.GetName()).FullName);
+
+        // Named in the switch but not embedded (not served), and not named at all.
+        Assert.Null(Dependencies.GetAssembly(new ResolveEventArgs("Telerik.WinControls")));
+        Assert.Null(Dependencies.GetAssembly(new ResolveEventArgs("Some.Library")));
+    }
+}
