@@ -25,6 +25,24 @@ namespace AlneBex.DAL.Repositories
             contactManager = contactManagerFactory();
         }
 
+        /// <summary>
+        /// An alternate contact needs its parent: use AddNewAltContact.
+        /// </summary>
+        public AltContact Create()
+        {
+            throw new NotImplementedException();
+        }
+
+        public void Delete(AltContact item)
+        {
+            ContactManager.DeleteAltContact(null, item);
+        }
+
+        public void Save()
+        {
+            ContactManager.Save();
+        }
+
         public AltContact AddNewAltContact(LinqLayer.Contact parent)
         {
             return ContactManager.AddAltContact(parent);

@@ -25,6 +25,24 @@ namespace AlneBex.DAL.Repositories
             contactManager = contactManagerFactory();
         }
 
+        /// <summary>
+        /// A dependent needs its parent: use AddNewDependent.
+        /// </summary>
+        public ContactDependant Create()
+        {
+            throw new NotImplementedException();
+        }
+
+        public void Delete(ContactDependant item)
+        {
+            ContactManager.DeleteDependent(null, item);
+        }
+
+        public void Save()
+        {
+            ContactManager.Save();
+        }
+
         public ContactDependant AddNewDependent(Contact parent)
         {
             return ContactManager.AddDependent(parent);

@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using LinqLayer.AuditCore;
+using static LinqLayer.AuditCore;
 
 namespace AlneBex.DAL.Repositories
 {

@@ -8,8 +8,7 @@ using AlneBex.DAL.Optimizations;
 namespace AlneBex.DAL.Repositories
 {
     /// <summary>
-    /// Wraps one InvoiceManager made once by the factory; there is no Create, so invoices come from
-    /// elsewhere.
+    /// Wraps one InvoiceManager made once by the factory.
     /// </summary>
     public class InvoiceRepository : IInvoiceRepository
     {
@@ -29,6 +28,21 @@ namespace AlneBex.DAL.Repositories
         {
             // A null optimization profile passes null options through to the manager.
             return InvoiceManager.LoadQuery(query, applyAfterCompilation, optimization != null ? optimization.Options : null);
+        }
+
+        public Invoice Create()
+        {
+            return InvoiceManager.AddNew();
+        }
+
+        public void Delete(Invoice item)
+        {
+            InvoiceManager.Delete(item);
+        }
+
+        public void Save()
+        {
+            InvoiceManager.Save();
         }
 
         public void Save(LinqLayer.Invoice item)

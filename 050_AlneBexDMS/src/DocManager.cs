@@ -42,7 +42,18 @@ namespace AlneBex.DMS
                 if (canRead)
                     return canRead;
 
-                DirectorySecurity security = Directory.GetAccessControl(RootPath);
+                DirectorySecurity security;
+                try
+                {
+                    security = Directory.GetAccessControl(RootPath);
+                }
+                catch (PlatformNotSupportedException)
+                {
+                    // No ACLs here (Mono): the folder is readable when its entries can be listed.
+                    Directory.EnumerateFileSystemEntries(RootPath).Any();
+                    canRead = true;
+                    return canRead;
+                }
                 AuthorizationRuleCollection acl = security.GetAccessRules(true, true, typeof(SecurityIdentifier));
 
                 foreach (FileSystemAccessRule ace in acl)

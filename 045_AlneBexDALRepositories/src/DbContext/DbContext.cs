@@ -45,9 +45,10 @@ namespace AlneBex.DAL.Repositories.DbContext
                  this.SaveOrInsertRecords();
                  this.DeleteRecords();
 
-                // Neither list is cleared, so a later Flush queues the same items again.
                 this.db.SubmitChanges(System.Data.Linq.ConflictMode.ContinueOnConflict);
                 save = false;
+                saved.Clear();
+                deleted.Clear();
             }
         }
 
@@ -97,7 +98,7 @@ namespace AlneBex.DAL.Repositories.DbContext
                 var table = this.GetTableProperty(item);
                 // Finds the table from the group's first item and passes the whole group, so every
                 // item of that type is deleted together.
-                table.PropertyType.InvokeMember("DeleteAllOnSubmit", BindingFlags.InvokeMethod, Type.DefaultBinder, table.GetValue(this.db), new[] { type });
+                ((ITable)table.GetValue(this.db)).DeleteAllOnSubmit(type);
             }
         }
 
@@ -169,7 +170,7 @@ namespace AlneBex.DAL.Repositories.DbContext
                 }
 
                 // Insert item into database
-                table.PropertyType.InvokeMember("InsertAllOnSubmit", BindingFlags.InvokeMethod, Type.DefaultBinder, table.GetValue(this.db), new object[] { inserted });
+                ((ITable)table.GetValue(this.db)).InsertAllOnSubmit(inserted);
             }
         }
 
