@@ -48,7 +48,7 @@ namespace Canon
             } 
             else
             {
-                retVal = new DirectoryInfo(appData.FullName + @"\" + _OTAppDirName);
+                retVal = new DirectoryInfo(Path.Combine(appData.FullName, _OTAppDirName));
             }
 
             return retVal;
@@ -141,7 +141,7 @@ namespace Canon
         /// <param name="ScannerToSave">Name of the Canon scanner to save.</param>
         public static void SaveScannerToRegistry(string ScannerToSave)
         {
-            using (RegistryKey key = Registry.CurrentUser.OpenSubKey(_OTSubKey, true))
+            using (RegistryKey key = Registry.CurrentUser.CreateSubKey(_OTSubKey))
             {
                 if (key != null)
                 {

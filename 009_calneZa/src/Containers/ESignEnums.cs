@@ -19,7 +19,9 @@ namespace calneZa.Containers
         [Description("Merge Field")]
         Field,
         [Description("Print Name")]
-        PrintName
+        PrintName,
+        [Description("Source")]
+        Source
     }
 
     public enum ESignControlMode

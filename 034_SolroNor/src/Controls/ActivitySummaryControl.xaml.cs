@@ -61,11 +61,11 @@ namespace SolroNor.Controls
 		/// </summary>
 		private Dictionary<Utility.ActivityIcons, String> _icons = new Dictionary<Utility.ActivityIcons, string>
 				{ { Utility.ActivityIcons.Calls, "/SolroNor;component/Resources/ic_callback.png" },
-										 { Utility.ActivityIcons.ToDos, "" },
-										 { Utility.ActivityIcons.Projects, "" },
-										 { Utility.ActivityIcons.Assignemnts, "" },
-										 { Utility.ActivityIcons.Documents, "" },
-										 { Utility.ActivityIcons.Alerts, "" }
+										 { Utility.ActivityIcons.ToDos, "/SolroNor;component/Resources/ic_todo.png" },
+										 { Utility.ActivityIcons.Projects, "/SolroNor;component/Resources/ic_projects.png" },
+										 { Utility.ActivityIcons.Assignemnts, "/SolroNor;component/Resources/ic_assignments.png" },
+										 { Utility.ActivityIcons.Documents, "/SolroNor;component/Resources/ic_documents.png" },
+										 { Utility.ActivityIcons.Alerts, "/SolroNor;component/Resources/ic_alerts.png" }
 				};
 
 		/// <summary>

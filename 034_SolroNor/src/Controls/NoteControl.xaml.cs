@@ -68,6 +68,7 @@ namespace SolroNor.Controls
         {
             InitializeComponent();
             NoteViewModel = noteControlViewModel;
+            fontSizeSettings.ItemsSource = noteControlViewModel.FontSizes;
             richControl.Document.Sections[0].Margins.Top = 5;
         }
 
