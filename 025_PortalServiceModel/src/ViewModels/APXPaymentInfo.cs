@@ -6,6 +6,7 @@ namespace PortalServiceModel.ViewModels
     /// </summary>
     public class APXPaymentInfo
     {
+        public int ID { get; set; }
         public string transaction_history_id { get; set; }
         public string payment_method_id { get; set; }
         public string merchant_profile_id { get; set; }

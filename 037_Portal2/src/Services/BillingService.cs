@@ -1,7 +1,7 @@
 using AutoMapper;
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using Newtonsoft.Json;
 using PortalServiceModel.ViewModels;
 using RestSharp;

@@ -7,7 +7,7 @@ using Newtonsoft.Json;
 using PortalServiceModel.Classes.Exceptions;
 using PortalServiceModel.ViewModels;
 using RestSharp;
-using Manager;
+using static Portal2.Manager;
 
 namespace Portal2.Services
 {

@@ -1,6 +1,6 @@
 using AutoMapper;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using Ninject;
 using PortalServiceModel.ViewModels;
 using System;

@@ -15,7 +15,7 @@ namespace Portal2.Services
     {
         void InitializeClientAndTokens(string clientURL);
         bool IsAPITokenAuthenticated();
-        IRestResponse SendRequestWithAPIAuthorization(string url, Method method, object requestData);
+        IRestResponse SendRequestWithAPIAuthorization(string url, Method method, object requestData = null);
         HttpResponseMessage SendRequestWithFileAndAPIAuthorization(string url, Method method, object requestData, FileInfo file);
         IRestResponse SendRequestWithFileStreamAndAPIAuthorization(string url, Method method, object requestData, Stream fileStream, string fileName);
         HttpResponseMessage DownloadDataWithAPIAuthorization(string url);
