@@ -105,7 +105,8 @@ public class ESignTests : IDisposable
         {
             string schema = Path.Combine(RepositoryRoot(), "LinqLayer", "Schema");
             SqlServer.TdsServer.LoadSchema(server.Port, "PelriNorPro", Path.Combine(schema, "PelriNorPro.sql"));
-            SqlServer.TdsServer.LoadSchema(server.Port, "PelriNorPro", Path.Combine(schema, "calneZa.sql"));
+            foreach (var file in Directory.GetFiles(schema, "*.sql").Where(x => Path.GetFileName(x) != "PelriNorPro.sql").OrderBy(x => x))
+                SqlServer.TdsServer.LoadSchema(server.Port, "PelriNorPro", file);
             LinqLayer.Utility.ForceOverrideSQLConnectionString($"Data Source=127.0.0.1,{server.Port};Initial Catalog=PelriNorPro;User ID=sa;Password=sa");
 
             CloudUtility.AddCompanyRecordIfNotExists();
