@@ -5,6 +5,7 @@ Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Drawing.Printing
 Imports NodaTime
+Imports DateInterval = Microsoft.VisualBasic.DateInterval
 
 Partial Public Module ReportGenerator
 

@@ -7,7 +7,6 @@ Imports ReportsGenerator.dsTimeEntry
 Imports CrystalDecisions.CrystalReports.Engine
 
 Partial Public Module ReportGenerator
-    Const newLine = ControlChars.NewLine
 
 #Region "Invoice Reports"
 
@@ -195,7 +194,7 @@ Partial Public Module ReportGenerator
 
         If IncludeStatement Then
             Dim s = New rptBillingStatements()
-            DTable(getBillingStatementsQuery(BillinStatementType.Current, "", "", "", inv.InvoiceDate, inv.InvoiceDate, True, "Print As", TempTableValues(inv.ContactID), True, ""), s.BillingStatement)
+            DTable(getBillingStatementsQuery(BillinStatementType.Current, "", "", "", inv.InvoiceDate, inv.InvoiceDate, True, "Print As", TempTableValues({inv.ContactID}), True, ""), s.BillingStatement)
             DTable(getMyCompanyInfoQuery(inv.ContactCompanyID), s.tblMyCompanyInfo)
             DTable(getInvoiceClosingQuery(" "), s.valTblInvoiceClosing)
             For Each row As rptBillingStatements.BillingStatementRow In s.BillingStatement

@@ -22,7 +22,7 @@ Partial Public Module ReportGenerator
     Private Sub GetPartDetailItemsTable(inv As LinqLayer.Invoice, ds As dsInvoice)
         If inv IsNot Nothing Then
             Dim partDetailsList As New List(Of partDetailData)
-            For Each item In inv.InvoiceLineItems
+            For Each item As LinqLayer.InvoiceLineItem In inv.InvoiceLineItems
                 For Each tcItem In item.AssociatedTimeCards
                     Dim partialItemTrue As Boolean = False
                     Dim newPartOld As partDetailData

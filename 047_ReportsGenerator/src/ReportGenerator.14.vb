@@ -8,8 +8,6 @@ Imports OTP_qniL
 
 Partial Module ReportGenerator
 
-    Private Const newLine As String = vbCrLf
-
     Public Function GenerateNextOccurrenceInSeries(customReport As CustomReports, Optional firstRun As Boolean = False) As DateTime
         ' Seconds are dropped here so the delivery time compares by whole minutes.
         Dim now As LocalDateTime = New LocalDate(Date.Now.Year, Date.Now.Month, Date.Now.Day) + New LocalTime(Date.Now.Hour, Date.Now.Minute) ' use minute precision
@@ -27,12 +25,12 @@ Partial Module ReportGenerator
             Case Utility.AutomationRecurType.Weekly
                 ' Walks forward day by day to the first day in the mask whose delivery time has
                 ' not yet passed; today counts if its time is still ahead.
-                While ((tmp + New LocalTime(customReport.DeliveryTime.Hour, customReport.DeliveryTime.Minute)) < now) OrElse Not customReport.DeliveryDayOfTheWeekMask.HasFlag(GetDayOfWeek(tmp.IsoDayOfWeek))
+                While ((tmp + New LocalTime(customReport.DeliveryTime.Hour, customReport.DeliveryTime.Minute)) < now) OrElse Not customReport.DeliveryDayOfTheWeekMask.HasFlag(GetDayOfWeek(tmp.DayOfWeek))
                     tmp += Period.FromDays(1)
                     ' Stepping onto Sunday jumps DeliveryInterval - 1 extra weeks, so weeks count
                     ' from Monday and Sunday already belongs to the next cycle. Example: interval
                     ' 2, mask Monday, today Tuesday gives Monday 13 days later.
-                    If tmp.IsoDayOfWeek = NodaTime.IsoDayOfWeek.Sunday Then
+                    If tmp.DayOfWeek = NodaTime.IsoDayOfWeek.Sunday Then
                         tmp += Period.FromWeeks(customReport.DeliveryInterval - 1)
                     End If
                 End While
@@ -73,9 +71,9 @@ Partial Module ReportGenerator
                     ' Uses <= where the first pass used <, so a slot falling exactly on the
                     ' current minute still moves on by at least one day; with < the outer loop
                     ' would keep finding d = now and never return.
-                    While ((tmp + New LocalTime(customReport.DeliveryTime.Hour, customReport.DeliveryTime.Minute)) <= now) OrElse Not customReport.DeliveryDayOfTheWeekMask.HasFlag(GetDayOfWeek(tmp.IsoDayOfWeek))
+                    While ((tmp + New LocalTime(customReport.DeliveryTime.Hour, customReport.DeliveryTime.Minute)) <= now) OrElse Not customReport.DeliveryDayOfTheWeekMask.HasFlag(GetDayOfWeek(tmp.DayOfWeek))
                         tmp += Period.FromDays(1)
-                        If tmp.IsoDayOfWeek = NodaTime.IsoDayOfWeek.Sunday Then
+                        If tmp.DayOfWeek = NodaTime.IsoDayOfWeek.Sunday Then
                             tmp += Period.FromWeeks(customReport.DeliveryInterval - 1)
                         End If
                     End While
@@ -123,7 +121,7 @@ Partial Module ReportGenerator
     ''' DBNull as well as Nothing gives the fallback, so values taken straight from data rows can be
     ''' passed in.
     ''' </summary>
-    Private Function nz(value As Object, retval As Object) As Object
+    Private Function nz(value As Object, Optional retval As Object = "") As Object
         If IsNothing(value) Then Return retval
         If value Is DBNull.Value Then Return retval
         Return value
@@ -136,7 +134,7 @@ Partial Module ReportGenerator
 
         Dim tmp As New LocalDate(month.Year, month.Month, 1)
 
-        If tmp.IsoDayOfWeek <> dayOfWeek Then
+        If tmp.DayOfWeek <> dayOfWeek Then
             tmp = tmp.[Next](dayOfWeek)
         End If
         tmp += Period.FromWeeks(instance - 1)

@@ -146,7 +146,7 @@ Partial Public Module ReportGenerator
     ''' skipped, so one list can serve several tables. Calling it twice on the same table
     ''' applies Decrypt to values that are already decrypted.
     ''' </summary>
-    Public Sub Decrypt(dt As DataTable, columns As String())
+    Public Sub Decrypt(dt As DataTable, ParamArray columns As String())
         For Each r As DataRow In dt.Rows
             For Each c In columns
                 If dt.Columns.Contains(c) Then

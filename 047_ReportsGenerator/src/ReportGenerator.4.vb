@@ -6,17 +6,6 @@ Imports ReportsGenerator.CrReportViewer
 Partial Public Module ReportGenerator
 
     ''' <summary>
-    ''' Each comma-separated entry is parsed as a Long and written back in invariant form, so these
-    ''' IN lists hold only integers. For example " 12, 007,-3" becomes "12,7,-3". An empty entry,
-    ''' such as the one after a trailing comma, or any non-numeric text throws FormatException. A
-    ''' value beyond the Long range throws OverflowException. Nothing and "" come back unchanged.
-    ''' </summary>
-    Private Function ToIdList(ByVal ids As String) As String
-        If String.IsNullOrEmpty(ids) Then Return ids
-        Return String.Join(",", ids.Split(","c).Select(Function(id) Long.Parse(id.Trim(), CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)))
-    End Function
-
-    ''' <summary>
     ''' Doubles every single quote so the value can sit inside a quoted SQL literal. For example
     ''' O'Brien becomes O''Brien. Nothing is passed through as Nothing.
     ''' </summary>

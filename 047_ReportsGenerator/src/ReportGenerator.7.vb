@@ -192,7 +192,7 @@ Partial Public Module ReportGenerator
         Dim ccl As New dsChecklist
         ' The checklist tables are only filled when checklists are requested. Otherwise the empty
         ' datasets are still bound to the checklist subreports further down.
-        If projectIncludeChecklist Then ScalarConnection.DTable(String.Format(GetReportSQLScript("DueDateProjectChecklist.sql"), "0, 1", strWhere), cl.Checklist)
+        If projectIncludeChecklist Then ScalarConnection.DTable(String.Format(GetReportSQLScript("DueDateProjectChecklist.sql"), "0, 1", If(whereClause <> String.Empty, " where " + whereClause, String.Empty)), cl.Checklist)
         If projectIncludeChecklist Then ScalarConnection.DTable(String.Format(GetReportSQLScript("DueDateCurrentStatusChecklist.sql"), If(whereClause <> String.Empty, " and " + whereClause, String.Empty)), ccl.Checklist)
         Dim report As New rptDueDatePartial
         Dim holder As New ReportDataHolder(ds, report)

@@ -270,7 +270,7 @@ Partial Public Module ReportGenerator
         If calculateOverTime Then
             Dim i = 0, count = ds.detail.Rows.Count, CT As Integer = nz(calculateType, 0)
             Dim q = From x As dsTimeSheet.detailRow In ds.detail.Rows
-                      Group By fldTimeCardDate Into Group
+                      Group By x.fldTimeCardDate Into Group
             For Each row In q
                 i += 1
                 Dim o As New OverTimeCalculator(employeeID, row.fldTimeCardDate, CT)

@@ -1,0 +1,9 @@
+-- The notes of the projects that #1 (a WHERE on c, s, p, dd) selects.
+select n.fldProjectID, n.fldProjectNoteDate, n.fldProjectNote
+from tblProjectNotes n
+inner join (select p.fldProjectID as SelectedID from tblProject p
+inner join tblContacts c on c.fldContactID = p.fldProjectContactID
+inner join (select p2.fldProjectID as DDProjectID, convert(datetime, isnull((select min(x.fldStatusDueDate) from tblProjectStatus x where x.fldProjectID = p2.fldProjectID and x.fldStatusCompleted = 0), p2.fldProjectDueDate)) as Due
+            from tblProject p2) dd on dd.DDProjectID = p.fldProjectID
+left join tblProjectStatus s on s.fldProjectID = p.fldProjectID and s.fldStatusDescriptionID = p.CurrentStatusDescriptionID {1}) sel on sel.SelectedID = n.fldProjectID
+order by n.fldProjectID, n.fldProjectNoteDate desc

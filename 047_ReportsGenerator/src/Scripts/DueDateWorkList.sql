@@ -1,0 +1,12 @@
+-- The steps of the projects that #1 (a WHERE on c, s, p, dd) selects, done flags in (#0).
+select w.fldProjectID, vps.fldProjectStatusDesc as Step, e.FullName as Staff, w.fldStatusBeginDate, w.fldStatusDueDate, w.fldStatusCompleted, w.fldStatusCompletedDate
+from tblProjectStatus w
+inner join (select p.fldProjectID as SelectedID from tblProject p
+inner join tblContacts c on c.fldContactID = p.fldProjectContactID
+inner join (select p2.fldProjectID as DDProjectID, convert(datetime, isnull((select min(x.fldStatusDueDate) from tblProjectStatus x where x.fldProjectID = p2.fldProjectID and x.fldStatusCompleted = 0), p2.fldProjectDueDate)) as Due
+            from tblProject p2) dd on dd.DDProjectID = p.fldProjectID
+left join tblProjectStatus s on s.fldProjectID = p.fldProjectID and s.fldStatusDescriptionID = p.CurrentStatusDescriptionID {1}) sel on sel.SelectedID = w.fldProjectID
+left join valTblProjectStatus vps on vps.fldProjectStatusID = w.fldStatusDescriptionID
+left join tblEmployees e on e.fldEmployeeID = w.fldStatusEmployeeID
+where w.fldStatusCompleted in ({0})
+order by w.fldProjectID, w.fldStatusBeginDate

@@ -1,0 +1,3 @@
+Public Class rptARAgingSummary
+    Inherits LayoutReport
+End Class

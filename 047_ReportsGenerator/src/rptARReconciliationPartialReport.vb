@@ -1,0 +1,3 @@
+Public Class rptARReconciliationPartialReport
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptARReconciliationSummary
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptAddressBookAccountNumber1
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptAddressBookContactName1
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptAvery5198
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptBillToContacts
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptContactList
+    Inherits LayoutReport
+End Class

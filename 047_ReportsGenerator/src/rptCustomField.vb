@@ -1,0 +1,3 @@
+Public Class rptCustomField
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptCustomFieldReportsCompanyListing
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptCustomFieldReportsPercentage
+    Inherits LayoutReport
+End Class

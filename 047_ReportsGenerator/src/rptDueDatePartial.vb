@@ -1,0 +1,3 @@
+Public Class rptDueDatePartial
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptFullContactReport
+    Inherits LayoutReport
+End Class

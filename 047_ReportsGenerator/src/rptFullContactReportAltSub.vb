@@ -1,0 +1,3 @@
+Public Class rptFullContactReportAltSub
+    Inherits LayoutReport
+End Class

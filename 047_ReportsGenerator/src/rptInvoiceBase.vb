@@ -1,0 +1,3 @@
+Public Class rptInvoiceBase
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptInvoiceBillingDetail
+    Inherits LayoutReport
+End Class

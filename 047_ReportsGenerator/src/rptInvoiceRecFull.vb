@@ -1,0 +1,3 @@
+Public Class rptInvoiceRecFull
+    Inherits LayoutReport
+End Class

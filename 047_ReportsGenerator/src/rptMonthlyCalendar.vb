@@ -1,0 +1,3 @@
+Public Class rptMonthlyCalendar
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptProfession
+    Inherits LayoutReport
+End Class

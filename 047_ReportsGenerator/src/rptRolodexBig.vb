@@ -1,0 +1,3 @@
+Public Class rptRolodexBig
+    Inherits LayoutReport
+End Class

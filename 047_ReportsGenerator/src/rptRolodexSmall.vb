@@ -1,0 +1,3 @@
+Public Class rptRolodexSmall
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptStaffActivity
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptStatus
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptTimeSheetMultiStaff
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptTimeSheetSummary
+    Inherits LayoutReport
+End Class

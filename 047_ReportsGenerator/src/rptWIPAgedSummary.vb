@@ -1,0 +1,3 @@
+Public Class rptWIPAgedSummary
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,3 @@
+Public Class rptWIPFull
+    Inherits LayoutReport
+End Class

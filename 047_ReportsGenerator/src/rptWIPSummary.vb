@@ -1,0 +1,3 @@
+Public Class rptWIPSummary
+    Inherits LayoutReport
+End Class

@@ -1,0 +1,94 @@
+-- Sample rows for the report example and tests: a small firm (two staff, three clients) with a quarter of time,
+-- invoices, payments, projects and activities (January to March 2024). Load after LinqLayer/Schema/*.sql.
+INSERT INTO valTblStates ([State/Province], fldStateName) VALUES ('IL', 'Illinois');
+INSERT INTO valTblCountries (fldCountry) VALUES ('USA');
+INSERT INTO valTblEntityTypes (fldEntityType) VALUES ('Corporation');
+INSERT INTO valTblEntityTypes (fldEntityType) VALUES ('Individual');
+INSERT INTO valTblProfessions (fldProfession) VALUES ('Attorney');
+INSERT INTO valTblProfessions (fldProfession) VALUES ('Physician');
+INSERT INTO valTblFamilyRelationships (fldFamilyRelationDesc) VALUES ('Spouse');
+INSERT INTO valTblContactTypes (fldContactType) VALUES ('Client');
+INSERT INTO valTblContactTypes (fldContactType) VALUES ('Prospect');
+INSERT INTO valTblLocations (fldLocationDesc) VALUES ('Main Office');
+INSERT INTO valTblWorkCodeGroups (fldWorkCodeGroupDescription) VALUES ('Tax');
+INSERT INTO valTblWorkCodeGroups (fldWorkCodeGroupDescription) VALUES ('Accounting');
+INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldWorkCodeGroupID, fldSortOrder, fldPaidTimeOff) VALUES ('Tax Preparation', 1, 1, 0);
+INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldWorkCodeGroupID, fldSortOrder, fldPaidTimeOff) VALUES ('Bookkeeping', 2, 2, 0);
+INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldWorkCodeGroupID, fldSortOrder, fldPaidTimeOff) VALUES ('Vacation', NULL, 3, 1);
+INSERT INTO valTblTimeCardExpenseCode (fldTCExpenseCodeDesc) VALUES ('Postage');
+INSERT INTO valTblProjectDescriptions (fldProjectDesc) VALUES ('Tax Return');
+INSERT INTO valTblProjectDescriptions (fldProjectDesc) VALUES ('Payroll');
+INSERT INTO valTblProjectStatus (fldProjectStatusDesc) VALUES ('Preparation');
+INSERT INTO valTblProjectStatus (fldProjectStatusDesc) VALUES ('Review');
+UPDATE tblMyCompanyInfo SET fldCustom1Label = 'Referral', fldPayPeriodID = 1, fldPeriodEndingWeekDay = 7, fldPayRollEndDate = '2024-03-09',
+    fldTimeCardNote = 'I certify these hours are correct.' WHERE fldCompanyID = 0;
+UPDATE tblMyCompanyInfo2 SET fldCompanyCountryID = 1 WHERE fldCompanyID = 0;
+
+INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, FullName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Ann', 'Able', 'Ann Able', 1, 1, 150, 60);
+INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, FullName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Bob', 'Baker', 'Bob Baker', 2, 0, 100, 40);
+
+INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldAccountNumber, fldAddressLine1, fldCity, fldState, fldZipCode, fldCountry,
+    fldEmailAddress, fldMainPhone, fldWorkPhone, fldMobilePhone, fldContactTypeID, fldEntityTypeID, fldProfessionID, fldAssignedEmpID, fldBillingManagerID, fldFYEnding, fldDOB, fldCustom1)
+    VALUES (0, 1, 'Alice', 'Acme', 'Acme Tax LLC', 'A-100', '10 Main Street', 'Springfield', 1, '62701', 'USA', 'alice@acme.test', '555-0110', '555-0111', '555-0112', 1, 1, 1, 1, 2, '2023-12-31', '1970-03-14', 'Web');
+INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldAccountNumber, fldAddressLine1, fldCity, fldState, fldZipCode, fldCountry,
+    fldEmailAddress, fldMainPhone, fldWorkPhone, fldMobilePhone, fldContactTypeID, fldEntityTypeID, fldProfessionID, fldAssignedEmpID, fldBillingManagerID, fldFYEnding, fldDOB, fldCustom1)
+    VALUES (0, 1, 'Ben', 'Birch', 'Birch & Co', 'B-200', '22 Oak Avenue', 'Springfield', 1, '62702', 'USA', 'ben@birch.test', '555-0120', '555-0121', NULL, 1, 1, 2, 2, 2, '2023-06-30', '1965-07-04', 'Referral');
+INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldAccountNumber, fldAddressLine1, fldCity, fldState, fldZipCode, fldCountry,
+    fldEmailAddress, fldMainPhone, fldContactTypeID, fldEntityTypeID, fldAssignedEmpID, fldBillingManagerID, fldBillingContactID, fldDOB)
+    VALUES (0, 1, 'Carl', 'Cedar', 'Cedar Family Trust', 'C-300', '3 Elm Court', 'Springfield', 1, '62703', 'USA', 'carl@cedar.test', '555-0130', 1, 2, 1, 1, 1, '1958-03-02');
+INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldMainPhone) VALUES (0, 0, 'Dora', 'Dale', 'Dale Former Client', '555-0140');
+INSERT INTO ContactInformation (ContactID, PortalUserID) VALUES (1, 7);
+INSERT INTO ContactInformation (ContactID, PortalUserID) VALUES (2, 0);
+INSERT INTO ContactGroupContact (ContactGroupID, ContactID, ContactTypeID) VALUES (1, 1, 1);
+INSERT INTO tblAltContacts (fldContactID, fldFirstName, fldLastName, fldTitle, fldWorkPhone, fldEmailAddress) VALUES (1, 'Amy', 'Assistant', 'Office Manager', '555-0113', 'amy@acme.test');
+INSERT INTO tblFamilyInfo (fldContactID, fldFirstName, fldLastName, fldRelationshipTypeID, fldHomePhone, fldDOB, fldOfficeID) VALUES (2, 'Beth', 'Birch', 1, '555-0122', '1967-03-21', 0);
+INSERT INTO tblContactRelationships (fldContactID, fldRelatedContactID, fldRelation, fldDescription) VALUES (1, 3, 'Trustee', 'Cedar Family Trust');
+INSERT INTO tblNotes (fldContactID, fldNoteDate, fldNoteSubject, fldNoteMemo) VALUES (1, '2024-02-05', 'Engagement letter', 'Signed for the 2023 return.');
+
+-- Time: billed in January (invoice 1001), unbilled in March, written off, paid time off
+INSERT INTO tblProject (fldProjectContactID, fldProjectDescriptionID, fldProjectYear, fldProjectEmployeeID, StaffInChargeID, CurrentStatusDescriptionID,
+    fldProjectReceivedDate, fldPromisedDate, fldProjectDueDate, fldProjectBudgetHours, fldProjectBudgetAmount, fldProjectNote)
+    VALUES (1, 1, 2023, 1, 2, 1, '2024-02-01', '2024-04-01', '2024-04-15', 10, 1500, 'Waiting for K-1s');
+INSERT INTO tblProject (fldProjectContactID, fldProjectDescriptionID, fldProjectYear, fldProjectEmployeeID, CurrentStatusDescriptionID, fldProjectReceivedDate, fldProjectDueDate)
+    VALUES (2, 2, 2024, 2, 2, '2024-03-01', '2024-04-30');
+INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusLocationID, fldStatusBeginDate, fldStatusDueDate, fldStatusAssignedByID, fldStatusNote)
+    VALUES (1, 2, 1, 2, 1, '2024-03-01', '2024-04-05', 1, 'Prepare the return');
+INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusLocationID, fldStatusBeginDate, fldStatusDueDate, fldStatusAssignedByID, fldStatusNote)
+    VALUES (2, 1, 2, 1, 1, '2024-03-10', '2024-04-20', 2, 'Review payroll filings');
+INSERT INTO tblProjectNotes (fldProjectID, fldProjectNoteDate, fldProjectNote) VALUES (1, '2024-03-04', 'Client sent brokerage statements');
+INSERT INTO tblChecklist (fldProjectID, fldStatusID, fldItem, fldDone, fldMissingInfo) VALUES (1, 1, 'Organizer received', 1, 0);
+INSERT INTO tblChecklist (fldProjectID, fldStatusID, fldItem, fldDone, fldMissingInfo) VALUES (1, 1, 'K-1 from partnership', 0, 1);
+
+INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID, fldInvoiceNote)
+    VALUES (1, 1, 1001, '2024-01-15', 500, 1, 2, 'Year-end planning');
+INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID, fldInvoiceNote)
+    VALUES (2, 2, 1002, '2024-02-10', 800, 1, 1, 'Quarterly bookkeeping');
+INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID, fldInvoiceNote)
+    VALUES (1, 1, 1003, '2024-03-20', 300, 1, 1, 'Tax return deposit');
+INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (1, '2024-02-01', 500, 'Check 4417', 1);
+INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2024-03-15', 300, 'Check 9012', 1);
+INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2024-03-25', 100, 'Retainer', 1);
+INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2024-03-28', 50, 'Courtesy discount', 3);
+INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) VALUES (1, 1, 500);
+INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) VALUES (2, 2, 300);
+
+INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardNote, fldTimeCardWorkCodeID, fldTimeCardProjectID, fldTimeCardTotalTime,
+    fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID, fldTimeCardInvoiceID, fldTimeCardBilledAmount)
+    VALUES (1, 1, '2024-01-10', 'Year-end planning meeting', 1, 1, 3, 3, 150, 2, 1, 500);
+INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardNote, fldTimeCardWorkCodeID, fldTimeCardProjectID, fldTimeCardTotalTime,
+    fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID)
+    VALUES (1, 2, '2024-03-05', 'Prepared Schedule C', 1, 1, 9.5, 9.5, 100, 1);
+INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardNote, fldTimeCardWorkCodeID, fldTimeCardProjectID, fldTimeCardTotalTime,
+    fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID)
+    VALUES (2, 2, '2024-03-06', 'Reconciled bank accounts', 2, 2, 4, 4, 100, 1);
+INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardNote, fldTimeCardWorkCodeID, fldTimeCardTotalTime,
+    fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID)
+    VALUES (3, 1, '2024-03-07', 'Trust accounting', 2, 2, 2, 150, 1);
+INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardNote, fldTimeCardWorkCodeID, fldTimeCardTotalTime, fldTimeCardBillableTime, fldTimeCardBillable)
+    VALUES (1, 2, '2024-03-08', 'Vacation day', 3, 8, 0, 0);
+INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (2, 1, 'Overnight mail', 25, 1, 1);
+INSERT INTO tblTimeCardMileage (fldTCMileageTimeCardID, fldTCMileageStart, fldTCMileageStop, fldTCMileageTotal, fldTCMileageCostPerMile, fldTCMileageFlatRate, fldTCMileageBillable, fldTCMileageReimbursable)
+    VALUES (3, 1200, 1240, 40, 0.5, 0, 1, 1);
+
+INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldCallEmployeeID, fldCallAssignedByID, fldCallNote, fldCallPriority) VALUES (1, '2024-03-04', 'Call about K-1 status', 1, 2, 'Left a message', 2);
+INSERT INTO tblToDos (fldToDoContactID, fldToDoEmployeeID, fldToDoSubject, fldToDoDate, fldToDoAssignedByID, fldToDoNote) VALUES (2, 2, 'Send payroll forms', '2024-03-12', 1, 'Forms 941 and W-3');

@@ -1,0 +1,55 @@
+Imports ReportsGenerator
+Imports ReportsGenerator.ReportGenerator
+
+''' <summary>One job of each report family 007 dispatches: the data loaded from the sample rows is in the exported PDF.</summary>
+<Collection("Reports")>
+Public Class ReportJobTests
+    Private ReadOnly db As ReportsDatabase
+    Private ReadOnly q1Begin As New Date(2024, 1, 1)
+    Private ReadOnly q1End As New Date(2024, 3, 31)
+
+    Public Sub New(db As ReportsDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub BillingAgingSummaryHoldsEachContactsBalanceInItsBucket()
+        ' Birch & Co: invoice 1002 (Feb 10, 800) less 300 applied is 500 over 30 days; the unapplied retainer (100)
+        ' and the discount (50) count in the current bucket, so the total is 350.
+        Dim pdf = db.Export(LoadARAgingSummary(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, False, False, True, 0, False, "", "", "Sample Company", "1"), "aging")
+        Assert.Contains("(Birch & Co)", pdf)
+        Assert.Contains("(500.00)", pdf)
+        Assert.Contains("(-150.00)", pdf)
+        Assert.Contains("(350.00)", pdf)
+        Assert.Contains("(Acme Tax LLC)", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub ContactAddressBookHoldsTheCurrentContactsAddresses()
+        Dim pdf = db.Export(LoadAddressBookReport("", 0, "", 0, "", 0, "", -1, 0, "", "", 0, "", "Sample Company", "1", "", All), "addressbook")
+        Assert.Contains("(10 Main Street)", pdf)
+        Assert.Contains("(Springfield, IL 62701)", pdf)
+        Assert.DoesNotContain("Dale Former Client", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectDueDatesHoldTheOpenProjectsWithTheirCurrentStepsDueDate()
+        Dim none = nullDate
+        Dim pdf = db.Export(LoadDueDateFullDetail("", "", "", "", "", "", "", "", none, none, none, none, "", "", "", q1Begin, New Date(2024, 6, 30), False, "Contact", "Due Date", False, True, False, False, False, False, True, "Sample Company", "1", 0, "", False, False, True, False, True, False, "", All, All, All, All, All, All, All, All), "duedate")
+        Assert.Contains("(Tax Return 2023)", pdf)
+        Assert.Contains("(04/05/2024)", pdf)
+        Assert.Contains("(K-1 from partnership)", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub StaffTimeSheetSplitsADaysHoursIntoRegularAndOvertime()
+        ' Bob worked 9.5 hours on Mar 5: with the daily rule 8 are regular and 1.5 overtime.
+        Dim holder = LoadTimeSheetSummaryReport(False, 2, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, True, 0, 0, "Sample Company", "1")
+        Dim value = Function(name As String) holder.ParameterFieldInfo.Cast(Of CrystalDecisions.Shared.ParameterField)().First(Function(p) p.Name = name).CurrentValues(0).Value
+        Assert.Equal(12.0, CDbl(value("Regular")))
+        Assert.Equal(1.5, CDbl(value("OverTime")))
+        Dim pdf = db.Export(holder, "timesheet")
+        Assert.Contains("(Bob Baker)", pdf)
+        Assert.Contains("(03/05/2024)", pdf)
+    End Sub
+End Class
