@@ -15,6 +15,11 @@ namespace AlneBex.ServiceModel.Azure
         /// Indicates that the resource is an Azure Service Bus Topic requiring Listen/Send
         /// permissions.
         /// </summary>
-        Topic
+        Topic,
+
+        /// <summary>
+        /// The Service Bus queue that the service pumps.
+        /// </summary>
+        ServiceBus = Queue
     }
 }

@@ -11,6 +11,17 @@ namespace AlneBex.ServiceModel.Transport
         Mobile = 4,
         VELVINIX = 8,
         Aimi = 16,
-        IXTEVEXManagerApp = 32
+        IXTEVEXManagerApp = 32,
+
+        /// <summary>
+        /// The service itself: clients address messages for the service's own handlers to it.
+        /// </summary>
+        IXTEVEXBackend = IXTEVEX,
+
+        /// <summary>
+        /// Every client type, so a reply sent To PelriNor with RespondBackTo reaches the sender,
+        /// whatever its type.
+        /// </summary>
+        PelriNor = OMX | Mobile | VELVINIX | Aimi | IXTEVEXManagerApp
     }
 }

@@ -1,6 +1,5 @@
 using LinqToQuerystring;
 using Nancy;
-using AlneBex.ServiceModel.Http.Responses;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -327,7 +327,9 @@ namespace AlneBex.Client.Transport
                     MessageReceived?.Invoke(this, new TransportMessageReceivedEventArgs(message));
                     if (message.To == TransportClientType.IXTEVEXBackend)
                         HandleIXTEVEXMessage(message, conn);
-                    else EnqueueMessage(message);
+                    // Packets are handled while the listener thread holds the lock and waits for
+                    // them, so routing waits for the lock on its own task.
+                    else Task.Run(() => EnqueueMessage(message));
                 }
                 else
                 {

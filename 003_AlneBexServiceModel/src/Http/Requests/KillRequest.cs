@@ -7,7 +7,7 @@ namespace AlneBex.ServiceModel.Http.Requests
     /// Route token {initiator} is filled from the Initiator property.
     /// </summary>
     [RequestRoute("/kill/{initiator}")]
-    public class KillRequest : IPost
+    public class KillRequest : IPost<string>
     {
         public Guid Initiator { get; set; }
     }
