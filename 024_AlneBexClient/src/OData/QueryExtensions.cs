@@ -36,6 +36,7 @@ namespace AlneBex.Client.OData
                 {typeof(tblEmployee), "employees"},
                 {typeof(tblNote), "notes" },
                 {typeof(tblProject), "projects" },
+                {typeof(tblProjectStatus), "assignments" },
                 {typeof(tblTimeCard), "timecards" },
                 {typeof(valTblContactType), "contacttypes" },
                 {typeof(valTblScheduleColor), "eventtypes"},

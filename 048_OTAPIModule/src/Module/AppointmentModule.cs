@@ -3,7 +3,6 @@ using Nancy;
 using Nancy.ModelBinding;
 using OTAPI.Module.Services.Appointment;
 using AlneBex.ServiceModel.Http.Requests.OTAPI.Appoointment;
-using AlneBex.ServiceModel.Http.Responses.OTAPI.Appoointment;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Appointment;
 
 namespace OTAPI.Module.Module

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using AutoMapper;
 using Nancy;
-using OTAPI.Module.Services.Country;
 using AlneBex.DAL.Repositories.DbContext;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Country;
 

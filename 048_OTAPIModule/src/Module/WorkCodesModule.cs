@@ -2,7 +2,6 @@ using System;
 using Nancy;
 using OTAPI.Module.Services.WorkCode;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels;
-using AlneBex.ServiceModel.Http.Responses.OTAPI.WorkCode;
 
 namespace OTAPI.Module.Module
 {

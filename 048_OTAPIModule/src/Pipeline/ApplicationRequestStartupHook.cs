@@ -34,6 +34,15 @@ namespace OTAPI.Module.Pipeline
             {
                 _logger.Trace($"[NancyPipeline] [Request] {ctx.Request.Path}");
 
+                // The gate is the module's: other routes of the host (whoami, ...) pass.
+                if (!IsModulePath(ctx))
+                {
+                    return null;
+                }
+
+                // Nancy's paths have no trailing slash ("/otapi/active"); the exempt paths below have one.
+                var path = ctx.Request.Path.TrimEnd('/') + "/";
+
                 // Allow kill URLs  - MAINTENANCE //
                 if (ctx.Request.Path.Contains("/kill/"))
                 {
@@ -41,13 +50,13 @@ namespace OTAPI.Module.Pipeline
                 }
 
                 // pings/auth don't require auth
-                if (ctx.Request.Path == "/otapi/active/" || ctx.Request.Path.Contains("/authenticate/"))
+                if (path == "/otapi/active/" || path.Contains("/authenticate/"))
                 {
                     return null;
                 }
 
                 // Exception for pay-now  - APXDataService consumes the Pay Now methods //
-                if (ctx.Request.Path.ToLower() == "/otapi/apx/paynow/" && ctx.Request.Method == "POST")
+                if (path.ToLower() == "/otapi/apx/paynow/" && ctx.Request.Method == "POST")
                 {
                     return null;
                 }
@@ -78,11 +87,22 @@ namespace OTAPI.Module.Pipeline
 
             pipelines.OnError.AddItemToEndOfPipeline((ctx, ex) =>
             {
+                if (!IsModulePath(ctx))
+                {
+                    return null;
+                }
+
                 _logger.Error($"[NancyPipeline] [Request] {ex.Message} {ctx.Request.Path} : {ex.ToString()}");
-                return new Response { StatusCode = ctx.Response.StatusCode, ReasonPhrase = ex.Message };
+                // No response yet: the gate above threw on a missing or unreadable token (the routes catch their own errors).
+                return new Response { StatusCode = ctx.Response?.StatusCode ?? HttpStatusCode.Unauthorized, ReasonPhrase = ex.Message };
             });
 
             _logger.Trace("[NancyPipeline] Initializing Completed");
+        }
+
+        private static bool IsModulePath(NancyContext ctx)
+        {
+            return ctx.Request.Path.StartsWith("/otapi/", StringComparison.OrdinalIgnoreCase);
         }
 
         private Response UnautherizedResponse(string message)

@@ -7,7 +7,6 @@ using Nancy.IO;
 using Newtonsoft.Json;
 using OTAPI.Module.Services.Contacts;
 using AlneBex.ServiceModel.Http.Requests.OTAPI.Contacts;
-using AlneBex.ServiceModel.Http.Responses.OTAPI.Contacts;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels;
 
 namespace OTAPI.Module.Module.Contacts

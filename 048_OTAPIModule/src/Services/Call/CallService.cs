@@ -2,20 +2,15 @@ using AutoMapper;
 using LinqLayer;
 using Nancy;
 using OTAPI.Module.Security.Extensions;
-using OTAPI.Module.Services.Common;
 using OTAPI.Module.Services.Contacts;
-using OTAPI.Module.Services.Interfaces;
 using AlneBex.DAL;
-using AlneBex.DAL.Client;
 using AlneBex.DAL.Optimizations;
 using AlneBex.DAL.Repositories;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Call;
 using System;
 using System.Collections.Generic;
 using System.Linq.Expressions;
-using AlneBex.DAL.Services;
 using System.Linq;
-using AlneBex.ServiceModel.Relay.Extensions;
 using AlneBex.Client.OData;
 
 namespace OTAPI.Module.Services.Call

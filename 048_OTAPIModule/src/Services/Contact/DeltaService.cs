@@ -141,58 +141,58 @@ namespace OTAPI.Module.Services.Contact
 
             switch (deltaEntityType)
             {
-                case DeltaEntityType.Contact:
+                case DeltaEntityType.contact:
                     deltaData = GetDeltaForContacts(deltaData, beginDate, endDate);
                     auditTable = "tblContacts";
                     break;
-                case DeltaEntityType.Alternate:
+                case DeltaEntityType.alternate:
                     deltaData = GetDeltaForAlternates(deltaData, beginDate, endDate);
                     auditTable = "tblAltContacts";
                     break;
-                case DeltaEntityType.Dependent:
+                case DeltaEntityType.dependent:
                     deltaData = GetDeltaForDependents(deltaData, beginDate, endDate);
                     auditTable = "tblFamilyInfo";
                     break;
-                case DeltaEntityType.Employee:
+                case DeltaEntityType.employee:
                     deltaData = GetDeltaForEmployees(deltaData, beginDate, endDate);
                     auditTable = "tblEmployees";
                     break;
-                case DeltaEntityType.Appointment:
+                case DeltaEntityType.appointment:
                     deltaData = GetDeltaForAppointments(deltaData, beginDate, endDate);
                     auditTable = "tblSchedule";
                     break;
-                case DeltaEntityType.Timecard:
+                case DeltaEntityType.timecard:
                     deltaData = GetDeltaForTimeCards(deltaData, beginDate, endDate);
                     auditTable = "tblTimeCard";
                     break;
-                case DeltaEntityType.Project:
+                case DeltaEntityType.project:
                     deltaData = GetDeltaForProjects(deltaData, beginDate, endDate);
                     auditTable = "tblProject";
                     break;
-                case DeltaEntityType.Assignment:
+                case DeltaEntityType.assignment:
                     deltaData = GetDeltaForAssignments(deltaData, beginDate, endDate);
                     auditTable = "tblProjectStatus";
                     break;
-                case DeltaEntityType.WorkCode:
+                case DeltaEntityType.workcodes:
                     deltaData = GetDeltaForWorkCodes(deltaData, beginDate, endDate);
                     auditTable = "valTblWorkCodes";
                     break;
-                case DeltaEntityType.Call:
+                case DeltaEntityType.call:
                     deltaData = GetDeltaForCalls(deltaData, beginDate, endDate);
                     auditTable = "tblCalls";
                     break;
-                case DeltaEntityType.Note:
+                case DeltaEntityType.note:
                     deltaData = GetDeltaForNotes(deltaData, beginDate, endDate);
                     auditTable = "tblNotes";
                     break;
-                case DeltaEntityType.Todo:
+                case DeltaEntityType.todo:
                     deltaData = GetDeltaForToDos(deltaData, beginDate, endDate);
                     auditTable = "tblToDos";
                     break;
                 // Contact images have no audit table of their own. They reuse the contact query
                 // and "tblContacts", so a deleted contact is also reported as a deleted image with
                 // the same external identifier.
-                case DeltaEntityType.ContactImage:
+                case DeltaEntityType.contactImages:
                     deltaData = GetDeltaForContactImages(deltaData, beginDate, endDate);
                     auditTable = "tblContacts";
                     break;
@@ -214,7 +214,7 @@ namespace OTAPI.Module.Services.Contact
             // deletions are silently left out.
             switch (deltaEntityType)
             {
-                case DeltaEntityType.Contact:
+                case DeltaEntityType.contact:
                     deletedEntriesForEntityType.ForEach(x =>
                     {
                         x.Fields.Each(y =>
@@ -231,7 +231,7 @@ namespace OTAPI.Module.Services.Contact
                         });
                     });
                     break;
-                case DeltaEntityType.Alternate:
+                case DeltaEntityType.alternate:
                     deletedEntriesForEntityType.ForEach(x =>
                     {
                         x.Fields.Each(y =>
@@ -243,8 +243,8 @@ namespace OTAPI.Module.Services.Contact
                         });
                     });
                     break;
-                case DeltaEntityType.Dependent:
-                case DeltaEntityType.ContactImage:
+                case DeltaEntityType.dependent:
+                case DeltaEntityType.contactImages:
                     deletedEntriesForEntityType.ForEach(x =>
                     {
                         x.Fields.Each(y =>
@@ -256,34 +256,34 @@ namespace OTAPI.Module.Services.Contact
                         });
                     });
                     break;
-                case DeltaEntityType.Employee:
+                case DeltaEntityType.employee:
                     // Integer-keyed types report deletions by the audit entry's ItemId, one Delete
                     // item per audit entry. Several entries for the same row in the range
                     // therefore give duplicate ids.
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Appointment:
+                case DeltaEntityType.appointment:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Timecard:
+                case DeltaEntityType.timecard:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Project:
+                case DeltaEntityType.project:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Assignment:
+                case DeltaEntityType.assignment:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.WorkCode:
+                case DeltaEntityType.workcodes:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Call:
+                case DeltaEntityType.call:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Note:
+                case DeltaEntityType.note:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
-                case DeltaEntityType.Todo:
+                case DeltaEntityType.todo:
                     deletedEntriesForEntityType.ForEach(x => { deltaData.Delete.Add(new DeltaItemIntIdModel { Id = x.ItemId }); });
                     break;
             }

@@ -58,7 +58,7 @@ namespace OTAPI.Module.Services.Contacts
             using (var repo = _contactRepositoryFactory())
             {
                 var contact = GetContactFromRepositoryByExtId(repo, contactExtId);
-                return _mapper.Map<Contact, ContactModel>(contact);
+                return _mapper.Map<LinqLayer.Contact, ContactModel>(contact);
             }
         }
 
@@ -66,7 +66,7 @@ namespace OTAPI.Module.Services.Contacts
         {
             using (var repo = _contactRepositoryFactory())
             {
-                return _mapper.Map<IList<Contact>, IList<ContactModel>>(
+                return _mapper.Map<IList<LinqLayer.Contact>, IList<ContactModel>>(
                     repo.Get(x => x.tblContacts.Where(y => y.fldCompanyID == context.CurrentUser.GetCompanyId() && y.fldCurrent == true),
                     query => query.ApplyQuery(context),
                     _optimization));
@@ -88,7 +88,7 @@ namespace OTAPI.Module.Services.Contacts
         {
             using (var repo = _contactRepositoryFactory())
             {
-                return _mapper.Map<IList<Contact>, IList<ContactImageModel>>(
+                return _mapper.Map<IList<LinqLayer.Contact>, IList<ContactImageModel>>(
                     repo.Get(x => x.tblContacts.Where(y => y.fldCompanyID == context.CurrentUser.GetCompanyId() && y.fldCurrent == true),
                     query => query.ApplyQuery(context),
                     _optimization));
@@ -134,21 +134,21 @@ namespace OTAPI.Module.Services.Contacts
                 var contactData = repo.Create();
                 _mapper.Map(contact, contactData);
                 repo.Save(contactData);
-                return _mapper.Map<Contact, ContactModel>(contactData);
+                return _mapper.Map<LinqLayer.Contact, ContactModel>(contactData);
             }
         }
 
-        public Contact GetContactFromRepositoryByExtId(IContactRepository contactRepository, Guid contactExtId)
+        public LinqLayer.Contact GetContactFromRepositoryByExtId(IContactRepository contactRepository, Guid contactExtId)
         {
-            return contactRepository.Get(x => x.tblContacts.Where(y => y.tblContact.fldExternalIdentifier == contactExtId), optimization: _optimization).FirstOrDefault();
+            return contactRepository.Get(x => x.tblContacts.Where(y => y.fldExternalIdentifier == contactExtId), optimization: _optimization).FirstOrDefault();
         }
 
-        public Contact GetContactFromRepositoryById(IContactRepository contactRepository, int contactId)
+        public LinqLayer.Contact GetContactFromRepositoryById(IContactRepository contactRepository, int contactId)
         {
             return contactRepository.Get(x => x.tblContacts).Where(y => y.ContactID == contactId).FirstOrDefault();
         }
 
-        public IList<Contact> GetDeltaContactsFromRepository(IContactRepository contactRepository, DateTime deltaBeginDelta, DateTime deltaEndDate, int companyId)
+        public IList<LinqLayer.Contact> GetDeltaContactsFromRepository(IContactRepository contactRepository, DateTime deltaBeginDelta, DateTime deltaEndDate, int companyId)
         {
             return contactRepository.Get(x => x.tblContacts
                 .Where(y => y.fldCompanyID == companyId && y.fldCurrent == true

@@ -34,7 +34,7 @@ namespace OTAPI.Module.Services.DbContext
                 // ToDictionary throws on a duplicate State_Province name, and the OrderBy is lost
                 // since the dictionary keeps no order. The call runs inside the using so the query
                 // ends before disposal.
-                return db.Get<PelriNorDataContext, valTblState>(x => x.valTblStates.OrderBy(y => y.State_Province)).ToDictionary(x => x.State_Province, x => x.StateID);
+                return db.Get<valTblState>(x => x.valTblStates.OrderBy(y => y.State_Province)).ToDictionary(x => x.State_Province, x => x.StateID);
             }
         }
     }

@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using AlneBex.DAL.LinqClient;
 
 namespace OTAPI.Module.Services.DbContext
 {

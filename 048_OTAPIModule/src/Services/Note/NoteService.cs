@@ -121,7 +121,7 @@ namespace OTAPI.Module.Services.Note
 			return noteRepository.Get(x => x.tblNotes.Where(y => x.tblContacts.Any(z=>z.fldContactID.Equals(y.fldContactID) && z.fldCurrent && z.fldCompanyID.Equals(companyId)))
 				.Where(y => (y.fldModifiedDate >= deltaBeginDelta && y.fldModifiedDate <= deltaEndDate)
 				|| (y.fldCreatedDate >= deltaBeginDelta && y.fldCreatedDate <= deltaEndDate)),
-				optimizationProfile: _optimization);
+				optimization: _optimization);
 		}
 	}
 }

@@ -85,7 +85,7 @@ using System.Linq;
                 todoDetails = IncludeContactIdForToDo(todoDetails);
 
                 //Update the ToDo details
-                _mapper.Map<ToDoModel, ToDo>(todoDetails, existingToDo);
+                _mapper.Map<ToDoModel, LinqLayer.ToDo>(todoDetails, existingToDo);
 
 				//Assign ModifiedDate to LastModified field
 				existingToDo._otApiModifedDate = todoDetails.ModifiedDate.Value;
@@ -104,7 +104,7 @@ using System.Linq;
                 //Create new ToDo
                 var newToDo = todoRepository.Create();
 
-				_mapper.Map<ToDoModel, ToDo>(todoDetails, newToDo);
+				_mapper.Map<ToDoModel, LinqLayer.ToDo>(todoDetails, newToDo);
 
 				//Assign OT-API created date to CreatedDate field
 				newToDo._otApiCreatedDate = todoDetails.CreatedDate;
@@ -147,14 +147,14 @@ using System.Linq;
             return todo;
         }
 		
-		private ToDo GetToDoFromRepository(IToDosRepository todoRepository, int todoId)
+		private LinqLayer.ToDo GetToDoFromRepository(IToDosRepository todoRepository, int todoId)
 		{
 			return todoRepository.Get(
 				x => x.tblToDos.Where(y => y.fldToDoID == todoId)
 				).FirstOrDefault();
 		}
 
-		public IList<ToDo> GetDeltaToDosFromRepository(IToDosRepository todoRepository, DateTime deltaBeginDelta, DateTime deltaEndDate, int companyId)
+		public IList<LinqLayer.ToDo> GetDeltaToDosFromRepository(IToDosRepository todoRepository, DateTime deltaBeginDelta, DateTime deltaEndDate, int companyId)
 		{
 			return todoRepository.Get(
 				x => x.tblToDos.Where(y => x.tblContacts.Any(

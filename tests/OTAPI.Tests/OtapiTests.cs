@@ -1,0 +1,215 @@
+using System;
+using System.Linq;
+using System.Net;
+using Newtonsoft.Json.Linq;
+using Xunit;
+
+/// <summary>048's routes as 020 serves them over its relay, one test a job.</summary>
+[Collection("OTAPI")]
+public class OtapiTests
+{
+    private const string Created = "2024-03-01T10:00:00", Modified = "2024-03-02T10:00:00";
+    private readonly OtapiHost host;
+
+    public OtapiTests(OtapiHost host)
+    {
+        this.host = host;
+    }
+
+    [Fact]
+    public void SignsInValidatesAndRefreshesTheToken()
+    {
+        var wrong = new JObject { ["EmailAddress"] = OtapiHost.Email, ["Password"] = "wrong", ["AccountNumber"] = "A-1" };
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("POST", "authenticate", null, wrong).Status);
+        host.Sql("INSERT INTO tblEmployees (fldCompanyID, fldEmailAddress, fldPassword, fldMobileEnabled, fldCurrentEmployee) VALUES (0, 'desk@sample-company.example', 'pw', 0, 1)");
+        var desktopOnly = new JObject { ["EmailAddress"] = "desk@sample-company.example", ["Password"] = "pw", ["AccountNumber"] = "A-1" };
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("POST", "authenticate", null, desktopOnly).Status);
+
+        var token = host.Login();
+        var key = host.Call("GET", "authenticate/validate_token", token);
+        Assert.Equal(HttpStatusCode.OK, key.Status);
+        Assert.True(Guid.TryParse(key.Body.Trim('"'), out _));
+
+        var refreshed = (string)JObject.Parse(host.Call("GET", "authenticate/refresh_token", token).Body)["Token"];
+        Assert.Equal(HttpStatusCode.OK, host.Call("GET", "employees", refreshed).Status);
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("GET", "employees", token).Status);   // the refresh's new key replaced it
+    }
+
+    [Fact]
+    public void RequestsWithoutOrWithABadTokenAreRefused()
+    {
+        var token = host.Login();
+        var forged = token.Substring(0, token.LastIndexOf('.') + 1) + "Zm9yZ2Vk";
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("GET", "contacts").Status);
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("GET", "contacts", "no.such.token").Status);
+        Assert.Equal(HttpStatusCode.Unauthorized, host.Call("GET", "contacts", forged).Status);
+    }
+
+    [Fact]
+    public void PingAnswersWithoutAToken()
+    {
+        Assert.Equal(HttpStatusCode.OK, host.Call("GET", "active").Status);
+    }
+
+    [Fact]
+    public void ContactsAreAddedEditedAndListedWithAFilterTitlesAndImages()
+    {
+        host.Sql("INSERT INTO valTblTitles (fldTitle) VALUES ('Dr')");
+        var token = host.Login();
+        var image = Convert.ToBase64String(new byte[] { 1, 2, 3 });
+        var id = NewContact(token, "Filter Co", image);
+        var edit = new JObject { ["FileAs"] = "Filter Co", ["FirstName"] = "Anne", ["ContactImage"] = image, ["CreatedDate"] = Created, ["ModifiedDate"] = Modified };
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "contacts/" + id, token, new JObject { ["ContactExtId"] = id, ["Contact"] = edit }).Status);
+
+        var listed = JArray.Parse(host.Call("GET", "contacts?$filter=fldCompanyName eq 'Filter Co'", token).Body).Single();
+        Assert.Equal(id, (string)listed["ExternalIdentifier"]);
+        Assert.Equal("Anne", (string)listed["FirstName"]);
+        Assert.Contains(JArray.Parse(host.Call("GET", "contacts/titles", token).Body), t => (string)t["Description"] == "Dr");
+        var images = JArray.Parse(host.Call("GET", "contacts/images", token).Body);
+        Assert.Equal(image, (string)images.Single(x => (string)x["ExternalIdentifier"] == id)["ContactImage"]);
+    }
+
+    [Theory]
+    [InlineData("alternates", "AltContact", "AltContactExtId")]
+    [InlineData("dependents", "Dependent", "DependentExtId")]
+    public void AlternatesAndDependentsAreAddedEditedListedAndDeleted(string route, string member, string idMember)
+    {
+        var token = host.Login();
+        var contact = NewContact(token, route + " Co");
+        JObject Person(string name) => new JObject { ["ContactExtId"] = contact, ["FirstName"] = name, ["CreatedDate"] = Created, ["ModifiedDate"] = Modified };
+
+        var added = JObject.Parse(host.Call("POST", route, token, new JObject { [member] = Person("Bob") }).Body);
+        var id = (string)added["ExternalIdentifier"];
+        Assert.Equal(contact, (string)added["ContactExtId"]);
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [idMember] = id, [member] = Person("Rob") }).Status);
+        Assert.Equal("Rob", (string)List(token, route).Single(x => (string)x["ExternalIdentifier"] == id)["FirstName"]);
+
+        Assert.Equal(HttpStatusCode.NoContent, host.Call("DELETE", route + "/" + id, token).Status);
+        Assert.DoesNotContain(List(token, route), x => (string)x["ExternalIdentifier"] == id);
+    }
+
+    [Theory]
+    [InlineData("appointments", "Appointment", "AppointmentId", "Subject", "{BeginDateTime:'2024-03-07T10:00:00',EndDateTime:'2024-03-07T11:00:00'}")]
+    [InlineData("calls", "Call", "CallId", "Subject", "{DueDate:'2024-03-07T10:00:00'}")]
+    [InlineData("notes", "Note", "NoteId", "Subject", "{Date:'2024-03-07T10:00:00'}")]
+    [InlineData("todos", "ToDo", "ToDoId", "Subject", "{DueDate:'2024-03-07T10:00:00'}")]
+    [InlineData("timecards", "TimeCard", "TimeCardId", "Note", "{BeginDateTime:'2024-03-07T10:00:00Z',EndDateTime:'2024-03-07T11:00:00Z'}")]
+    public void ActivitiesAreAddedEditedListedAndDeleted(string route, string member, string idMember, string text, string times)
+    {
+        var token = host.Login();
+        var contact = NewContact(token, route + " Co");
+        JObject Activity(string value)
+        {
+            var model = JObject.Parse(times);
+            model["ContactExtId"] = contact;
+            model["EmployeeId"] = 1;
+            model[text] = value;
+            model["CreatedDate"] = Created;
+            model["ModifiedDate"] = Modified;
+            return model;
+        }
+
+        var added = JObject.Parse(host.Call("POST", route, token, new JObject { [member] = Activity("first") }).Body);
+        var id = (int)added["Id"];
+        Assert.Equal(contact, (string)added["ContactExtId"]);
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [idMember] = id, [member] = Activity("second") }).Status);
+        Assert.Equal("second", (string)List(token, route).Single(x => (int)x["Id"] == id)[text]);
+
+        Assert.Equal(HttpStatusCode.NoContent, host.Call("DELETE", route + "/" + id, token).Status);
+        Assert.DoesNotContain(List(token, route), x => (int)x["Id"] == id);
+    }
+
+    [Fact]
+    public void ReadOnlyListsAnswerFromTheDatabase()
+    {
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Lists Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var project = Convert.ToInt32(host.Sql("INSERT INTO tblProject (fldProjectContactID) VALUES (@p0); SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var step = Convert.ToInt32(host.Sql("INSERT INTO tblProjectStatus (fldProjectID) VALUES (@p0); SELECT CONVERT(int, SCOPE_IDENTITY())", project));
+        host.Sql("INSERT INTO tblProjectStatusRelations (fldProjectStatusID, fldProjectID) VALUES (@p0, @p1)", step, project);
+        var workCode = Convert.ToInt32(host.Sql("INSERT INTO valTblWorkCodes (fldWorkCodeDesc) VALUES ('Tax return'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        host.Sql("UPDATE tblEmployees SET fldEmployeeWCDefaultID = @p0 WHERE fldEmailAddress = @p1", workCode, OtapiHost.Email);
+        host.Sql("UPDATE tblMyCompanyInfo2 SET RoundActualTime = 15 WHERE fldCompanyID = 0");
+        host.Sql("INSERT INTO tblCurrentEvent (fldEventTypeID, fldCompanyName) VALUES (1, 'Lists Co')");
+        host.Sql("INSERT INTO valTblScheduleColor (fldScheduleColorDescription) VALUES ('Meeting')");
+        host.Sql("INSERT INTO valTblContactTypes (fldContactType) VALUES ('Client')");
+        host.Sql("INSERT INTO valTblLocations (fldLocationDesc) VALUES ('Office')");
+        host.Sql("INSERT INTO valTblCountries (fldCountry) VALUES ('Canada')");
+        var token = host.Login();
+
+        Assert.Contains(List(token, "employees"), x => (string)x["Email"] == OtapiHost.Email && (bool)x["MobileEnabled"]);
+        Assert.Contains(List(token, "projects"), x => (int)x["Id"] == project && (string)x["FileAs"] == "Lists Co");
+        Assert.Contains(List(token, "assignments"), x => (int)x["Id"] == step && (int)x["ContactId"] == contact);
+        Assert.Contains(List(token, "workCodes"), x => (string)x["Description"] == "Tax return");
+        Assert.Contains(List(token, "activity"), x => (string)x["DisplayName"] == "Lists Co");
+        Assert.Contains(List(token, "types/eventtypes"), x => (string)x["Description"] == "Meeting");
+        Assert.Contains(List(token, "types/contacttypes"), x => (string)x["Description"] == "Client");
+        Assert.Contains(List(token, "types/locationtypes"), x => (string)x["Description"] == "Office");
+        Assert.Contains(List(token, "countries"), x => (string)x["Name"] == "Canada");
+        var settings = JObject.Parse(host.Call("GET", "settings", token).Body);
+        Assert.Equal(15, (int)settings["Company"]["PayrollAndTime"]["TimeSettings"]["RoundActualTime"]);
+        Assert.Equal(workCode, (int)settings["User"]["DefaultValues"]["WorkCodes"]["WorkCode"]);
+    }
+
+    [Fact]
+    public void DeltaSyncGivesTheChangesOfEachEntityTypeWithDeletionsFromTheAuditLog()
+    {
+        var token = host.Login();
+        var contact = NewContact(token, "Delta Co");
+        var alternate = (string)JObject.Parse(host.Call("POST", "alternates", token, new JObject
+        {
+            ["AltContact"] = new JObject { ["ContactExtId"] = contact, ["FirstName"] = "Gone", ["CreatedDate"] = Created }
+        }).Body)["ExternalIdentifier"];
+        host.Call("DELETE", "alternates/" + alternate, token);
+        var call = (int)JObject.Parse(host.Call("POST", "calls", token, new JObject
+        {
+            ["Call"] = new JObject { ["ContactExtId"] = contact, ["EmployeeId"] = 1, ["DueDate"] = Created, ["CreatedDate"] = Created }
+        }).Body)["Id"];
+        host.Call("DELETE", "calls/" + call, token);
+
+        JObject Delta(string type) => JObject.Parse(host.Call("POST", "delta", token, new JObject
+        {
+            ["RequestData"] = new JObject { ["EntityType"] = type, ["BeginDate"] = "20000101000000000", ["EndDate"] = "20991231000000000" }
+        }).Body);
+        Assert.Contains(Delta("contact")["Add"], x => (string)x["ExternalIdentifier"] == contact);
+        Assert.Contains(Delta("alternate")["Delete"], x => (string)x["ExternalIdentifier"] == alternate);
+        Assert.Contains(Delta("call")["Delete"], x => (int)x["Id"] == call);
+        foreach (var type in new[] { "dependent", "employee", "appointment", "timecard", "project", "assignment", "workcodes", "note", "todo", "contactImages" })
+            Assert.NotNull(Delta(type)["Edit"]);
+    }
+
+    [Fact]
+    public void PayNowRecordsAPaymentOnlyWhenThePaymentServiceSaysPaid()
+    {
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Pay Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var invoice = Convert.ToInt32(host.Sql("INSERT INTO tblInvoice (fldContactID, fldInvoiceAmount, fldAPXPayNowToken) VALUES (@p0, 80, 'link-9'); SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var payNow = new JObject { ["PaymentPayNow"] = new JObject { ["InvoiceId"] = invoice, ["AccountNumber"] = "A-1" } };
+        int Payments() => Convert.ToInt32(host.Sql("SELECT COUNT(*) FROM tblPaymentInvoice WHERE fldPIInvoiceID = @p0", invoice));
+
+        Assert.Equal(HttpStatusCode.OK, host.Call("POST", "apx/PayNow", null, payNow).Status);
+        Assert.Equal(0, Payments());   // APX says unpaid
+
+        var paid = new JObject { ["Amount"] = 80, ["TransactionId"] = "T-9" };   // the test's own call pays the link
+        Assert.Equal(HttpStatusCode.Created, OtapiHost.Send("POST", host.Web.BaseUrl + "apx/paynow/link-9/payments", null, paid).Status);
+        Assert.Equal(HttpStatusCode.OK, host.Call("POST", "apx/PayNow", null, payNow).Status);
+        Assert.Equal(1, Payments());
+        Assert.Equal("T-9", host.Sql("SELECT fldPaymentReference FROM tblPayment WHERE fldPaymentContactID = @p0", contact));
+
+        Assert.Equal(HttpStatusCode.BadRequest, host.Call("POST", "apx/PayNow", null, payNow).Status);   // already paid
+        Assert.Equal(1, Payments());
+    }
+
+    private string NewContact(string token, string name, string image = null)
+    {
+        var contact = new JObject { ["FileAs"] = name, ["FirstName"] = "Ann", ["ContactImage"] = image, ["CreatedDate"] = Created, ["ModifiedDate"] = Modified };
+        var added = host.Call("POST", "contacts", token, new JObject { ["Contact"] = contact });
+        Assert.Equal(HttpStatusCode.OK, added.Status);
+        return (string)JObject.Parse(added.Body)["ExternalIdentifier"];
+    }
+
+    private JArray List(string token, string route)
+    {
+        var answer = host.Call("GET", route, token);
+        Assert.True(answer.Status == HttpStatusCode.OK, route + ": " + answer.Status);
+        return JArray.Parse(answer.Body);
+    }
+}
