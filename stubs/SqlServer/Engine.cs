@@ -965,7 +965,8 @@ namespace SqlServer
                     break;
                 default: throw new SqlError(208, "Invalid object name '" + view + "'.");
             }
-            Run("DROP TABLE IF EXISTS temp.\"" + view + "\"; CREATE TEMP TABLE \"" + view + "\" (" + cols + ")");
+            // names in the catalog views compare without case, as in SQL Server's default collation
+            Run("DROP TABLE IF EXISTS temp.\"" + view + "\"; CREATE TEMP TABLE \"" + view + "\" (" + Regex.Replace(cols, @"VARCHAR\(\d+\)", "$0 COLLATE NOCASE") + ")");
             using (var cmd = new SqliteCommand("INSERT INTO temp.\"" + view + "\" " + select, db))
             {
                 if (select.Contains("@cat")) cmd.Parameters.AddWithValue("@cat", Catalog);

@@ -33,6 +33,7 @@ namespace SqlServer
                 case double f: return SqlType.Base1900.AddDays(f);
             }
             string s = Convert.ToString(v, Inv).Trim();
+            if (s == "") return SqlType.Base1900;
             if (DateTime.TryParseExact(s, DateFormats, Inv, DateTimeStyles.AllowWhiteSpaces | DateTimeStyles.NoCurrentDateDefault, out DateTime r)
                 || DateTime.TryParse(s, Inv, DateTimeStyles.AllowWhiteSpaces, out r))
                 return r.Year == 1 && s.Contains(":") && !s.Contains("-") && !s.Contains("/") ? SqlType.Base1900 + r.TimeOfDay : r;
@@ -249,6 +250,14 @@ namespace SqlServer
                 case "year": case "month": case "day": return DatePart(name, a[0]);
                 case "tsql_convert": return ConvertTo((string)a[0], a[1], a.Length > 2 ? a[2] : null);
                 case "tsql_typeinfo": return TypeInfo(a[0], a[1]);
+                case "tsql_xml":
+                {
+                    // the xml type's value(path): text of the path's first node (an XPath 1.0 path), NULL when none
+                    if (a[0] == null) return null;
+                    var r = System.Xml.XPath.Extensions.XPathEvaluate(System.Xml.Linq.XDocument.Parse(Convert.ToString(a[0], Inv)), Convert.ToString(a[1], Inv));
+                    var first = r is System.Collections.IEnumerable e && !(r is string) ? e.Cast<object>().FirstOrDefault() : r;
+                    return first is System.Xml.Linq.XElement x ? x.Value : first is System.Xml.Linq.XAttribute at ? at.Value : first is System.Xml.Linq.XText tx ? tx.Value : first == null ? null : Convert.ToString(first, Inv);
+                }
                 case "tsql_objname":
                 {
                     if (a[0] == null) return null;
@@ -303,5 +312,6 @@ namespace SqlServer
         [SqliteFunction(Name = "tsql_typeinfo", Arguments = 2)] private class F20 : Fn { }
         [SqliteFunction(Name = "tsql_objname", Arguments = 1)] private class F21 : Fn { }
         [SqliteFunction(Name = "datalength", Arguments = 1)] private class F22 : Fn { }
+        [SqliteFunction(Name = "tsql_xml", Arguments = 2)] private class F23 : Fn { }
     }
 }

@@ -1,6 +1,7 @@
 // Stand-in for Microsoft SQL Server (not part of the product): reads T-SQL into tokens and
 // statements, and rewrites an expression or statement into SQLite's dialect (names, TOP,
-// CONVERT/CAST, ISNULL, date functions, identity and session values, catalog views, '+' on strings).
+// CONVERT/CAST, ISNULL, date functions, identity and session values, catalog views, '+' on strings,
+// the xml type's value(), comparisons by data-type precedence).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -320,7 +321,7 @@ namespace SqlServer
         /// <summary>Rewrites a statement or expression; returns SQLite tokens.</summary>
         public List<Tok> Rewrite(List<Tok> src)
         {
-            var t = Names(src);
+            var t = Names(XmlValues(new List<Tok>(src)));
             CollectAliases(t);
             t = Selects(t);
             var r = new List<Tok>();
@@ -401,25 +402,61 @@ namespace SqlServer
             }
             Derived(r);
             Concat(r);
-            DateLiterals(r);
+            Compares(r);
             return r;
+        }
+
+        /// <summary>The xml type's "column.value(path, type)" becomes CONVERT(type, tsql_xml(column, path)).</summary>
+        private static List<Tok> XmlValues(List<Tok> t)
+        {
+            for (int i = 2; i + 2 < t.Count; i++)
+            {
+                if (!t[i].Is("value") || !t[i - 1].IsOp(".") || !t[i + 1].IsOp("(") || t[i + 2].Kind != K.Str) continue;
+                int st = OperandStart(t, i - 2), close = TSql.Close(t, i + 1);
+                var a = TSql.SplitCommas(t.GetRange(i + 2, close - i - 2));
+                var repl = TSql.Lex("CONVERT(").Concat(a[1]).Concat(TSql.Lex(", tsql_xml(")).Concat(t.GetRange(st, i - 1 - st))
+                    .Append(new Tok(K.Op, ",")).Concat(a[0]).Concat(TSql.Lex("))")).ToList();
+                t.RemoveRange(st, close - st + 1);
+                t.InsertRange(st, repl);
+            }
+            return t;
         }
 
         private static bool IsCompare(Tok t) => t.Kind == K.Op && (t.Text == "=" || t.Text == "<>" || t.Text == "!=" || t.Text == "<" || t.Text == ">" || t.Text == "<=" || t.Text == ">=");
 
-        /// <summary>A string literal compared with a date column becomes the stored date form, as SQL Server
-        /// converts it to datetime before comparing.</summary>
-        private void DateLiterals(List<Tok> r)
+        /// <summary>Comparisons follow data-type precedence, as SQL Server converts the string side to the other
+        /// side's type (date, number or bit) before comparing: a string literal becomes the stored date form in
+        /// place, any other string operand is converted where it stands.</summary>
+        private void Compares(List<Tok> r)
         {
-            for (int i = 0; i < r.Count; i++)
+            for (int i = 1; i + 1 < r.Count; i++)
             {
-                if (r[i].Kind != K.Str || !System.Text.RegularExpressions.Regex.IsMatch(r[i].Text, @"^\s*\d{1,4}[-/.]\d{1,2}[-/.]\d{1,4}([ T].*)?$|^\d{8}$")) continue;
-                int op = i >= 2 && IsCompare(r[i - 1]) ? i - 1 : i >= 3 && r[i - 1].Is("BETWEEN") ? i - 1 : i >= 5 && r[i - 1].Is("AND") && r[i - 3].Is("BETWEEN") ? i - 3 : -1;
-                SqlType other = null;
-                if (op > 0) { int st = OperandStart(r, op - 1); other = TypeOf(r.GetRange(st, op - st)); }
-                else if (i + 2 < r.Count && IsCompare(r[i + 1])) { int en = OperandEnd(r, i + 2); other = TypeOf(r.GetRange(i + 2, en - i - 1)); }
-                if (other != null && other.IsDate) r[i] = DateLiteral(r[i]);
+                bool between = r[i].Is("BETWEEN");
+                if (!IsCompare(r[i]) && !between) continue;
+                int ls = OperandStart(r, i - 1), re = OperandEnd(r, i + 1);
+                if (ls > 0 && IsArith(r[ls - 1]) || re + 1 < r.Count && IsArith(r[re + 1]) && !between) continue;
+                SqlType left = TypeOf(r.GetRange(ls, i - ls)), right = TypeOf(r.GetRange(i + 1, re - i));
+                if (between && re + 2 < r.Count && r[re + 1].Is("AND")) Coerce(r, re + 2, OperandEnd(r, re + 2), left);
+                Coerce(r, i + 1, re, left);
+                // the left side of "SET column = ..." is a target, not an operand
+                if (!between && !(ls > 0 && (r[ls - 1].Is("SET") || r[ls - 1].IsOp(",")))) i += Coerce(r, ls, i - 1, right);
             }
+        }
+
+        private static bool IsArith(Tok t) => t.Kind == K.Op && new[] { "+", "-", "*", "/", "%", "||" }.Contains(t.Text);
+
+        /// <summary>Converts the string operand r[s..e] to type other where precedence says so; returns the tokens added.</summary>
+        private int Coerce(List<Tok> r, int s, int e, SqlType other)
+        {
+            var side = r.GetRange(s, e - s + 1);
+            if (other == null || other.Precedence < SqlType.Bit.Precedence || TypeOf(side)?.IsString != true) return 0;
+            if (other.IsDate && side.Count == 1 && side[0].Kind == K.Str) { r[s] = DateLiteral(side[0]); return 0; }
+            var repl = new List<Tok> { new Tok(K.Word, "tsql_convert"), new Tok(K.Op, "("), new Tok(K.Str, other.ToString()), new Tok(K.Op, ",") };
+            repl.AddRange(side);
+            repl.Add(new Tok(K.Op, ")"));
+            r.RemoveRange(s, side.Count);
+            r.InsertRange(s, repl);
+            return repl.Count - side.Count;
         }
 
         public static Tok DateLiteral(Tok t)
@@ -676,6 +713,7 @@ namespace SqlServer
         }
 
         private readonly Dictionary<string, List<Tok>> derived = new Dictionary<string, List<Tok>>(StringComparer.OrdinalIgnoreCase);
+        private readonly HashSet<string> visiting = new HashSet<string>(StringComparer.OrdinalIgnoreCase); // derived tables being typed
 
         /// <summary>Declared type of alias.column (or of column in any table of the statement).</summary>
         public SqlType ColumnType(string alias, string column)
@@ -683,7 +721,9 @@ namespace SqlServer
             if (alias != null && derived.TryGetValue(alias, out var inner))
             {
                 var item = Items(inner)?.FirstOrDefault(x => string.Equals(x.Name, column, StringComparison.OrdinalIgnoreCase));
-                return item == null ? null : TypeOf(item.Expr);
+                if (item == null || !visiting.Add(alias)) return null;
+                try { return TypeOf(item.Expr); }
+                finally { visiting.Remove(alias); }
             }
             IEnumerable<string> tables = alias == null ? Aliases.Values.Distinct() : Aliases.TryGetValue(alias, out string t) ? new[] { t } : new string[0];
             foreach (var table in tables)
@@ -691,7 +731,8 @@ namespace SqlServer
                 var c = session.Columns(table);
                 if (c != null && c.TryGetValue(column, out SqlType type)) return type;
             }
-            return null;
+            // a column named without its alias may be a derived table's
+            return alias == null ? derived.Keys.Select(d => ColumnType(d, column)).FirstOrDefault(x => x != null) : null;
         }
     }
 }

@@ -153,6 +153,7 @@ namespace SqlServer
         {
             if (v is string s)
             {
+                if (s.Trim() == "") return 0d; // as SQL Server converts '' to 0
                 if (double.TryParse(s.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out double d))
                     return s.Contains(".") || s.Contains("e") || s.Contains("E") ? (object)(decimal)d : Math.Truncate(d);
                 throw new SqlError(245, "Conversion failed when converting the varchar value '" + s + "' to a number.");

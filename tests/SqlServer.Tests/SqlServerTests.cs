@@ -183,6 +183,32 @@ GO
         }
     }
 
+    [Fact]
+    public void XmlValueDerivedColumnsAndStringsComparedWithNumbersFollowSqlServer()
+    {
+        using (var db = new Db(@"CREATE TABLE dbo.Calls (id int IDENTITY(1,1) PRIMARY KEY, fldDate datetime NULL, Info nvarchar(max) NULL)
+            CREATE TABLE dbo.ToDos (fldDue datetime NULL)
+            INSERT INTO dbo.Calls (fldDate, Info) VALUES ('01-15-2024', '<S><FEIN>12-345</FEIN></S>'), ('12-31-1899', '<S/>'), ('03-31-2024 10:00:00', NULL)
+            INSERT INTO dbo.ToDos (fldDue) VALUES ('04-01-2024')"))
+        using (var c = db.Open())
+        {
+            // xml value(): text of the first match, NULL when the element or the column is missing
+            var values = new List<object>();
+            using (var r = new SqlCommand("SELECT C.Info.value('(/S/FEIN)[1]', 'nvarchar(max)'), Info.value('(/S/FEIN)[1]', 'nvarchar(max)') FROM dbo.Calls C ORDER BY id", c).ExecuteReader())
+                while (r.Read()) values.AddRange(new[] { r.GetValue(0), r.GetValue(1) });
+            Assert.Equal(new object[] { "12-345", "12-345", DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value }, values);
+            // a derived table's datetime column named without its alias is still compared as a date
+            Assert.Equal(2, new SqlCommand("SELECT COUNT(*) FROM (SELECT fldDate AS d FROM dbo.Calls UNION ALL SELECT fldDue FROM dbo.ToDos) a " +
+                "WHERE d BETWEEN '01-01-2024' AND '03-31-2024 23:59:59'", c).ExecuteScalar());
+            // an int compared with an nvarchar parameter: the string is converted to int ('' to 0)
+            var year = new SqlCommand("SELECT COUNT(*) FROM dbo.Calls WHERE datepart(year, fldDate) > @YearFilter", c);
+            year.Parameters.AddWithValue("@YearFilter", "1900");
+            Assert.Equal(2, year.ExecuteScalar());
+            year.Parameters[0].Value = "";
+            Assert.Equal(3, year.ExecuteScalar());
+        }
+    }
+
     public class MigrationContext : DataContext
     {
         public static string Connection;
