@@ -641,7 +641,7 @@ Public Class IntegrationForm
     Private Sub RefreshContactList()
         If availableContactList IsNot Nothing Then
             If availableContactList.Count > 0 Then
-                AvailableContactBindingSource.DataSource = availableContactList.OrderBy(Function(c) c.Name)
+                AvailableContactBindingSource.DataSource = availableContactList.OrderBy(Function(c) c.Name).ToList()
             Else
                 AvailableContactBindingSource.DataSource = availableContactList
             End If
@@ -650,7 +650,7 @@ Public Class IntegrationForm
 
         If selectedContactList IsNot Nothing Then
             If selectedContactList.Count > 0 Then
-                SelectedContactBindingSource.DataSource = selectedContactList.OrderBy(Function(c) c.Name)
+                SelectedContactBindingSource.DataSource = selectedContactList.OrderBy(Function(c) c.Name).ToList()
             Else
                 SelectedContactBindingSource.DataSource = selectedContactList
             End If
@@ -664,7 +664,7 @@ Public Class IntegrationForm
     Private Sub RefreshProFileList()
         If availableProFileList IsNot Nothing Then
             If availableProFileList.Count > 0 Then
-                AvailableProFileBindingSource.DataSource = availableProFileList.OrderBy(Function(p) p.Display)
+                AvailableProFileBindingSource.DataSource = availableProFileList.OrderBy(Function(p) p.Display).ToList()
             Else
                 AvailableProFileBindingSource.DataSource = availableProFileList
             End If
@@ -673,7 +673,7 @@ Public Class IntegrationForm
 
         If selectedProFileList IsNot Nothing Then
             If selectedProFileList.Count > 0 Then
-                SelectedProFileBindingSource.DataSource = selectedProFileList.OrderBy(Function(p) p.Display)
+                SelectedProFileBindingSource.DataSource = selectedProFileList.OrderBy(Function(p) p.Display).ToList()
             Else
                 SelectedProFileBindingSource.DataSource = selectedProFileList
             End If
@@ -1095,6 +1095,7 @@ Public Class IntegrationForm
     End Sub
 
     Private Sub SaveFolders()
+        mc.SetProFileFilePath(cboReturnType.Text, cboYear.SelectedValue, txtExportFolder.Text)
         mc.Save()
     End Sub
 

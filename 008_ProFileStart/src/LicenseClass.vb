@@ -222,7 +222,7 @@ Public Class LicenseClass
 #End Region
 
   Private Overloads Shared Function GetEndpoint() As EndpointAddress
-    Return New EndpointAddress("https://license.licensing-service.example/License.asmx")
+    Return New EndpointAddress(If(System.Configuration.ConfigurationManager.AppSettings("LicenseServiceUrl"), "https://license.licensing-service.example/License.asmx"))
   End Function
 
   Private Overloads Shared Function GetBinding() As BasicHttpBinding
@@ -252,7 +252,7 @@ Public Class LicenseClass
 
     ' Transport mode needs the https endpoint, and the Message settings below are not used in this
     ' mode.
-    result.Security.Mode = BasicHttpSecurityMode.Transport
+    result.Security.Mode = If(GetEndpoint().Uri.Scheme = Uri.UriSchemeHttps, BasicHttpSecurityMode.Transport, BasicHttpSecurityMode.None)
     result.Security.Transport.ClientCredentialType = HttpClientCredentialType.None
     result.Security.Transport.ProxyCredentialType = HttpProxyCredentialType.None
     result.Security.Transport.Realm = ""

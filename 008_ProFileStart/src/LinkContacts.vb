@@ -30,7 +30,7 @@ Public Class LinkContacts
 
     Private Sub LinkContacts_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pelriNorContactList = New LinqLayer.ContactNameManager(True, Utility.CompanyID)
-        Me.PelriNorContactBindingSource.DataSource = pelriNorContactList.OrderBy(Function(c) c.Name)
+        Me.PelriNorContactBindingSource.DataSource = pelriNorContactList.OrderBy(Function(c) c.Name).ToList()
         PelriNorContactBindingSource.ResetBindings(False)
 
         ' Wired with AddHandler rather than Handles so the SilentlySet methods can detach and
@@ -299,13 +299,13 @@ Public Class LinkContacts
 
     Private Sub RefreshPelriNorList()
         If pelriNorContactList IsNot Nothing Then
-            Me.PelriNorContactBindingSource.DataSource = pelriNorContactList.OrderBy(Function(c) c.Name)
+            Me.PelriNorContactBindingSource.DataSource = pelriNorContactList.OrderBy(Function(c) c.Name).ToList()
             PelriNorContactBindingSource.ResetBindings(False)
         End If
     End Sub
     Private Sub RefreshIntegrationList()
         If integrationContactList IsNot Nothing Then
-            Me.IntegrationContactBindingSource.DataSource = integrationContactList.OrderBy(Function(p) p.Display)
+            Me.IntegrationContactBindingSource.DataSource = integrationContactList.OrderBy(Function(p) p.Display).ToList()
             IntegrationContactBindingSource.ResetBindings(False)
         End If
 

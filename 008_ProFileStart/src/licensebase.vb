@@ -433,7 +433,7 @@ Class LicenseBase
         Dim hashid = System.Text.Encoding.ASCII.GetBytes(Utility.nz(Utility.DLookup("prodCode", "tblMyCompanyInfo2", "fldCompanyID = 0"), 0).ToString)
 
         Dim ws As regNfo
-        Dim x As New System.ServiceModel.EndpointAddress("https://license.example/advRegSvc.asmx")
+        Dim x As New System.ServiceModel.EndpointAddress(If(System.Configuration.ConfigurationManager.AppSettings("RegistrationServiceUrl"), "https://license.example/advRegSvc.asmx"))
 
         Dim y As New System.ServiceModel.BasicHttpBinding
         y.Name = "UpdateRequestSoap"
@@ -453,7 +453,7 @@ Class LicenseBase
         y.ReaderQuotas.MaxArrayLength = 16384
         y.ReaderQuotas.MaxBytesPerRead = 4096
         y.ReaderQuotas.MaxNameTableCharCount = 16384
-        y.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.Transport
+        y.Security.Mode = If(x.Uri.Scheme = Uri.UriSchemeHttps, System.ServiceModel.BasicHttpSecurityMode.Transport, System.ServiceModel.BasicHttpSecurityMode.None)
         y.Security.Transport.ClientCredentialType = System.ServiceModel.HttpClientCredentialType.None
         y.Security.Transport.ProxyCredentialType = System.ServiceModel.HttpProxyCredentialType.None
         y.Security.Transport.Realm = ""

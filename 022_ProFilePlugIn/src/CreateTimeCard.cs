@@ -335,7 +335,7 @@ namespace ProFilePlugIn
             // zero-hour card.
             bool disableTimeCardcancel = (bool)pfInterop.Utility.nz(pfInterop.Utility.dLookup("DisableTimeCardCancel", "tblMyCompanyInfo2",
                 "fldCompanyID = " + (int)pfInterop.Utility.nz(pfInterop.Utility.dLookup("fldCompanyID", "tblEmployees",
-                "fldEmployeeID = " + cboStaff.SelectedValue), 0)), false);
+                "fldEmployeeID = " + otf.getEmployeeID(cboStaff.Text)), 0)), false);
 
             // The negative and zero checks run only while the form has a nonzero Opacity.
             if (this.calculateTotalTime() < 0 && this.Opacity > 0) //Ask to disable negative numbers.

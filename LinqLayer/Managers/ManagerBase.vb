@@ -45,7 +45,11 @@ Public MustInherit Class ManagerBase(Of TBo As BusinessObject(Of TRow), TRow As 
                 Utility.HandleExceptionXML(ex)
             End Try
         End If
-        Dim rows = CompiledQuery.Compile(query).Invoke(db)
+        ' A query that is only a table (Function(d) d.tblX) is read as the table itself: LINQ to SQL compiles such a
+        ' body as a single row.
+        Dim body = query.Body
+        If body.NodeType = ExpressionType.Convert Then body = DirectCast(body, UnaryExpression).Operand
+        Dim rows = If(TypeOf body Is MemberExpression, query.Compile().Invoke(db), CompiledQuery.Compile(query).Invoke(db))
         If applyAfterCompilation IsNot Nothing Then rows = applyAfterCompilation(rows)
         Dim result As New List(Of TB)
         For Each row In rows

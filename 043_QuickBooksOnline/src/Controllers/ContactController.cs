@@ -103,13 +103,13 @@ namespace QuickBooksOnline.Controllers
         }
 
         /// <summary>
-        /// The service returns local contacts here, which are then mapped to ContactDTOs.
+        /// The service returns the QuickBooks Online customers, which are mapped to ContactDTOs.
         /// </summary>
         public async Task<List<ContactDTO>> GetAllContactsForSync()
         {
             try
             {
-                List<LinqLayer.Contact> contacts = await _contactService.GetAllContactsAsync(false);
+                List<Customer> contacts = await _contactService.GetAllContactsAsync(false);
                 List<ContactDTO> dtos = Mapper.Map<List<ContactDTO>>(contacts);
 
                 return dtos;

@@ -8,6 +8,7 @@ using LinqLayer;
 using Newtonsoft.Json;
 using QuickBooksOnline.DTO;
 using QuickBooksOnline.Helpers;
+using Utility = QuickBooksOnline.Helpers.Utility;
 using QuickBooksOnline.Models;
 using QuickBooksOnline.Services.Implementations;
 using QuickBooksOnline.Services.Interfaces;

@@ -10,6 +10,7 @@ using System.Collections.Generic;
 using System.Threading.Tasks;
 using Intuit.Ipp.Exception;
 using QuickBooksOnline.Helpers;
+using Utility = QuickBooksOnline.Helpers.Utility;
 
 namespace QuickBooksOnline.Controllers
 {

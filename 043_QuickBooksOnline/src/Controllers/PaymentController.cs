@@ -5,6 +5,7 @@ using Intuit.Ipp.QueryFilter;
 using LinqLayer;
 using QuickBooksOnline.DTO;
 using QuickBooksOnline.Helpers;
+using Utility = QuickBooksOnline.Helpers.Utility;
 using QuickBooksOnline.Services.Implementations;
 using QuickBooksOnline.Services.Interfaces;
 using System;

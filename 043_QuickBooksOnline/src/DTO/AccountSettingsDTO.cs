@@ -21,5 +21,10 @@ namespace QuickBooksOnline.DTO
         /// </summary>
         public KeyValuePair<string, string> DefaultLateFeeItem { get; set; }
         public KeyValuePair<string, string> DefaultNonTaxableItem { get; set; }
+        /// <summary>
+        /// Income and expense accounts of the items made from work codes.
+        /// </summary>
+        public QBOReferenceTypeDTO DefaultServiceIncomeAccount { get; set; }
+        public QBOReferenceTypeDTO DefaultServiceExpenseAccount { get; set; }
     }
 }

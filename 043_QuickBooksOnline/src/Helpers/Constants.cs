@@ -88,8 +88,9 @@ namespace QuickBooksOnline.Helpers
         public const string LOG_FILE = "QBOLog.log";
         private const string production = "production";
         private const string sandbox = "sandbox";
-        const string baseUrlProduction = "https://quickbooks.api.intuit.com/";
-        const string baseUrlSandbox = "https://sandbox-quickbooks.api.intuit.com/";
+        // The application settings QBOProductionBaseUrl and QBOSandboxBaseUrl point the service elsewhere.
+        static string baseUrlProduction => ConfigurationManager.AppSettings["QBOProductionBaseUrl"] ?? "https://quickbooks.api.intuit.com/";
+        static string baseUrlSandbox => ConfigurationManager.AppSettings["QBOSandboxBaseUrl"] ?? "https://sandbox-quickbooks.api.intuit.com/";
         public const string CALLBACK_URL = "https://www.callback.example";
         public const int TOKEN_EXPIRES_IN = 60;
 

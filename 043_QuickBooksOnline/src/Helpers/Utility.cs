@@ -140,6 +140,22 @@ namespace QuickBooksOnline.Helpers
         #region Helpers
 
         /// <summary>
+        /// Encrypts with the product's cipher; null or empty gives an empty string.
+        /// </summary>
+        public static string EncryptString(string value)
+        {
+            return string.IsNullOrEmpty(value) ? string.Empty : otCryptoProvider.otCipher.EncryptString(value);
+        }
+
+        /// <summary>
+        /// Decrypts what EncryptString gave; null or empty gives an empty string.
+        /// </summary>
+        public static string DecryptString(string value)
+        {
+            return string.IsNullOrEmpty(value) ? string.Empty : otCryptoProvider.otCipher.DecryptString(value);
+        }
+
+        /// <summary>
         /// Truncates to at most length characters; null or empty gives an empty string. For
         /// example, ("Invoice", 3) gives "Inv".
         /// </summary>

@@ -8,6 +8,7 @@ using Newtonsoft.Json.Linq;
 using QuickBooksOnline.DTO;
 using QuickBooksOnline.DTO.Invoice_Related;
 using QuickBooksOnline.Helpers;
+using Utility = QuickBooksOnline.Helpers.Utility;
 
 namespace QuickBooksOnline.Mappings
 {
@@ -163,7 +164,7 @@ namespace QuickBooksOnline.Mappings
             .ForMember(x => x.Qty, opt => opt.MapFrom(y => Convert.ToDecimal(y.Qty)))
             .ForMember(x => x.QtySpecified, opt => opt.MapFrom(y => y.Qty > 0));
 
-            CreateMap<InvLineItem, Intuit.Ipp.Data.Line>()
+            CreateMap<InvoiceLineItem, Intuit.Ipp.Data.Line>()
             .ForMember(x => x.Description, opt => opt.MapFrom(y => ExtensionMethods.IsRTF(y.Description) ? ExtensionMethods.FromRTF(y.Description) : y.Description))
             .ForMember(x => x.Amount, opt => opt.MapFrom(y => Math.Abs(Convert.ToDecimal(y.Amount))))
             .ForMember(x => x.AmountSpecified, opt => opt.MapFrom(y => true))

@@ -138,7 +138,7 @@ namespace QuickBooksOnline.Mappings
         {
             // One-way only: no map from EmployeeDTO back to Employee is set up. A missing phone,
             // mobile or email object gives string.Empty.
-            CreateMap<Employee, DTO.EmployeeDTO>()
+            CreateMap<Intuit.Ipp.Data.Employee, DTO.EmployeeDTO>()
                    .ForMember(x => x.PrimaryPhone, opt => opt.MapFrom(y => y.PrimaryPhone != null ?  y.PrimaryPhone.FreeFormNumber: string.Empty))
                    .ForMember(x => x.Mobile, opt => opt.MapFrom(y => y.Mobile != null? y.Mobile.FreeFormNumber : string.Empty))
                    .ForMember(x => x.PrimaryEmailAddr, opt => opt.MapFrom(y => y.PrimaryEmailAddr != null ? y.PrimaryEmailAddr.Address : string.Empty));
@@ -147,7 +147,7 @@ namespace QuickBooksOnline.Mappings
         }
         private void InvoiceMapping()
         {
-            CreateMap<Invoice, DTO.InvoiceDTO>()
+            CreateMap<Intuit.Ipp.Data.Invoice, DTO.InvoiceDTO>()
               .ReverseMap();
 
             CreateMap<Line, DTO.InvoiceLineItemDTO>()
@@ -162,7 +162,7 @@ namespace QuickBooksOnline.Mappings
             CreateMap<PaymentMethod, DTO.PaymentMethodDTO>()
                 .ReverseMap();
 
-            CreateMap<Payment, DTO.PaymentDTO>()
+            CreateMap<Intuit.Ipp.Data.Payment, DTO.PaymentDTO>()
                 .ReverseMap();
         }
     }

@@ -5,6 +5,7 @@ using Intuit.Ipp.QueryFilter;
 using Intuit.Ipp.Security;
 using LinqLayer;
 using QuickBooksOnline.Helpers;
+using Utility = QuickBooksOnline.Helpers.Utility;
 using QuickBooksOnline.Services.Interfaces;
 using System.Threading;
 using Intuit.Ipp.OAuth2PlatformClient;
