@@ -3,7 +3,7 @@
 ''' NeedSave is set on new objects and cleared when they are saved.
 ''' </summary>
 Public MustInherit Class BusinessObject(Of TRow As Class)
-    Friend ReadOnly Row As TRow
+    Friend Row As TRow
 
     Protected Sub New(row As TRow)
         Me.Row = row

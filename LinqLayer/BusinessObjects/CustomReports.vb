@@ -6,10 +6,14 @@ Partial Public Class CustomReports
         MyBase.New(row)
     End Sub
 
-    Public ReadOnly Property ReportsCustomTable As ReportsCustom
+    <System.Xml.Serialization.XmlIgnore>
+    Public Property ReportsCustomTable As ReportsCustom
         Get
             Return Row
         End Get
+        Set(value As ReportsCustom)
+            Row = value
+        End Set
     End Property
 
     Public ReadOnly Property CustomReportID As Integer

@@ -1,6 +1,5 @@
 using Common.Logging;
 using LinqLayer;
-using AlneBex.DAL.Interfaces;
 using AlneBex.Jobs;
 using CustomReportsAutomation.Module.Services;
 using System;

@@ -6,7 +6,6 @@ using CustomReportsAutomation.Module.Services;
 using CustomReportsAutomation.Module.Modules;
 using LinqLayer;
 using AlneBex.DAL;
-using AlneBex.Dispatching;
 using AlneBex.Jobs;
 using AlneBex.ServiceModel;
 using Common.Logging;

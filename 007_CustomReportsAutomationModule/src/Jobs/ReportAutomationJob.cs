@@ -6,7 +6,6 @@ using CustomReportsAutomation.Module.Services;
 using CustomReportsAutomation.Module.Modules;
 using LinqLayer;
 using AlneBex.DAL;
-using AlneBex.Dispatching;
 using AlneBex.Jobs;
 using AlneBex.ServiceModel;
 using Common.Logging;
@@ -178,7 +177,7 @@ namespace CustomReportsAutomation.Module.Jobs
                 _logger.Trace(string.Format("[Report Automation] [{0}] Calculating next run date.", _syncJobName));
                 // The next date is worked out and saved whether or not the report was built, so
                 // one failed build does not make the job repeat at once.
-                customReport.NextDeliveryDate = ReportGenerator.GenerateNextOccurrenceInSeries(customReport, fixedForLocal: false);
+                customReport.NextDeliveryDate = ReportGenerator.GenerateNextOccurrenceInSeries(customReport);
 
                 //update run next
                 _logger.Trace(string.Format("[Report Automation] [{0}] Saving report.", _syncJobName));

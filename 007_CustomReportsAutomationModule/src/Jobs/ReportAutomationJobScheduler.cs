@@ -7,7 +7,6 @@ using CustomReportsAutomation.Module.Services;
 using CustomReportsAutomation.Module.Modules;
 using LinqLayer;
 using AlneBex.DAL;
-using AlneBex.Dispatching;
 using AlneBex.Jobs;
 using AlneBex.ServiceModel;
 using Common.Logging;
@@ -88,6 +87,8 @@ namespace CustomReportsAutomation.Module.Jobs
             // StartAllJobs can still find _checkReportJobs null.
             var checkReportJobsThread = new Thread(()=> 
             {
+                // The checker's first pass waits for the jobs above, else it starts a second job for each report.
+                syncThread.Join();
                 _checkReportJobs = new CheckReportJobsJob(_loggerFactory, _jobFactory, _customReportsService, this);
                 _checkReportJobs.Start();
             });

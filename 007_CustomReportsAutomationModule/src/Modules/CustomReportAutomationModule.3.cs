@@ -1,14 +1,4 @@
-using CustomReportsAutomation.Common;
-using CustomReportsAutomation.Common.Helpers;
 using LinqLayer;
-using Ninject.Extensions.Logging;
-using AlneBex.Client.Commands.Authentication;
-using AlneBex.Client.Components.Authentication;
-using AlneBex.Client.Components.Services;
-using AlneBex.Client.Core.Extensions;
-using AlneBex.Helpers;
-using AlneBex.ServiceModel.Types;
-using AlneBex.ServiceModel.Types.Commands.ReportingTypes;
 using ReportsGenerator;
 using System;
 using System.IO;

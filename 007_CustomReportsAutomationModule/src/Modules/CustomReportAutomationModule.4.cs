@@ -1,6 +1,5 @@
 using Common.Logging;
 using CustomReportsAutomation.Module.Helpers;
-using CustomReportsAutomation.Module.Providers;
 using LinqLayer;
 using Ninject;
 using AlneBex.Client;

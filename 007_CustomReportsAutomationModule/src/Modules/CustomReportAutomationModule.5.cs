@@ -4,7 +4,6 @@ using System.Linq;
 using System.Xml.Serialization;
 using Common.Logging;
 using LinqLayer;
-using AlneBex.Services.Jobs;
 using ReportsGenerator;
 
 namespace CustomReportsAutomation.Module.Modules

@@ -8,11 +8,9 @@ using System.Data.Linq.Mapping;
 using AlneBex.ServiceModel;
 using AlneBex.Jobs;
 using CustomReportsAutomation.Module.Services;
-using LorraTia.Services.MessengerAPI;
 using LinqLayer;
 using ReportsGenerator;
 using Common.Logging;
-using OTP_qniL;
 using Ninject;
 using Ninject.Extensions.Conventions;
 

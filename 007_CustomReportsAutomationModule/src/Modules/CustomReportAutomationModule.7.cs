@@ -1,7 +1,6 @@
 using Common.Logging;
 using LinqLayer;
 using Ninject;
-using AlneBex.DAL.Interfaces;
 using CustomReportsAutomation.Module.Services;
 using ReportsGenerator;
 using System;

@@ -47,8 +47,8 @@ namespace CustomReportsAutomation.Module.Services
         public void updateCustomReport(CustomReports soruceReport, int customReportID)
         {
             ReportManager report = null;
-            // Only the five groups listed produce a manager; any other Group value leaves report
-            // null, so GetCustomReport below throws NullReferenceException.
+            // The five groups listed are another product's; this product's groups are numbered as
+            // ReportManager.Group and take the default.
             switch (soruceReport.Group)
             {
                 case (byte)ReportManager.Group.SALESMIX:
@@ -65,6 +65,9 @@ namespace CustomReportsAutomation.Module.Services
                     break;
                 case (byte)ReportManager.Group.PRODUCTIVITY:
                     report = new ReportManager(ReportManager.Group.PRODUCTIVITY);
+                    break;
+                default:
+                    report = new ReportManager((ReportManager.Group)soruceReport.Group);
                     break;
             }
 

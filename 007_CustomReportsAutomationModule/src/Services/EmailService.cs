@@ -20,10 +20,14 @@ namespace CustomReportsAutomation.Module.Services
         private const string senderAddress = "No-Reply@reports.example";
         private string customerIdentifier = string.Empty;
         private string logsLocation = string.Empty;
+        // The mail server, a setting under Software\Dormetro\SecAttr (defaults: the one the mails went to before).
+        private readonly string smtpHost = RegistrySettings.GetRegistryValue("SMTPServer", "smtp.sendgrid.net");
+        private readonly int smtpPort = RegistrySettings.GetRegistryValue("SMTPPort", 587);
 
         public EmailService(ILoggerFactoryAdapter loggerFactory)
         {
             _logger = loggerFactory.GetLogger(this.GetType());
+            messengerManager = new MessengerManager(smtpHost, smtpPort);
 
             // These database lookups and the template run once at construction. Under the
             // singleton binding every report email reuses the same subject and HTML body, and a
@@ -61,8 +65,7 @@ namespace CustomReportsAutomation.Module.Services
                 emailMessage.Attachments.Add(attachment);
 
                 _logger.Trace("[Email Service] Sending email message.");
-                // Port 587 is the SMTP submission port.
-                SmtpClient client = new SmtpClient("smtp.sendgrid.net", Convert.ToInt32(587));
+                SmtpClient client = new SmtpClient(smtpHost, smtpPort);
                 string username = "apikey";
                 string password = "<SENDGRID_API_KEY>";
                 client.Credentials = new NetworkCredential(username, password);

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using LinqLayer;
 using AlneBex.ServiceModel;
-using AlneBex.Security;
 
 namespace CustomReportsAutomation.Module.Services
 {
