@@ -12,9 +12,9 @@ namespace otpnet
 
     public delegate void LoggedHandler(LogLevel level, string message);
 
-    public delegate void ClientJoinHandler(Remoting.Client client);
+    public delegate void ClientJoinHandler(Client client);
 
-    public delegate void ClientLeaveHandler(Remoting.Client client);
+    public delegate void ClientLeaveHandler(Client client);
 
     /// <summary>
     /// Indicates the mode in which the client is currently connected to the server.

@@ -180,7 +180,7 @@ namespace otpnet
         public List<ClientAssemblies> GetClientVersions()
         {
             var ret = new List<ClientAssemblies>();
-            var remote = RemoteCall<ClientInfo>.Create(Methods.Static.GetClientInfo);
+            var remote = RemoteCall<ClientInfo>.Create(Remoting.Methods.Static.GetClientInfo);
 
             foreach (var client in GetClients().Where(x => x.ID != GetClientID()))
             {

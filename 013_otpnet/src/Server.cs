@@ -55,7 +55,7 @@ namespace otpnet
         {
             if (!Running)
             {
-                NetworkChange.NetworkAvailabilityChanged += NetworkChange_NetworkAvailabilityChanged;
+                Network.AvailabilityChanged += NetworkChange_NetworkAvailabilityChanged;
                 CreateServer();
                 Running = true;
             }
@@ -65,7 +65,7 @@ namespace otpnet
         {
             if (Running)
             {
-                NetworkChange.NetworkAvailabilityChanged -= NetworkChange_NetworkAvailabilityChanged;
+                Network.AvailabilityChanged -= NetworkChange_NetworkAvailabilityChanged;
                 DestroyServer();
                 Running = false;
             }
@@ -91,7 +91,7 @@ namespace otpnet
                 foreach (var uri in GetURIsForProtocol())
                 {
                     var contract2 = contract;
-                    var binding = Protocol == "net.pipe" ? (Binding)new NetNamedPipeBinding(NetNamedPipeSecurityMode.None) : new NetTcpBinding(SecurityMode.None);
+                    var binding = Helpers.WithoutTransactionFlow(Protocol == "net.pipe" ? (Binding)new NetNamedPipeBinding(NetNamedPipeSecurityMode.None) : new NetTcpBinding(SecurityMode.None));
                     var endpoint = new ServiceEndpoint(contract2, binding, new EndpointAddress(uri))
                     {
                         ListenUriMode = ListenUriMode.Unique
@@ -126,7 +126,7 @@ namespace otpnet
             }
             else
             {
-                return new Uri($"{Protocol}://{address}:0/otpnet");
+                return new Uri($"{Protocol}://{address}:{OtpnetRegHelper.GetKeyValue<int>("otpnetPort", 0, false)}/otpnet");
             }
         }
 

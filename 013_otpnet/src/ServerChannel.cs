@@ -144,7 +144,7 @@ namespace otpnet
             }
         });
 
-        System.Net.NetworkInformation.NetworkChange.NetworkAvailabilityChanged += NetworkChange_NetworkAvailabilityChanged;
+        Network.AvailabilityChanged += NetworkChange_NetworkAvailabilityChanged;
 
         // Keep-alive thread wakes every 9 minutes, or at once when Destroy sets DestroyPending,
         // which also ends the loop.
@@ -233,7 +233,9 @@ namespace otpnet
 
                 try
                 {
-                    Channel.Close();
+                    // Mono's net.tcp never completes a graceful close of a duplex session, so the
+                    // wait is short before the Abort below.
+                    Channel.Close(TimeSpan.FromSeconds(2));
                 }
                 catch (Exception ex)
                 {
@@ -354,11 +356,12 @@ namespace otpnet
                     {
                         server = server.ToLower();
                         // Loopback aliases are swapped for the host name so the Locator sees the
-                        // real IPv4 addresses of this machine.
+                        // real IPv4 addresses of this machine, unless otpnet runs on loopback.
                         if (
-                            server == "localhost" ||
+                            (server == "localhost" ||
                             server == "." ||
-                            server == "127.0.0.1")
+                            server == "127.0.0.1") &&
+                            !System.Net.IPAddress.IsLoopback(Network.IPAddresses[0]))
                         {
                             server = System.Net.Dns.GetHostName();
                         }
@@ -526,6 +529,7 @@ namespace otpnet
             {
                 binding = new NetTcpBinding(endpoint.Identity == null ? SecurityMode.None : SecurityMode.Transport);
             }
+            binding = Helpers.WithoutTransactionFlow(binding);
 
             Proxy = new DuplexChannelFactory<Service.IServerService>(
                 context,
@@ -632,7 +636,7 @@ namespace otpnet
                 Disconnect();
                 ServerWatcher.Close();
 
-                System.Net.NetworkInformation.NetworkChange.NetworkAvailabilityChanged -= NetworkChange_NetworkAvailabilityChanged;
+                Network.AvailabilityChanged -= NetworkChange_NetworkAvailabilityChanged;
                 // Releases any Do callers still in Monitor.Wait; they see Destroyed and return
                 // null.
                 Monitor.PulseAll(SyncRoot);

@@ -203,6 +203,8 @@ namespace otpnet.Discovery
             };
             using (var client = new UdpClient(AddressFamily.InterNetwork))
             {
+                // Multicast leaves on the interface the listeners joined the group on.
+                client.Client.SetSocketOption(SocketOptionLevel.IP, SocketOptionName.MulticastInterface, Network.IPAddresses[0].GetAddressBytes());
                 var buffer = Helpers.Serialize(probe);
                 if (new Uri(UriString).Scheme == "net.pipe")
                 {

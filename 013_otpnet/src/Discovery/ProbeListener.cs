@@ -8,8 +8,6 @@ using System.Threading.Tasks;
 
 namespace otpnet.Discovery
 {
-    internal delegate void ProbeReceivedHandler(Probe probe);
-
     internal class ProbeListener
     {
         private bool Opened;
@@ -57,7 +55,8 @@ namespace otpnet.Discovery
                         }
                         catch (SocketException sex)
                         {
-                            if (sex.ErrorCode != 10004)
+                            // 10004: the socket was closed by Close (Mono reports other codes, hence Opened).
+                            if (sex.ErrorCode != 10004 && Opened)
                                 throw new Exception("Probe listener failed for Error Code:  " + sex.ErrorCode, sex);
                         }
                         catch (Exception ex)

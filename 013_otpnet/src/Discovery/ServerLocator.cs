@@ -78,6 +78,13 @@ namespace otpnet.Discovery
             var accept = listener.BeginAcceptTcpClient(null, null);
             using (var client = new UdpClient(AddressFamily.InterNetwork))
             {
+                client.Client.SetSocketOption(SocketOptionLevel.IP, SocketOptionName.MulticastInterface, Network.IPAddresses[0].GetAddressBytes());
+                // Every otpnet process on a machine listens on the discovery port, and a unicast
+                // datagram reaches only one of them: probes to this machine go to the group instead.
+                if (IPAddress.IsLoopback(address))
+                {
+                    address = Beacon.MulticastAddressGroup;
+                }
                 var buffer = Helpers.Serialize(probe);
                 client.Send(buffer, buffer.Length, new IPEndPoint(address, Network.DiscoveryPort));
                 Network.Log(LogLevel.Trace, "Sent probe [ID={0}] to {1}:{2}.", probe.ID, address, Network.DiscoveryPort);

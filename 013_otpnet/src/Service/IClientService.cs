@@ -16,6 +16,12 @@ namespace otpnet.Service
         [OperationContract(IsOneWay = true)]
         void Exec(Byte[] method, Byte[][] args);
 
+        /// <summary>
+        /// Call as a one-way request: the client answers with IServerService.Return(call, result).
+        /// </summary>
+        [OperationContract(IsOneWay = true)]
+        void Invoke(int call, Byte[] method, Byte[][] args);
+
         [OperationContract]
         Byte[] GetLockInfo();
 

@@ -45,6 +45,13 @@ namespace otpnet.Service
         [OperationContract(IsOneWay = true)]
         void Exec(int client, Byte[] method, Byte[][] args);
 
+        /// <summary>
+        /// The answer of a client to Invoke: Mono's WCF cannot carry the reply of a two-way
+        /// callback, so Call is relayed as the one-way Invoke and answered through here.
+        /// </summary>
+        [OperationContract(IsOneWay = true)]
+        void Return(int call, otpnet.Remoting.Core.RemoteResult result);
+
         [OperationContract]
         List<Client> GetClientsInRoom(string room);
 

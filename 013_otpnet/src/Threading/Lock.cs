@@ -19,6 +19,57 @@ namespace otpnet.Threading
             SyncRoot = new Object();
         }
 
+        /// <summary>
+        /// Takes the named lock of the domain for this thread, waiting while another client holds it.
+        /// </summary>
+        public static void Enter(string name)
+        {
+            int thread = Thread.CurrentThread.ManagedThreadId;
+            Use(x => { x.Lock_Enter(name, thread); return true; });
+            IncrementLock(name, thread);
+        }
+
+        public static bool TryEnter(string name, int timeout)
+        {
+            int thread = Thread.CurrentThread.ManagedThreadId;
+            if (!Use(x => x.Lock_TryEnter(name, thread, timeout)))
+            {
+                return false;
+            }
+
+            IncrementLock(name, thread);
+            return true;
+        }
+
+        public static void Exit(string name)
+        {
+            int thread = Thread.CurrentThread.ManagedThreadId;
+            if (Use(x => x.Lock_Exit(name, thread)) != 0)
+            {
+                throw new SynchronizationLockException();
+            }
+
+            DecrementLock(name, thread);
+        }
+
+        private static T Use<T>(Func<Service.IServerService, T> call)
+        {
+            if (!Network.Joined)
+            {
+                throw new InvalidOperationException(ErrorMessage.NETWORK_NOT_JOINED);
+            }
+
+            var channel = ServerChannel.Pool.Take(Network.GeneralRoom.Region);
+            try
+            {
+                return channel.Run(call).Result;
+            }
+            finally
+            {
+                ServerChannel.Pool.Release(channel);
+            }
+        }
+
         private static void IncrementLock(string name, int thread)
         {
             lock (SyncRoot)

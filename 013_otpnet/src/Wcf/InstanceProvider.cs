@@ -22,7 +22,7 @@ namespace otpnet.Wcf
         /// A new ServerService each time; the message is ignored and nothing is disposed on
         /// release.
         /// </summary>
-        public object GetInstance(InstanceContext instanceContext, Message message)
+        public object GetInstance(InstanceContext instanceContext, System.ServiceModel.Channels.Message message)
         {
             return new Service.ServerService(server);
         }

@@ -1,4 +1,3 @@
-using otpnet.Remoting.SessionState;
 using otpnet.Service;
 using System;
 using System.Linq;

@@ -1,0 +1,114 @@
+using System;
+using System.Data.SqlClient;
+using System.IO;
+using System.Linq;
+using otpnetFileSystem;
+using Xunit;
+
+namespace otpnet.Tests
+{
+    /// <summary>
+    /// The file server (MainFileSystem) with the otpnet server, and the messenger as a client.
+    /// </summary>
+    public class FileSystemTests : IDisposable
+    {
+        private const string Name = "report.bin";
+        private static readonly DateTime Sent = new DateTime(2024, 3, 4, 9, 30, 0);
+
+        private readonly string root = Path.Combine(Path.GetTempPath(), "otpnetfs-" + Guid.NewGuid().ToString("N"));
+        private readonly byte[] original = new byte[100000];
+        private readonly SqlServer.TdsServer sql;
+        private readonly string connection;
+        private readonly Server server;
+        private readonly MainFileSystem files;
+        private readonly Peer messenger;
+
+        public FileSystemTests()
+        {
+            Directory.CreateDirectory(root);
+            Peer.Settings(root);
+            new Random().NextBytes(original);
+
+            sql = SqlServer.TdsServer.Start(0, root);
+            SqlServer.TdsServer.LoadSchema(sql.Port, "PelriNorPro", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "otpnetFileSystem.sql"));
+            connection = string.Format(Peer.Connection, sql.Port);
+
+            server = new Server();
+            server.Start();
+            files = new MainFileSystem();
+            files.StartReceivingServer();
+            messenger = Peer.Start("messenger", 7, MainFileSystem.FileServerRoom.Name);
+            Peer.Until(() => server.Clients.Count(x => x.Rooms.Contains(MainFileSystem.FileServerRoom.Name)) == 2);
+        }
+
+        public void Dispose()
+        {
+            Peer.Stop(messenger);
+            files.StopReceivingServer();
+            server.Stop();
+            sql.Dispose();
+            Directory.Delete(root, true);
+        }
+
+        [Fact]
+        public void UploadedFileIsStoredEncrypted()
+        {
+            string stored = Upload();
+            Assert.NotEqual(original, File.ReadAllBytes(stored));
+
+            string decrypted = Path.Combine(root, "decrypted.bin");
+            new FileEncryption().AESDecrypt(stored, decrypted, Name, FileEncryption.GetPassword(connection), FileEncryption.GetSalt(connection), "MD5", FileEncryption.GetIV(Sent), 256);
+            Assert.Equal(original, File.ReadAllBytes(decrypted));
+        }
+
+        [Fact]
+        public void FileComesBackDecryptedSilently()
+        {
+            Upload();
+
+            string saved = messenger.Fetch(Name, 1, connection, null);
+            try
+            {
+                Assert.Equal(original, File.ReadAllBytes(saved));
+            }
+            finally
+            {
+                File.Delete(saved);
+            }
+        }
+
+        [Fact]
+        public void FileComesBackThroughTheSaveDialog()
+        {
+            Upload();
+            string saveAs = Path.Combine(root, "saved.bin");
+
+            Assert.Equal(saveAs, messenger.Fetch(Name, 1, connection, saveAs));
+            Assert.Equal(original, File.ReadAllBytes(saveAs));
+        }
+
+        /// <summary>
+        /// Records messenger message 1 and sends its attachment, as the messenger does; returns
+        /// where the file server keeps it, once all of it is there.
+        /// </summary>
+        private string Upload()
+        {
+            using (var db = new SqlConnection(connection))
+            using (var command = new SqlCommand("INSERT INTO MessengerMessages (fldDateSent) VALUES (@sent)", db))
+            {
+                command.Parameters.AddWithValue("@sent", Sent);
+                db.Open();
+                command.ExecuteNonQuery();
+            }
+
+            string file = Path.Combine(root, Name);
+            File.WriteAllBytes(file, original);
+            messenger.Upload(file, connection, Sent, 1);
+
+            string stored = Path.Combine(Utility.GetServerDestinationFolder(connection),
+                FileEncryption.GetEncriptedFileName(Name, FileEncryption.GetPassword(connection), FileEncryption.GetSalt(connection), "MD5", FileEncryption.GetIV(Sent), 256));
+            Peer.Until(() => File.Exists(stored) && new FileInfo(stored).Length == (original.Length / 16 + 1) * 16);
+            return stored;
+        }
+    }
+}

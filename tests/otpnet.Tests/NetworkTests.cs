@@ -1,0 +1,145 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using Xunit;
+
+namespace otpnet.Tests
+{
+    public class NetworkTests : IDisposable
+    {
+        private readonly Server server;
+        private readonly List<Peer> peers = new List<Peer>();
+
+        public NetworkTests()
+        {
+            Peer.Settings(Path.GetTempPath());
+            server = new Server();
+            server.Start();
+        }
+
+        public void Dispose()
+        {
+            peers.ForEach(Peer.Stop);
+            server.Stop();
+        }
+
+        private Peer Start(string name, int employee)
+        {
+            var peer = Peer.Start(name, employee);
+            peers.Add(peer);
+            return peer;
+        }
+
+        [Fact]
+        public void EachClientGetsWhatIsAddressedToIt()
+        {
+            var alice = Start("alice", 7);
+            var bob = Start("bob", 8);
+            var carol = Start("carol", 8);
+
+            alice.Post("to all");
+            alice.Post("to bob", to: bob.ID);
+            alice.Post("to employee 8", employee: 8);
+            bob.Post("to employee 7", employee: 7);
+            Peer.Until(() => bob.Received.Length == 3 && carol.Received.Length == 2 && alice.Received.Length == 1, 10);
+
+            Assert.Equal(new[] { "to all", "to bob", "to employee 8" }, bob.Received);
+            Assert.Equal(new[] { "to all", "to employee 8" }, carol.Received);
+            Assert.Equal(new[] { "to employee 7" }, alice.Received);
+        }
+
+        [Fact]
+        public void ClientListsTheOthersAndTheirVersions()
+        {
+            using (var bob = Demo("bob", 8))
+            {
+                var alice = Start("alice", 7);
+                Peer.Until(() => alice.Versions().Length == 1);
+
+                Assert.Equal(new[] { "bob 8: otpnetDemo " + typeof(otpnetDemo.Program).Assembly.GetName().Version }, alice.Versions());
+            }
+        }
+
+        [Fact]
+        public void RemoteStaticCallRunsOnTheOtherClient()
+        {
+            using (var bob = Demo("bob", 8))
+            {
+                var alice = Start("alice", 7);
+                Peer.Until(() => alice.Versions().Length == 1);
+
+                Assert.Equal("bob (process " + bob.Id + ")", alice.Call("bob"));
+            }
+        }
+
+        [Fact]
+        public void DistributedLockIsTakenAndReleased()
+        {
+            var alice = Start("alice", 7);
+            var bob = Start("bob", 8);
+
+            alice.Enter("invoices");
+            Assert.False(bob.TryEnter("invoices"));
+            Assert.Throws<SynchronizationLockException>(() => bob.Exit("invoices"));
+            alice.Exit("invoices");
+            Assert.True(bob.TryEnter("invoices"));
+            bob.Exit("invoices");
+        }
+
+        [Fact]
+        public void ClientReconnectsAfterServerRestart()
+        {
+            var alice = Start("alice", 7);
+            var bob = Start("bob", 8);
+
+            server.Stop();
+            server.Start();
+            Peer.Until(() => server.Clients.Count(x => x.Rooms.Contains("Demo")) == 2);
+
+            alice.Post("after restart");
+            Peer.Until(() => bob.Received.Length == 1, 10);
+            Assert.Equal(new[] { "after restart" }, bob.Received);
+        }
+
+        /// <summary>
+        /// The example program as a client of its own process: "chat NAME EMPLOYEE" stays on the
+        /// network until its standard input closes.
+        /// </summary>
+        private static Demo Demo(string name, int employee)
+        {
+            return new Demo(Process.Start(new ProcessStartInfo("mono", "otpnetDemo.exe chat " + name + " " + employee)
+            {
+                WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
+                UseShellExecute = false,
+                RedirectStandardInput = true
+            }));
+        }
+    }
+
+    internal sealed class Demo : IDisposable
+    {
+        private readonly Process process;
+
+        public Demo(Process process)
+        {
+            this.process = process;
+        }
+
+        public int Id
+        {
+            get { return process.Id; }
+        }
+
+        public void Dispose()
+        {
+            process.StandardInput.Close();
+            if (!process.WaitForExit(15000))
+            {
+                process.Kill();
+            }
+        }
+    }
+}
