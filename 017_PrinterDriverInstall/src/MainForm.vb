@@ -324,7 +324,8 @@ Public Class MainForm
 
 #Region "*********************************Is WindowsNT*************************************"
     Private Function IsWindowsNT() As Boolean
-        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+        ' Mono reports Linux as Unix; there the spooler and the driver's libraries are stand-ins (stubs/PrinterDriver).
+        If Environment.OSVersion.Platform = PlatformID.Win32NT OrElse Environment.OSVersion.Platform = PlatformID.Unix Then
             Return True
         End If
         Return False
@@ -2058,6 +2059,12 @@ Public Class MainForm
         m_szPrinterDrvDir = m_szPrinterDrvDir.TrimEnd(Chr(0))
         m_szBootupDrive = m_szBootupDrive.TrimEnd(Chr(0))
         m_szBootupDrive = m_szBootupDrive & ":"
+        ' Mono has no system folder and no drives on Linux: there the Windows folder is %SystemRoot%, and the boot
+        ' drive is the folder that holds it.
+        If Environment.SystemDirectory = "" Then
+            m_szSystemDir = Environment.GetEnvironmentVariable("SystemRoot") & "\System32"
+            m_szBootupDrive = IO.Path.GetDirectoryName(Environment.GetEnvironmentVariable("SystemRoot"))
+        End If
 
         Progress = 0
 

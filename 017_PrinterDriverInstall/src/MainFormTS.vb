@@ -416,7 +416,8 @@ Public Class MainFormTS
 
         ' Win32NT covers every NT-based Windows version, so this check rejects only non-NT
         ' platforms.
-        If (System.Environment.OSVersion.Platform = PlatformID.Win32NT) Then
+        ' Mono reports Linux as Unix; there the spooler and the driver's libraries are stand-ins (stubs/PrinterDriver).
+        If (System.Environment.OSVersion.Platform = PlatformID.Win32NT OrElse System.Environment.OSVersion.Platform = PlatformID.Unix) Then
             Return True
         End If
         Return False
@@ -2298,6 +2299,12 @@ Public Class MainFormTS
         ' are cut and a colon is added, so "C" plus three nulls becomes "C:". Every path built
         ' from m_szBootupDrive depends on this form, for example "C:\Program Files\PelriNor".
         m_szBootupDrive = m_szBootupDrive.TrimEnd(Microsoft.VisualBasic.Chr(0)) & ":"
+        ' Mono has no system folder and no drives on Linux: there the Windows folder is %SystemRoot%, and the boot
+        ' drive is the folder that holds it.
+        If Environment.SystemDirectory = "" Then
+            m_szSystemDir = Environment.GetEnvironmentVariable("SystemRoot") & "\System32"
+            m_szBootupDrive = IO.Path.GetDirectoryName(Environment.GetEnvironmentVariable("SystemRoot"))
+        End If
 #End Region
 
         'Displays the System variables at installation.

@@ -308,7 +308,8 @@ Friend Class Utility
     End Sub
 
     Public Shared Function IsWindowsNT() As Boolean
-        If System.Environment.OSVersion.Platform = PlatformID.Win32NT Then
+        ' Mono reports Linux as Unix; there the spooler and the driver's libraries are stand-ins (stubs/PrinterDriver).
+        If System.Environment.OSVersion.Platform = PlatformID.Win32NT OrElse System.Environment.OSVersion.Platform = PlatformID.Unix Then
             Return True
         Else
             Return False

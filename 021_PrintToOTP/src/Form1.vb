@@ -66,6 +66,40 @@ Public Class Form1
         '@ Create document as containers and also to detemine the filepath and Filename
         Dim newDocument = _documentManager.AddNew
 
+        Dim docPath As String = _documentFile.FullName
+        Dim docFileName As String = _documentFile.Name
+
+        newDocument.DocumentPath = docPath
+
+        ' Only names with five or more space-separated parts are shortened, to their last four
+        ' parts. For example, "a b c d e.pdf" splits into 5 parts, the loop runs over indexes 1 to
+        ' 4, and the result is "b c d e.pdf". A name with four parts is rebuilt unchanged.
+        If docFileName.Contains(" ") Then
+            Dim FileNameParts As String() = docFileName.Split(" ")
+            If FileNameParts.Count > 3 Then
+                docFileName = ""
+                For i = FileNameParts.Count - 4 To FileNameParts.Count - 1
+                    docFileName &= FileNameParts(i) & " "
+                Next
+            End If
+        End If
+        newDocument.FileName = docFileName.Trim
+
+        newDocument.EmployeeID = GetEmployeeId()
+        Utility.WriteToFile("(5) Got EmployeeID")
+        newDocument.DocumentDate = Date.Now
+
+        newDocument.DocumentPrivate = False
+        newDocument.FileExtension = ".pdf"
+        newDocument.FileType = "Adobe Acrobat 7.0 Document"
+        newDocument.SentToTimeCard = False
+
+        NewDocumentManagerBindingSource.DataSource = _documentManager
+
+        ' AddNew appends, so MoveLast makes the new document Current. The selection handlers and
+        ' SaveAs all write to Current.
+        NewDocumentManagerBindingSource.MoveLast()
+
         Me.lblPresentStatus.Text = "Initializing"
 
         Dim contactsManager As New ContactNameManager
@@ -109,40 +143,6 @@ Public Class Form1
 
         Utility.WriteToFile("(4) All Document Categories Fetched")
 
-        Dim docPath As String = _documentFile.FullName
-        Dim docFileName As String = _documentFile.Name
-
-        newDocument.DocumentPath = docPath
-
-        ' Only names with five or more space-separated parts are shortened, to their last four
-        ' parts. For example, "a b c d e.pdf" splits into 5 parts, the loop runs over indexes 1 to
-        ' 4, and the result is "b c d e.pdf". A name with four parts is rebuilt unchanged.
-        If docFileName.Contains(" ") Then
-            Dim FileNameParts As String() = docFileName.Split(" ")
-            If FileNameParts.Count > 3 Then
-                docFileName = ""
-                For i = FileNameParts.Count - 4 To FileNameParts.Count - 1
-                    docFileName &= FileNameParts(i) & " "
-                Next
-            End If
-        End If
-        newDocument.FileName = docFileName.Trim
-
-        newDocument.EmployeeID = GetEmployeeId()
-        Utility.WriteToFile("(5) Got EmployeeID")
-        newDocument.DocumentDate = Date.Now
-
-        newDocument.DocumentPrivate = False
-        newDocument.FileExtension = ".pdf"
-        newDocument.FileType = "Adobe Acrobat 7.0 Document"
-        newDocument.SentToTimeCard = False
-
-        NewDocumentManagerBindingSource.DataSource = _documentManager
-
-        ' AddNew appends, so MoveLast makes the new document Current. The selection handlers and
-        ' SaveAs all write to Current.
-        NewDocumentManagerBindingSource.MoveLast()
-
         cboContact.Focus()
 
         cboYear.SelectedItem = Nothing
@@ -183,15 +183,16 @@ Public Class Form1
     ''' </summary>
     Private Sub cmdCancel_Click(sender As Object, e As System.EventArgs) Handles cmdCancel.Click
         Dim unsavedFileInfo As New FileInfo(_filePath)
+        ' FileIO.FileSystem here and below: Mono's My.Computer.FileSystem.DeleteFile with these options deletes a folder.
         If unsavedFileInfo.Exists Then
-            My.Computer.FileSystem.DeleteFile(_filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            FileIO.FileSystem.DeleteFile(_filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         End If
 
         ' An empty group path means there is no group file to remove.
         If _groupFilePath <> "" Then
             Dim groupFileInfo As New FileInfo(_groupFilePath)
             If groupFileInfo.Exists Then
-                My.Computer.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
         End If
 
@@ -427,7 +428,7 @@ Public Class Form1
             If _groupFilePath <> "" Then
                 Dim groupFileInfo As New FileInfo(_groupFilePath)
                 If groupFileInfo.Exists Then
-                    My.Computer.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    FileIO.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                 End If
             End If
 
@@ -437,13 +438,13 @@ Public Class Form1
             SetProgress(99, "Deleting temp files...")
             Dim unsavedFileInfo As New FileInfo(_filePath)
             If unsavedFileInfo.Exists Then
-                My.Computer.FileSystem.DeleteFile(_filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(_filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
 
             If _groupFilePath <> "" Then
                 Dim groupFileInfo As New FileInfo(_groupFilePath)
                 If groupFileInfo.Exists Then
-                    My.Computer.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    FileIO.FileSystem.DeleteFile(_groupFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                 End If
             End If
             DialogResult = DialogResult.Cancel
@@ -477,7 +478,7 @@ Public Class Form1
         Utility.WriteToFile(String.Format("Refresh Request Done @ {0}", Date.Now.ToString))
         ' The one-second pause runs whether or not a request was posted, and Leave is always
         ' called afterwards.
-        Threading.Thread.Sleep(1000)
+        System.Threading.Thread.Sleep(1000)
         Network.Leave()
     End Sub
     Friend Sub SendRefreshRequest(type As Long, _
@@ -488,7 +489,7 @@ Public Class Form1
         ' posts nothing.
         If Not otpNetIsAvailable Then Exit Sub
 
-        If delay.HasValue Then Threading.Thread.Sleep(delay.Value)
+        If delay.HasValue Then System.Threading.Thread.Sleep(delay.Value)
 
         Dim request As New Hashtable()
         request.Add("Action", "RefreshEvent")
@@ -617,7 +618,7 @@ Public Class Form1
         Progress = value
         ' DoEvents lets the label and bar repaint while this long synchronous work runs on the UI
         ' thread.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub HideProgress()

@@ -183,7 +183,7 @@ Public Class NewDocumentManager
     Private Function GetEmployeeID() As Integer
 
         ' Reads EmployeeID under the current user's registry, defaulting to 0.
-        Dim RportReg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro")
+        Dim RportReg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro\SecAttr")
         Dim rVal = RportReg.GetValue("EmployeeID", 0)
         RportReg.Close()
         Return rVal
