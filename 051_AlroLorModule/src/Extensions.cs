@@ -51,7 +51,7 @@ public static class Extensions
     {
         return (T)IfNull((object)source, (object)value);
     }
-    public static object IfNull(this object source, object valueIfNull)
+    public static object IfNull(this object source, object valueIfNull = null)
     {
         if (source == null)
             return valueIfNull;
@@ -274,5 +274,10 @@ public static class Extensions
         source.GetDirectories().Each(x => x.Delete(true));
     }
 
+    /// <summary>Runs the SQL text and gives its first value.</summary>
+    public static object RunScalar(this string sql)
+    {
+        return LinqLayer.Utility.RunScalar(sql);
+    }
 }
 }

@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using OMXUtility;
+using static AlroLor.Module.OMXUtility;
 using AlroLor.Module.Data_Classes;
 using AlroLor.Module.Models;
 

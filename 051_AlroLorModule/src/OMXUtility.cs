@@ -316,7 +316,7 @@ namespace AlroLor.Module
         {
             return employee.SuperAdmin || employee.SuperUser;
         }
-        public static bool IsDate1Greater(DateTime date1, DateTime date2)
+        public static bool IsDate1Greater(this DateTime date1, DateTime date2)
         {
             // Both values are converted to UTC before comparing. A Local and a Utc value that name
             // the same instant therefore compare equal.
@@ -423,7 +423,7 @@ namespace AlroLor.Module
                 return sm.FirstOrDefault() != null ? sm.FirstOrDefault().StateID : 0;
             }
         }
-        public static int GetOTIDFromLinkID(string otLinkID)
+        public static int GetOTIDFromLinkID(this string otLinkID)
         {
             int ID = 0;
             // Takes the text after the last '-'. "OTMain-42" gives 42, and a non-numeric tail

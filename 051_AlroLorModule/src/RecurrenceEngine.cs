@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Common.Logging;
-using OMXUtility;
+using static AlroLor.Module.OMXUtility;
 using AlroLor.Module.Data_Classes;
 using AlroLor.Module.Models;
 
@@ -41,9 +41,9 @@ namespace AlroLor.Module
             _logger.Trace("[Recurrence Engine] Getting repeating appointments and grouping them.");
             var repeats = repeatingAppointments.GroupBy(
                 x => x.ScheduleRepeatID,
-                (x) => new Repeat
+                (key, x) => new Repeat
                 {
-                    ID = x.Key,
+                    ID = key,
                     Events = x.ToList()
                 }
             ).ToList();

@@ -172,7 +172,8 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPro
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusAssignedByID') ALTER TABLE dbo.tblProjectStatus ADD fldStatusAssignedByID int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusNote') ALTER TABLE dbo.tblProjectStatus ADD fldStatusNote nvarchar(max) NULL;
 IF OBJECT_ID('dbo.tblProjectNotes') IS NULL CREATE TABLE dbo.tblProjectNotes (fldProjectNoteID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldProjectID int NOT NULL, fldProjectNoteDate datetime NULL, fldProjectNote nvarchar(max) NULL);
-IF OBJECT_ID('dbo.tblChecklist') IS NULL CREATE TABLE dbo.tblChecklist (fldChecklistID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldProjectID int NOT NULL, fldStatusID int NULL, fldItem nvarchar(255) NULL, fldDone bit NOT NULL DEFAULT 0, fldMissingInfo bit NOT NULL DEFAULT 0);
+-- One checklist table for the project checklists (047) and the call/to-do checklists (051).
+IF OBJECT_ID('dbo.tblChecklist') IS NULL CREATE TABLE dbo.tblChecklist (fldChecklistID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldProjectID int NOT NULL DEFAULT 0, fldStatusID int NULL, fldItem nvarchar(255) NULL, fldDone bit NOT NULL DEFAULT 0, fldMissingInfo bit NOT NULL DEFAULT 0, fldSourceType nvarchar(20) NOT NULL DEFAULT '', fldSourceID int NOT NULL DEFAULT 0, fldDescription nvarchar(255) NULL, fldCompleted bit NOT NULL DEFAULT 0);
 
 -- Activities: calls, to-dos and appointments
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallTime') ALTER TABLE dbo.tblCalls ADD fldCallTime datetime NULL;

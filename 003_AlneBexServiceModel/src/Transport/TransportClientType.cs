@@ -22,6 +22,14 @@ namespace AlneBex.ServiceModel.Transport
         /// Every client type, so a reply sent To PelriNor with RespondBackTo reaches the sender,
         /// whatever its type.
         /// </summary>
-        PelriNor = OMX | Mobile | VELVINIX | Aimi | IXTEVEXManagerApp
+        PelriNor = OMX | Mobile | VELVINIX | Aimi | IXTEVEXManagerApp,
+
+        /// <summary>Names 051 AlroLor sends under: the Outlook add-in and OMX web views are OMX clients, the desktop
+        /// and its scheduling module are VELVINIX, and a reply to "the client" goes to every type (RespondBackTo picks the one).</summary>
+        Outlook = OMX,
+        OMXWeb = OMX,
+        Desktop = VELVINIX,
+        SchedulingModuleClient = VELVINIX,
+        Client = PelriNor
     }
 }

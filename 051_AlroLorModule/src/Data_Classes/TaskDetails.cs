@@ -1,4 +1,4 @@
-using OMXUtility;
+using static AlroLor.Module.OMXUtility;
 
 namespace AlroLor.Module.Data_Classes
 {

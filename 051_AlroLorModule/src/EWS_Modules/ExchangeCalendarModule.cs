@@ -9,6 +9,7 @@ using AlroLor.Module.Services;
 using AutoMapper;
 using LinqLayer;
 using AlroLor.Module.Data_Classes;
+using EventType = Microsoft.Exchange.WebServices.Data.EventType;
 
 namespace AlroLor.Module.EWS_Modules
 {

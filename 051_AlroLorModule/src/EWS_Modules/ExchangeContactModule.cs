@@ -8,6 +8,8 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
+using ContactType = AlneBex.ServiceModel.Transport.OMX.Data_Classes.ContactType;
+using EventType = Microsoft.Exchange.WebServices.Data.EventType;
 
 namespace AlroLor.Module.EWS_Modules
 {

@@ -7,7 +7,7 @@ using Microsoft.Exchange.WebServices.Data;
 using AlroLor.Module.Data_Classes;
 using AlroLor.Module.Models;
 using AlroLor.Module.Services;
-using OMXUtility = AlroLor.Module.Data_Classes.OMXUtility;
+using OMXUtility = AlroLor.Module.OMXUtility;
 using TaskType = AlneBex.ServiceModel.Transport.OMX.Data_Classes.TaskType;
 
 namespace AlroLor.Module.EWS_Modules
@@ -265,30 +265,30 @@ namespace AlroLor.Module.EWS_Modules
             if (GetAllOTTaks(employee))
             {
                 _logger.Trace("[Task Module] All task types were chosen.");
-                taskIDs.Add(TaskType.Call, allCalls.Select(x => x.CallID).ToList());
-                taskIDs.Add(TaskType.ToDo, allToDos.Select(x => x.ToDoID).ToList());
-                taskIDs.Add(TaskType.ProjectAssignment, allAssignments.Select(x => x.StatusID).ToList());
-                taskIDs.Add(TaskType.Project, allAssignments.Select(x => x.ProjectID).Distinct().ToList());
+                taskIDs.Add(TaskType.Calls, allCalls.Select(x => x.CallID).ToList());
+                taskIDs.Add(TaskType.ToDos, allToDos.Select(x => x.ToDoID).ToList());
+                taskIDs.Add(TaskType.ProjectAssignments, allAssignments.Select(x => x.StatusID).ToList());
+                taskIDs.Add(TaskType.Projects, allAssignments.Select(x => x.ProjectID).Distinct().ToList());
             }
             else
             {
                 if (employee.ExchangeTaskSyncCalls)
                 {
                     _logger.Trace("[Task Module] Call tasks were chosen.");
-                    taskIDs.Add(TaskType.Call, allCalls.Select(x => x.CallID).ToList());
+                    taskIDs.Add(TaskType.Calls, allCalls.Select(x => x.CallID).ToList());
                 }
 
                 if (employee.ExchangeTaskSyncToDos)
                 {
                     _logger.Trace("[Task Module] Todo tasks were chosen.");
-                    taskIDs.Add(TaskType.ToDo, allToDos.Select(x => x.ToDoID).ToList());
+                    taskIDs.Add(TaskType.ToDos, allToDos.Select(x => x.ToDoID).ToList());
                 }
 
                 if (employee.ExchangeTaskSyncAssignments)
                 {
                     _logger.Trace("[Task Module] Project assignment tasks were chosen.");
-                    taskIDs.Add(TaskType.ProjectAssignment, allAssignments.Select(x => x.StatusID).ToList());
-                    taskIDs.Add(TaskType.Project, allAssignments.Select(x => x.ProjectID).Distinct().ToList());
+                    taskIDs.Add(TaskType.ProjectAssignments, allAssignments.Select(x => x.StatusID).ToList());
+                    taskIDs.Add(TaskType.Projects, allAssignments.Select(x => x.ProjectID).Distinct().ToList());
                 }
             }
 

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
 using System.Threading.Tasks;
+using Task = System.Threading.Tasks.Task;
 using Common.Logging;
 using Microsoft.Exchange.WebServices.Data;
 using AlroLor.Module.EWS_Modules;

@@ -1,9 +1,9 @@
 using Common.Logging;
 using Microsoft.Exchange.WebServices.Data;
 using AlroLor.Module;
-using OTmiscFunctions;
 using AlneBex.Client.Transport;
 using AlneBex.Jobs;
+using AlneBex.ServiceModel.Transport;
 using AlneBex.ServiceModel.Transport.OMX.Data_Classes;
 using AlneBex.ServiceModel.Transport.OMX.ToClient;
 using AlroLor.Module.Exchange_Web_Service;
@@ -15,6 +15,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
 using System.Threading.Tasks;
+using Task = System.Threading.Tasks.Task;
 
 namespace AlroLor.Module.Jobs
 {

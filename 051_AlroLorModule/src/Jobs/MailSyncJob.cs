@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.Threading.Tasks;
+using Task = System.Threading.Tasks.Task;
 using Common.Logging;
 using Microsoft.Exchange.WebServices.Data;
 using AlneBex.Client.Transport;

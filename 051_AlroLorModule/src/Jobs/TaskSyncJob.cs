@@ -16,6 +16,8 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
 using System.Threading.Tasks;
+using Task = System.Threading.Tasks.Task;
+using EventType = Microsoft.Exchange.WebServices.Data.EventType;
 
 namespace AlroLor.Module.Jobs
 {

@@ -2,15 +2,11 @@ using System;
 using System.Linq;
 using AutoMapper;
 using LinqLayer;
-using LinqLayer.MyCompany;
-using MapperModule.Properties;
+using static LinqLayer.MyCompany;
 using Microsoft.Exchange.WebServices.Data;
-using OTDMS.Data;
-using AlneBex.Client.Exchange;
 using AlneBex.ServiceModel.Infrastructure.Exchange;
 using AlroLor.Module.Models;
 using Contact = LinqLayer.Contact;
-using TimeZone = LinqLayer.TimeZone;
 
 namespace AlroLor.Module.Mappings
 {
@@ -359,7 +355,7 @@ namespace AlroLor.Module.Mappings
                 .ForMember(dest => dest.UniqueID, opt => opt.MapFrom(src => src.UniqueID));
             
             //Convert Exchange Appointment to Reporting Services Schedule
-            CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => 60 * src.ScheduleHours))
+            CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => (int)(60 * src.ScheduleHours)))
                 .AfterMap((source, dest) =>
                 {
                     // A reminder counts only when the flag is true and at least one of minutes or
@@ -405,7 +401,7 @@ namespace AlroLor.Module.Mappings
             //Convert Reporting Services Calendar into Exchange Appointment to add
             CreateMap<global::Microsoft.Exchange.WebServices.Data.Appointment, EWSAppointmentModel>().ForMember(dest => dest.UniqueID, opt => opt.MapFrom(src => src.Id.UniqueId))
                 .ForMember(dest => dest.BodyText, opt => opt.MapFrom(src => src.Body.Text))
-                .ForMember(dest => dest.DurationMinutes, opt => opt.MapFrom(src => src.Duration.TotalMinutes))
+                .ForMember(dest => dest.DurationMinutes, opt => opt.MapFrom(src => (int)src.Duration.TotalMinutes))
                 .ForMember(dest => dest.Recurrence, opt => opt.MapFrom(src => src.Recurrence))
                 .ForMember(dest => dest.NumberOfOccurrences, opt => opt.MapFrom(src => src.Recurrence != null ? src.Recurrence.EndDate.HasValue ? src.GetRecurrenceRange().NumberOfOccurrences : 0 : 0))
                 .AfterMap((source, dest) => { dest.OTReminderMinutes = source.IsReminderSet == true ? source.ReminderMinutesBeforeStart : (int?)null; });
@@ -835,10 +831,10 @@ namespace AlroLor.Module.Mappings
                     default:
                         return "Normal";
                 }
-            })).ForMember(x => x.ActualHours, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value.TotalHours : (double?)null))
+            })).ForMember(x => x.ActualHours, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value / 60.0 : (double?)null))
                 .ForMember(x => x.Completed, p => p.MapFrom(q => q.IsComplete))
-                .ForMember(x => x.Popup, p => p.MapFrom(q => q.IsReminderSet.GetValueOrDefault()))
-                .ForMember(x => x.BudgetHours, p => p.MapFrom(q => q.TotalWork.Value.TotalHours))
+                .ForMember(x => x.Popup, p => p.MapFrom(q => q.IsReminderSet))
+                .ForMember(x => x.BudgetHours, p => p.MapFrom(q => q.TotalWork.HasValue ? q.TotalWork.Value / 60.0 : (double?)null))
                 .AfterMap((source, dest) =>
                 {
                     // Remind is copied only when Popup is false and a due time exists. Otherwise
@@ -866,10 +862,10 @@ namespace AlroLor.Module.Mappings
                         default:
                             return "Normal";
                     }
-                })).ForMember(x => x.ActualHours, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value.TotalHours : (double?)null))
+                })).ForMember(x => x.ActualHours, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value / 60.0 : (double?)null))
                 .ForMember(x => x.Completed, p => p.MapFrom(q => q.IsComplete))
-                .ForMember(x => x.Popup, p => p.MapFrom(q => q.IsReminderSet.GetValueOrDefault()))
-                .ForMember(x => x.BudgetHours, p => p.MapFrom(q => q.TotalWork.Value.TotalHours))
+                .ForMember(x => x.Popup, p => p.MapFrom(q => q.IsReminderSet))
+                .ForMember(x => x.BudgetHours, p => p.MapFrom(q => q.TotalWork.HasValue ? q.TotalWork.Value / 60.0 : (double?)null))
                 .AfterMap((source, dest) =>
                 {
                     // The same condition as for calls: Remind is filled only when the popup is off
@@ -881,7 +877,7 @@ namespace AlroLor.Module.Mappings
                 });
 
             //Convert Reporting Services Task into Obligation Tracker Project assignments
-            CreateMap<EWSTaskModel, ProjectAssignment>().ForMember(x => x.TimeActual, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value.TotalHours : (double?)null))
+            CreateMap<EWSTaskModel, ProjectAssignment>().ForMember(x => x.TimeActual, p => p.MapFrom(q => q.ActualWork.HasValue ? q.ActualWork.Value / 60.0 : (double?)null))
                 .ForMember(x => x.Completed, p => p.MapFrom(q => q.IsComplete))
                 .ForMember(x => x.CompletedDate, p => p.MapFrom(q => q.CompleteDate))
                 .ForMember(x => x.Priority, opt => opt.ResolveUsing(src =>
@@ -899,7 +895,7 @@ namespace AlroLor.Module.Mappings
                             return "Normal";
                     }
                 })).ForMember(x => x.Popup, p => p.MapFrom(q => q.IsReminderSet == true))
-                .ForMember(x => x.TimeEstimate, p => p.MapFrom(q => q.TotalWork.Value.Hours))
+                .ForMember(x => x.TimeEstimate, p => p.MapFrom(q => q.TotalWork.HasValue ? q.TotalWork.Value / 60.0 : (double?)null))
                 .AfterMap((source, dest) =>
                 {
                     // Reminder is copied only when the popup is off and a due time exists.

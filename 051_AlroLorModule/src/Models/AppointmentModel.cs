@@ -60,5 +60,10 @@ namespace AlroLor.Module.Models
         public int ModifiedBy { get; set; }
         public int EmployeeID { get; set; }
         public int ScheduleRepeatID { get; set; }
-    }
+    
+        public int ID => ScheduleID;
+        public string Subject => DisplayAs;
+        public DateTime ModifiedDateUTC => ModifiedDate.ToUniversalTime();
+        public int? OTReminderMinutes { get; set; }
+}
 }

@@ -1,5 +1,5 @@
 using System;
-using OMXUtility;
+using static AlroLor.Module.OMXUtility;
 using LinqLayer;
 
 namespace AlroLor.Module.Models
@@ -22,7 +22,7 @@ namespace AlroLor.Module.Models
         /// </summary>
         public DateTime CallDate { get; set; }
         public DateTime CallTime { get; set; }
-        public Priority Priority { get; set; }
+        public Microsoft.Exchange.WebServices.Data.Importance Priority { get; set; }
         public bool Popup { get; set; }
         public double BudgetHours { get; set; }
         public DateTime ReminderDateTime { get; set; }
@@ -54,5 +54,11 @@ namespace AlroLor.Module.Models
         /// Identifies the matching item in the mail server sync.
         /// </summary>
         public string OTLinkID { get; set; }
-    }
+    
+        // When the call starts and is due, and when and how its reminder is set, as an Exchange task takes them.
+        public DateTime OTStartDate => CallDate.Date + CallTime.TimeOfDay;
+        public DateTime OTTargetDate => OTStartDate;
+        public DateTime ReminderTime => ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
+        public int? ReminderIsSet => Popup ? ReminderUnit : (int?)null;
+}
 }

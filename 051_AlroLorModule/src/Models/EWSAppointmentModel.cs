@@ -35,5 +35,9 @@ namespace AlroLor.Module.Models
         /// </summary>
         public OccurrenceInfoCollection ModifiedOccurrences { get; set; }
         public DeletedOccurrenceInfoCollection DeletedOccurrences { get; set; }
-    }
+    
+        public MessageBody Body { get; set; }
+        public int? OTReminderMinutes { get; set; }
+        public int ScheduleID { get; set; }
+}
 }

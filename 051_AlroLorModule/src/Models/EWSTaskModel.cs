@@ -29,5 +29,9 @@ namespace AlroLor.Module.Models
         public string Subject { get; set; }
         public string BodyText { get; set; }
         public DateTime LastModifiedTime { get; set; }
-    }
+    
+        public bool IsComplete => Status == TaskStatus.Completed;
+        public Importance Priority => Importance;
+        public int ReminderMinutes { get; set; }
+}
 }

@@ -1,5 +1,5 @@
 using System;
-using OMXUtility;
+using static AlroLor.Module.OMXUtility;
 using LinqLayer;
 
 namespace AlroLor.Module.Models
@@ -25,7 +25,7 @@ namespace AlroLor.Module.Models
         public double TimeActual { get; set; }
         public DateTime? EndDate { get; set; }
         public DateTime? EndTime { get; set; }
-        public Priority Priority { get; set; }
+        public Microsoft.Exchange.WebServices.Data.Importance Priority { get; set; }
         public bool Popup { get; set; }
         public double TimeEstimate { get; set; }
         /// <summary>
@@ -41,5 +41,9 @@ namespace AlroLor.Module.Models
         public string Note { get; set; }
         public CheckListManager AssignmentCheckListManager { get; set; }
         public string OTLinkID { get; set; }
-    }
+    
+        // When the assignment's reminder is due (PopupReminderValue days before it begins) and how it is set.
+        public DateTime ReminderTime => (BeginDate ?? DateTime.Today).AddDays(-PopupReminderValue);
+        public int? ReminderIsSet => Popup ? PopupUnit : (int?)null;
+}
 }

@@ -108,6 +108,9 @@ namespace AlroLor.Module.Models
             return items.Values.Where(x => x != null).ToList();
         }
 
+        /// <summary>The series' appointments by date, as Exchange appointments take them.</summary>
+        public Dictionary<DateTime, OTAppointmentModel> RecurrenceList => items.Where(x => x.Value != null).ToDictionary(x => x.Key, x => new OTAppointmentModel(x.Value));
+
         #region Generators
 
         public static RecurrenceModel Yearly(int month, int day, int interval)

@@ -398,5 +398,8 @@ namespace AlroLor.Module.Models
         }
 
         #endregion
-    }
+    
+        public int ID => RepeatID;
+        public int? OTReminderMinutes { get; set; }
+}
 }

@@ -56,7 +56,7 @@ namespace AlroLor.Module.Models
         //
         // Returns:
         //     The OMXUtility.Priority value that indicates the to-do item's priority.
-        public OMXUtility.Priority Priority { get; set; }
+        public Microsoft.Exchange.WebServices.Data.Importance Priority { get; set; }
         //
         // Remarks:
         //     Gets or sets a value that indicates whether a reminder popup window appears
@@ -175,5 +175,11 @@ namespace AlroLor.Module.Models
             get { return _OTLinkID; }
             set { _OTLinkID = value; }
         }
-    }
+    
+        // When the to-do starts and is due, and when and how its reminder is set, as an Exchange task takes them.
+        public DateTime OTStartDate => ToDoDate.Date + ToDoTime.TimeOfDay;
+        public DateTime OTTargetDate => OTStartDate;
+        public DateTime ReminderTime => ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
+        public int? ReminderIsSet => Popup ? ReminderUnit : (int?)null;
+}
 }

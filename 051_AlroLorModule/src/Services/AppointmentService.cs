@@ -34,7 +34,7 @@ namespace AlroLor.Module.Services
                 new Expression<Func<tblSchedule, object>>[]
                 {
                     m => m.fldScheduleID, m => m.fldScheduleContactID, m => m.fldScheduleDurationHr, m => m.fldScheduleDurationMin,
-                    m => m.IsAllDay, m => m.fldSchedulePopup, m => m.fldSchedulePopupUnit, m => m.fldSchedulePopupValue, m => m.fldPriority,
+                    m => m.fldScheduleAllDay, m => m.fldSchedulePopup, m => m.fldSchedulePopupUnit, m => m.fldSchedulePopupValue, m => m.fldPriority,
                     m => m.fldScheduleBegin, m => m.fldScheduleEnd, m => m.fldModifiedDate, m => m.fldScheduleNotes, m => m.fldDisplayAs,
                     m => m.fldScheduleConfirmed, m => m.fldScheduleCancelled, m => m.fldScheduleCompleted, m => m.fldLocation
                 }
@@ -97,7 +97,7 @@ namespace AlroLor.Module.Services
                     var newAppointment = scheduleRepository.Create();
                     var now = DateTime.Now;
                     // Stores the date alone, with the time set to midnight.
-                    newAppointment.CreatedDate = new DateTime(now.Year, now.Month, now.Day);
+                    newAppointment.ScheduleTable.fldCreatedDate = new DateTime(now.Year, now.Month, now.Day);
                     // The time of day goes into its own field on a fixed date, so only the hour,
                     // minute and second carry meaning.
                     newAppointment.CreatedTime = new DateTime(1899, 12, 30, now.Hour, now.Minute, now.Second);
@@ -170,8 +170,8 @@ namespace AlroLor.Module.Services
                     // monthly pattern; for example, a weekly series ending 300 days out keeps
                     // growing. A finite series runs until the model's occurrence count reaches
                     // Exchange's NumberOfOccurrences.
-                    while ((!ewsMasterAppointment.Recurrence.HasEnd && ((otRecurrenceModel.RecurrenceType != PatternTypeConstants.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 366)
-                        || (otRecurrenceModel.RecurrenceType == PatternTypeConstants.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 31)))
+                    while ((!ewsMasterAppointment.Recurrence.HasEnd && ((otRecurrenceModel.RecurrenceType != OMXUtility.RecurrenceType.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 366)
+                        || (otRecurrenceModel.RecurrenceType == OMXUtility.RecurrenceType.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 31)))
                         || otRecurrenceModel.Occurrences < ewsMasterAppointment.NumberOfOccurrences)
                     {
                         // An Exchange exception is matched by date only, comparing its original
@@ -340,8 +340,8 @@ namespace AlroLor.Module.Services
 
                         // Uses the same horizon as when the series was created: 366 days ahead, or
                         // 31 for monthly. An existing series is topped up rather than rebuilt.
-                        while ((otRecurrenceModel.RecurrenceType != PatternTypeConstants.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 366)
-                            || (otRecurrenceModel.RecurrenceType == PatternTypeConstants.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 31))
+                        while ((otRecurrenceModel.RecurrenceType != OMXUtility.RecurrenceType.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 366)
+                            || (otRecurrenceModel.RecurrenceType == OMXUtility.RecurrenceType.Monthly && otRecurrenceModel.PatternEnd.Subtract(monthEnd).TotalDays < 31))
                         {
                             var newOTID = CreateAppointment(employee, contactName);
 

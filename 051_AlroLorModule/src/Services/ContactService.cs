@@ -53,7 +53,7 @@ namespace AlroLor.Module.Services
                                                p => p.fldPrintAs,
                                                p => p.fldFirstName,
                                                p => p.fldLastName,
-                                               p => p.fldContactMiddleInitial,
+                                               p => p.fldMiddleInitial,
                                                p => p.fldNotes,
                                                p => p.fldTitle,
                                                p => p.fldWebAddress,

@@ -180,7 +180,7 @@ namespace AlroLor.Module.Services
                 // Outgoing mail is given ExchangeInboxDocumentCategory and incoming mail
                 // ExchangeSentDocumentCategory, which is the opposite of what the names suggest;
                 // check which category callers expect before changing this.
-                doc.FileTypeID = mail.Outgoing ? employee.ExchangeInboxDocumentCategory : employee.ExchangeSentDocumentCategory;
+                doc.FileTypeID = mail.Outgoing ? employee.ExchangeSentDocumentCategory : employee.ExchangeInboxDocumentCategory;
                 doc.HasAttachment = mail.HasAttachments;
 
                 // The file on disk must exist before Save so the stored record does not point at a

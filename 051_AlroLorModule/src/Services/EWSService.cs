@@ -13,6 +13,7 @@ using System.Linq;
 using System.Threading;
 using static AlroLor.Module.OMXUtility;
 using AppointmentType = Microsoft.Exchange.WebServices.Data.AppointmentType;
+using Contact = Microsoft.Exchange.WebServices.Data.Contact;
 
 namespace AlroLor.Module.Services
 {
@@ -784,6 +785,7 @@ namespace AlroLor.Module.Services
                         }
                 }
 
+                ewsContact.SetExtendedProperty(extendedPropertyOTLinkID, otLinkID);
                 ewsContact.Save(contactFolderToSync);
                 // The item is reloaded after saving only to fetch the server's LastModifiedTime.
                 ewsContact.Load(new PropertySet(ItemSchema.LastModifiedTime));
@@ -915,6 +917,7 @@ namespace AlroLor.Module.Services
                         }
                 }
 
+                ewsTask.SetExtendedProperty(extendedPropertyOTLinkID, (sourceTask as CallModel)?.OTLinkID ?? (sourceTask as ToDoModel)?.OTLinkID ?? (sourceTask as ProjectAssignmentModel)?.OTLinkID);
                 ewsTask.Save(employee.ExchangeTaskFolderToSync);
                 ewsTask.Load(new PropertySet(ItemSchema.LastModifiedTime));
             }

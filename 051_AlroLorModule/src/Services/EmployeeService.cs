@@ -35,7 +35,7 @@ namespace AlroLor.Module.Services
             // an unloaded value.
             _optimization.Optimize<tblEmployee>(
                 x => x.fldEmployeeID,
-                x => x.fldCurrent,
+                x => x.fldCurrentEmployee,
                 x => x.fldCompanyID,
                 x => x.fldSuperAdmin,
                 x => x.fldSuperUser,

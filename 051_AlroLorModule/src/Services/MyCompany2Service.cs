@@ -7,7 +7,7 @@ using AlneBex.DAL.Repositories;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using LinqLayer.MyCompany;
+using static LinqLayer.MyCompany;
 
 namespace AlroLor.Module.Services
 {
@@ -40,7 +40,7 @@ namespace AlroLor.Module.Services
 
         #region IMyCompany2Service Members
 
-        public List<MyCompany2Model> GetMyCompany2Records(Func<MyCompany2Info, bool> predicate = null)
+        public List<MyCompany2Model> GetMyCompany2Records(Func<MyCompanyInfo2, bool> predicate = null)
         {
             List<MyCompany2Model> returnMyCompany2Detail = new List<MyCompany2Model>();
             try
@@ -66,7 +66,7 @@ namespace AlroLor.Module.Services
             return returnMyCompany2Detail;
         }
 
-        public MyCompany2Model GetMyCompany2Record(Func<MyCompany2Info, bool> predicate)
+        public MyCompany2Model GetMyCompany2Record(Func<MyCompanyInfo2, bool> predicate)
         {
             MyCompany2Model returnMyCompany2Detail = new MyCompany2Model();
             try
@@ -104,7 +104,7 @@ namespace AlroLor.Module.Services
                     if (dbMyCompany2Detail == null) throw new ArgumentException(string.Format("[MyCompany2 Service] Error updating employee. Employee with id {0} is not found.", myCompany2Details.CompanyID));
 
                     //throw the new object in the old one which is overwritten with the changes we want
-                    _mapper.Map<MyCompany2Model, MyCompany2Info>(myCompany2Details, dbMyCompany2Detail);
+                    _mapper.Map<MyCompany2Model, MyCompanyInfo2>(myCompany2Details, dbMyCompany2Detail);
 
                     //and save it in the database
                     repository.Save(dbMyCompany2Detail);

@@ -191,7 +191,7 @@ namespace AlroLor.Module.Services
 
                     newOTCall.ContactID = contactID;
                     newOTCall.CreatedBy = employee.EmployeeID;
-                    newOTCall.CreatedDate = DateTime.Now;
+                    newOTCall.CallTable.fldCreatedDate = DateTime.Now;
                     // CallID is read after Save for both the log entry and the read-back, so it
                     // must already be set by then. If it is not, the lookup by id returns no row.
                     callRepository.Save(newOTCall);
@@ -229,7 +229,7 @@ namespace AlroLor.Module.Services
 
                     newOTToDo.ContactID = contactID;
                     newOTToDo.CreatedBy = employee.EmployeeID;
-                    newOTToDo.CreatedDate = DateTime.Now;
+                    newOTToDo.ToDoTable.fldCreatedDate = DateTime.Now;
                     todoRepository.Save(newOTToDo);
 
                     _logger.Trace(string.Format("[Task Service] Created new todo with id = {0}", newOTToDo.ToDoID));

@@ -1,0 +1,505 @@
+' The call, to-do and project assignment columns and members that 051 AlroLor's task sync reads and writes (DDL in
+' Schema/alrolor.sql). ID is the link the Exchange task carries; Priority is the name an Exchange task's importance
+' has ("High", "Normal" or "Low") over the 1 (urgent) to 5 (for your information) of the database.
+Partial Public Class tblCall
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldRemind As DateTime?
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldReturnedYourCall As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldCameToSeeYou As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldWantsToSeeYou As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldWillCallAgain As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldPleaseCall As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldTelephoned As Boolean
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldOutGoing As Boolean
+End Class
+
+Partial Public Class tblToDo
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldRemind As DateTime?
+    <Column(DbType:="NVarChar(255) NULL")>
+    Public Property fldUniqueID As String
+End Class
+
+Partial Public Class tblProjectStatus
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldBeginDate As DateTime?
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldCompleted As Boolean
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldCompletedDate As DateTime?
+    <Column(DbType:="NVarChar(MAX) NULL")>
+    Public Property fldNote As String
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldPopup As Boolean
+    <Column(DbType:="Int NULL")>
+    Public Property fldPriority As Integer?
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldReminder As DateTime?
+    <Column(DbType:="Float NULL")>
+    Public Property fldTimeActual As Double?
+    <Column(DbType:="Float NULL")>
+    Public Property fldTimeEstimate As Double?
+End Class
+
+Friend NotInheritable Class TaskPriority
+    Public Shared Function Name(priority As Integer?) As String
+        If priority Is Nothing OrElse priority.Value = 3 Then Return "Normal"
+        Return If(priority.Value < 3, "High", "Low")
+    End Function
+
+    Public Shared Function Value(name As String) As Integer?
+        Select Case name
+            Case "High" : Return 2
+            Case "Low" : Return 4
+            Case Else : Return 3
+        End Select
+    End Function
+End Class
+
+Partial Public Class Calls
+    Private checkList As CheckListManager
+
+    Public Property Subject As String
+        Get
+            Return Row.fldSubject
+        End Get
+        Set(value As String)
+            Row.fldSubject = value
+        End Set
+    End Property
+
+    Public ReadOnly Property ID As String
+        Get
+            Return "OTCall-" & Row.fldCallID
+        End Get
+    End Property
+
+    Public Property ContactID As Integer
+        Get
+            Return Row.fldContactID
+        End Get
+        Set(value As Integer)
+            Row.fldContactID = value
+        End Set
+    End Property
+
+    Public Property CreatedBy As Integer
+        Get
+            Return If(Row.fldFor, 0)
+        End Get
+        Set(value As Integer)
+            Row.fldFor = value
+        End Set
+    End Property
+
+    Public Property CallDate As DateTime
+        Get
+            Return If(Row.fldCallDate, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldCallDate = Utility.DbDate(value)
+        End Set
+    End Property
+
+    Public Property Completed As Boolean
+        Get
+            Return Row.fldCompleted
+        End Get
+        Set(value As Boolean)
+            Row.fldCompleted = value
+        End Set
+    End Property
+
+    Public Property ActualHours As Double?
+        Get
+            Return Row.fldActualHours
+        End Get
+        Set(value As Double?)
+            Row.fldActualHours = value
+        End Set
+    End Property
+
+    Public Property BudgetHours As Double?
+        Get
+            Return Row.fldBudgetHours
+        End Get
+        Set(value As Double?)
+            Row.fldBudgetHours = value
+        End Set
+    End Property
+
+    Public Property Notes As String
+        Get
+            Return Row.fldNotes
+        End Get
+        Set(value As String)
+            Row.fldNotes = value
+        End Set
+    End Property
+
+    Public Property Results As String
+        Get
+            Return Row.fldCallResults
+        End Get
+        Set(value As String)
+            Row.fldCallResults = value
+        End Set
+    End Property
+
+    Public Property Popup As Boolean
+        Get
+            Return Row.fldCallPopup
+        End Get
+        Set(value As Boolean)
+            Row.fldCallPopup = value
+        End Set
+    End Property
+
+    Public Property Priority As String
+        Get
+            Return TaskPriority.Name(Row.fldPriority)
+        End Get
+        Set(value As String)
+            Row.fldPriority = TaskPriority.Value(value)
+        End Set
+    End Property
+
+    Public Property Remind As DateTime
+        Get
+            Return If(Row.fldRemind, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldRemind = Utility.DbDate(value)
+        End Set
+    End Property
+
+    Public Property ReturnedYourCall As Boolean
+        Get
+            Return Row.fldReturnedYourCall
+        End Get
+        Set(value As Boolean)
+            Row.fldReturnedYourCall = value
+        End Set
+    End Property
+
+    Public Property CameToSeeYou As Boolean
+        Get
+            Return Row.fldCameToSeeYou
+        End Get
+        Set(value As Boolean)
+            Row.fldCameToSeeYou = value
+        End Set
+    End Property
+
+    Public Property WantsToSeeYou As Boolean
+        Get
+            Return Row.fldWantsToSeeYou
+        End Get
+        Set(value As Boolean)
+            Row.fldWantsToSeeYou = value
+        End Set
+    End Property
+
+    Public Property WillCallagain As Boolean
+        Get
+            Return Row.fldWillCallAgain
+        End Get
+        Set(value As Boolean)
+            Row.fldWillCallAgain = value
+        End Set
+    End Property
+
+    Public Property PleaseCall As Boolean
+        Get
+            Return Row.fldPleaseCall
+        End Get
+        Set(value As Boolean)
+            Row.fldPleaseCall = value
+        End Set
+    End Property
+
+    Public Property Telephoned As Boolean
+        Get
+            Return Row.fldTelephoned
+        End Get
+        Set(value As Boolean)
+            Row.fldTelephoned = value
+        End Set
+    End Property
+
+    Public Property OutGoing As Boolean
+        Get
+            Return Row.fldOutGoing
+        End Get
+        Set(value As Boolean)
+            Row.fldOutGoing = value
+        End Set
+    End Property
+
+    Public ReadOnly Property CheckListItems As CheckListManager
+        Get
+            Return If(checkList, (Function() As CheckListManager
+                                     checkList = New CheckListManager("Call", Row.fldCallID)
+                                     Return checkList
+                                 End Function)())
+        End Get
+    End Property
+End Class
+
+Partial Public Class ToDo
+    Private checkList As CheckListManager
+
+    Public Property Subject As String
+        Get
+            Return Row.fldToDoSubject
+        End Get
+        Set(value As String)
+            Row.fldToDoSubject = value
+        End Set
+    End Property
+
+    Public ReadOnly Property ID As String
+        Get
+            Return "OTToDo-" & Row.fldToDoID
+        End Get
+    End Property
+
+    Public Property ContactID As Integer
+        Get
+            Return Row.fldToDoContactID
+        End Get
+        Set(value As Integer)
+            Row.fldToDoContactID = value
+        End Set
+    End Property
+
+    Public Property CreatedBy As Integer
+        Get
+            Return If(Row.fldToDoEmployeeID, 0)
+        End Get
+        Set(value As Integer)
+            Row.fldToDoEmployeeID = value
+        End Set
+    End Property
+
+    Public Property ToDoDate As DateTime
+        Get
+            Return If(Row.fldToDoDate, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldToDoDate = Utility.DbDate(value)
+        End Set
+    End Property
+
+    Public Property Completed As Boolean
+        Get
+            Return Row.fldToDoCompleted
+        End Get
+        Set(value As Boolean)
+            Row.fldToDoCompleted = value
+        End Set
+    End Property
+
+    Public Property ActualHours As Double?
+        Get
+            Return Row.fldActualHours
+        End Get
+        Set(value As Double?)
+            Row.fldActualHours = value
+        End Set
+    End Property
+
+    Public Property BudgetHours As Double?
+        Get
+            Return Row.fldBudgetHours
+        End Get
+        Set(value As Double?)
+            Row.fldBudgetHours = value
+        End Set
+    End Property
+
+    Public Property Notes As String
+        Get
+            Return Row.fldToDoNotes
+        End Get
+        Set(value As String)
+            Row.fldToDoNotes = value
+        End Set
+    End Property
+
+    Public Property Results As String
+        Get
+            Return Row.fldToDoResults
+        End Get
+        Set(value As String)
+            Row.fldToDoResults = value
+        End Set
+    End Property
+
+    Public Property Popup As Boolean
+        Get
+            Return Row.fldToDoReminderOn
+        End Get
+        Set(value As Boolean)
+            Row.fldToDoReminderOn = value
+        End Set
+    End Property
+
+    Public Property Priority As String
+        Get
+            Return TaskPriority.Name(Row.fldToDoPriority)
+        End Get
+        Set(value As String)
+            Row.fldToDoPriority = TaskPriority.Value(value)
+        End Set
+    End Property
+
+    Public Property Remind As DateTime
+        Get
+            Return If(Row.fldRemind, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldRemind = Utility.DbDate(value)
+        End Set
+    End Property
+
+    Public Property UniqueID As String
+        Get
+            Return Row.fldUniqueID
+        End Get
+        Set(value As String)
+            Row.fldUniqueID = value
+        End Set
+    End Property
+
+    Public ReadOnly Property CheckListItems As CheckListManager
+        Get
+            Return If(checkList, (Function() As CheckListManager
+                                     checkList = New CheckListManager("ToDo", Row.fldToDoID)
+                                     Return checkList
+                                 End Function)())
+        End Get
+    End Property
+End Class
+
+Partial Public Class ProjectAssignment
+    Private checkList As CheckListManager
+
+    Public ReadOnly Property ID As String
+        Get
+            Return "OTProjectAssignment-" & Row.fldStatusID
+        End Get
+    End Property
+
+    Public Property DescriptionID As Integer?
+        Get
+            Return Row.fldStatusDescriptionID
+        End Get
+        Set(value As Integer?)
+            Row.fldStatusDescriptionID = value
+        End Set
+    End Property
+
+    Public ReadOnly Property TFEvent As String
+        Get
+            Return Row.StatusDescription
+        End Get
+    End Property
+
+    Public Property BeginDate As DateTime?
+        Get
+            Return Row.fldBeginDate
+        End Get
+        Set(value As DateTime?)
+            Row.fldBeginDate = value
+        End Set
+    End Property
+
+    Public Property Completed As Boolean
+        Get
+            Return Row.fldCompleted
+        End Get
+        Set(value As Boolean)
+            Row.fldCompleted = value
+        End Set
+    End Property
+
+    Public Property CompletedDate As DateTime?
+        Get
+            Return Row.fldCompletedDate
+        End Get
+        Set(value As DateTime?)
+            Row.fldCompletedDate = value
+        End Set
+    End Property
+
+    Public Property Note As String
+        Get
+            Return Row.fldNote
+        End Get
+        Set(value As String)
+            Row.fldNote = value
+        End Set
+    End Property
+
+    Public Property Popup As Boolean
+        Get
+            Return Row.fldPopup
+        End Get
+        Set(value As Boolean)
+            Row.fldPopup = value
+        End Set
+    End Property
+
+    Public Property Priority As String
+        Get
+            Return TaskPriority.Name(Row.fldPriority)
+        End Get
+        Set(value As String)
+            Row.fldPriority = TaskPriority.Value(value)
+        End Set
+    End Property
+
+    Public Property Reminder As DateTime
+        Get
+            Return If(Row.fldReminder, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldReminder = Utility.DbDate(value)
+        End Set
+    End Property
+
+    Public Property TimeActual As Double?
+        Get
+            Return Row.fldTimeActual
+        End Get
+        Set(value As Double?)
+            Row.fldTimeActual = value
+        End Set
+    End Property
+
+    Public Property TimeEstimate As Double?
+        Get
+            Return Row.fldTimeEstimate
+        End Get
+        Set(value As Double?)
+            Row.fldTimeEstimate = value
+        End Set
+    End Property
+
+    Public ReadOnly Property AssignmentCheckListManager As CheckListManager
+        Get
+            Return If(checkList, (Function() As CheckListManager
+                                     checkList = New CheckListManager("ProjectAssignment", Row.fldStatusID)
+                                     Return checkList
+                                 End Function)())
+        End Get
+    End Property
+End Class
