@@ -10,6 +10,7 @@ using Portal2.Bootstrapper;
 using Portal2.Services;
 using PortalServiceModel.ViewModels;
 using Xunit;
+using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
 
 /// <summary>The jobs of 037 Portal2, each through Manager.Instance as the desktop program calls it.</summary>
 [Collection("Portal2")]
