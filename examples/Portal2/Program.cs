@@ -10,6 +10,7 @@ using LinqLayer;
 using Portal2;
 using PortalServiceModel.Validators;
 using PortalServiceModel.ViewModels;
+using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
 
 namespace Portal2.Example
 {
