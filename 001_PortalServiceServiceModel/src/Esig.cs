@@ -29,6 +29,13 @@ namespace PortalService.ServiceModel
         public DateTime Time { get; set; }
     }
 
+    public enum ESignStatus
+    {
+        Pending,
+        Signed,
+        Declined
+    }
+
     [System.Serializable]
     public class ESignatureUserActionObject
     {

@@ -29,9 +29,9 @@ namespace PortalService.ServiceModel
     }
 
     /// <summary>
-    /// The route has an {id} placeholder, but the class has no id property to bind it to.
+    /// Creates the invoice; the portal's id for it comes back in the response.
     /// </summary>
-    [HttpContract("/me/invoices/{id}", HttpMethods.Post)]
+    [HttpContract("/me/invoices", HttpMethods.Post)]
     public class CreateInvoiceRequest : IPost<InvoiceResponse>
     {
         public double total { get; set; }

@@ -74,10 +74,9 @@ namespace PortalService.ServiceModel
     }
 
     /// <summary>
-    /// POST shares its route with PATCH and DELETE but has no id property, so the {id} route value
-    /// is not bound here.
+    /// Creates the payment; the portal's id for it comes back in the response.
     /// </summary>
-    [HttpContract("/me/payments/{id}", HttpMethods.Post)]
+    [HttpContract("/me/payments", HttpMethods.Post)]
     public class CreatePaymentRequest : IPost<PaymentResponse>
     {
         public int invoice_id { get; set; }

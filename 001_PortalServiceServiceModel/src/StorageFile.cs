@@ -68,4 +68,17 @@ namespace PortalService.ServiceModel
         public int id { get; set; }
     }
     #endregion
+
+    #region Response
+    public class FileResponse
+    {
+        public int id { get; set; }
+        public int user_id { get; set; }
+        public string file_name { get; set; }
+        public string mime_type { get; set; }
+        public int size { get; set; }
+        public int? project_id { get; set; }
+        public int created_at { get; set; }
+    }
+    #endregion
 }

@@ -19,7 +19,17 @@ namespace ServiceRegistryHelper
         ServiceStopping = 0x0020,
         ProcessStopping = 0x0040,
         ProcessStopped = 0x0080,
-        Faulted = 0x0100
+        Faulted = 0x0100,
+        Unknown = 0x0200,
+        Starting = 0x0400,
+        StartingChildProcess = 0x0800,
+        Starting_ChannelConnected = 0x1000,
+        Started = 0x2000,
+        Stopped = 0x4000,
+        Error_Stopping = 0x8000,
+        WaitingForConnections = 0x10000,
+        ConnectionsEstablished = 0x20000,
+        Closing = 0x40000
     }
 
     [DataContract]

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Threading.Tasks;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using cytelor.Business;
 using PortalService.ServiceModel;
 

@@ -16,12 +16,12 @@ namespace cytelor
 		public static int ToUnixTimestamp( this Instant source )
 		{
 			// Whole seconds since 1970 in UTC, truncated to int; values after early 2038 overflow.
-			return ( int )( source - Instant.FromTicksSinceUnixEpoch( 0 ) ).ToTimeSpan().TotalSeconds;
+			return ( int )( source - Instant.FromUnixTimeTicks( 0 ) ).ToTimeSpan().TotalSeconds;
 		}
 
 		public static long ToMillisecondsSinceUnixEpoch( this Instant source )
 		{
-			return ( long )( source - Instant.FromTicksSinceUnixEpoch( 0 ) ).ToTimeSpan( ).TotalMilliseconds;
+			return ( long )( source - Instant.FromUnixTimeTicks( 0 ) ).ToTimeSpan( ).TotalMilliseconds;
 		}
 
 		public static DateTime ToLocalTime( this Instant source )

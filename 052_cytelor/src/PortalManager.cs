@@ -1,6 +1,6 @@
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using Newtonsoft.Json;
 using Ninject;
 using Ninject.Extensions.Factory;

@@ -47,7 +47,7 @@ namespace cytelor.Server
             Rebind<ISecurityTokenHandler>().ToMethod(x =>
             {
                 var handler = Kernel.Get<SecurityTokenHandler>();
-                handler.SecurityKey = ("SECURITY_KEY_HEX_PLACEHOLDER").StripWhitespace().FromHex();
+                handler.SecurityKey = RegistrySettings.GetRegistryValue("ApiSecurityKey", "SECURITY_KEY_HEX_PLACEHOLDER").StripWhitespace().FromHex();
                 return handler;
             }).InSingletonScope();
             Rebind<IHubService>().ToMethod(x =>

@@ -29,6 +29,10 @@ namespace cytelor.Server
 
         public static ServiceHost AddAnnouncmentService(this ServiceHost host)
         {
+            // Mono's WCF Discovery fails to send the announcement, and the host then never opens:
+            // there the service goes unannounced and clients connect by its address.
+            if (Type.GetType("Mono.Runtime") != null)
+                return host;
             ServiceDiscoveryBehavior discoveryBehavior = new ServiceDiscoveryBehavior();
             discoveryBehavior.AnnouncementEndpoints.Add(new UdpAnnouncementEndpoint());
             host.Description.Behaviors.Add(discoveryBehavior);

@@ -13,13 +13,27 @@ using System.Net;
 using System.Security.Principal;
 using ChildProcesses;
 using cytelor.ManagementContract;
+using otSvcShared;
 using otSvcShared.Helpers;
 
 namespace cytelor.Server
 {
     [Serializable]
-    public class cytelorPlugin : ILive
+    public class cytelorPlugin : MarshalByRefObject, IotServiceHostPlugin, ILive
     {
+        public event StartupCompleteHandler StartupComplete;
+        public event StartupFailedHandler StartupFailed;
+        public event ServicePausedHandler Paused;
+        public event ResumedHandler Resumed;
+        public event ResumeFailedHandler ResumeFailed;
+        public event ErrorEncounteredHandler ErrorEncountered;
+        public event ShutdownCompleteHandler ShutdownComplete;
+        public event InfoMessageHandler InfoMessage;
+
+        /// <summary>The service host asks the update service for the plug-in by this name.</summary>
+        public string ServiceName { get { return "cytelor"; } }
+
+        public int State { get; private set; }
         ServiceHost MaintenanceHosts;
 
         private AULib autoUpdate
@@ -84,6 +98,32 @@ namespace cytelor.Server
             {
                 PostError(ex);
             }
+
+            State = AssemblyManager.STATE_RUNNING;
+            if (StartupComplete != null) StartupComplete(this);
+        }
+
+        public void PauseService()
+        {
+            StopService();
+            State = AssemblyManager.STATE_PAUSED;
+            if (Paused != null) Paused(this);
+        }
+
+        /// <summary>The plug-in takes no data from the host.</summary>
+        public void PostData(string data)
+        {
+        }
+
+        /// <summary>The host leaves the plug-in's AppDomain to it: unloaded once this call has returned.</summary>
+        public void Unload()
+        {
+            System.Threading.ThreadPool.QueueUserWorkItem(_ => AppDomain.Unload(AppDomain.CurrentDomain));
+        }
+
+        public override object InitializeLifetimeService()
+        {
+            return null;
         }
 
 
@@ -173,7 +213,10 @@ namespace cytelor.Server
 
         public void Shutdown(int reason)
         {
+            this.StopAndWait();
             this.StopService();
+            State = AssemblyManager.STATE_SHUTDOWN;
+            if (ShutdownComplete != null) ShutdownComplete(this, reason);
         }
         private void PostLog(string message, params object[] args)
         {
@@ -200,9 +243,10 @@ namespace cytelor.Server
             this.SetUpdateVersion(version);
         }
 
+        /// <summary>The management service's host name: the ManagementHost setting, else this computer's name.</summary>
         static string LocalHostName()
         {
-            return Dns.GetHostName();
+            return LinqLayer.RegistrySettings.GetRegistryValue("ManagementHost", Dns.GetHostName());
         }
 
         private void SetUpdateVersion(string version)

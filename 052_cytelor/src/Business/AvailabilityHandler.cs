@@ -110,14 +110,14 @@ namespace cytelor.Business
                     //if found, create an availability time with the exception override
                     var duration = series.Duration;
                     var start1 = (myDate + series.StartTime).InUtc().ToInstant();
-                    var end = start1.PlusTicks(duration.Ticks);
+                    var end = start1.PlusTicks(duration.BclCompatibleTicks);
                     // Today's occurrence that has already begun is trimmed to run from now to its
                     // end; if the end time is earlier than now, the end is taken as falling on the
                     // next day.
                     if (myDate == currentDate && series.StartTime <= currentTime)
                     {
                         //if it's the start date date, we need to calculate the exact remaining time
-                        var seriesEndTime = series.StartTime.PlusTicks(duration.Ticks);
+                        var seriesEndTime = series.StartTime.PlusTicks(duration.BclCompatibleTicks);
                         //we need to verify if the series ends tomorrow we need to add 1 day to days difference
                         if (seriesEndTime < currentTime)
                             duration = Period.Between(currentDate + currentTime, myDate.PlusDays(1) + seriesEndTime).ToDuration();
@@ -213,10 +213,10 @@ namespace cytelor.Business
                             myDate = myDate + Period.FromDays(1);
 
                             //increment the remaining weeks in case the period is larger than a week (every 2 weeks for example)
-                            if (myDate.IsoDayOfWeek == IsoDayOfWeek.Sunday)
+                            if (myDate.DayOfWeek == IsoDayOfWeek.Sunday)
                                 myDate = myDate + Period.FromWeeks(series.Interval - 1);
                         }
-                        while (!series.DayOfWeekMask.HasFlag(GetDayOfWeek(myDate.IsoDayOfWeek)));
+                        while (!series.DayOfWeekMask.HasFlag(GetDayOfWeek(myDate.DayOfWeek)));
                         break;
                     case RecurrenceType.Yearly:
                         myDate = GetDay(new LocalDate(myDate.Year, series.MonthOfYear, 1).PlusYears(series.Interval), series.DayOfMonth);
@@ -270,10 +270,10 @@ namespace cytelor.Business
                     // Period.Between(...).Weeks is computed between two Sundays, so it is a whole
                     // number of weeks.
                     start = start.PlusWeeks(SnapToInterval((int)Period.Between(start, GetFirstDayOfWeek(notBefore)).Weeks, series.Interval));
-                    while (start < notBefore || !series.DayOfWeekMask.HasFlag(GetDayOfWeek(start.IsoDayOfWeek)))
+                    while (start < notBefore || !series.DayOfWeekMask.HasFlag(GetDayOfWeek(start.DayOfWeek)))
                     {
                         start = start + Period.FromDays(1);
-                        if (start.IsoDayOfWeek == IsoDayOfWeek.Sunday)
+                        if (start.DayOfWeek == IsoDayOfWeek.Sunday)
                             start = start + Period.FromWeeks(series.Interval - 1);
                     }
                     return start;
@@ -328,7 +328,7 @@ namespace cytelor.Business
                 case RecurrenceType.Weekly:
                     firstOccurrence = series.PatternStartDate;
                     //go incrementing start date until we find the first day that it's on the weeks's recurrence mask
-                    while (!series.DayOfWeekMask.HasFlag(GetDayOfWeek(firstOccurrence.IsoDayOfWeek)))
+                    while (!series.DayOfWeekMask.HasFlag(GetDayOfWeek(firstOccurrence.DayOfWeek)))
                     {
                         firstOccurrence = firstOccurrence.PlusDays(1);
                     }
@@ -419,7 +419,7 @@ namespace cytelor.Business
         /// </summary>
         public LocalDate GetFirstDayOfWeek(LocalDate date)
         {
-            return date.IsoDayOfWeek == IsoDayOfWeek.Sunday ? date : date.Previous(IsoDayOfWeek.Sunday);
+            return date.DayOfWeek == IsoDayOfWeek.Sunday ? date : date.Previous(IsoDayOfWeek.Sunday);
         }
 
         /// <summary>
@@ -430,7 +430,7 @@ namespace cytelor.Business
         {
             instance = Math.Min(instance, 5);
             var firstDay = new LocalDate(month.Year, month.Month, 1);
-            if (firstDay.IsoDayOfWeek != dayOfWeek)
+            if (firstDay.DayOfWeek != dayOfWeek)
                 firstDay = firstDay.Next(dayOfWeek);
 
             var instanceDay = firstDay + Period.FromWeeks(instance - 1);

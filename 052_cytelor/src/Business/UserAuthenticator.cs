@@ -35,7 +35,7 @@ namespace cytelor.Business
 				{
 					// Time is taken before the request, so the expiry errs early; for example
 					// expires_in 3600 ends the token an hour after the request was sent.
-					var expire_check = clock.Now;
+					var expire_check = clock.GetCurrentInstant();
 					var result = http.Post<TokenResponse>( new GetTokenRequest
 					{
 						user = email,
@@ -61,7 +61,7 @@ namespace cytelor.Business
 			lock(token_lock)
 			{
 				// Re-authenticates when the token is missing or has expired.
-				if(string.IsNullOrEmpty( token ) || (token != string.Empty && clock.Now >= expires))
+				if(string.IsNullOrEmpty( token ) || (token != string.Empty && clock.GetCurrentInstant() >= expires))
 				{
 					using(var context = db.BeginWork())
 					{

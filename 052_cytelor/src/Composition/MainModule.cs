@@ -4,7 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using Common.Logging;
-using JobBus;
 using LinqLayer;
 using Ninject;
 using Ninject.Extensions.Conventions;
@@ -15,7 +14,6 @@ using NodaTime;
 using otpnet;
 using cytelor.Business;
 using cytelor.Data;
-using cytelor.Jobs;
 using cytelor.Logging;
 using cytelor.Proxy;
 

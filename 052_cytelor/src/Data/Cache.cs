@@ -27,11 +27,11 @@ namespace cytelor.Data
             lock (cache) {
                 // An entry is stale from the instant Expires is reached, so a zero lifetime
                 // reloads on every call.
-                if (!cache.ContainsKey(key) || (clock.Now >= cache[key].Expires)) {
+                if (!cache.ContainsKey(key) || (clock.GetCurrentInstant() >= cache[key].Expires)) {
                     cache.Remove(key);
                     // find runs inside the lock, so a slow load blocks every other key; if it
                     // throws, the stale entry is already removed and nothing is stored.
-                    cache.Add(key, new TItem { Value = find(key), Expires = clock.Now + lifetime });
+                    cache.Add(key, new TItem { Value = find(key), Expires = clock.GetCurrentInstant() + lifetime });
                 }
                 return cache[key].Value;
             }

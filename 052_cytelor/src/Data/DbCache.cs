@@ -24,12 +24,12 @@ namespace cytelor.Data
             lock (valueLock) {
                 // The initialized flag is needed because the default expires would otherwise be
                 // compared before any load has happened.
-                if (!initialized || (clock.Now >= expires)) {
+                if (!initialized || (clock.GetCurrentInstant() >= expires)) {
                     // Set before load runs, so if load throws, later calls still reload because
                     // expires stays in the past or at its default.
                     initialized = true;
                     value = load();
-                    expires = clock.Now + lifetime;
+                    expires = clock.GetCurrentInstant() + lifetime;
                 }
                 return value;
             }

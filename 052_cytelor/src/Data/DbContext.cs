@@ -9,8 +9,7 @@ using System.Net;
 using System.Net.NetworkInformation;
 using System.Net.Sockets;
 using NodaTime;
-using NodaTimeExtensions = OTP_Core.NodaTimeExtensions;
-using cytelor.Extensions;
+using NodaTimeExtensions = cytelor.NodaTimeExtensions;
 
 namespace cytelor.Data
 {

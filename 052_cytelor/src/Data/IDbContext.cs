@@ -5,7 +5,6 @@ using LinqLayer;
 using cytelor.Http;
 using System.Collections;
 using NodaTime;
-using cytelor.Settings;
 
 namespace cytelor.Data
 {

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
-using MSMS = cytelor.Settings.MSMSConnection;
 using System.Linq;
 using System.Data;
 using System.Collections;

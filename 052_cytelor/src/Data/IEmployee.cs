@@ -1,4 +1,3 @@
-using PropertyName = LinqLayer.EmployeeProperty;
 
 namespace cytelor.Data
 {

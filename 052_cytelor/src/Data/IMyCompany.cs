@@ -1,5 +1,3 @@
-using Property1 = LinqLayer.MyCompanyProperty1;
-using Property2 = LinqLayer.MyCompanyProperty2;
 
 namespace cytelor.Data
 {

@@ -1,4 +1,3 @@
-using PropertyName = LinqLayer.ProjectProperty;
 using System;
 
 namespace cytelor.Data

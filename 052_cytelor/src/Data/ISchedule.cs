@@ -1,4 +1,3 @@
-using PropertyName = LinqLayer.ScheduleProperty;
 using System;
 using System.Collections.Generic;
 

@@ -1,4 +1,3 @@
-using PropertyName = LinqLayer.StateProperty;
 
 namespace cytelor.Data
 {

@@ -1,4 +1,3 @@
-using PropertyName = LinqLayer.TimeCardProperty;
 using System;
 
 namespace cytelor.Data

@@ -227,7 +227,8 @@ namespace cytelor.Http
 
         private IHttpRequest CreateRequest(string method, string uri, IHttpContent content = null)
         {            
-            return CreateRequest(method, new Uri(uri, UriKind.RelativeOrAbsolute), content);
+            // A path ("/me/...") is relative: Mono would read it as an absolute file URI.
+            return CreateRequest(method, new Uri(uri, uri.StartsWith("/") ? UriKind.Relative : UriKind.RelativeOrAbsolute), content);
         }
 
         /// <summary>

@@ -96,7 +96,8 @@ namespace cytelor.Http
             }
 
             // RelativeOrAbsolute lets templates without a host through.
-            return new Uri(uri, UriKind.RelativeOrAbsolute);
+            // A path ("/me/...") is relative: Mono would read it as an absolute file URI.
+            return new Uri(uri, uri.StartsWith("/") ? UriKind.Relative : UriKind.RelativeOrAbsolute);
         }
 
         /// <summary>

@@ -3,8 +3,6 @@ using System.Diagnostics;
 
 namespace cytelor.Logging
 {
-    public delegate void CriticalExceptionHandler(Exception ex);
-    public delegate void EventLoggedHandler(TraceEventType type, string value);
 
     public static class LogFormatters
     {

@@ -1,7 +1,7 @@
 using AutoMapper;
 using NodaTime;
 using cytelor.Business;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using System;
 
 namespace cytelor.ObjectMapping {

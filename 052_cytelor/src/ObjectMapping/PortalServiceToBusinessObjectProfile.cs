@@ -17,17 +17,17 @@ namespace cytelor.ObjectMapping
             CreateMap<ProjectResponse, Business.ProjectObject>();
 
             CreateMap<FileResponse, Business.FileObject>()
-                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromSecondsSinceUnixEpoch(y.created_at)));
+                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromUnixTimeSeconds(y.created_at)));
 
             CreateMap<PaymentResponse, Business.PaymentObject>()
-                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromSecondsSinceUnixEpoch(y.created_at)));
+                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromUnixTimeSeconds(y.created_at)));
 
             CreateMap<ScheduleRequestResponse, Business.ScheduleRequestObject>()
-                .ForMember(x => x.Start, x => x.MapFrom(y => Instant.FromSecondsSinceUnixEpoch(y.start)))
+                .ForMember(x => x.Start, x => x.MapFrom(y => Instant.FromUnixTimeSeconds(y.start)))
                 .ForMember(x => x.Duration, x => x.MapFrom(y => Duration.FromMinutes(y.duration)));
 
             CreateMap<MessageResponse, Business.MessageObject>()
-                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromSecondsSinceUnixEpoch(y.created_at)));
+                .ForMember(x => x.CreatedAt, x => x.MapFrom(y => Instant.FromUnixTimeSeconds(y.created_at)));
 
             CreateMap<APXPaymentMethodResponse, Business.APXPaymentMethodObject>()
                 .ForMember(x => x.ExpirationDate, x => x.MapFrom(y => y.exp_date));

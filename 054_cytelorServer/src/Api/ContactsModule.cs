@@ -6,9 +6,9 @@ namespace cytelor.Server.Api
     using System.Net;
     using Nancy;
     using Nancy.ModelBinding;
+    using HttpStatusCode = Nancy.HttpStatusCode;
     using cytelor.Data;
     using Nancy.Security;
-    using cytelor.Server.Entities;
     using cytelor.Server.Infrastructure;
     using cytelor.Server.Model;
     using cytelor.Server.Network;
@@ -26,7 +26,7 @@ namespace cytelor.Server.Api
     public class ContactsModule : NancyModule
     {
         private readonly INancyUtility util;
-        private readonly ObjectMapping.IMappingService mapper;
+        private readonly cytelor.ObjectMapping.IMappingService mapper;
         private readonly IFullContactValidator validator;
         private readonly IModelHandler model;
         private readonly INetworkService net;
@@ -42,7 +42,7 @@ namespace cytelor.Server.Api
         /// <param name="validator"></param>
         public ContactsModule(
             INancyUtility util,
-            ObjectMapping.IMappingService mapper,
+            cytelor.ObjectMapping.IMappingService mapper,
             IFullContactValidator validator,
             INetworkService net,
             INotificationHandler notification,
@@ -76,7 +76,7 @@ namespace cytelor.Server.Api
                 if (work.IsAuthorizedStaff)
                 {
                     var contacts = work.Db.Query(x => x.tblContacts).OrderBy(x => x.fldCompanyName);
-                    return work.Query.Apply(contacts.Project(mapper));
+                    return work.Query.Apply(contacts.Project<LinqLayer.tblContact, LightContactResource>(mapper));
                 }
                 else if (work.IsAuthorizedClient)
                 {
@@ -84,7 +84,7 @@ namespace cytelor.Server.Api
                     var clientContacts = work.Db.Query(
                         db => db.tblContacts.Where(
                             c => contactsList.Contains(c.fldContactID)));
-                    return work.Query.Apply(clientContacts.Project(mapper));
+                    return work.Query.Apply(clientContacts.Project<LinqLayer.tblContact, LightContactResource>(mapper));
                 }
 
                 return HttpStatusCode.Forbidden;

@@ -111,14 +111,14 @@ namespace cytelor.Server.Api
                 var contacts = c.Contacts.Select(x => x.ContactID).ToList();
                 // Epoch 0 becomes 1970-01-01 00:00 UTC before conversion to local time, because
                 // the stored schedule times are compared as local values.
-                var start = (Instant.FromSecondsSinceUnixEpoch(startEpoch)).ToLocalTime();
-                var end = Instant.FromSecondsSinceUnixEpoch(endEpoch).ToLocalTime();
+                var start = (Instant.FromUnixTimeSeconds(startEpoch)).ToLocalTime();
+                var end = Instant.FromUnixTimeSeconds(endEpoch).ToLocalTime();
                 // The filter matches any overlap with the window: a start inside it, an end inside
                 // it, or an event that spans the whole window. A null contact id becomes 0, which
                 // only matches if a client contact has id 0.
                 return c.Query.Apply(
                     c.Db.GetScheduleEvents(db => db.tblSchedules
-                        .Where(x => contacts.Contains(x.fldScheduleContactID ?? 0)
+                        .Where(x => contacts.Contains(x.fldScheduleContactID)
                                  && ((x.fldScheduleBegin >= start && x.fldScheduleBegin <= end)
                                  ||  (x.fldScheduleEnd >= start && x.fldScheduleEnd <= end)
                                  ||  (x.fldScheduleBegin < start && x.fldScheduleEnd > end))))
@@ -227,7 +227,7 @@ namespace cytelor.Server.Api
                 // 403, whatever client rights it has.
                 if (c.Employee == null) return HttpStatusCode.Forbidden;
 
-                var currentTime = clock.Now;
+                var currentTime = clock.GetCurrentInstant();
                 // The window runs from one hour before to one hour after now; at 10:30 that is
                 // 09:30 to 11:30 local time.
                 var lowerLimit = (currentTime - Duration.FromHours(1)).ToLocalTime();
@@ -275,7 +275,7 @@ namespace cytelor.Server.Api
                     scheduleEvent.Arrival = true;
                     // The arrival time is stored as local time, matching how the schedule queries
                     // compare times.
-                    scheduleEvent.ArrivalTime = clock.Now.ToLocalTime();
+                    scheduleEvent.ArrivalTime = clock.GetCurrentInstant().ToLocalTime();
 
                     c.Db.SaveChanges();
 

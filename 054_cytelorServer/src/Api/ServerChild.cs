@@ -35,8 +35,8 @@ namespace cytelor.Server.Api
         {
             using (var context = this.util.BeginWork(this.Context))
             {
-                var start = Instant.FromSecondsSinceUnixEpoch(startEpoch);
-                var end = Instant.FromSecondsSinceUnixEpoch(endEpoch);
+                var start = Instant.FromUnixTimeSeconds(startEpoch);
+                var end = Instant.FromUnixTimeSeconds(endEpoch);
 
                 // Get the blockout times as calculated from the availability templates.
                 var availability = context.Db.GetAvailability(employeeID);
@@ -86,18 +86,18 @@ namespace cytelor.Server.Api
             return context.Db.GetScheduleEvents(db =>
                 {
                     // Q1: Get all-day events with employee being linked directly.
-                    var q1 = db.tblSchedules.Where(x => x.IsAllDay == true && 
+                    var q1 = db.tblSchedules.Where(x => x.fldScheduleAllDay == true && 
                                                         x.fldScheduleEmployeeID == employeeID && (
                                                         (x.fldScheduleBegin >= localStart && x.fldScheduleBegin <= localEnd) ||
                                                         (x.fldScheduleEnd >= localStart && x.fldScheduleEnd <= localEnd) ||
                                                         (x.fldScheduleBegin < localStart && x.fldScheduleEnd > localEnd)) &&
-                                                        !contacts.Contains(x.fldScheduleContactID ?? 0));
+                                                        !contacts.Contains(x.fldScheduleContactID));
 
                     // Q2: Get all-day events with employee being assigned in schedule multiple.
                     var q2 =
                     (from x in db.tblSchedules
                         join m in db.tblScheduleMultipleStaffs on x.fldScheduleMultipleID equals m.fldScheduleMultipleID
-                        where m.fldStaffID == employeeID && x.IsAllDay == true && (
+                        where m.fldStaffID == employeeID && x.fldScheduleAllDay == true && (
                             (x.fldScheduleBegin >= localStart && x.fldScheduleBegin <= localEnd) ||
                             (x.fldScheduleEnd >= localStart && x.fldScheduleEnd <= localEnd) ||
                             (x.fldScheduleBegin < localStart && x.fldScheduleEnd > localEnd))
@@ -118,7 +118,7 @@ namespace cytelor.Server.Api
                                                         (x.fldScheduleBegin >= localStart && x.fldScheduleBegin <= localEnd) ||
                                                         (x.fldScheduleEnd >= localStart && x.fldScheduleEnd <= localEnd) ||
                                                         (x.fldScheduleBegin < localStart && x.fldScheduleEnd > localEnd)) &&
-                                                        !contacts.Contains(x.fldScheduleContactID ?? 0));
+                                                        !contacts.Contains(x.fldScheduleContactID));
 
                     // Q2: Get all events with employee being assigned in schedule multiple.
                     var q2 =

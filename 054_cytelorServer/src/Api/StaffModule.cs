@@ -24,7 +24,7 @@ namespace cytelor.Server.Api
             this.dbService = dbService;
 
             Get["/staff"] = _ => GetStaff((bool)Request.Query.current);
-            Get["/staff/{id:int}"] = c => GetStaff(c.id);
+            Get["/staff/{id:int}"] = c => GetStaff((int)c.id);
         }
 
         public object GetStaff(bool current)

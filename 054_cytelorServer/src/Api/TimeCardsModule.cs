@@ -29,7 +29,7 @@ namespace cytelor.Server.Api
             
             // GET
             Get["/time_cards"] = _ =>
-                GetTimeCards(Request.Query.date);
+                GetTimeCards(Request.Query.date.HasValue ? (int?)Request.Query.date : null);
 
             // month_time_cards?start=1322298000&end=1322384400
             Get["/month_time_cards"] = _ =>
@@ -66,7 +66,7 @@ namespace cytelor.Server.Api
                 // otherwise the Unix-seconds value is passed as an Instant.
                 var timecards = (date == null)
                     ? context.Db.GetTimeCards(context.Employee.EmployeeID)
-                    : context.Db.GetTimeCards(context.Employee.EmployeeID, Instant.FromSecondsSinceUnixEpoch(date.Value));
+                    : context.Db.GetTimeCards(context.Employee.EmployeeID, Instant.FromUnixTimeSeconds(date.Value));
 
                 // Mapping is materialised with ToList before AsQueryable, so the query options in
                 // context.Query run in memory against resources, not against the database.
@@ -90,8 +90,8 @@ namespace cytelor.Server.Api
                 // timestamps.
                 var timecards = context.Db.GetTimeCards(query => query.tblTimeCards.Where(x => 
                     x.fldTimeCardEmployeeID == context.Employee.EmployeeID &&
-                    x.fldTimeCardDate >= Instant.FromSecondsSinceUnixEpoch(start).ToLocalTime().Date &&
-                    x.fldTimeCardDate <= Instant.FromSecondsSinceUnixEpoch(end).ToLocalTime().Date));
+                    x.fldTimeCardDate >= Instant.FromUnixTimeSeconds(start).ToLocalTime().Date &&
+                    x.fldTimeCardDate <= Instant.FromUnixTimeSeconds(end).ToLocalTime().Date));
 
                 var timecardResources = timecards
                     .Select(x => mapper.Map<TimeCardResource>(x))
@@ -135,7 +135,7 @@ namespace cytelor.Server.Api
                         return HttpStatusCode.NotFound;
                 }
 
-                timecard.TimeCardDate = Instant.FromSecondsSinceUnixEpoch(state.Model.date).ToLocalTime().Date;
+                timecard.TimeCardDate = Instant.FromUnixTimeSeconds(state.Model.date).ToLocalTime().Date;
                 // EmployeeID is always taken from the session, never from the request body, on
                 // both create and update.
                 timecard.EmployeeID = context.Employee.EmployeeID;
@@ -148,8 +148,8 @@ namespace cytelor.Server.Api
                 // billable time is also 2.0 only if is_billable is set.
                 if(state.Model.start != state.Model.end)
                 {
-                    timecard.StartTime = Instant.FromSecondsSinceUnixEpoch(state.Model.start).ToLocalTime();
-                    timecard.EndTime = Instant.FromSecondsSinceUnixEpoch(state.Model.end).ToLocalTime();
+                    timecard.StartTime = Instant.FromUnixTimeSeconds(state.Model.start).ToLocalTime();
+                    timecard.EndTime = Instant.FromUnixTimeSeconds(state.Model.end).ToLocalTime();
                     timecard.TotalTime = (timecard.EndTime.Value - timecard.StartTime.Value).TotalHours;
                     timecard.BillableTime = (state.Model.is_billable ? timecard.TotalTime : 0.0);
                 }
@@ -160,8 +160,8 @@ namespace cytelor.Server.Api
                 }
                 else
                 {
-                    timecard.StartTime = Instant.FromSecondsSinceUnixEpoch(state.Model.start).ToLocalTime();
-                    timecard.EndTime = Instant.FromSecondsSinceUnixEpoch(state.Model.end).ToLocalTime();
+                    timecard.StartTime = Instant.FromUnixTimeSeconds(state.Model.start).ToLocalTime();
+                    timecard.EndTime = Instant.FromUnixTimeSeconds(state.Model.end).ToLocalTime();
                     timecard.TotalTime = state.Model.hours;
                     timecard.BillableTime = state.Model.billable_hours;
                 }
@@ -209,7 +209,7 @@ namespace cytelor.Server.Api
                         return HttpStatusCode.NotFound;
                 }
 
-                timecard.TimeCardDate = Instant.FromSecondsSinceUnixEpoch(state.Model.date).ToLocalTime().Date;
+                timecard.TimeCardDate = Instant.FromUnixTimeSeconds(state.Model.date).ToLocalTime().Date;
                 timecard.ContactID = state.Model.contact_id;
                 timecard.WorkCodeID = state.Model.work_code_id;
                 timecard.ProjectID = state.Model.project_id;

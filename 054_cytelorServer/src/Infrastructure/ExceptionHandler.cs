@@ -3,6 +3,7 @@ using System;
 using Nancy;
 using Nancy.ModelBinding;
 using Nancy.Responses;
+using Nancy.Serialization.JsonNet;
 
 namespace cytelor.Server.Infrastructure
 {

@@ -112,7 +112,7 @@ namespace cytelor.Server.Management
         /// Reads every company registry folder on a worker thread and attaches the current status
         /// of each config, looked up by its Display name.
         /// </summary>
-        public Task<List<SQLConfig>> GetSqlConfigurations()
+        public List<SQLConfig> GetSqlConfigurations()
         {
             var task = Task.Factory.StartNew<List<SQLConfig>>(() => {
 
@@ -128,29 +128,29 @@ namespace cytelor.Server.Management
                 return dataItems;
             });
 
-            return task;
+            return task.Result;
         }
 
-        public Task UpdateOrAddSqlConfig(SQLConfig sql)
+        public void UpdateOrAddSqlConfig(SQLConfig sql)
         {
             var task = Task.Factory.StartNew(() => {
                 RegistryHelper.UpdateOrAddConfig(sql);
             });
 
-            return task;
+            task.Wait();
         }
 
         /// <summary>
         /// Removes both the registry folder and the stored status for that name.
         /// </summary>
-        public Task DeleteConfig(string FolderName)
+        public void DeleteConfig(string FolderName)
         {
             var task = Task.Factory.StartNew(() => {
                 RegistryHelper.RemoveConfig(FolderName);
                 cytelorStartUp.RemoveConfigStatus(FolderName);
             });
 
-            return task;
+            task.Wait();
         }
 
         /// <summary>
@@ -256,14 +256,14 @@ namespace cytelor.Server.Management
             return config == null ? null : config.Display;
         }
 
-        public Task StartSpecificServiceName(string configName)
+        public void StartSpecificServiceName(string configName)
         {
-            return Task.Factory.StartNew(() => cytelorStartUp.StartSpecificServer(configName));
+            Task.Factory.StartNew(() => cytelorStartUp.StartSpecificServer(configName));
         }
 
-        public Task StopSpecificServiceName(string configName)
+        public void StopSpecificServiceName(string configName)
         {
-            return Task.Factory.StartNew(() => cytelorStartUp.StopSpecificServer(configName));
+            Task.Factory.StartNew(() => cytelorStartUp.StopSpecificServer(configName));
         }
     }
 }

@@ -19,14 +19,14 @@ namespace cytelor.Server.Messaging
     readonly IAppointmentNotifications notify;
     readonly IDbService db;
     readonly INetworkService net;
-    readonly ObjectMapping.IMappingService mapper;
+    readonly cytelor.ObjectMapping.IMappingService mapper;
     readonly IDbCache cache;
     readonly ILog logger;
-    readonly Business.IContactHandler contactHandler;
+    readonly cytelor.Business.IContactHandler contactHandler;
 
     #endregion
 
-    public APXQueueHandler(IHttpClient http, IAppointmentNotifications notify, IDbService db, INetworkService net, ObjectMapping.IMappingService mapper, IDbCache cache, ILoggerFactoryAdapter loggerFactory, Business.IContactHandler contactHandler)
+    public APXQueueHandler(IHttpClient http, IAppointmentNotifications notify, IDbService db, INetworkService net, cytelor.ObjectMapping.IMappingService mapper, IDbCache cache, ILoggerFactoryAdapter loggerFactory, cytelor.Business.IContactHandler contactHandler)
     {
       this.http = http;
       this.notify = notify;
@@ -70,11 +70,11 @@ namespace cytelor.Server.Messaging
     /// <summary>
     /// The body holds only the id, so the full record is fetched from the portal over HTTP.
     /// </summary>
-    Business.APXPaymentMethodObject Load(BrokeredWrapper wrapper)
+    cytelor.Business.APXPaymentMethodObject Load(BrokeredWrapper wrapper)
     {
       dynamic portalObject = JObject.Parse(wrapper.Body);
 
-      return mapper.Map<Business.APXPaymentMethodObject>(
+      return mapper.Map<cytelor.Business.APXPaymentMethodObject>(
           http.Get(new PortalService.ServiceModel.GetAPXPaymentMethodRequest {
             id = (int)portalObject.id }));
     }
@@ -82,7 +82,7 @@ namespace cytelor.Server.Messaging
     /// <summary>
     /// Always inserts a new row, so a repeated created event adds a duplicate.
     /// </summary>
-    void OnCreated(Business.APXPaymentMethodObject request)
+    void OnCreated(cytelor.Business.APXPaymentMethodObject request)
     {
       using (var scope = this.db.BeginWork()) {
         var newMethod = scope.CreateAPXPaymentMethod();

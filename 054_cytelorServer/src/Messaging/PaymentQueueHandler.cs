@@ -94,9 +94,9 @@ namespace cytelor.Server.Messaging
             workerQueue.AddJob(new Job()
             {
                 EstLeaseTime = 20,
-                JobScope = JobScope.Company,
-                JobStatus = JobStatus.Ready,
-                JobType = JobType.RetryPortalPayment,
+                JobScope = JobScope.BillingManagerLevel,
+                JobStatus = JobStatus.Issued,
+                JobType = JobType.PortalPaymentConflict,
                 XMLParams = reqJSON
             });
         }

@@ -168,12 +168,12 @@ namespace cytelor.Server.Messaging
 
         private bool ProceedWithTask(UnreadPortalMessage upm)
         {
-            return ProceedWithTask(upm.id, PortalNotificationType.Message);
+            return ProceedWithTask(upm.id, PortalNotificationType.UnreadMessageNotification);
         }
 
         private bool ProceedWithTask(NewPortalFile npf)
         {
-            return ProceedWithTask(npf.id, PortalNotificationType.FileUpload);
+            return ProceedWithTask(npf.id, PortalNotificationType.NewFileNotification);
         }
 
         private void HandleTask(NewPortalFile npf)
@@ -225,7 +225,7 @@ namespace cytelor.Server.Messaging
 
             foreach (var v in currentNotificationTaskObjectList)
             {
-                if (v.Value.NotificationType == PortalNotificationType.Message)
+                if (v.Value.NotificationType == PortalNotificationType.UnreadMessageNotification)
                 {
                     using (MemoryStream ms = new MemoryStream())
                     {
@@ -237,7 +237,7 @@ namespace cytelor.Server.Messaging
 
             foreach (var v in currentNotificationTaskObjectList)
             {
-                if (v.Value.NotificationType == PortalNotificationType.FileUpload)
+                if (v.Value.NotificationType == PortalNotificationType.NewFileNotification)
                 {
                     using (MemoryStream ms = new MemoryStream())
                     {

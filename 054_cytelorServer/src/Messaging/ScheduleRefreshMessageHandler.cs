@@ -85,7 +85,7 @@ namespace cytelor.Server.Messaging
                 // The portal start is Unix seconds and duration is whole minutes. For example,
                 // 09:00 to 09:45 is 45; any change in either resets the request to await client
                 // confirmation.
-                if (schedule.ScheduleBegin != Instant.FromSecondsSinceUnixEpoch(req.start).ToLocalTime() ||
+                if (schedule.ScheduleBegin != Instant.FromUnixTimeSeconds(req.start).ToLocalTime() ||
                     (int)(schedule.ScheduleEnd - schedule.ScheduleBegin).TotalMinutes != req.duration)
                 {
                     schedule.Confirmed = false;
@@ -123,16 +123,16 @@ namespace cytelor.Server.Messaging
                     {
                         // Office requests are marked cancelled, and schedule_id 0 unlinks them
                         // from the deleted schedule.
-                        http.Patch(new UpdateScheduleRequestRequest() { cancelled = true, schedule_id = 0 });
+                        http.Patch(new UpdateScheduleRequestRequest() { id = req.id, cancelled = true, schedule_id = 0 });
                     }
                     else
                     {
                         if (!req.cancelled)
                         {
-                            http.Patch(new UpdateScheduleRequestRequest() { cancelled = true, schedule_id = 0 });
+                            http.Patch(new UpdateScheduleRequestRequest() { id = req.id, cancelled = true, schedule_id = 0 });
                         }
                         else
-                            http.Patch(new UpdateScheduleRequestRequest() { schedule_id = 0 });
+                            http.Patch(new UpdateScheduleRequestRequest() { id = req.id, schedule_id = 0 });
                     }
 
                 }

@@ -23,7 +23,7 @@ namespace cytelor.Server.Messaging
 
         public bool Handle(Message message)
         {
-            if (message.Type == MessageType.STRING_JSON)
+            if (message.Type == MessageType.Json)
             {
                 // The payload must be a JSON object. A JSON array or a bad string makes this throw
                 // out of Handle instead of returning false.

@@ -21,12 +21,12 @@ namespace cytelor.Server.Network
             this.logger.Info("otpnet network service initializing");
 
             // async, but don't need to wait for it we only want logging
-            Network.Join(Domain.From(sqlConnectionString), "cytelor", 0).ContinueWith(x =>
+            otpnet.Network.Join(Domain.From(sqlConnectionString), "cytelor", 0).ContinueWith(x =>
             {
                 this.logger.Info("otpnet network connection: " + !x.IsFaulted);
             });
 
-            Network.Logged += Network_Logged;
+            otpnet.Network.Logged += Network_Logged;
 
             // The named rooms are created and joined only on first access of AimiRoom or
             // CytelorWorkerRoom, so a room that is never used is never joined.
@@ -44,34 +44,34 @@ namespace cytelor.Server.Network
                 return new RoomAdapter(room);
             });
 
-            GeneralRoom = new RoomAdapter(Network.GeneralRoom);
+            GeneralRoom = new RoomAdapter(otpnet.Network.GeneralRoom);
             Global = new GlobalEvents(GeneralRoom);
         }
 
-        public bool Connected => Network.Connected;
+        public bool Connected => otpnet.Network.Connected;
 
-        private void Network_Logged(LogLevel level, string message)
+        private void Network_Logged(otpnet.LogLevel level, string message)
         {
             // A level that matches no case is not logged.
             switch (level)
             {
-                case LogLevel.Debug:
+                case otpnet.LogLevel.Debug:
                     this.logger.Debug(message);
                     break;
 
-                case LogLevel.Error:
+                case otpnet.LogLevel.Error:
                     this.logger.Error(message);
                     break;
 
-                case LogLevel.Info:
+                case otpnet.LogLevel.Info:
                     this.logger.Info(message);
                     break;
 
-                case LogLevel.Trace:
+                case otpnet.LogLevel.Trace:
                     this.logger.Trace(message);
                     break;
 
-                case LogLevel.Warning:
+                case otpnet.LogLevel.Warn:
                     this.logger.Warn(message);
                     break;
             }
@@ -97,8 +97,8 @@ namespace cytelor.Server.Network
 
                 // Leave runs before the handler is removed, so messages logged while leaving still
                 // reach the logger.
-                Network.Leave();
-                Network.Logged -= Network_Logged;
+                otpnet.Network.Leave();
+                otpnet.Network.Logged -= Network_Logged;
                 disposed = true;
             }
         }

@@ -58,7 +58,7 @@ namespace cytelor.Server.ObjectMapping
             // from one in office 0.
             CreateMap<LinqLayer.tblContact, LightContactResource>()
                 .ForMember(x => x.account_number, x => x.MapFrom(y => y.fldAccountNumber))
-                .ForMember(x => x.office_id, x => x.MapFrom(y => y.fldCompanyID ?? 0))
+                .ForMember(x => x.office_id, x => x.MapFrom(y => y.fldCompanyID))
                 .ForMember(x => x.company_name, x => x.MapFrom(y => y.fldCompanyName))
                 .ForMember(x => x.id, x => x.MapFrom(y => y.fldContactID))
                 .ForMember(x => x.is_current, x => x.MapFrom(y => y.fldCurrent));

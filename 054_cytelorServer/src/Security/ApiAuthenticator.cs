@@ -48,12 +48,12 @@ namespace cytelor.Server.Security
                         if (TokenRenewing != null)
                             TokenRenewing(this, EventArgs.Empty);
 
-                        var issued = clock.Now;
+                        var issued = clock.GetCurrentInstant();
                         var request = new GetTokenRequest
                         {
                             account = db.Lookup<Int32>("prodCode", "tblMyCompanyInfo2", "fldCompanyID = 0"),
                             company = db.Lookup<String>("fldCompanyName", "tblMyCompanyInfo", "fldCompanyID = 0"),
-                            api_key = db.Lookup<String>("PortalApiKey", "tblMyCompanyInfo2", "fldCompanyID = 0")
+                            api_key = db.Lookup<String>("fldPortalApiKey", "tblMyCompanyInfo2", "fldCompanyID = 0")
                         };
 
                         if (String.IsNullOrEmpty(request.account.ToString()))
@@ -92,7 +92,7 @@ namespace cytelor.Server.Security
         }
         private void RenewToken()
         {
-            Thread.Sleep((expires - clock.Now - Duration.FromSeconds(10)).ToTimeSpan());
+            Thread.Sleep((expires - clock.GetCurrentInstant() - Duration.FromSeconds(10)).ToTimeSpan());
             logger.Info("Auth token expired. Renewing token...");
             token = string.Empty;
             Task.Factory.StartNew(() =>
@@ -103,7 +103,7 @@ namespace cytelor.Server.Security
 
         private Boolean TokenExpired
         {
-            get { return String.IsNullOrEmpty(token) || token != String.Empty && clock.Now >= expires; }
+            get { return String.IsNullOrEmpty(token) || token != String.Empty && clock.GetCurrentInstant() >= expires; }
         }
     }
 }

@@ -23,7 +23,7 @@ namespace cytelor.Server.Security
         public SecurityTokenResource CreateToken(IDictionary<String, Object> claims, Duration lifetime)
         {
             claims = new Dictionary<String, Object>(claims);
-            claims.Add("exp", (clock.Now + lifetime).ToUnixTimestamp());
+            claims.Add("exp", (clock.GetCurrentInstant() + lifetime).ToUnixTimestamp());
 
             var content = util.Base64Encode(util.GetBytes(util.JsonEncode(claims)));
             using (var sha = new HMACSHA256(SecurityKey))
@@ -58,7 +58,7 @@ namespace cytelor.Server.Security
                         if (claims.ContainsKey("exp"))
                         {
                             var exp = Convert.ToInt32(claims["exp"]);
-                            if (clock.Now >= Instant.FromSecondsSinceUnixEpoch(exp))
+                            if (clock.GetCurrentInstant() >= Instant.FromUnixTimeSeconds(exp))
                                 throw new SecurityTokenException("Token is expired.");
                             claims.Remove("exp");
                         }

@@ -23,20 +23,20 @@ namespace cytelor.ManagementContract
         /// until the service replies.
         /// </summary>
         [OperationContract]
-        Task<List<SQLConfig>> GetSqlConfigurations();
+        List<SQLConfig> GetSqlConfigurations();
 
         [OperationContract]
         void SetSqlConfigurations(List<SQLConfig> configs);
 
         [OperationContract]
-        Task UpdateOrAddSqlConfig(SQLConfig sql);
+        void UpdateOrAddSqlConfig(SQLConfig sql);
 
         /// <summary>
         /// Configurations are deleted by folder name, while status and start/stop calls use the
         /// config name.
         /// </summary>
         [OperationContract]
-        Task DeleteConfig(string FolderName);
+        void DeleteConfig(string FolderName);
 
         [OperationContract]
         void StartService();
@@ -58,10 +58,10 @@ namespace cytelor.ManagementContract
         string GetConfigName(string server, string instance, string database);
 
         [OperationContract]
-        Task StartSpecificServiceName(string configName);
+        void StartSpecificServiceName(string configName);
 
         [OperationContract]
-        Task StopSpecificServiceName(string configName);
+        void StopSpecificServiceName(string configName);
 
     }
 }

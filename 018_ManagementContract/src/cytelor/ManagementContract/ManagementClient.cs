@@ -38,16 +38,23 @@ namespace cytelor.ManagementContract
         /// </summary>
         public bool Subscribe() => Channel.Subscribe();
         public bool Unsubscribe() => Channel.Unsubscribe();
-        public Task<List<SQLConfig>> GetSqlConfigurations() => Channel.GetSqlConfigurations();
+        // The operations answer synchronously on the wire (Mono's WCF can't carry Task results); the client still
+        // offers them as tasks.
+        public Task<List<SQLConfig>> GetSqlConfigurations() => Task.Factory.StartNew(() => Channel.GetSqlConfigurations());
+        List<SQLConfig> IManagementService.GetSqlConfigurations() => Channel.GetSqlConfigurations();
         public void SetSqlConfigurations(List<SQLConfig> configs)=>Channel.SetSqlConfigurations(configs);
-        public Task UpdateOrAddSqlConfig(SQLConfig sql)=>Channel.UpdateOrAddSqlConfig(sql);
-        public Task DeleteConfig(string FolderName)=>Channel.DeleteConfig(FolderName);
+        public Task UpdateOrAddSqlConfig(SQLConfig sql)=>Task.Factory.StartNew(() => Channel.UpdateOrAddSqlConfig(sql));
+        void IManagementService.UpdateOrAddSqlConfig(SQLConfig sql)=>Channel.UpdateOrAddSqlConfig(sql);
+        public Task DeleteConfig(string FolderName)=>Task.Factory.StartNew(() => Channel.DeleteConfig(FolderName));
+        void IManagementService.DeleteConfig(string FolderName)=>Channel.DeleteConfig(FolderName);
         public void StartService()=>Channel.StartService();
         public void StopService()=>Channel.StopService();
         public void RestartService()=>Channel.RestartService();
         public ConfigStatus GetConfigStatus(string Name)=>Channel.GetConfigStatus(Name);
         public string GetConfigName(string server, string instance, string database)=> Channel.GetConfigName(server, instance, database);
-        public Task StartSpecificServiceName(string configName)=> Channel.StartSpecificServiceName(configName);
-        public Task StopSpecificServiceName(string configName)=> Channel.StopSpecificServiceName(configName);
+        public Task StartSpecificServiceName(string configName)=> Task.Factory.StartNew(() => Channel.StartSpecificServiceName(configName));
+        void IManagementService.StartSpecificServiceName(string configName)=> Channel.StartSpecificServiceName(configName);
+        public Task StopSpecificServiceName(string configName)=> Task.Factory.StartNew(() => Channel.StopSpecificServiceName(configName));
+        void IManagementService.StopSpecificServiceName(string configName)=> Channel.StopSpecificServiceName(configName);
     }
 }

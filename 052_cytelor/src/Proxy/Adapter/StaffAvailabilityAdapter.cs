@@ -42,8 +42,8 @@ namespace cytelor.Proxy.Adapter {
         }
 
         public DaysOfWeek DayOfWeekMask {
-            get { return this.source.DayOfWeekMask; }
-            set { this.source.DayOfWeekMask = value; }
+            get { return (DaysOfWeek)this.source.DayOfWeekMask; }
+            set { this.source.DayOfWeekMask = (int)value; }
         }
 
         /// <summary>
@@ -103,8 +103,8 @@ namespace cytelor.Proxy.Adapter {
         }
 
         public RecurrenceType RecurrenceType {
-            get { return this.source.RecurrenceType; }
-            set { this.source.RecurrenceType = value; }
+            get { return (RecurrenceType)this.source.RecurrenceType; }
+            set { this.source.RecurrenceType = (int)value; }
         }
 
         /// <summary>

@@ -24,9 +24,9 @@ namespace cytelor.Server.Messaging.WorkerQueue {
                         case "questionnaire_import":
                             workerQueue.AddJob(new Job() {
                                 EstLeaseTime = 20,
-                                JobScope = JobScope.Client,
-                                JobStatus = JobStatus.Pending,
-                                JobType = JobType.Workstation,
+                                JobScope = JobScope.ContactManagerLevel,
+                                JobStatus = JobStatus.Issued,
+                                JobType = JobType.QuestionnaireImport,
                                 XMLParams = OtpXMLSerializer.ToXMLString(new SerializableDictionary<String, String>(request.parameters))
                             });
                             wrapper.Message.Complete();
@@ -34,9 +34,9 @@ namespace cytelor.Server.Messaging.WorkerQueue {
                         case "esignature_complete":
                             workerQueue.AddJob(new Job() {
                                 EstLeaseTime = 20,
-                                JobScope = JobScope.eSignatureProcess,
-                                JobStatus = JobStatus.Pending,
-                                JobType = JobType.eSignatureComplete,
+                                JobScope = JobScope.DocumentManagerLevel,
+                                JobStatus = JobStatus.Issued,
+                                JobType = JobType.ESignDocumentImport,
                                 XMLParams = OtpXMLSerializer.ToXMLString(new SerializableDictionary<String, String>(request.parameters))
                             });
                             wrapper.Message.Complete();
@@ -44,9 +44,9 @@ namespace cytelor.Server.Messaging.WorkerQueue {
                         case "remote_questionnaire_import":
                             workerQueue.AddJob(new Job() {
                                 EstLeaseTime = 20,
-                                JobScope = JobScope.Client,
-                                JobStatus = JobStatus.Pending,
-                                JobType = JobType.Remote,
+                                JobScope = JobScope.ContactManagerLevel,
+                                JobStatus = JobStatus.Issued,
+                                JobType = JobType.RemoteQuestionnaireImport,
                                 XMLParams = OtpXMLSerializer.ToXMLString(new SerializableDictionary<String, String>(request.parameters))
                             });
                             wrapper.Message.Complete();
@@ -54,8 +54,8 @@ namespace cytelor.Server.Messaging.WorkerQueue {
                         case "client_walkin":
                             workerQueue.AddJob(new Job() {
                                 EstLeaseTime = 20,
-                                JobScope = JobScope.WalkIn,
-                                JobStatus = JobStatus.Pending,
+                                JobScope = JobScope.WalkinManagerLevel,
+                                JobStatus = JobStatus.Issued,
                                 JobType = JobType.ClientWalkIn,
                                 XMLParams = OtpXMLSerializer.ToXMLString(new SerializableDictionary<String, String>(request.parameters))
                             });

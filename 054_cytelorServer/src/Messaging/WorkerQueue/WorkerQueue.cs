@@ -8,6 +8,7 @@ using System.Linq;
 using cytelor.Server.Network;
 using otpnet;
 using Common.Logging;
+using cytelor.Common.Network;
 
 namespace cytelor.Server.Messaging.WorkerQueue {
     public class WorkerQueue : IWorkerQueue {
@@ -161,7 +162,7 @@ namespace cytelor.Server.Messaging.WorkerQueue {
 								if (!JobFailedCount.ContainsKey(result.ID))JobFailedCount.Add(result.ID, 0);
 								JobFailedCount[result.ID]++;
 								logger.Error(String.Format("Job:{0} Failed ({1} attempts): {2}", result.ID, JobFailedCount[result.ID], result.Error));
-								if (JobFailedCount[result.ID] >= 10 && result.JobType != JobType.eSignatureComplete) {
+								if (JobFailedCount[result.ID] >= 10 && result.JobType != JobType.ESignDocumentImport) {
 									logger.Error(String.Format("Job:{0} Removing Job Permanently", result.ID));
 									RemoveJobFromQueue(result.ID);
 								} else {

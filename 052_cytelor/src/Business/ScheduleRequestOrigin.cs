@@ -1,0 +1,11 @@
+namespace cytelor.Business
+{
+    /// <summary>
+    /// Who made a schedule request (ScheduleRequestObject.Origin): the client on the portal, or the office.
+    /// </summary>
+    public enum ScheduleRequestOrigin
+    {
+        Client = 0,
+        Admin = 1
+    }
+}

@@ -1,0 +1,67 @@
+// The desktop program's part (it is not in the repository): 052's PortalManager jobs on the company
+// the registry names first, against the portal its PortalEndpoint names. Each job prints what came
+// back or the error it met.
+using System;
+using System.IO;
+using System.Linq;
+using System.Text;
+using cytelor;
+using LinqLayer;
+
+namespace Cytelor.Example
+{
+    internal static class Desktop
+    {
+        public static void Run(string email, string password)
+        {
+            var folder = ServiceRegistryHelper.RegistryHelper.CompanyRegistryFolders().OrderBy(x => x).First();
+            PortalConfig.PortalEndpointFunc = () => ServiceRegistryHelper.RegistryHelper.CheckPortalEndpoingFromRegistry(folder);
+            var portal = PortalManager.Instance;
+            // The managers stay open while their records are used (contacts read their portal IDs lazily).
+            var employees = new EmployeeManager(true);
+            var employee = employees.First();
+            RegistrySettings.EmployeeID = employee.EmployeeID;
+            var contacts = new ContactManager(x => x.tblContacts.Where(c => c.fldCurrent));
+            var contact = contacts.First();
+
+            Job("employees: sign in", () => { portal.SignIn(employee, email, password); return portal.IsAuthenticated(); });
+            Job("employees: update or add", () => { portal.UpdateOrAddEmployee(employee); return "ok"; });
+            Job("contacts: update or add", () => { portal.UpdateOrAddContact(contact); return "portal user " + portal.ContactExists(contact); });
+            Job("contacts: e-mail taken", () => portal.CheckEmailExists("carl@client.example"));
+            Job("projects: folder", () => portal.UpdateOrAddFolder(new PortalFolder { name = "2026", user_id = contact.ContactID }));
+            Job("files: upload", () =>
+            {
+                var file = Path.Combine(Path.GetTempPath(), "cytelor-example.txt");
+                File.WriteAllText(file, "A document for the client.");
+                return portal.UploadAsync(new FileInfo(file), contact.ContactID, 0, null, 0, true).Result;
+            });
+            Job("files: list", () => string.Join(",", portal.GetFiles(contact).Select(x => x.FileName)));
+            Job("messages: post", () => portal.PostMessage(portal.GetFiles(contact).First(), "Please sign this."));
+            Job("invoices: upload", () =>
+            {
+                using (var invoices = new InvoiceManager(contact.ContactID))
+                {
+                    var invoice = invoices.FirstOrDefault();
+                    return invoice == null ? "no invoice" : portal.UploadInvoice(invoice, () => new MemoryStream(Encoding.UTF8.GetBytes("%PDF-1.4"))).ToString();
+                }
+            });
+            Job("payments: new on the portal", () => portal.GetAllNewPayments().Count);
+            Job("questionnaires: preview", () => portal.PreviewQuestionnaire(1));
+            Job("APX: merchant", () => { portal.UploadAPXAccountInfo("profile-1", "merchant-1"); return "ok"; });
+            Job("APX: toggle", () => { portal.ToggleAPXPortal(true); return "ok"; });
+            Job("schedule requests: notify change", () => { portal.NotifyScheduleChange(1, false); return "ok"; });
+        }
+
+        private static void Job(string name, Func<object> job)
+        {
+            try
+            {
+                Console.WriteLine(name + ": " + job());
+            }
+            catch (Exception ex)
+            {
+                Console.WriteLine(name + ": failed: " + ex.GetBaseException().Message + (Environment.GetEnvironmentVariable("CYTELOR_TRACE") != null ? ex.ToString() : ""));
+            }
+        }
+    }
+}

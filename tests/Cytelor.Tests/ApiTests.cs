@@ -1,0 +1,58 @@
+using System.Net;
+using Xunit;
+
+/// <summary>The worker's API (Nancy, on the relay): the header sign-in of staff and clients, and the client token.</summary>
+[Collection("Cytelor")]
+public class ApiTests
+{
+    private readonly CytelorSystem system;
+
+    public ApiTests(CytelorSystem system)
+    {
+        this.system = system;
+    }
+
+    private HttpStatusCode Call(string method, string path, string role, string user, string body, out string answer)
+    {
+        var request = (HttpWebRequest)WebRequest.Create(system.ApiUrl + path);
+        request.Method = method;
+        request.Accept = "application/json";
+        if (role != null)
+        {
+            request.Headers["Application-Role"] = role;
+            request.Headers["Application-User"] = user;
+            request.Headers["Application-Scope"] = "*";
+        }
+        if (body != null)
+        {
+            request.ContentType = "application/json";
+            var bytes = System.Text.Encoding.UTF8.GetBytes(body);
+            using (var stream = request.GetRequestStream()) stream.Write(bytes, 0, bytes.Length);
+        }
+        HttpWebResponse response;
+        try { response = (HttpWebResponse)request.GetResponse(); }
+        catch (WebException ex) when (ex.Response != null) { response = (HttpWebResponse)ex.Response; }
+        using (response)
+        using (var reader = new System.IO.StreamReader(response.GetResponseStream()))
+        {
+            answer = reader.ReadToEnd();
+            return response.StatusCode;
+        }
+    }
+
+    [Fact]
+    public void Contacts_AnswerStaffAndTheirOwnClient_AndTheTokenNeedsTheClientsSecret()
+    {
+        string answer;
+        Assert.True(HttpStatusCode.OK == Call("GET", "contacts", "staff", "1", null, out answer), answer);
+        Assert.Contains("\"company_name\":\"Client Co\"", answer);
+        Assert.Equal(HttpStatusCode.OK, Call("GET", "contacts", "client", "2", null, out answer));
+        Assert.Contains("\"id\":1", answer);
+        Assert.Equal(HttpStatusCode.Forbidden, Call("GET", "contacts", "client", "99", null, out answer));
+        Assert.Equal(HttpStatusCode.Forbidden, Call("GET", "contacts", null, null, null, out answer));
+
+        Assert.Equal(HttpStatusCode.OK, Call("POST", "auth/token", "staff", "1", "{\"contact_id\":1,\"secret\":\"123456789\"}", out answer));
+        Assert.Contains("access_token", answer);
+        Assert.Equal(HttpStatusCode.Unauthorized, Call("POST", "auth/token", "staff", "1", "{\"contact_id\":1,\"secret\":\"987654321\"}", out answer));
+    }
+}
