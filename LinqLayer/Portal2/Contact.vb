@@ -50,16 +50,22 @@ Partial Public Class Contact
         End Set
     End Property
 
-    Public ReadOnly Property CompanyName As String
+    Public Property CompanyName As String
         Get
             Return If(Row.fldCompanyName, "")
         End Get
+        Set(value As String)
+            Row.fldCompanyName = value
+        End Set
     End Property
 
-    Public ReadOnly Property PrintAs As String
+    Public Property PrintAs As String
         Get
             Return If(Row.fldPrintAs, "")
         End Get
+        Set(value As String)
+            Row.fldPrintAs = value
+        End Set
     End Property
 
     Public ReadOnly Property APXPayerID As String
@@ -83,10 +89,13 @@ Partial Public Class Contact
         End Get
     End Property
 
-    Public ReadOnly Property EmailAddress As String
+    Public Property EmailAddress As String
         Get
             Return If(Row.fldEmailAddress, "")
         End Get
+        Set(value As String)
+            Row.fldEmailAddress = value
+        End Set
     End Property
 
     Public ReadOnly Property WebAddress As String
