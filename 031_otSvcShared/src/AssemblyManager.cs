@@ -567,6 +567,7 @@ namespace otSvcShared {
             }
 
             this.whPause = new ManualResetEvent(false);
+            this.exit = false;
             core = new Thread(coreLoop);
             core.Start();
             this.Run();
