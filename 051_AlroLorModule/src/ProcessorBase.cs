@@ -44,9 +44,12 @@ namespace AlroLor.Module
         internal static void SetPauseStatus(bool pauseProcessing)
         {
             // Setting the current value again returns early, so waiting threads are not woken for
-            // nothing.
+            // nothing. Taking the pause waits while another processor holds it, so that the check
+            // and the take are one step and two processors never hold it at once.
             lock (processingLockObj)
             {
+                while (pauseProcessing && isProcessingPaused)
+                    System.Threading.Monitor.Wait(processingLockObj);
                 if (isProcessingPaused == pauseProcessing)
                     return;
 

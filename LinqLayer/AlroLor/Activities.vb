@@ -66,6 +66,15 @@ End Class
 Partial Public Class Calls
     Private checkList As CheckListManager
 
+    Public Property ModifiedDate As DateTime
+        Get
+            Return If(Row.fldModifiedDate, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldModifiedDate = Utility.DbDate(value)
+        End Set
+    End Property
+
     Public Property Subject As String
         Get
             Return Row.fldSubject
@@ -255,6 +264,15 @@ End Class
 
 Partial Public Class ToDo
     Private checkList As CheckListManager
+
+    Public Property ModifiedDate As DateTime
+        Get
+            Return If(Row.fldModifiedDate, Utility.NullDate)
+        End Get
+        Set(value As DateTime)
+            Row.fldModifiedDate = Utility.DbDate(value)
+        End Set
+    End Property
 
     Public Property Subject As String
         Get

@@ -38,6 +38,20 @@ End Class
 
 Partial Public Class Schedule
 
+    ''' <summary>An appointment not yet in the database (051 maps an Exchange series' master onto one).</summary>
+    Public Sub New()
+        MyBase.New(New tblSchedule())
+        IsNew = True
+    End Sub
+
+    ''' <summary>The company name of the appointment's contact (Exchange subjects begin with it).</summary>
+    Public ReadOnly Property CompanyName As String
+        Get
+            Dim contact = ScalarConnection.DRow("SELECT fldCompanyName FROM tblContacts WHERE fldContactID = @id", New System.Data.SqlClient.SqlParameter("@id", Row.fldScheduleContactID))
+            Return If(contact Is Nothing, Nothing, TryCast(contact("fldCompanyName"), String))
+        End Get
+    End Property
+
     Public Property ContactID As Integer
         Get
             Return Row.fldScheduleContactID

@@ -22,13 +22,19 @@ namespace Microsoft.Exchange.WebServices.Data
         public bool IsAllDayEvent { get; set; }
         public string Location { get; set; }
         public LegacyFreeBusyStatus LegacyFreeBusyStatus { get; set; } = LegacyFreeBusyStatus.Busy;
-        public AppointmentType AppointmentType { get; internal set; }
+        public AppointmentType AppointmentType => appointmentType;
         public Recurrence Recurrence { get; set; }
-        public OccurrenceInfo FirstOccurrence { get; internal set; }
-        public OccurrenceInfo LastOccurrence { get; internal set; }
-        public OccurrenceInfoCollection ModifiedOccurrences { get; internal set; }
-        public DeletedOccurrenceInfoCollection DeletedOccurrences { get; internal set; }
-        public DateTime? OriginalStart { get; internal set; }
+        public OccurrenceInfo FirstOccurrence => firstOccurrence;
+        public OccurrenceInfo LastOccurrence => lastOccurrence;
+        public OccurrenceInfoCollection ModifiedOccurrences => modifiedOccurrences;
+        public DeletedOccurrenceInfoCollection DeletedOccurrences => deletedOccurrences;
+        public DateTime? OriginalStart => originalStart;
+        // What the server alone sets has no setter (as in the API), so that mapping a model onto an item never writes it.
+        internal AppointmentType appointmentType;
+        internal OccurrenceInfo firstOccurrence, lastOccurrence;
+        internal OccurrenceInfoCollection modifiedOccurrences;
+        internal DeletedOccurrenceInfoCollection deletedOccurrences;
+        internal DateTime? originalStart;
         internal string MasterId { get; set; }
 
         /// <summary>Appointments gathered for a series before they are created one by one.</summary>
@@ -68,8 +74,8 @@ namespace Microsoft.Exchange.WebServices.Data
                 id = new ItemId($"{Id.UniqueId}#{index}"), parentFolderId = ParentFolderId, Subject = Subject, Body = Body,
                 Start = start, End = start + Duration, IsAllDayEvent = IsAllDayEvent, Location = Location, Importance = Importance,
                 Sensitivity = Sensitivity, LegacyFreeBusyStatus = LegacyFreeBusyStatus, IsReminderSet = IsReminderSet,
-                ReminderMinutesBeforeStart = ReminderMinutesBeforeStart, AppointmentType = AppointmentType.Occurrence,
-                OriginalStart = start, MasterId = Id.UniqueId, DateTimeCreated = DateTimeCreated, LastModifiedTime = LastModifiedTime
+                ReminderMinutesBeforeStart = ReminderMinutesBeforeStart, appointmentType = AppointmentType.Occurrence,
+                originalStart = start, MasterId = Id.UniqueId, dateTimeCreated = DateTimeCreated, lastModifiedTime = LastModifiedTime
             };
             occurrence.ExtendedProperties.CopyFrom(ExtendedProperties);
             return occurrence;
@@ -79,16 +85,16 @@ namespace Microsoft.Exchange.WebServices.Data
         {
             if (MasterId != null)
             {
-                AppointmentType = AppointmentType.Exception;
+                appointmentType = AppointmentType.Exception;
                 var master = (Appointment)m.Item(MasterId);
-                master.ModifiedOccurrences = master.ModifiedOccurrences ?? new OccurrenceInfoCollection();
+                master.modifiedOccurrences = master.ModifiedOccurrences ?? new OccurrenceInfoCollection();
                 master.ModifiedOccurrences.Replace(new OccurrenceInfo(Id, Start, End, OriginalStart.Value));
-                master.LastModifiedTime = LastModifiedTime;
+                master.lastModifiedTime = LastModifiedTime;
                 master.Summarize(m);
                 m.Log(EventType.Modified, master);
                 return;
             }
-            AppointmentType = Recurrence == null ? AppointmentType.Single : AppointmentType.RecurringMaster;
+            appointmentType = Recurrence == null ? AppointmentType.Single : AppointmentType.RecurringMaster;
             if (Recurrence != null)
                 Summarize(m);
         }
@@ -96,8 +102,8 @@ namespace Microsoft.Exchange.WebServices.Data
         private void Summarize(Mailbox m)
         {
             var occurrences = m.Occurrences(this);
-            FirstOccurrence = occurrences.Select(o => new OccurrenceInfo(o.Id, o.Start, o.End, o.OriginalStart.Value)).FirstOrDefault();
-            LastOccurrence = occurrences.Select(o => new OccurrenceInfo(o.Id, o.Start, o.End, o.OriginalStart.Value)).LastOrDefault();
+            firstOccurrence = occurrences.Select(o => new OccurrenceInfo(o.Id, o.Start, o.End, o.OriginalStart.Value)).FirstOrDefault();
+            lastOccurrence = occurrences.Select(o => new OccurrenceInfo(o.Id, o.Start, o.End, o.OriginalStart.Value)).LastOrDefault();
         }
 
         /// <summary>A first change of an occurrence makes it an exception of its series.</summary>
@@ -113,10 +119,10 @@ namespace Microsoft.Exchange.WebServices.Data
             var master = (Appointment)m.Item(MasterId);
             m.Items.RemoveAll(i => i.Id.UniqueId == Id.UniqueId);
             master.ModifiedOccurrences?.Remove(Id);
-            if (master.ModifiedOccurrences?.Count == 0) master.ModifiedOccurrences = null;
-            master.DeletedOccurrences = master.DeletedOccurrences ?? new DeletedOccurrenceInfoCollection();
+            if (master.ModifiedOccurrences?.Count == 0) master.modifiedOccurrences = null;
+            master.deletedOccurrences = master.DeletedOccurrences ?? new DeletedOccurrenceInfoCollection();
             master.DeletedOccurrences.Add(new DeletedOccurrenceInfo(OriginalStart.Value));
-            master.LastModifiedTime = DateTime.Now;
+            master.lastModifiedTime = DateTime.Now;
             master.Summarize(m);
             m.Log(EventType.Modified, master);
         }

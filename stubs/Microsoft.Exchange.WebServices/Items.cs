@@ -24,9 +24,10 @@ namespace Microsoft.Exchange.WebServices.Data
         public string ItemClass { get; set; } = "IPM.Note";
         public string Subject { get; set; }
         public MessageBody Body { get; set; } = new MessageBody(BodyType.Text, string.Empty);
-        public DateTime DateTimeCreated { get; internal set; }
-        public DateTime LastModifiedTime { get; internal set; }
-        public DateTime DateTimeReceived { get; internal set; }
+        public DateTime DateTimeCreated => dateTimeCreated;
+        public DateTime LastModifiedTime => lastModifiedTime;
+        public DateTime DateTimeReceived => dateTimeReceived;
+        internal DateTime dateTimeCreated, lastModifiedTime, dateTimeReceived;
         public DateTime DateTimeSent { get; set; }
         public Importance Importance { get; set; } = Importance.Normal;
         public Sensitivity Sensitivity { get; set; }
@@ -72,6 +73,8 @@ namespace Microsoft.Exchange.WebServices.Data
             var stored = Bind(service, Id, propertySet);
             foreach (var property in GetType().GetProperties().Where(p => p.CanWrite && p.GetSetMethod(true) != null && p.DeclaringType != typeof(object)))
                 property.GetSetMethod(true).Invoke(this, new[] { property.GetValue(stored) });
+            foreach (var field in GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Where(f => f.IsAssembly))
+                field.SetValue(this, field.GetValue(stored));
             ExtendedProperties.CopyFrom(stored.ExtendedProperties);
             Attachments.CopyFrom(stored.Attachments);
         }
@@ -89,8 +92,8 @@ namespace Microsoft.Exchange.WebServices.Data
             var folder = m.Folder(parentFolderId);
             id = new ItemId(Guid.NewGuid().ToString("N"));
             this.parentFolderId = folder.Id;
-            DateTimeCreated = LastModifiedTime = DateTime.Now;
-            if (DateTimeReceived == default(DateTime)) DateTimeReceived = DateTimeCreated;
+            dateTimeCreated = lastModifiedTime = DateTime.Now;
+            if (DateTimeReceived == default(DateTime)) dateTimeReceived = DateTimeCreated;
             OnSaving(m);
             m.Items.Add(this);
             m.Log(EventType.Created, this);
@@ -103,7 +106,7 @@ namespace Microsoft.Exchange.WebServices.Data
             service.Request("UpdateItem", m =>
             {
                 int index = m.Items.FindIndex(i => i.Id.UniqueId == Id.UniqueId);
-                LastModifiedTime = DateTime.Now;
+                lastModifiedTime = DateTime.Now;
                 OnSaving(m);
                 if (index >= 0)
                 {

@@ -80,7 +80,9 @@ public sealed class AlroLorService : IDisposable
 
     public void Dispose()
     {
-        database.Dispose();
+        // A job that the last test's module stopped may still be finishing a run in the folder.
+        try { database.Dispose(); }
+        catch (IOException) { Thread.Sleep(3000); Directory.Delete(database.Folder, true); }
     }
 }
 

@@ -37,13 +37,15 @@ public class JobTests
 
     private int Status(int employeeID) => (int)service.Scalar("SELECT fldExchangeAuthStatus FROM tblEmployees WHERE fldEmployeeID = @id", ("@id", employeeID));
 
-    private bool HasContactJob(int employeeID)
+    /// <summary>The scheduler's job of the employee from one of its lists (_contactSyncJobs, ...), or null.</summary>
+    private object Job(int employeeID, string list)
     {
-        var scheduler = kernel.Get<IExchangeJobScheduler>();
-        var jobs = (ThreadSafeDictionary<int, ContactSyncJob>)typeof(ExchangeJobScheduler).GetField("_contactSyncJobs", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(scheduler);
-        // A job counts once it has started (the scheduler adds it to its list just before it starts it).
-        return jobs != null && jobs.IsInCollection(employeeID) && jobs[employeeID].HasJobStarted;
+        var jobs = (System.Collections.IDictionary)typeof(ExchangeJobScheduler).GetField(list, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(kernel.Get<IExchangeJobScheduler>());
+        return jobs?[employeeID];
     }
+
+    // A job counts once it has started (the scheduler adds it to its list just before it starts it).
+    private bool HasContactJob(int employeeID) => (Job(employeeID, "_contactSyncJobs") as ContactSyncJob)?.HasJobStarted == true;
 
     [Fact]
     public void LoginCheckMarksGoodAndBadCredentials()
@@ -68,9 +70,11 @@ public class JobTests
             AlroLorService.WaitFor(() => HasContactJob(employee), "the contact sync job");
 
             service.Scalar("UPDATE tblEmployees SET fldExchangeContactSettings = NULL WHERE fldEmployeeID = @id", ("@id", employee));
-            new CheckSyncJobsJob(kernel.Get<ILoggerFactoryAdapter>(), kernel.Get<Func<AlneBex.Jobs.IJob>>(),
-                kernel.Get<IEmployeeService>(), kernel.Get<IExchangeJobScheduler>()).JobTask();
-            Assert.False(HasContactJob(employee));
+            var watcher = new CheckSyncJobsJob(kernel.Get<ILoggerFactoryAdapter>(), kernel.Get<Func<AlneBex.Jobs.IJob>>(),
+                kernel.Get<IEmployeeService>(), kernel.Get<IExchangeJobScheduler>());
+            watcher.Start();
+            AlroLorService.WaitFor(() => !HasContactJob(employee), "the watcher to stop the contact sync job");
+            watcher.Stop();
         }
         finally { module.Uninitialize(); }
     }
@@ -91,14 +95,17 @@ public class JobTests
                 .Any(c => c.CompanyName == "Acme Corp" && c.ExtendedProperties.Any(p => (p.Value as string) == "OTMain-" + otContact)), "Acme Corp in Exchange");
             AlroLorService.WaitFor(() => (int)service.Scalar("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Eve' AND fldLastName = 'Exchange'") == 1, "Eve in the database");
 
-            // A change on the Exchange side reaches the database when the job runs again.
+            // A change on either side, after the first run, reaches the other when the job runs again.
+            AlroLorService.WaitFor(() => (Job(employee, "_contactSyncJobs") as ContactSyncJob)?.IsJobCurrentlyRunning == false, "the first run to end");
             eve = Contact.Bind(mailbox, eve.Id);
             eve.Surname = "Changed";
             eve.Update(ConflictResolutionMode.AlwaysOverwrite);
+            service.Scalar("UPDATE tblContacts SET fldLastName = 'Tracked', fldModifiedDate = @now WHERE fldContactID = @id", ("@now", DateTime.Now.AddSeconds(1)), ("@id", otContact));
             var scheduler = kernel.Get<IExchangeJobScheduler>();
             scheduler.StopContactSyncJob(employee);
             scheduler.StartNewContactSyncJob(employee);
             AlroLorService.WaitFor(() => (int)service.Scalar("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Eve' AND fldLastName = 'Changed'") == 1, "Eve's change in the database");
+            AlroLorService.WaitFor(() => mailbox.FindItems(WellKnownFolderName.Contacts, new ItemView(100)).Cast<Contact>().Any(c => c.GivenName == "Otto" && c.Surname == "Tracked"), "Otto's change in Exchange");
         }
         finally { module.Uninitialize(); }
     }
@@ -154,22 +161,130 @@ public class JobTests
     }
 
     [Fact]
-    public void CalendarSyncCarriesAnAppointmentToExchange()
+    public void CalendarSyncCarriesRepeatingSeriesBothWays()
     {
         int employee = service.AddEmployee(out var login, calendarSettings: "<Settings><SyncEnabled>True</SyncEnabled><Folder>calendar</Folder>"
             + "<Add>True</Add><Update>True</Update><Delete>True</Delete><SyncFrom>2000-01-01T00:00:00</SyncFrom></Settings>");
         int contact = (int)service.Scalar("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldPrintAs) VALUES (0, 1, 'Cal', 'Endar', 'Calendar Client', 'Calendar Client'); SELECT CAST(SCOPE_IDENTITY() AS int)");
-        var start = DateTime.Today.AddDays(1).AddHours(10);
-        int appointment = (int)service.Scalar(@"INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, fldScheduleAllDay, fldScheduleReminderOn, fldSchedulePopup)
-            VALUES (@contact, @employee, @start, @end, 'Meet Calendar Client', 0, 0, 0); SELECT CAST(SCOPE_IDENTITY() AS int)", ("@contact", contact), ("@employee", employee), ("@start", start), ("@end", start.AddHours(1)));
+        // The database's weekly series: three Mondays at 10:00 under one repeat row.
+        var monday = DateTime.Today.AddDays(7 - (int)DateTime.Today.DayOfWeek + 1).AddHours(10);
+        int repeat = (int)service.Scalar("INSERT INTO tblScheduleRepeat (fldScheduleContactID, fldDisplayAs) VALUES (@contact, 'Weekly review'); SELECT CAST(SCOPE_IDENTITY() AS int)", ("@contact", contact));
+        for (int week = 0; week < 3; week++)
+            service.Scalar(@"INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, fldScheduleAllDay, fldScheduleReminderOn, fldSchedulePopup, fldScheduleRepeatID, fldModifiedDate)
+                VALUES (@contact, @employee, @start, @end, 'Weekly review', 0, 0, 0, @repeat, @start)", ("@contact", contact), ("@employee", employee),
+                ("@start", monday.AddDays(7 * week)), ("@end", monday.AddDays(7 * week).AddHours(1)), ("@repeat", repeat));
+        // Exchange's daily series: four days at 14:00.
         var mailbox = service.Mailbox(login);
+        var standup = new Appointment(mailbox) { Subject = "Calendar Client ~ Daily standup", Start = monday.AddDays(1).AddHours(4), End = monday.AddDays(1).AddHours(4.5) };
+        standup.Recurrence = new Recurrence.DailyPattern(standup.Start.Date, 1) { NumberOfOccurrences = 4 };
+        standup.Save(WellKnownFolderName.Calendar);
 
         var module = Start();
         try
         {
-            AlroLorService.WaitFor(() => mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(100)).Cast<Appointment>().Any(a => a.Subject == "Meet Calendar Client"), "the appointment in Exchange");
+            AlroLorService.WaitFor(() => mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(100)).Cast<Appointment>().Any(a => a.AppointmentType == AppointmentType.RecurringMaster
+                && a.Recurrence is Recurrence.WeeklyPattern && a.ExtendedProperties.Any(p => (p.Value as string) == "OTRpeatApt-" + repeat)), "the weekly series in Exchange");
+            AlroLorService.WaitFor(() => (int)service.Scalar("SELECT COUNT(DISTINCT fldScheduleRepeatID) FROM tblSchedule WHERE fldDisplayAs = 'Daily standup' AND fldScheduleContactID = @contact", ("@contact", contact)) == 1
+                && (int)service.Scalar("SELECT COUNT(*) FROM tblSchedule WHERE fldDisplayAs = 'Daily standup' AND fldScheduleRepeatID IS NOT NULL") == 4, "the daily series in the database");
+
+            // A change of the weekly series in Exchange renames its rows, and none of its occurrences is lost on either side.
+            AlroLorService.WaitFor(() => (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false, "the first run to end");
+            var weekly = mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(100)).Cast<Appointment>().Single(a => a.Recurrence is Recurrence.WeeklyPattern);
+            weekly.Subject = "Calendar Client ~ Weekly check";
+            weekly.Update(ConflictResolutionMode.AlwaysOverwrite);
+            var scheduler = kernel.Get<IExchangeJobScheduler>();
+            scheduler.StopCalendarSyncJob(employee);
+            scheduler.StartNewCalendarSyncJob(employee);
+            AlroLorService.WaitFor(() => (int)service.Scalar("SELECT COUNT(*) FROM tblSchedule WHERE fldDisplayAs = 'Weekly check' AND fldScheduleRepeatID = @repeat", ("@repeat", repeat)) == 3
+                && (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false, "the renamed series in the database");
+            Assert.Null(Appointment.Bind(mailbox, weekly.Id).DeletedOccurrences);
         }
         finally { module.Uninitialize(); }
+    }
+
+    [Fact]
+    public void DeletesOnEitherSideAndDatabaseChangesReachTheOtherSide()
+    {
+        const string sync = "<SyncEnabled>True</SyncEnabled><Add>True</Add><Update>True</Update><Delete>True</Delete><SyncFrom>2000-01-01T00:00:00</SyncFrom>";
+        int employee = service.AddEmployee(out var login, contactSettings: "<Settings>" + sync + "<Folder>contacts</Folder></Settings>",
+            calendarSettings: "<Settings>" + sync + "<Folder>calendar</Folder></Settings>", taskSettings: "<Settings>" + sync + "<Folder>tasks</Folder><Calls>True</Calls><ToDos>True</ToDos></Settings>");
+        int contact = (int)service.Scalar("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldPrintAs) VALUES (0, 1, 'Dora', 'Delete', 'Delete Client', 'Delete Client'); SELECT CAST(SCOPE_IDENTITY() AS int)");
+        var start = DateTime.Today.AddDays(3).AddHours(9);
+        int appointment = (int)service.Scalar(@"INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, fldScheduleAllDay, fldScheduleReminderOn, fldSchedulePopup, fldModifiedDate)
+            VALUES (@contact, @employee, @start, @end, 'Database meeting', 0, 0, 0, @now); SELECT CAST(SCOPE_IDENTITY() AS int)", ("@contact", contact), ("@employee", employee), ("@start", start), ("@end", start.AddHours(1)), ("@now", DateTime.Now));
+        int review = (int)service.Scalar(@"INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, fldScheduleAllDay, fldScheduleReminderOn, fldSchedulePopup, fldModifiedDate)
+            VALUES (@contact, @employee, @start, @end, 'Database review', 0, 0, 0, @now); SELECT CAST(SCOPE_IDENTITY() AS int)", ("@contact", contact), ("@employee", employee), ("@start", start.AddDays(1)), ("@end", start.AddDays(1).AddHours(1)), ("@now", DateTime.Now));
+        int call = (int)service.Scalar("INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldFor, fldCompleted, fldTaskList) VALUES (@contact, @date, 'Database call', @employee, 0, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
+            ("@contact", contact), ("@date", start), ("@employee", employee));
+        var mailbox = service.Mailbox(login);
+        new Contact(mailbox) { GivenName = "Xena", Surname = "Exchange", CompanyName = "Xena Ltd" }.Save(WellKnownFolderName.Contacts);
+        new Appointment(mailbox) { Subject = "Exchange meeting", Start = start.AddHours(3), End = start.AddHours(4) }.Save(WellKnownFolderName.Calendar);
+        new Task(mailbox) { Subject = "Exchange task", StartDate = start.Date }.Save(WellKnownFolderName.Tasks);
+        Func<Item, string> link = i => i.ExtendedProperties.Select(p => p.Value as string).FirstOrDefault(v => v != null && v.StartsWith("OT"));
+        Func<WellKnownFolderName, Item> exchange = folder => mailbox.FindItems(folder, new ItemView(1000)).FirstOrDefault(i => (i.Subject ?? "").Contains("Exchange") || (i as Contact)?.GivenName == "Xena");
+        Func<string, bool> inExchange = otLink => new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks }
+            .Any(folder => mailbox.FindItems(folder, new ItemView(1000)).Any(i => link(i) == otLink));
+        Func<string, bool> inDatabase = sql => (int)service.Scalar(sql) > 0;
+
+        var module = Start();
+        var scheduler = kernel.Get<IExchangeJobScheduler>();
+        try
+        {
+            // Both sides' items are linked.
+            foreach (var otLink in new[] { "OTMain-" + contact, "OTApt-" + appointment, "OTApt-" + review, "OTCall-" + call })
+                AlroLorService.WaitFor(() => inExchange(otLink), otLink + " in Exchange");
+            foreach (var folder in new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks })
+                AlroLorService.WaitFor(() => link(exchange(folder)) != null, "Exchange's item of " + folder + " linked");
+            string xena = link(exchange(WellKnownFolderName.Contacts)), meeting = link(exchange(WellKnownFolderName.Calendar)), task = link(exchange(WellKnownFolderName.Tasks));
+            Assert.True(inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Xena' AND fldContactID = " + xena.Split('-')[1]));
+
+            // The database's items go (the review moves an hour on), and Exchange's are deleted there, once the first runs are over.
+            AlroLorService.WaitFor(() => (Job(employee, "_contactSyncJobs") as ContactSyncJob)?.IsJobCurrentlyRunning == false && (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false
+                && (Job(employee, "_taskSyncJobs") as TaskSyncJob)?.IsJobCurrentlyRunning == false, "the first runs to end");
+            service.Scalar("DELETE FROM tblContacts WHERE fldContactID = @id", ("@id", contact));
+            service.Scalar("DELETE FROM tblSchedule WHERE fldScheduleID = @id", ("@id", appointment));
+            service.Scalar("DELETE FROM tblCalls WHERE fldCallID = @id", ("@id", call));
+            service.Scalar("UPDATE tblSchedule SET fldScheduleBegin = @start, fldScheduleEnd = @end, fldModifiedDate = @now WHERE fldScheduleID = @id",
+                ("@start", start.AddDays(1).AddHours(1)), ("@end", start.AddDays(1).AddHours(2)), ("@now", DateTime.Now.AddSeconds(1)), ("@id", review));
+            foreach (var folder in new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks })
+                exchange(folder).Delete(DeleteMode.MoveToDeletedItems);
+            scheduler.StopAllJobs(employee);
+            scheduler.StartNewContactSyncJob(employee);
+            scheduler.StartNewCalendarSyncJob(employee);
+            scheduler.StartNewTaskSyncJob(employee);
+
+            foreach (var otLink in new[] { "OTMain-" + contact, "OTApt-" + appointment, "OTCall-" + call })
+                AlroLorService.WaitFor(() => !inExchange(otLink), otLink + " deleted in Exchange");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldContactID = " + xena.Split('-')[1]), "Exchange's contact deleted in the database");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblSchedule WHERE fldScheduleID = " + meeting.Split('-')[1]), "Exchange's appointment deleted in the database");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblToDos WHERE fldToDoID = " + task.Split('-')[1]), "Exchange's task deleted in the database");
+            AlroLorService.WaitFor(() => mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(1000)).Any(i => link(i) == "OTApt-" + review && ((Appointment)i).Start == start.AddDays(1).AddHours(1)), "the review moved in Exchange");
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
+    public void RepeatGroupsAreReadAsTheExchangePatternsTheyBecome()
+    {
+        var events = new List<AlroLor.Module.Models.AppointmentModel>();
+        void Add(int group, params DateTime[] begins) => events.AddRange(begins.Select(b => new AlroLor.Module.Models.AppointmentModel { ScheduleRepeatID = group, ScheduleBegin = b, ScheduleEnd = b.AddHours(1), Duration = 60 }));
+        Add(1, new DateTime(2030, 1, 1, 10, 0, 0), new DateTime(2030, 1, 15, 10, 0, 0), new DateTime(2030, 1, 29, 10, 0, 0), new DateTime(2030, 2, 12, 10, 0, 0)); // every other Tuesday
+        Add(2, new DateTime(2030, 1, 15, 9, 0, 0), new DateTime(2030, 2, 15, 9, 0, 0), new DateTime(2030, 3, 15, 9, 0, 0), new DateTime(2030, 4, 15, 9, 0, 0)); // the 15th
+        Add(3, new DateTime(2030, 1, 9, 9, 0, 0), new DateTime(2030, 2, 13, 9, 0, 0), new DateTime(2030, 3, 13, 9, 0, 0), new DateTime(2030, 4, 10, 9, 0, 0)); // the second Wednesday
+        Add(4, new DateTime(2030, 1, 2, 14, 0, 0), new DateTime(2030, 1, 5, 14, 0, 0), new DateTime(2030, 1, 8, 14, 0, 0), new DateTime(2030, 1, 11, 14, 0, 0)); // every third day
+        Add(5, new DateTime(2030, 1, 2, 8, 0, 0), new DateTime(2030, 1, 2, 16, 0, 0)); // twice on one day: no pattern
+
+        var groups = kernel.Get<IRecurrenceEngine>().GetRepeatingGroups(events);
+        Recurrence Pattern(int group) => kernel.Get<AutoMapper.IMappingEngine>().Map(groups[group].RecurrenceModel, new Appointment(new ExchangeService(ExchangeVersion.Exchange2007_SP1))).Recurrence;
+        var weekly = Assert.IsType<Recurrence.WeeklyPattern>(Pattern(1));
+        Assert.Equal((2, DayOfTheWeek.Tuesday), (weekly.Interval, weekly.DaysOfTheWeek.Single()));
+        Assert.Equal(15, Assert.IsType<Recurrence.MonthlyPattern>(Pattern(2)).DayOfMonth);
+        var nth = Assert.IsType<Recurrence.RelativeMonthlyPattern>(Pattern(3));
+        Assert.Equal((DayOfTheWeek.Wednesday, DayOfTheWeekIndex.Second), (nth.DayOfTheWeek, nth.DayOfTheWeekIndex));
+        var daily = Assert.IsType<Recurrence.DailyPattern>(Pattern(4));
+        Assert.Equal((3, new DateTime(2030, 1, 2, 14, 0, 0), new DateTime(2030, 1, 11, 14, 0, 0)), (daily.Interval, daily.StartDate, daily.EndDate.Value));
+        Assert.Null(groups[5].RecurrenceModel);
+        Assert.Equal(2, groups[5].Events.Count);
     }
 
     private sealed class Replies : ITransportQueue

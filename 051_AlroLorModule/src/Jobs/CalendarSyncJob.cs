@@ -288,13 +288,14 @@ namespace AlroLor.Module.Jobs
                         allSyncedOTAppointments.RemoveAll(x => deletedIDs.Contains(x.ScheduleID));
                         allUnsyncedOTAppointments.RemoveAll(x => deletedIDs.Contains(x.ScheduleID));
 
-                        // Maps processed Exchange appointments back to their OT schedule IDs so
-                        // that the matching OT appointments are skipped in the update step too.
-                        var processedOTAppointmentIDs = allSyncedEWSAppointments.Where(x => processedEWSAppointmentUniqueIDs.Contains(x.UniqueID)).Select(x => OMXUtility.GetOTIDFromLinkID(x.OTLinkID)).ToList();
-                        allSyncedOTAppointments.RemoveAll(x => processedOTAppointmentIDs.Contains(x.ScheduleID));
+                        // Maps processed Exchange appointments back to their OT links (a series' link
+                        // names its repeat ID, a single one's its schedule ID) so that the matching OT
+                        // appointments are skipped in the update step too.
+                        var processedOTAppointmentIDs = allSyncedEWSAppointments.Where(x => processedEWSAppointmentUniqueIDs.Contains(x.UniqueID)).Select(x => x.OTLinkID).ToList();
+                        allSyncedOTAppointments.RemoveAll(x => processedOTAppointmentIDs.Contains(x.OTLinkID));
 
-                        // Remove from the unsynced lists.
-                        allSyncedEWSAppointments.RemoveAll(x => processedEWSAppointmentUniqueIDs.Contains(x.UniqueID));
+                        // Remove from the unsynced lists (a processed series with its occurrences, which share its link).
+                        allSyncedEWSAppointments.RemoveAll(x => processedEWSAppointmentUniqueIDs.Contains(x.UniqueID) || processedOTAppointmentIDs.Contains(x.OTLinkID));
                         allUnsyncedEWSAppointments.RemoveAll(x => processedEWSAppointmentUniqueIDs.Contains(x.UniqueID));
                     }
 

@@ -383,11 +383,20 @@ namespace AlroLor.Module.Mappings
                         // null into -1.
                         dest.OTReminderMinutes = null;
                     }
+
+                    // A repeat ID greater than zero gives every item in that series the same
+                    // "OTRpeatApt-" link. Otherwise the link is built from the schedule's own ID.
+                    if (source.ScheduleRepeatID > 0)
+                        dest.OTLinkID = String.Format("{0}{1}", "OTRpeatApt-", source.ScheduleRepeatID);
+                    else
+                        dest.OTLinkID = String.Format("{0}{1}", "OTApt-", source.ScheduleID);
                 });
             // The model's ID becomes ScheduleID, and the UTC modified date fills ModifiedDate
             // without any conversion here.
             CreateMap<AppointmentModel, Schedule>().ForMember(dest => dest.ScheduleID, opt => opt.MapFrom(src => src.ID))
-                .ForMember(dest => dest.ModifiedDate, opt => opt.MapFrom(src => src.ModifiedDateUTC));
+                .ForMember(dest => dest.ModifiedDate, opt => opt.MapFrom(src => src.ModifiedDateUTC))
+                // The row's begin has no setter of its own: the begin and end are set together.
+                .AfterMap((source, dest) => dest.SetBeginEndTime(source.ScheduleBegin, source.ScheduleEnd, source.IsAllDay));
 
             //Convert Exchange Appointment to Repeating Schedule Entries
             CreateMap<Schedule, tblScheduleRepeat>().ForMember(dest => dest.fldCreatedDate, opt => opt.MapFrom(src => src.CreatedDateUTC))
@@ -404,7 +413,13 @@ namespace AlroLor.Module.Mappings
                 .ForMember(dest => dest.DurationMinutes, opt => opt.MapFrom(src => (int)src.Duration.TotalMinutes))
                 .ForMember(dest => dest.Recurrence, opt => opt.MapFrom(src => src.Recurrence))
                 .ForMember(dest => dest.NumberOfOccurrences, opt => opt.MapFrom(src => src.Recurrence != null ? src.Recurrence.EndDate.HasValue ? src.GetRecurrenceRange().NumberOfOccurrences : 0 : 0))
-                .AfterMap((source, dest) => { dest.OTReminderMinutes = source.IsReminderSet == true ? source.ReminderMinutesBeforeStart : (int?)null; });
+                .AfterMap((source, dest) => { dest.OTReminderMinutes = source.IsReminderSet == true ? source.ReminderMinutesBeforeStart : (int?)null; })
+                .AfterMap((src, dest) =>
+                {
+                    // If the property is missing, the model gets an empty string, never null.
+                    ExtendedProperty someProperty = src.ExtendedProperties.FirstOrDefault(prop => prop.PropertyDefinition.Equals(OMXUtility.extendedPropertyOTLinkID));
+                    dest.OTLinkID = someProperty == null ? String.Empty : ((String)someProperty.Value);
+                });
 
             //Convert Reporting Services Calendar into Exchange Appointment to add
             CreateMap<EWSAppointmentModel, global::Microsoft.Exchange.WebServices.Data.Appointment>().ForMember(dest => dest.Body, opt => opt.MapFrom(src => src.Body != null ? src.Body : new MessageBody(src.BodyText)))
@@ -476,6 +491,11 @@ namespace AlroLor.Module.Mappings
             //Convert Reporting Services Calendar into Exchange Appointment to update
             CreateMap<AppointmentModel, global::Microsoft.Exchange.WebServices.Data.Appointment>().ForMember(dest => dest.Body, opt => opt.MapFrom(src => src.Notes))
                 .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.Location))
+                .AfterMap((src, dest) =>
+                {
+                    SetEWSTimes(dest, src.ScheduleBegin, src.Duration, src.IsAllDay);
+                    dest.Subject = GetEWSSubject(src.DisplayAs, src.Confirmed, src.Cancelled, src.Completed, src.CompanyName);
+                })
                 .AfterMap((source, dest) =>
                 {
                     // Null means a non-repeating appointment with no reminder, and -1 means a
@@ -500,6 +520,7 @@ namespace AlroLor.Module.Mappings
                     // The link ID is the model's ID, which ties the Exchange item back to the
                     // Schedule row.
                     dest.SetCustomProperty(ExtendedPropertyDefinitionKeys.OTLinkID, AlneBex.ServiceModel.Domain.Exchange.ExtendedPropertyType.Int32, source.ID);
+                    dest.SetExtendedProperty(OMXUtility.extendedPropertyOTLinkID, source.OTLinkID);
                     // Null is written as -1, so the property is always present as an Int32.
                     dest.SetCustomProperty(ExtendedPropertyDefinitionKeys.OTReminderMinutes, AlneBex.ServiceModel.Domain.Exchange.ExtendedPropertyType.Int32, source.OTReminderMinutes ?? -1);
                     dest.SetCustomProperty(ExtendedPropertyDefinitionKeys.EventText, AlneBex.ServiceModel.Domain.Exchange.ExtendedPropertyType.String, strEventText);
@@ -510,13 +531,21 @@ namespace AlroLor.Module.Mappings
             CreateMap<RepeatAppointmentModel, global::Microsoft.Exchange.WebServices.Data.Appointment>().ForMember(dest => dest.Body, opt => opt.MapFrom(src => src.Notes))
                 .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.Location))
                 .ForMember(dest => dest.Start, opt => opt.MapFrom(src => src.Start))
+                .AfterMap((src, dest) =>
+                {
+                    // Date, time and all-day fields are written only for Single and Exception
+                    // items. Master and occurrence items keep the times they already have, because
+                    // a recurring series defines them.
+                    if (dest.AppointmentType == AppointmentType.Single || dest.AppointmentType == AppointmentType.Exception)
+                        SetEWSTimes(dest, src.Start, src.Duration, src.IsAllDay);
+                    dest.Subject = GetEWSSubject(src.DisplayAs, src.Confirmed, src.Cancelled, src.Completed, src.Contact);
+                })
                 .AfterMap((source, dest) =>
                 {
                     //Always Normal sensitivity on Repeating Appointments. Required  in accordance with Exchange team and limitations in Exchange Web Services.
                     dest.Sensitivity = Sensitivity.Normal; // Mark normal
 
-                    // Unlike the non-repeating map, no OTLinkID is written here. Only reminder
-                    // minutes and event text are set.
+                    // The series' link ("OTRpeatApt-"), reminder minutes and event text are set.
                     var startDate = dest.Start.ToString();
                     var endDate = dest.End.ToString();
                     var strEventText = $"This is a Confidential Obligation Tracker Appointment Event Type: {typeof(RepeatAppointmentModel)}\r\nStart Date: {startDate}\r\nEnd Date: {endDate}";
@@ -524,6 +553,7 @@ namespace AlroLor.Module.Mappings
                     // converts -1 back into "no reminder".
                     dest.SetCustomProperty(ExtendedPropertyDefinitionKeys.OTReminderMinutes, AlneBex.ServiceModel.Domain.Exchange.ExtendedPropertyType.Int32, source.OTReminderMinutes ?? -1);
                     dest.SetCustomProperty(ExtendedPropertyDefinitionKeys.EventText, AlneBex.ServiceModel.Domain.Exchange.ExtendedPropertyType.String, strEventText);
+                    dest.SetExtendedProperty(OMXUtility.extendedPropertyOTLinkID, source.OTLinkID);
                 });
 
             //Want to stop auto-mapping silently in magic strings so using a new map for every object inheritance situation. Model to Model works.
@@ -586,7 +616,40 @@ namespace AlroLor.Module.Mappings
                             // Whoever consumes AppointmentsInSeries must create them.
                             dest.AppointmentsInSeries.Add(appointment);
                         }
-                    });
+                    })
+                .AfterMap((src, dest) =>
+                {
+                    // The start and end dates each take the appointment's time of day.
+                    DateTime patternStart = Extensions.Time(src.PatternStart, src.TimeOfDay);
+                    switch (src.RecurrenceType)
+                    {
+                        case OMXUtility.RecurrenceType.Daily:
+                            dest.Recurrence = new Recurrence.DailyPattern(patternStart, src.Interval);
+                            break;
+                        case OMXUtility.RecurrenceType.Weekly:
+                            dest.Recurrence = new Recurrence.WeeklyPattern(patternStart, src.Interval, GetEWSWeekDays(src.WeekDays));
+                            break;
+                        case OMXUtility.RecurrenceType.Monthly:
+                            dest.Recurrence = new Recurrence.MonthlyPattern(patternStart, src.Interval, src.Day);
+                            break;
+                        case OMXUtility.RecurrenceType.MonthNth:
+                            // Instance is one-based while DayOfTheWeekIndex starts at zero, so
+                            // Instance 1 is First and 5 is Last.
+                            dest.Recurrence = new Recurrence.RelativeMonthlyPattern(patternStart, src.Interval, GetEWSDayOfTheWeek(src.WeekDays), (DayOfTheWeekIndex)(src.Instance - 1));
+                            break;
+                        case OMXUtility.RecurrenceType.Yearly:
+                            // Month is cast directly, so src.Month must already use the enum's
+                            // numbering, with January as 1.
+                            dest.Recurrence = new Recurrence.YearlyPattern(patternStart, (Month)src.Month, src.Day);
+                            break;
+                        case OMXUtility.RecurrenceType.YearNth:
+                            dest.Recurrence = new Recurrence.RelativeYearlyPattern(patternStart, (Month)src.Month, GetEWSDayOfTheWeek(src.WeekDays), (DayOfTheWeekIndex)(src.Instance - 1));
+                            break;
+                    }
+                    // Runs after the switch, so a RecurrenceType not listed above leaves
+                    // Recurrence unset and this line throws.
+                    dest.Recurrence.EndDate = Extensions.Time(src.PatternEnd, src.TimeOfDay);
+                });
 
             //Convert Exchange Appointment to Obligation Tracker Schedule
             CreateMap<EWSAppointmentModel, Schedule>().ForMember(dest => dest.Notes, opt => opt.MapFrom(src => src.BodyText))
@@ -598,6 +661,9 @@ namespace AlroLor.Module.Mappings
                     // are derived from the same test.
                     dest.OTReminder = source.OTReminderMinutes != null;
                     dest.OTReminderMinutes = source.OTReminderMinutes;
+                    dest.SetBeginEndTime(source.Start, source.End, source.IsAllDayEvent);
+
+                    dest.DisplayAs = GetOTDisplayAs(source.Subject);
                 });
 
             //Convert Exchange Appointment to Repeating Appointment
@@ -608,6 +674,7 @@ namespace AlroLor.Module.Mappings
                 .AfterMap((source, dest) =>
                 {
                     dest.OTReminderMinutes = source.OTReminderMinutes;
+                    dest.DisplayAs = GetOTDisplayAs(source.Subject);
                 });
 
             //Convert Repeating Appointment to Obligation Tracker Schedule
@@ -694,6 +761,10 @@ namespace AlroLor.Module.Mappings
                     dest.ReminderMinutes = source.IsReminderSet
                         ? source.ReminderMinutesBeforeStart
                         : 0;
+
+                    // Tasks without the link property get an empty link id.
+                    var loadResult = source.ExtendedProperties.FirstOrDefault(prop => prop.PropertyDefinition.Equals(OMXUtility.extendedPropertyOTLinkID));
+                    dest.OTLinkID = loadResult == null ? string.Empty : (string)loadResult.Value;
                 });
 
             //Mapping for tag "Calls"

@@ -86,76 +86,6 @@ namespace AlroLor.Module.Mappings
         }
 
         /// <summary>
-        /// Days are added Sunday to Saturday; no flags gives an empty array.
-        /// </summary>
-        private DayOfTheWeek[] GetEWSWeekDays(DaysOfWeek weekDays)
-        {
-            List<DayOfTheWeek> days = new List<DayOfTheWeek>();
-            if (weekDays.HasFlag(DaysOfWeek.Sunday))
-            {
-                days.Add(DayOfTheWeek.Sunday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Monday))
-            {
-                days.Add(DayOfTheWeek.Monday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Tuesday))
-            {
-                days.Add(DayOfTheWeek.Tuesday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Wednesday))
-            {
-                days.Add(DayOfTheWeek.Wednesday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Thursday))
-            {
-                days.Add(DayOfTheWeek.Thursday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Friday))
-            {
-                days.Add(DayOfTheWeek.Friday);
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Saturday))
-            {
-                days.Add(DayOfTheWeek.Saturday);
-            }
-            return days.ToArray();
-        }
-
-        /// <summary>
-        /// A relative pattern takes one day only, so with several flags set the earliest from
-        /// Sunday wins; no flag at all gives Saturday.
-        /// </summary>
-        private DayOfTheWeek GetEWSDayOfTheWeek(DaysOfWeek weekDays)
-        {
-            if (weekDays.HasFlag(DaysOfWeek.Sunday))
-            {
-                return DayOfTheWeek.Sunday;
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Monday))
-            {
-                return DayOfTheWeek.Monday;
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Tuesday))
-            {
-                return DayOfTheWeek.Tuesday;
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Wednesday))
-            {
-                return DayOfTheWeek.Wednesday;
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Thursday))
-            {
-                return DayOfTheWeek.Thursday;
-            }
-            if (weekDays.HasFlag(DaysOfWeek.Friday))
-            {
-                return DayOfTheWeek.Friday;
-            }
-            return DayOfTheWeek.Saturday;
-        }
-
-        /// <summary>
         /// Numbers 1 to 5 run from most to least urgent; anything else, zero included, maps to
         /// Normal.
         /// </summary>
@@ -392,42 +322,6 @@ namespace AlroLor.Module.Mappings
                 .ForMember(o => o.BusinessStreetAddress2, opt => opt.ResolveUsing(src => RegexSearch(src.Street, @".+\n(.+)", 1)))
                 .ForMember(o => o.BusinessPhone, opt => opt.ResolveUsing(src => RegexSearch(src.BusinessPhone, @"(?:\+[0-9]+ )?(?:[0-9]{3}(?:-|\.| )|\([0-9]{3}\) ?)?[0-9]{3}(?:-|\.)[0-9]{4}", 0)))
                 .ForMember(o => o.BusinessPhoneExtension, opt => opt.ResolveUsing(src => RegexSearch(src.BusinessPhone, @",,,,([0-9]+)", 1)));
-
-            // RecurrenceModel > Appointment
-            CreateMap<RecurrenceModel, Appointment>()
-                .AfterMap((src, dest) =>
-                {
-                    // The start and end dates each take the appointment's time of day.
-                    DateTime patternStart = Extensions.Time(src.PatternStart, src.TimeOfDay);
-                    switch (src.RecurrenceType)
-                    {
-                        case OMXUtility.RecurrenceType.Daily:
-                            dest.Recurrence = new Recurrence.DailyPattern(patternStart, src.Interval);
-                            break;
-                        case OMXUtility.RecurrenceType.Weekly:
-                            dest.Recurrence = new Recurrence.WeeklyPattern(patternStart, src.Interval, GetEWSWeekDays(src.WeekDays));
-                            break;
-                        case OMXUtility.RecurrenceType.Monthly:
-                            dest.Recurrence = new Recurrence.MonthlyPattern(patternStart, src.Interval, src.Day);
-                            break;
-                        case OMXUtility.RecurrenceType.MonthNth:
-                            // Instance is one-based while DayOfTheWeekIndex starts at zero, so
-                            // Instance 1 is First and 5 is Last.
-                            dest.Recurrence = new Recurrence.RelativeMonthlyPattern(patternStart, src.Interval, GetEWSDayOfTheWeek(src.WeekDays), (DayOfTheWeekIndex)(src.Instance - 1));
-                            break;
-                        case OMXUtility.RecurrenceType.Yearly:
-                            // Month is cast directly, so src.Month must already use the enum's
-                            // numbering, with January as 1.
-                            dest.Recurrence = new Recurrence.YearlyPattern(patternStart, (Month)src.Month, src.Day);
-                            break;
-                        case OMXUtility.RecurrenceType.YearNth:
-                            dest.Recurrence = new Recurrence.RelativeYearlyPattern(patternStart, (Month)src.Month, GetEWSDayOfTheWeek(src.WeekDays), (DayOfTheWeekIndex)(src.Instance - 1));
-                            break;
-                    }
-                    // Runs after the switch, so a RecurrenceType not listed above leaves
-                    // Recurrence unset and this line throws.
-                    dest.Recurrence.EndDate = Extensions.Time(src.PatternEnd, src.TimeOfDay);
-                });
         }
     }
 }

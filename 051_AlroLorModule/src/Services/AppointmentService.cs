@@ -358,6 +358,10 @@ namespace AlroLor.Module.Services
                         }
                     }
 
+                    // The series' rows take what its master and pattern now hold (the exceptions below then take their own).
+                    foreach (var otEvent in otRecurrenceModel.GetEvents())
+                        UpdateAppointment(otEvent.ScheduleID, otEvent, OMXUtility.AppointmentType.OTAppointmentModel);
+
                     _logger.Trace(string.Format("[OMX] [Appointment Service] Syncing EWS exceptions to OT."));
                     // Exceptions dated after the current pattern end are ignored, because no
                     // occurrence exists for them yet.
