@@ -92,8 +92,8 @@ namespace ProFilePlugIn
                 }
                 // The handlers index wc with the combo SelectedIndex, so combo items follow wc
                 // order.
-                if (wc[l].WCNumeric != "") cboWorkCodeNumeric.Items.Add(wc[l].WCNumeric);
-                if (wc[l].WCDesc != "") cboWorkCodeDesc.Items.Add(wc[l].WCDesc);
+                cboWorkCodeNumeric.Items.Add(wc[l].WCNumeric);
+                cboWorkCodeDesc.Items.Add(wc[l].WCDesc);
             }
 
             //handling for employees

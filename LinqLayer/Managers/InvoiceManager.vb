@@ -10,7 +10,7 @@ Partial Public Class InvoiceManager
         Return New Invoice(row)
     End Function
 
-    ''' <summary>Records a Pay Now payment of the invoice: the payment and its application to the invoice.</summary>
+    ''' <summary>Records a Pay Now payment of the invoice: the payment, its application to the invoice, and the link as paid.</summary>
     Public Sub PayNowCreatePayment(invoice As Invoice, payNowItem As PaymentStatusItemResponse, payNowHistory As APXPayNowHistoryResponse)
         Dim payment As New tblPayment With {
             .fldPaymentContactID = invoice.InvoiceTable.fldContactID,
@@ -23,6 +23,7 @@ Partial Public Class InvoiceManager
             .fldPIPaymentID = payment.fldPaymentID,
             .fldPIInvoiceID = invoice.InvoiceID,
             .fldPIAmount = payNowItem.Amount})
+        invoice.InvoiceTable.fldAPXPayNowIsPaid = True
         db.SubmitChanges()
     End Sub
 End Class

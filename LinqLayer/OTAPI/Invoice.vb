@@ -8,6 +8,10 @@ Partial Public Class tblInvoice
     ''' <summary>The token of the invoice's Pay Now link on APX.</summary>
     <Column(DbType:="NVarChar(100) NULL")>
     Public Property fldAPXPayNowToken As String
+
+    ''' <summary>The payment made on the Pay Now link has been recorded.</summary>
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldAPXPayNowIsPaid As Boolean
 End Class
 
 Partial Public Class Invoice
@@ -17,10 +21,10 @@ Partial Public Class Invoice
         End Get
     End Property
 
-    ''' <summary>The payments applied to the invoice cover its total.</summary>
+    ''' <summary>The payment made on the invoice's Pay Now link has been recorded.</summary>
     Public ReadOnly Property PayNowIsPaid As Boolean
         Get
-            Return Balance <= 0D
+            Return Row.fldAPXPayNowIsPaid
         End Get
     End Property
 End Class

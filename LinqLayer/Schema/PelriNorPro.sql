@@ -3,7 +3,7 @@
 -- Load into a new catalog through the SQL Server stand-in:
 --   mono stubs/SqlServer/bin/Debug/SqlServer.exe --data ./data --load PelriNorPro LinqLayer/Schema/PelriNorPro.sql
 
-CREATE TABLE dbo.tblContacts (
+IF OBJECT_ID('dbo.tblContacts') IS NULL CREATE TABLE dbo.tblContacts (
     fldContactID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldCompanyID int NOT NULL,
     fldCurrent bit NOT NULL DEFAULT 0,
@@ -12,61 +12,61 @@ CREATE TABLE dbo.tblContacts (
     fldCompanyName nvarchar(100) NULL
 );
 
-CREATE TABLE dbo.tblAltContacts (
+IF OBJECT_ID('dbo.tblAltContacts') IS NULL CREATE TABLE dbo.tblAltContacts (
     fldAltContactID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactID int NOT NULL,
     fldFirstName nvarchar(50) NULL,
     fldLastName nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.tblFamilyInfo (
+IF OBJECT_ID('dbo.tblFamilyInfo') IS NULL CREATE TABLE dbo.tblFamilyInfo (
     fldFamilyInfoID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactID int NOT NULL,
     fldFirstName nvarchar(50) NULL,
     fldLastName nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.tblEmployees (
+IF OBJECT_ID('dbo.tblEmployees') IS NULL CREATE TABLE dbo.tblEmployees (
     fldEmployeeID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldCompanyID int NOT NULL,
     fldFirstName nvarchar(50) NULL,
     fldLastName nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.tblCalls (
+IF OBJECT_ID('dbo.tblCalls') IS NULL CREATE TABLE dbo.tblCalls (
     fldCallID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactID int NOT NULL,
     fldCallDate datetime NULL,
     fldSubject nvarchar(255) NULL
 );
 
-CREATE TABLE dbo.tblToDos (
+IF OBJECT_ID('dbo.tblToDos') IS NULL CREATE TABLE dbo.tblToDos (
     fldToDoID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldToDoContactID int NOT NULL,
     fldToDoEmployeeID int NULL,
     fldToDoSubject nvarchar(255) NULL
 );
 
-CREATE TABLE dbo.tblNotes (
+IF OBJECT_ID('dbo.tblNotes') IS NULL CREATE TABLE dbo.tblNotes (
     fldNoteID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactID int NOT NULL,
     fldNoteDate datetime NULL,
     fldNoteSubject nvarchar(255) NULL
 );
 
-CREATE TABLE dbo.tblProject (
+IF OBJECT_ID('dbo.tblProject') IS NULL CREATE TABLE dbo.tblProject (
     fldProjectID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldProjectContactID int NOT NULL,
     fldProjectDescriptionID int NULL
 );
 
-CREATE TABLE dbo.tblProjectStatus (
+IF OBJECT_ID('dbo.tblProjectStatus') IS NULL CREATE TABLE dbo.tblProjectStatus (
     fldStatusID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldProjectID int NOT NULL,
     fldEmployeeID int NULL
 );
 
-CREATE TABLE dbo.tblTimeCard (
+IF OBJECT_ID('dbo.tblTimeCard') IS NULL CREATE TABLE dbo.tblTimeCard (
     fldTimeCardID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldTimeCardContactID int NOT NULL,
     fldTimeCardEmployeeID int NULL,
@@ -74,13 +74,13 @@ CREATE TABLE dbo.tblTimeCard (
     fldTimeCardNote nvarchar(255) NULL
 );
 
-CREATE TABLE dbo.tblCurrentEvent (
+IF OBJECT_ID('dbo.tblCurrentEvent') IS NULL CREATE TABLE dbo.tblCurrentEvent (
     fldEventID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldEventTypeID int NULL,
     fldCompanyName nvarchar(100) NULL
 );
 
-CREATE TABLE dbo.tblSchedule (
+IF OBJECT_ID('dbo.tblSchedule') IS NULL CREATE TABLE dbo.tblSchedule (
     fldScheduleID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldScheduleContactID int NOT NULL,
     fldScheduleEmployeeID int NULL,
@@ -89,21 +89,21 @@ CREATE TABLE dbo.tblSchedule (
     fldScheduleRepeatID int NULL
 );
 
-CREATE TABLE dbo.tblScheduleRepeat (
+IF OBJECT_ID('dbo.tblScheduleRepeat') IS NULL CREATE TABLE dbo.tblScheduleRepeat (
     fldScheduleRepeatID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldScheduleContactID int NULL,
     fldScheduleBegin datetime NULL,
     fldScheduleEnd datetime NULL
 );
 
-CREATE TABLE dbo.tblInvoice (
+IF OBJECT_ID('dbo.tblInvoice') IS NULL CREATE TABLE dbo.tblInvoice (
     fldInvoiceID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactID int NOT NULL,
     fldInvoiceDate datetime NULL,
     fldInvoiceAmount money NULL
 );
 
-CREATE TABLE dbo.tblPayment (
+IF OBJECT_ID('dbo.tblPayment') IS NULL CREATE TABLE dbo.tblPayment (
     fldPaymentID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldPaymentContactID int NOT NULL,
     fldPaymentDate datetime NULL,
@@ -111,14 +111,14 @@ CREATE TABLE dbo.tblPayment (
     fldPaymentReference nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.tblPaymentInvoice (
+IF OBJECT_ID('dbo.tblPaymentInvoice') IS NULL CREATE TABLE dbo.tblPaymentInvoice (
     fldPaymentInvoiceID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldPIPaymentID int NOT NULL,
     fldPIInvoiceID int NOT NULL,
     fldPIAmount money NULL
 );
 
-CREATE TABLE dbo.tblDocuments (
+IF OBJECT_ID('dbo.tblDocuments') IS NULL CREATE TABLE dbo.tblDocuments (
     fldDocumentID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldDocumentCompanyID int NOT NULL,
     fldDocumentDate datetime NULL,
@@ -138,49 +138,49 @@ CREATE TABLE dbo.tblDocuments (
     fldDocumentArchiveDate datetime NULL
 );
 
-CREATE TABLE dbo.valTblWorkCodes (
+IF OBJECT_ID('dbo.valTblWorkCodes') IS NULL CREATE TABLE dbo.valTblWorkCodes (
     fldWorkCodeID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldWorkCodeDesc nvarchar(100) NULL
 );
 
-CREATE TABLE dbo.valTblContactTypes (
+IF OBJECT_ID('dbo.valTblContactTypes') IS NULL CREATE TABLE dbo.valTblContactTypes (
     fldContactTypeID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldContactType nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.valTblTitles (
+IF OBJECT_ID('dbo.valTblTitles') IS NULL CREATE TABLE dbo.valTblTitles (
     fldTitleID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldTitle nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.valTblScheduleColor (
+IF OBJECT_ID('dbo.valTblScheduleColor') IS NULL CREATE TABLE dbo.valTblScheduleColor (
     fldScheduleColorID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldScheduleColorDescription nvarchar(50) NULL
 );
 
-CREATE TABLE dbo.valTblLocations (
+IF OBJECT_ID('dbo.valTblLocations') IS NULL CREATE TABLE dbo.valTblLocations (
     fldLocationID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldLocationDesc nvarchar(100) NULL
 );
 
-CREATE TABLE dbo.tblMyCompanyInfo (
+IF OBJECT_ID('dbo.tblMyCompanyInfo') IS NULL CREATE TABLE dbo.tblMyCompanyInfo (
     fldCompanyID int NOT NULL PRIMARY KEY,
     fldCompanyName nvarchar(100) NULL,
     fldDocumentManageFoldersPath nvarchar(255) NULL
 );
 
-CREATE TABLE dbo.tblMyCompanyInfo2 (
+IF OBJECT_ID('dbo.tblMyCompanyInfo2') IS NULL CREATE TABLE dbo.tblMyCompanyInfo2 (
     fldCompanyID int NOT NULL PRIMARY KEY,
     prodCode int NULL
 );
 
-CREATE TABLE dbo.ReportsCustom (
+IF OBJECT_ID('dbo.ReportsCustom') IS NULL CREATE TABLE dbo.ReportsCustom (
     CustomReportID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     ReportName nvarchar(100) NULL
 );
 
 -- Audit trail written on every SubmitChanges (038 PririRia's Auditor) and read by LinqLayer.AuditCore.
-CREATE TABLE dbo.AuditData (
+IF OBJECT_ID('dbo.AuditData') IS NULL CREATE TABLE dbo.AuditData (
     AuditID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     Object nvarchar(100) NOT NULL,
     ObjectID int NOT NULL,
@@ -193,5 +193,5 @@ CREATE TABLE dbo.AuditData (
 );
 
 -- One sample company: the main company has ID 0; its documents are filed under /srv/pelrinor/docs.
-INSERT INTO dbo.tblMyCompanyInfo (fldCompanyID, fldCompanyName, fldDocumentManageFoldersPath) VALUES (0, 'Sample Company', '/srv/pelrinor/docs');
-INSERT INTO dbo.tblMyCompanyInfo2 (fldCompanyID, prodCode) VALUES (0, 100001);
+IF NOT EXISTS (SELECT * FROM dbo.tblMyCompanyInfo WHERE fldCompanyID = 0) INSERT INTO dbo.tblMyCompanyInfo (fldCompanyID, fldCompanyName, fldDocumentManageFoldersPath) VALUES (0, 'Sample Company', '/srv/pelrinor/docs');
+IF NOT EXISTS (SELECT * FROM dbo.tblMyCompanyInfo2 WHERE fldCompanyID = 0) INSERT INTO dbo.tblMyCompanyInfo2 (fldCompanyID, prodCode) VALUES (0, 100001);

@@ -3,7 +3,7 @@
 --   mono stubs/SqlServer/bin/Debug/SqlServer.exe --data ./data --load PelriNorPro LinqLayer/Schema/autoreminder.sql
 -- Columns that other parts may add to the same tables are added only when missing.
 
-CREATE TABLE dbo.tblAutoReminderIntervals (
+IF OBJECT_ID('dbo.tblAutoReminderIntervals') IS NULL CREATE TABLE dbo.tblAutoReminderIntervals (
     fldAutoReminderIntervalID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldCompanyID int NOT NULL,
     fldEventTypeID int NOT NULL,
@@ -22,7 +22,7 @@ CREATE TABLE dbo.tblAutoReminderIntervals (
     fldTextMessage nvarchar(max) NULL
 );
 
-CREATE TABLE dbo.tblEmailTemplates (
+IF OBJECT_ID('dbo.tblEmailTemplates') IS NULL CREATE TABLE dbo.tblEmailTemplates (
     fldEmailTemplateID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldCompanyID int NOT NULL,
     fldStandardTemplateID int NULL,
@@ -35,7 +35,7 @@ CREATE TABLE dbo.tblEmailTemplates (
     fldEmailClosingHTML nvarchar(max) NULL
 );
 
-CREATE TABLE dbo.tblEmailLog (
+IF OBJECT_ID('dbo.tblEmailLog') IS NULL CREATE TABLE dbo.tblEmailLog (
     fldEmailLogID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldScheduleID int NOT NULL,
     fldDateSent datetime NULL,
@@ -60,6 +60,6 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFam
 
 -- The sample company's three reminder e-mails (fldStandardTemplateID: TemplateTypes.AutoEmail1..3). Merge fields in
 -- brackets: [FirstName] [LastName] [AppointmentDate] [AppointmentTime] [CompanyName].
-INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 1, 'Your appointment on [AppointmentDate]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>this is a reminder of your appointment on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');
-INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 2, 'Reminder: appointment on [AppointmentDate]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>we look forward to seeing you on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');
-INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 3, 'Last reminder: appointment at [AppointmentTime]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>your appointment is on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');
+IF NOT EXISTS (SELECT * FROM dbo.tblEmailTemplates WHERE fldCompanyID = 0 AND fldStandardTemplateID = 1) INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 1, 'Your appointment on [AppointmentDate]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>this is a reminder of your appointment on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');
+IF NOT EXISTS (SELECT * FROM dbo.tblEmailTemplates WHERE fldCompanyID = 0 AND fldStandardTemplateID = 2) INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 2, 'Reminder: appointment on [AppointmentDate]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>we look forward to seeing you on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');
+IF NOT EXISTS (SELECT * FROM dbo.tblEmailTemplates WHERE fldCompanyID = 0 AND fldStandardTemplateID = 3) INSERT INTO dbo.tblEmailTemplates (fldCompanyID, fldStandardTemplateID, fldSubject, fldEmailFrom, fldEmailFromDisplay, fldEmailBodyHTML, fldEmailClosingHTML) VALUES (0, 3, 'Last reminder: appointment at [AppointmentTime]', 'office@sample-company.example', 'Sample Company', '<p>Dear [FirstName] [LastName],</p><p>your appointment is on [AppointmentDate] at [AppointmentTime].</p>', '<p>Kind regards,<br/>[CompanyName]</p>');

@@ -180,6 +180,7 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblMyC
 
 -- Invoices: the token of the invoice's Pay Now link on APX.
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldAPXPayNowToken') ALTER TABLE dbo.tblInvoice ADD fldAPXPayNowToken nvarchar(100) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldAPXPayNowIsPaid') ALTER TABLE dbo.tblInvoice ADD fldAPXPayNowIsPaid bit NOT NULL DEFAULT 0;
 
 -- The sample company reaches APX at the stand-in web services (stubs/WebServices, port 8095).
 UPDATE dbo.tblMyCompanyInfo2 SET fldAPXURL = 'http://127.0.0.1:8095/apx/' WHERE fldCompanyID = 0 AND fldAPXURL IS NULL;

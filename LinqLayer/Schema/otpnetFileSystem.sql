@@ -2,7 +2,7 @@
 -- the file attached to it. Load after PelriNorPro.sql:
 --   mono stubs/SqlServer/bin/Debug/SqlServer.exe --data ./data --load PelriNorPro LinqLayer/Schema/otpnetFileSystem.sql
 
-CREATE TABLE dbo.MessengerMessages (
+IF OBJECT_ID('dbo.MessengerMessages') IS NULL CREATE TABLE dbo.MessengerMessages (
     fldMessageID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldDateSent datetime NULL
 );

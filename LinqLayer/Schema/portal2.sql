@@ -30,22 +30,22 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPay
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPaymentInvoice') AND name = 'fldPortal2ID') ALTER TABLE dbo.tblPaymentInvoice ADD fldPortal2ID int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblDocuments') AND name = 'fldPortal2ID') ALTER TABLE dbo.tblDocuments ADD fldPortal2ID int NULL;
 
-CREATE TABLE dbo.tblQuestionnaires (
+IF OBJECT_ID('dbo.tblQuestionnaires') IS NULL CREATE TABLE dbo.tblQuestionnaires (
     fldQuestionnaireID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldQuestionnaireData nvarchar(max) NULL
 );
 
-CREATE TABLE dbo.tblQuestionnaireQuestions (
+IF OBJECT_ID('dbo.tblQuestionnaireQuestions') IS NULL CREATE TABLE dbo.tblQuestionnaireQuestions (
     fldQuestionID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldQuestionData nvarchar(max) NULL
 );
 
-CREATE TABLE dbo.tblQuestionnaireChoices (
+IF OBJECT_ID('dbo.tblQuestionnaireChoices') IS NULL CREATE TABLE dbo.tblQuestionnaireChoices (
     fldChoiceID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldChoiceData nvarchar(max) NULL
 );
 
-CREATE TABLE dbo.tblQuestionnaireLinks (
+IF OBJECT_ID('dbo.tblQuestionnaireLinks') IS NULL CREATE TABLE dbo.tblQuestionnaireLinks (
     fldLinkID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldParentQuestionnaireID int NOT NULL,
     fldOnQuestionID int NOT NULL,

@@ -3,7 +3,7 @@
 
 -- The ProFile folders of each company: year and folder per return type, and the contact entity types
 -- (valTblEntityTypes: 1 individual, 2 corporation, 3 trust) that export to it.
-CREATE TABLE dbo.tblProFileFilePaths (
+IF OBJECT_ID('dbo.tblProFileFilePaths') IS NULL CREATE TABLE dbo.tblProFileFilePaths (
     fldProFileFilePathID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     fldCompanyID int NOT NULL,
     fldProFileTaxType nvarchar(10) NOT NULL,
@@ -12,9 +12,9 @@ CREATE TABLE dbo.tblProFileFilePaths (
     fldFileLocation nvarchar(1000) NULL,
     fldEntityTypeIDs nvarchar(255) NULL
 );
-INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T1', 'T1', '', '1');
-INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T2', 'T2', '', '2');
-INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T3', 'T3', '', '3');
+IF NOT EXISTS (SELECT * FROM dbo.tblProFileFilePaths WHERE fldCompanyID = 0 AND fldProFileTaxType = 'T1') INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T1', 'T1', '', '1');
+IF NOT EXISTS (SELECT * FROM dbo.tblProFileFilePaths WHERE fldCompanyID = 0 AND fldProFileTaxType = 'T2') INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T2', 'T2', '', '2');
+IF NOT EXISTS (SELECT * FROM dbo.tblProFileFilePaths WHERE fldCompanyID = 0 AND fldProFileTaxType = 'T3') INSERT INTO dbo.tblProFileFilePaths (fldCompanyID, fldProFileTaxType, fldEntityDescription, fldFileLocation, fldEntityTypeIDs) VALUES (0, 'T3', 'T3', '', '3');
 
 -- Contacts: entity type, and the ProFile client file a contact is linked to.
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldEntityTypeID') ALTER TABLE dbo.tblContacts ADD fldEntityTypeID int NULL;

@@ -1,7 +1,7 @@
 -- 043 QuickBooksOnline: the company's QuickBooks Online connection and settings, the QuickBooks Online ids and sync
 -- tokens of contacts, employees, work codes, invoices, expense codes and payments, and the fields sent with them (T-SQL).
--- Loaded after PelriNorPro.sql and after reports.sql, whose expense code table it adds two columns to (skipped while
--- that table is missing). Every statement runs only when its column or table is missing, so the file may run again.
+-- Loaded after PelriNorPro.sql; the expense code table is created as reports.sql creates it when that file has not run
+-- yet. Every statement runs only when its column or table is missing, so the file may run again.
 
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblMyCompanyInfo2') AND name = 'QBOAccessToken') ALTER TABLE dbo.tblMyCompanyInfo2 ADD QBOAccessToken nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblMyCompanyInfo2') AND name = 'QBORefreshToken') ALTER TABLE dbo.tblMyCompanyInfo2 ADD QBORefreshToken nvarchar(max) NULL;
@@ -41,8 +41,9 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInv
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'QBOSyncToken') ALTER TABLE dbo.tblInvoice ADD QBOSyncToken nvarchar(50) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPayment') AND name = 'fldPaymentTypeID') ALTER TABLE dbo.tblPayment ADD fldPaymentTypeID int NOT NULL DEFAULT 1;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPayment') AND name = 'QBOId') ALTER TABLE dbo.tblPayment ADD QBOId nvarchar(50) NULL;
-IF OBJECT_ID('dbo.valTblTimeCardExpenseCode') IS NOT NULL AND NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.valTblTimeCardExpenseCode') AND name = 'fldIsTaxable') ALTER TABLE dbo.valTblTimeCardExpenseCode ADD fldIsTaxable bit NOT NULL DEFAULT 0;
-IF OBJECT_ID('dbo.valTblTimeCardExpenseCode') IS NOT NULL AND NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.valTblTimeCardExpenseCode') AND name = 'QBOId') ALTER TABLE dbo.valTblTimeCardExpenseCode ADD QBOId nvarchar(50) NULL;
+IF OBJECT_ID('dbo.valTblTimeCardExpenseCode') IS NULL CREATE TABLE dbo.valTblTimeCardExpenseCode (fldTCExpenseCodeID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldTCExpenseCodeDesc nvarchar(100) NULL);
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.valTblTimeCardExpenseCode') AND name = 'fldIsTaxable') ALTER TABLE dbo.valTblTimeCardExpenseCode ADD fldIsTaxable bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.valTblTimeCardExpenseCode') AND name = 'QBOId') ALTER TABLE dbo.valTblTimeCardExpenseCode ADD QBOId nvarchar(50) NULL;
 
 IF OBJECT_ID('dbo.valTblTaxRegions') IS NULL CREATE TABLE dbo.valTblTaxRegions (fldTaxRegionID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldTaxRegionDesc nvarchar(100) NULL, QBOId nvarchar(50) NULL);
 IF OBJECT_ID('dbo.valTblPaymentTypes') IS NULL CREATE TABLE dbo.valTblPaymentTypes (fldPaymentTypeID int IDENTITY(1,1) NOT NULL PRIMARY KEY, fldPaymentTypeDesc nvarchar(50) NULL, fldPaymentCreditCard bit NULL, QBOId nvarchar(50) NULL);

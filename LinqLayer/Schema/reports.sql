@@ -203,10 +203,10 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.Report
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.ReportsCustom') AND name = 'DeliveryTime') ALTER TABLE dbo.ReportsCustom ADD DeliveryTime datetime NOT NULL DEFAULT '1970-01-01 08:00:00';
 
 -- Reference values the reports label their rows with
-INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (1, 'Unbilled');
-INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (2, 'Billed');
-INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (3, 'No Charge');
-INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (4, 'Written Off');
-INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (1, 'Open');
-INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (2, 'Paid');
-INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (3, 'Void');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceCodes WHERE fldInvoiceCodeID = 1) INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (1, 'Unbilled');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceCodes WHERE fldInvoiceCodeID = 2) INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (2, 'Billed');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceCodes WHERE fldInvoiceCodeID = 3) INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (3, 'No Charge');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceCodes WHERE fldInvoiceCodeID = 4) INSERT INTO dbo.valTblInvoiceCodes (fldInvoiceCodeID, fldInvoiceCodeDesc) VALUES (4, 'Written Off');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceStatus WHERE fldInvoiceStatusID = 1) INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (1, 'Open');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceStatus WHERE fldInvoiceStatusID = 2) INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (2, 'Paid');
+IF NOT EXISTS (SELECT * FROM dbo.valTblInvoiceStatus WHERE fldInvoiceStatusID = 3) INSERT INTO dbo.valTblInvoiceStatus (fldInvoiceStatusID, fldInvoiceStatus) VALUES (3, 'Void');

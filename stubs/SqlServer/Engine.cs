@@ -145,7 +145,7 @@ namespace SqlServer
             if ((x = Regex.Match(m, "near \"(.*)\": syntax error")).Success) return new SqlError(102, "Incorrect syntax near '" + x.Groups[1].Value + "'.");
             if ((x = Regex.Match(m, @"UNIQUE constraint failed: (\w+)\.(.+)")).Success) return new SqlError(2627, "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key in object 'dbo." + x.Groups[1].Value + "'.", 14);
             if ((x = Regex.Match(m, @"NOT NULL constraint failed: (\w+)\.(.+)")).Success) return new SqlError(515, "Cannot insert the value NULL into column '" + x.Groups[2].Value + "', table 'dbo." + x.Groups[1].Value + "'; column does not allow nulls. INSERT fails.");
-            if (m.Contains("already exists")) return new SqlError(2714, "There is already an object named '" + Regex.Match(m, "(\\w+) already exists").Groups[1].Value + "' in the database.");
+            if (m.Contains("already exists")) return new SqlError(2714, "There is already an object named '" + Regex.Match(m, "(\\w+)\"? already exists").Groups[1].Value + "' in the database.");
             if (m.StartsWith("no such function")) return new SqlError(195, "'" + m.Substring(18) + "' is not a recognized built-in function name.");
             if (m.Contains("CHECK constraint failed")) return new SqlError(547, "The statement conflicted with the CHECK constraint. " + m);
             if (m.Contains("FOREIGN KEY constraint failed")) return new SqlError(547, "The statement conflicted with the FOREIGN KEY constraint.");

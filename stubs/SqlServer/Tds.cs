@@ -31,10 +31,10 @@ namespace SqlServer
         public static SqlType Parse(string decl)
         {
             if (string.IsNullOrWhiteSpace(decl)) return null;
-            var m = Regex.Match(decl.Trim().ToLowerInvariant(), @"^\[?([a-z_0-9 ]+?)\]?\s*(?:\(\s*(max|-?\d+)\s*(?:,\s*(\d+)\s*)?\))?$");
+            var m = Regex.Match(decl.Trim().ToLowerInvariant(), @"^\[?([a-z_0-9 ]+?)\]?\s*(?:\(\s*(max|-?\s*\d+)\s*(?:,\s*(\d+)\s*)?\))?$");
             if (!m.Success) return null;
             string n = m.Groups[1].Value.Trim();
-            int a = m.Groups[2].Value == "" ? 0 : m.Groups[2].Value == "max" ? -1 : int.Parse(m.Groups[2].Value);
+            int a = m.Groups[2].Value == "" ? 0 : m.Groups[2].Value == "max" ? -1 : int.Parse(m.Groups[2].Value.Replace(" ", ""));
             int b = m.Groups[3].Value == "" ? 0 : int.Parse(m.Groups[3].Value);
             switch (n)
             {

@@ -188,13 +188,13 @@ public class OtapiTests
         Assert.Equal(HttpStatusCode.OK, host.Call("POST", "apx/PayNow", null, payNow).Status);
         Assert.Equal(0, Payments());   // APX says unpaid
 
-        var paid = new JObject { ["Amount"] = 80, ["TransactionId"] = "T-9" };   // the test's own call pays the link
+        var paid = new JObject { ["Amount"] = 50, ["TransactionId"] = "T-9" };   // the test's own call pays part of the invoice on the link
         Assert.Equal(HttpStatusCode.Created, OtapiHost.Send("POST", host.Web.BaseUrl + "apx/paynow/link-9/payments", null, paid).Status);
         Assert.Equal(HttpStatusCode.OK, host.Call("POST", "apx/PayNow", null, payNow).Status);
         Assert.Equal(1, Payments());
         Assert.Equal("T-9", host.Sql("SELECT fldPaymentReference FROM tblPayment WHERE fldPaymentContactID = @p0", contact));
 
-        Assert.Equal(HttpStatusCode.BadRequest, host.Call("POST", "apx/PayNow", null, payNow).Status);   // already paid
+        Assert.Equal(HttpStatusCode.BadRequest, host.Call("POST", "apx/PayNow", null, payNow).Status);   // the link's payment is recorded once
         Assert.Equal(1, Payments());
     }
 

@@ -93,7 +93,7 @@ Public Class PlugInTests
             world.Run("UPDATE tblMyCompanyInfo2 SET TimeSheetShowStartEnd = 1 WHERE fldCompanyID = 0")
         End Try
         Dim card = Row("SELECT fldTimeCardEmployeeID, fldTimeCardWorkCodeID, fldTimeCardProjectID, fldTimeCardTotalTime, fldTimeCardBillableTime, fldTimeCardStartTime FROM tblTimeCard WHERE fldTimeCardContactID = @c", contactID)
-        Assert.Equal({world.EmployeeID, 1, projectID}, {CInt(card(0)), CInt(card(1)), CInt(card(2))})
+        Assert.Equal({world.EmployeeID, 2, projectID}, {CInt(card(0)), CInt(card(1)), CInt(card(2))})
         Assert.Equal({2.5, 2.5}, {CDbl(card(3)), CDbl(card(4))})
         Assert.Equal(DBNull.Value, card(5))
     End Sub

@@ -32,8 +32,9 @@ Public NotInheritable Class ProFileWorld
         Next
         RegistryHelper.UpdateOrAddConfig(New SQLConfig With {.Display = "PelriNor", .Server = "127.0.0.1", .Instance = "DORMETROSYSTEMS," & server.Port,
                                                              .Database = "PelriNorPro", .User = "sa", .Password = "sa"})
+        Run("INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldBillable) VALUES ('Bookkeeping', 1)")
         Run("INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldWorkCodeNumeric, fldBillable) VALUES ('Tax preparation', '100', 1)")
-        Run("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldCurrentEmployee, ProFileUse, fldEmployeeWCDefaultID) VALUES (0, 'Pat', 'Lee', 1, 1, 1)")
+        Run("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldCurrentEmployee, ProFileUse, fldEmployeeWCDefaultID) VALUES (0, 'Pat', 'Lee', 1, 1, 2)")
         Run("INSERT INTO valtblFileType (fldFileTypeDescription) VALUES ('Tax Returns')")
         Run("INSERT INTO valTblProjectDescriptions (fldProjectDesc) VALUES ('T1 Personal Return')")
         Run("UPDATE tblMyCompanyInfo2 SET ProFileDocCategoryID = 1 WHERE fldCompanyID = 0")

@@ -223,12 +223,13 @@ GO
         [Column(DbType = "NVarChar(100)")] public string Name;
         [Column(DbType = "Int NOT NULL")] public int Age;
         [Column(DbType = "NVarChar(20)")] public string Nickname;
+        [Column(DbType = "NVarChar(MAX)")] public string Notes;
     }
 
     [Fact]
     public async Task MigratorFindsAMissingAndAWidenedColumnAndAppliesBoth()
     {
-        using (var db = new Db("CREATE TABLE dbo.Person (ID int IDENTITY(1,1) NOT NULL PRIMARY KEY, Name nvarchar(50) NULL, Age int NOT NULL)\nINSERT INTO dbo.Person (Name, Age) VALUES ('Ann', 30)"))
+        using (var db = new Db("CREATE TABLE dbo.Person (ID int IDENTITY(1,1) NOT NULL PRIMARY KEY, Name nvarchar(50) NULL, Age int NOT NULL, Notes nvarchar(max) NULL)\nINSERT INTO dbo.Person (Name, Age) VALUES ('Ann', 30)"))
         {
             MigrationContext.Connection = db.ConnectionString;
             var updater = new Updater(db.ConnectionString);
