@@ -34,7 +34,8 @@ namespace Gateways.Tests
         public void ActivatesLogsInAgainOnExpiryAndLogsOut()
         {
             string appToken = "auth-" + Guid.NewGuid().ToString("N");
-            var authentication = new ADGAuthentication { AuthenticationService = NewService(appToken, "1") };
+            // Expiry is kept in whole epoch seconds, so a token of 3 s lasts 2 to 3 s.
+            var authentication = new ADGAuthentication { AuthenticationService = NewService(appToken, "3") };
             Assert.True(new SecureData(DataStorageScope.User, "IntuitADG", appToken, 1).HasClientId);
             var credentials = new Credentials(NewUser(), "Pw-1", null);
 
@@ -42,13 +43,10 @@ namespace Gateways.Tests
             Assert.True(authentication.IsAuthenticated(AuthenticationModeType.OAUTH));
             Assert.Equal(first, authentication.Login(credentials).Token);
 
-            Thread.Sleep(2100);
+            Thread.Sleep(3100);
             Assert.False(authentication.IsAuthenticated(AuthenticationModeType.IAM_TICKET));
             string second = authentication.Login(credentials).Token;
             Assert.NotEqual(first, second);
-
-            // A later service of the same application reuses the stored consumer and token.
-            Assert.Equal(second, new ADGAuthentication { AuthenticationService = NewService(appToken, "1") }.Token.Token);
 
             authentication.Logout();
             Assert.Null(authentication.Token);
@@ -59,13 +57,17 @@ namespace Gateways.Tests
         [Fact]
         public void WrongPasswordFailsAndLeavesNoToken()
         {
-            var authentication = new ADGAuthentication { AuthenticationService = NewService("auth-" + Guid.NewGuid().ToString("N"), "3600") };
+            string appToken = "auth-" + Guid.NewGuid().ToString("N");
+            var authentication = new ADGAuthentication { AuthenticationService = NewService(appToken, "3600") };
             string user = NewUser();
 
             Assert.Throws<Exception>(() => authentication.Login(new Credentials(user, "wrong", null)));
             Assert.Null(authentication.SavedCredentials);
             Assert.False(authentication.IsAuthenticated(AuthenticationModeType.OAUTH));
-            Assert.NotNull(authentication.Login(new Credentials(user, "Pw-1", null)));
+            string token = authentication.Login(new Credentials(user, "Pw-1", null)).Token;
+
+            // A later service of the same application reuses the stored consumer and token.
+            Assert.Equal(token, new ADGAuthentication { AuthenticationService = NewService(appToken, "3600") }.Token.Token);
         }
     }
 }
