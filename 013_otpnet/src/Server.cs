@@ -147,7 +147,7 @@ namespace otpnet
 
             if (Host != null)
             {
-                Beacon.Destroy();
+                Beacon?.Destroy();
                 Beacon = null;
 
                 AcceptingClients = false;

@@ -146,13 +146,14 @@ namespace cytelor.Server {
         }
 
         /// <summary>
-        /// Polls once a second until every known status is Stopped or Error_Stopping, with no time
-        /// limit. With no statuses it returns at once.
+        /// Polls once a second until every known status is Stopped or Error_Stopping and every worker
+        /// has ended (a worker reports Stopped before it exits; its name starts again only once it
+        /// has left ServiceStack), with no time limit. With no statuses it returns at once.
         /// </summary>
         public static void StopAllServicesAndWait () {
             lock(isWorking) {
                 StopAllServices();
-                while(ServiceStatuses.All(x => x.Value == ConfigStatus.Stopped || x.Value == ConfigStatus.Error_Stopping) == false) {
+                while(ServiceStatuses.All(x => x.Value == ConfigStatus.Stopped || x.Value == ConfigStatus.Error_Stopping) == false || ServiceStack.Count > 0) {
                     Thread.Sleep(1000);
                 }
             }

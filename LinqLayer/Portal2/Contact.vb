@@ -166,9 +166,8 @@ Partial Public Class ContactManager
         User
     End Enum
 
-    ''' <summary>The contact with the ID (by ContactID; the other kinds of ID are not loaded here).</summary>
+    ''' <summary>The contact with the ID (by ContactID, else by its portal user: ContactInformation.PortalUserID).</summary>
     Public Sub New(id As Integer, idType As ID_Type)
-        If idType <> ID_Type.ContactID Then Throw New NotSupportedException(idType.ToString())
-        LoadQuery(Function(d) d.tblContacts.Where(Function(x) x.fldContactID = id))
+        Me.New(id, idType, -1)
     End Sub
 End Class

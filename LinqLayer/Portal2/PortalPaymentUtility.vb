@@ -14,7 +14,7 @@ Partial Public NotInheritable Class PortalPaymentUtility
         Public Property Info As String
         Public Property CreatedAt As DateTime
         Public Property IsPortal2Payment As Boolean
-        Public Property Applications As List(Of PaymentInvoiceResponse)
+        Public Property Applications As New List(Of PaymentInvoiceResponse)
     End Class
 
     ''' <summary>The part of a portal payment applied to one invoice (InvoiceId is the portal's invoice ID).</summary>

@@ -38,10 +38,13 @@ Partial Public Class ContactManager
         LoadQuery(Function(d) d.tblContacts.Where(Function(x) x.fldCompanyID = companyID AndAlso (x.fldCurrent OrElse Not currentOnly)))
     End Sub
 
-    ''' <summary>The contact with the ID (by ContactID) in the company; -1 for any company.</summary>
+    ''' <summary>The contact with the ID (by ContactID, else by its portal user: ContactInformation.PortalUserID) in the company; -1 for any company.</summary>
     Public Sub New(id As Integer, idType As ID_Type, companyID As Integer)
-        If idType <> ID_Type.ContactID Then Throw New NotSupportedException(idType.ToString())
-        LoadQuery(Function(d) d.tblContacts.Where(Function(x) x.fldContactID = id AndAlso (companyID = -1 OrElse x.fldCompanyID = companyID)))
+        If idType = ID_Type.ContactID Then
+            LoadQuery(Function(d) d.tblContacts.Where(Function(x) x.fldContactID = id AndAlso (companyID = -1 OrElse x.fldCompanyID = companyID)))
+        Else
+            LoadQuery(Function(d) d.tblContacts.Where(Function(x) x.ContactInformations.Any(Function(i) i.PortalUserID = id) AndAlso (companyID = -1 OrElse x.fldCompanyID = companyID)))
+        End If
     End Sub
 End Class
 

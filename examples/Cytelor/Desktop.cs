@@ -18,10 +18,11 @@ namespace Cytelor.Example
             PortalConfig.PortalEndpointFunc = () => ServiceRegistryHelper.RegistryHelper.CheckPortalEndpoingFromRegistry(folder);
             var portal = PortalManager.Instance;
             // The managers stay open while their records are used (contacts read their portal IDs lazily).
-            var employees = new EmployeeManager(true);
+            // The staff member who signs in and the sample's client (other samples' records come first in the catalog).
+            var employees = new EmployeeManager(x => x.tblEmployees.Where(e => e.fldCurrentEmployee && e.fldPortalEmailAddress == email));
             var employee = employees.First();
             RegistrySettings.EmployeeID = employee.EmployeeID;
-            var contacts = new ContactManager(x => x.tblContacts.Where(c => c.fldCurrent));
+            var contacts = new ContactManager(x => x.tblContacts.Where(c => c.fldCurrent && c.fldEmailAddress == "carl@client.example"));
             var contact = contacts.First();
 
             Job("employees: sign in", () => { portal.SignIn(employee, email, password); return portal.IsAuthenticated(); });

@@ -2,4 +2,4 @@
 -- sign-in, a client with a tax id (the API's client secret) and an invoice for the desktop jobs.
 INSERT INTO dbo.tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldEmailAddress, fldCurrentEmployee, fldPortalEmailAddress, fldPortalPassword, fldPortalUserID) VALUES (0, 'Ann', 'Staff', 'ann@firm.example', 1, 'ann@firm.example', 'pw', 1);
 INSERT INTO dbo.tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldPrintAs, fldEmailAddress, fldFEIN) VALUES (0, 1, 'Carl', 'Client', 'Client Co', 'Client Co', 'carl@client.example', '12-3456789');
-INSERT INTO dbo.tblInvoice (fldContactID, fldInvoiceDate, fldInvoiceAmount, fldInvoiceNumber) VALUES (1, '2026-12-01', 120.00, 1001);
+INSERT INTO dbo.tblInvoice (fldContactID, fldInvoiceDate, fldInvoiceAmount, fldInvoiceNumber) SELECT fldContactID, '2026-12-01', 120.00, 1001 FROM dbo.tblContacts WHERE fldEmailAddress = 'carl@client.example';

@@ -55,4 +55,17 @@ public class ApiTests
         Assert.Contains("access_token", answer);
         Assert.Equal(HttpStatusCode.Unauthorized, Call("POST", "auth/token", "staff", "1", "{\"contact_id\":1,\"secret\":\"987654321\"}", out answer));
     }
+
+    [Fact]
+    public void ScheduleEvent_IsConfirmedByItsClientWithPatch_AndNotByAnother()
+    {
+        system.Execute("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs) VALUES (1, 1, '2031-03-01 10:00:00', '2031-03-01 11:00:00', 'Patched review')");
+        var id = (int)system.Scalar("SELECT max(fldScheduleID) FROM tblSchedule");
+        var body = "{\"id\":" + id + ",\"start\":1930125600,\"duration\":60,\"subject\":\"Patched review\",\"confirmed\":true}";
+        string answer;
+        Assert.Equal(HttpStatusCode.Forbidden, Call("PATCH", "schedule/" + id, "client", "99", body, out answer));
+        Assert.Equal(false, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = " + id));
+        Assert.True(HttpStatusCode.NoContent == Call("PATCH", "schedule/" + id, "client", "2", body, out answer), answer);
+        Assert.Equal(true, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = " + id));
+    }
 }

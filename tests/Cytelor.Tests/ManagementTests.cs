@@ -25,6 +25,8 @@ public class ManagementTests
         public void StatusChanged(string ConfigName, ConfigStatus status) { lock (Lines) Lines.Add(ConfigName + " " + status); }
 
         public bool Has(string line) { lock (Lines) return Lines.Any(x => x.Contains(line)); }
+
+        public int Count(string line) { lock (Lines) return Lines.Count(x => x == line); }
     }
 
     [Fact]
@@ -63,6 +65,11 @@ public class ManagementTests
             client.DeleteConfig("spare").Wait();
             Assert.DoesNotContain(client.GetSqlConfigurations().Result, x => x.Display == "spare");
             Assert.Equal(ConfigStatus.ConnectionsEstablished, client.GetConfigStatus("pelrinor"));
+
+            // A restart stops the worker, which exits (Stopped twice: its own report, then the host's on its
+            // exit code 0), and starts it again.
+            client.RestartService();
+            system.WaitFor(() => callback.Count("pelrinor Stopped") == 2 && client.GetConfigStatus("pelrinor") == ConfigStatus.ConnectionsEstablished, "the company to restart");
             client.Unsubscribe();
         }
         finally

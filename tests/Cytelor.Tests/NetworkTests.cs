@@ -24,6 +24,7 @@ public class NetworkTests
         // As the desktop program: on the company's network, it signals a change of availability.
         PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;
         Assert.True(Network.Join(Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "practice", 1).Wait(TimeSpan.FromSeconds(30)));
+        var room = new Room("CytelorWorkerRoom");
         try
         {
             PortalManager.Instance.NotifyAvailabilityChanged(1);
@@ -43,7 +44,6 @@ public class NetworkTests
             Assert.Equal("60", Json.Get(system.Firm.Get("schedule_requests", requestID), "duration"));
 
             // As a workstation worker: it takes the company's jobs and reports each one done.
-            var room = new Room("CytelorWorkerRoom");
             room.MessageReceived += message =>
             {
                 if (message.Type == (int)CytelorMessageType.RequestWorker)
@@ -61,6 +61,8 @@ public class NetworkTests
         }
         finally
         {
+            // Left as the desktop leaves them: a room still joined keeps the discovery listener open.
+            if (room.Joined) room.Leave();
             Network.Leave();
         }
     }

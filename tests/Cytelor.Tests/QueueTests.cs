@@ -40,14 +40,33 @@ public class QueueTests
     [Fact]
     public void EmailRequest_SendsTheTemplatesMailThroughThePortal_AndApxToggleSetsTheCompanyFlag()
     {
+        // Other tests' events send mails too: this one is the next after those already sent.
+        var sent = system.Firm.All("emails").Count();
         system.Queue("/email_request/", "{\"template_type\":\"NewClient\",\"reference_id\":1,\"reference_object\":\"contact_id\",\"parameters\":{}}");
-        system.WaitFor(() => system.Firm.All("emails").Any(), "the e-mail to reach the portal");
-        var body = Convert.FromBase64String(Json.Get(system.Firm.All("emails").First(), "body"));
+        system.WaitFor(() => system.Firm.All("emails").Count() > sent, "the e-mail to reach the portal");
+        var body = Convert.FromBase64String(Json.Get(system.Firm.All("emails").Skip(sent).First(), "body"));
         var mail = (OTEmailRequest)new BinaryFormatter().Deserialize(new MemoryStream(body));
         Assert.Equal("Your client portal account", mail.Subject);
         Assert.Equal("office@sample-company.example", mail.From.EmailAddress);
 
         system.Queue("/apx_toggle", "{\"apx_enabled\":true}");
         system.WaitFor(() => Equals(system.Scalar("SELECT fldAPXPortalEnabled FROM tblMyCompanyInfo2 WHERE fldCompanyID = 0"), true), "the APX flag");
+    }
+
+    [Fact]
+    public void ApxUserIdAndPortalPayment_FindTheContactByItsPortalUser_AndBookThePaymentOnItsInvoice()
+    {
+        system.Queue("/apx_user_id/created", "{\"payer_id\":\"P-77\",\"user_id\":2}");
+        system.WaitFor(() => Equals(system.Scalar("SELECT fldAPXPayerID FROM tblContacts WHERE fldContactID = 1"), "P-77"), "the contact's APX payer id");
+
+        // The client's invoice is 9001 on the portal; user 2 pays 50 of it there.
+        system.Execute("UPDATE tblInvoice SET fldPortalID = 9001 WHERE fldContactID = 1");
+        var payment = system.Firm.Add("payments", Json.Object(Json.Num("invoice_id", 9001), Json.Num("user_id", 2), Json.Num("amount", 50),
+            Json.Str("source", "APX"), Json.Num("created_at", 1797300000),
+            Json.Array("applications", new[] { Json.Object(Json.Num("Id", 31), Json.Num("InvoiceId", 9001), Json.Num("Amount", 50)) })));
+        system.Queue("/sync_portal_payment/", "{\"id\":" + Json.Get(payment, "id") + "}");
+        system.WaitFor(() => system.Scalar("SELECT fldPIAmount FROM tblPaymentInvoice WHERE PortalID = 31") != null, "the payment to be booked");
+        Assert.Equal(50m, system.Scalar("SELECT fldPIAmount FROM tblPaymentInvoice WHERE PortalID = 31"));
+        Assert.Equal(0, system.Scalar("SELECT COUNT(*) FROM tblPortalPaymentConflicts"));
     }
 }

@@ -94,6 +94,8 @@ namespace cytelor.Server.Network
                 // to leave it.
                 if (aimiRoom.IsValueCreated)
                     aimiRoom.Value.Dispose();
+                if (cytelorWorkerRoom.IsValueCreated)
+                    cytelorWorkerRoom.Value.Dispose();
 
                 // Leave runs before the handler is removed, so messages logged while leaving still
                 // reach the logger.
