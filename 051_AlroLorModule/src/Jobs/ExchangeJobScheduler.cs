@@ -38,6 +38,7 @@ namespace AlroLor.Module.Jobs
 
         private CheckEmployeesExchangeAuthenticationJob _checkEmployeesExchangeAuthenticationJob;
         private CheckSyncJobsJob _checkSyncJobs;
+        private readonly object _startLock = new object();
 
         //outside sync job collections to allow schedule to check if a job is running for a worker
         private ThreadSafeDictionary<int, ContactSyncJob> _contactSyncJobs = new ThreadSafeDictionary<int, ContactSyncJob>();
@@ -132,6 +133,9 @@ namespace AlroLor.Module.Jobs
                 // here.
                 var employees = _employeeService.GetEmployees(null).Where(employee => employee.Current).ToList();
 
+                // Under the lock that StartNew...SyncJob's threads take too, so that the watcher's first
+                // run, starting a job that this thread has yet to add, can't add a second one.
+                lock (_startLock)
                 foreach (EmployeeModel e in employees) //add a new job for each employee we're about to create
                 {
                     var employeeID = e.EmployeeID;
@@ -219,8 +223,8 @@ namespace AlroLor.Module.Jobs
         #region Start Single Jobs
 
         /// <summary>
-        /// The job is created and added on a new thread, after this method returns. Two calls close
-        /// together can both pass an IsInCollection check before either job is added.
+        /// The job is created and added on a new thread, after this method returns. That thread
+        /// adds none when the employee already has one (say, the start-up thread added it since).
         /// </summary>
         public void StartNewContactSyncJob(int employeeID)
         {
@@ -236,11 +240,14 @@ namespace AlroLor.Module.Jobs
 
             var syncJobThread = new Thread(() =>
             {
-                var contactSyncJob = new ContactSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeContactModule, employeeID);
-                _contactSyncJobs.AddToCollection(employeeID, contactSyncJob);
+                lock (_startLock)
+                {
+                    if (_contactSyncJobs.IsInCollection(employeeID)) return;
+                    var contactSyncJob = new ContactSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeContactModule, employeeID);
+                    _contactSyncJobs.AddToCollection(employeeID, contactSyncJob);
 
-                _contactSyncJobs[employeeID].Start();
-
+                    _contactSyncJobs[employeeID].Start();
+                }
             });
             syncJobThread.Start();
         }
@@ -257,10 +264,14 @@ namespace AlroLor.Module.Jobs
 
             var syncJobThread = new Thread(() =>
             {
-                var calendarSyncJob = new CalendarSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeCalendarModule, employeeID);
-                _calendarSyncJobs.AddToCollection(employeeID, calendarSyncJob);
+                lock (_startLock)
+                {
+                    if (_calendarSyncJobs.IsInCollection(employeeID)) return;
+                    var calendarSyncJob = new CalendarSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeCalendarModule, employeeID);
+                    _calendarSyncJobs.AddToCollection(employeeID, calendarSyncJob);
 
-                _calendarSyncJobs[employeeID].Start();
+                    _calendarSyncJobs[employeeID].Start();
+                }
             });
             syncJobThread.Start();
         }
@@ -277,10 +288,14 @@ namespace AlroLor.Module.Jobs
 
             var syncJobThread = new Thread(() =>
             {
-                var mailSyncJob = new MailSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeEmailModule, employeeID);
-                _mailSyncJobs.AddToCollection(employeeID, mailSyncJob);
+                lock (_startLock)
+                {
+                    if (_mailSyncJobs.IsInCollection(employeeID)) return;
+                    var mailSyncJob = new MailSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeEmailModule, employeeID);
+                    _mailSyncJobs.AddToCollection(employeeID, mailSyncJob);
 
-                _mailSyncJobs[employeeID].Start();
+                    _mailSyncJobs[employeeID].Start();
+                }
             });
             syncJobThread.Start();
         }
@@ -297,10 +312,14 @@ namespace AlroLor.Module.Jobs
 
             var syncJobThread = new Thread(() =>
             {
-                var taskSyncJob = new TaskSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeTaskModule, employeeID);
-                _taskSyncJobs.AddToCollection(employeeID, taskSyncJob);
+                lock (_startLock)
+                {
+                    if (_taskSyncJobs.IsInCollection(employeeID)) return;
+                    var taskSyncJob = new TaskSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeTaskModule, employeeID);
+                    _taskSyncJobs.AddToCollection(employeeID, taskSyncJob);
 
-                _taskSyncJobs[employeeID].Start();
+                    _taskSyncJobs[employeeID].Start();
+                }
             });
             syncJobThread.Start();
         }
