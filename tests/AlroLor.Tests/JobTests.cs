@@ -224,7 +224,7 @@ public class JobTests
         Func<WellKnownFolderName, Item> exchange = folder => mailbox.FindItems(folder, new ItemView(1000)).FirstOrDefault(i => (i.Subject ?? "").Contains("Exchange") || (i as Contact)?.GivenName == "Xena");
         Func<string, bool> inExchange = otLink => new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks }
             .Any(folder => mailbox.FindItems(folder, new ItemView(1000)).Any(i => link(i) == otLink));
-        Func<string, bool> inDatabase = sql => (int)service.Scalar(sql) > 0;
+        Func<string, string, bool> inDatabase = (sql, link) => (int)service.Scalar(sql, ("@id", int.Parse(link.Split('-')[1]))) > 0;
 
         var module = Start();
         var scheduler = kernel.Get<IExchangeJobScheduler>();
@@ -236,7 +236,7 @@ public class JobTests
             foreach (var folder in new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks })
                 AlroLorService.WaitFor(() => link(exchange(folder)) != null, "Exchange's item of " + folder + " linked");
             string xena = link(exchange(WellKnownFolderName.Contacts)), meeting = link(exchange(WellKnownFolderName.Calendar)), task = link(exchange(WellKnownFolderName.Tasks));
-            Assert.True(inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Xena' AND fldContactID = " + xena.Split('-')[1]));
+            Assert.True(inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Xena' AND fldContactID = @id", xena));
 
             // The database's items go (the review moves an hour on), and Exchange's are deleted there, once the first runs are over.
             AlroLorService.WaitFor(() => (Job(employee, "_contactSyncJobs") as ContactSyncJob)?.IsJobCurrentlyRunning == false && (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false
@@ -255,9 +255,9 @@ public class JobTests
 
             foreach (var otLink in new[] { "OTMain-" + contact, "OTApt-" + appointment, "OTCall-" + call })
                 AlroLorService.WaitFor(() => !inExchange(otLink), otLink + " deleted in Exchange");
-            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldContactID = " + xena.Split('-')[1]), "Exchange's contact deleted in the database");
-            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblSchedule WHERE fldScheduleID = " + meeting.Split('-')[1]), "Exchange's appointment deleted in the database");
-            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblToDos WHERE fldToDoID = " + task.Split('-')[1]), "Exchange's task deleted in the database");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldContactID = @id", xena), "Exchange's contact deleted in the database");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblSchedule WHERE fldScheduleID = @id", meeting), "Exchange's appointment deleted in the database");
+            AlroLorService.WaitFor(() => !inDatabase("SELECT COUNT(*) FROM tblToDos WHERE fldToDoID = @id", task), "Exchange's task deleted in the database");
             AlroLorService.WaitFor(() => mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(1000)).Any(i => link(i) == "OTApt-" + review && ((Appointment)i).Start == start.AddDays(1).AddHours(1)), "the review moved in Exchange");
         }
         finally { module.Uninitialize(); }

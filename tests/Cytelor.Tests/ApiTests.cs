@@ -64,8 +64,8 @@ public class ApiTests
         var body = "{\"id\":" + id + ",\"start\":1930125600,\"duration\":60,\"subject\":\"Patched review\",\"confirmed\":true}";
         string answer;
         Assert.Equal(HttpStatusCode.Forbidden, Call("PATCH", "schedule/" + id, "client", "99", body, out answer));
-        Assert.Equal(false, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = " + id));
+        Assert.Equal(false, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = @p0", id));
         Assert.True(HttpStatusCode.NoContent == Call("PATCH", "schedule/" + id, "client", "2", body, out answer), answer);
-        Assert.Equal(true, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = " + id));
+        Assert.Equal(true, system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = @p0", id));
     }
 }

@@ -50,9 +50,8 @@ public sealed class CytelorSystem : IDisposable
         Firm.Settings(WebServices.Json.Object(WebServices.Json.Str("api_key", "sample-portal-key")));
         Firm.Add("users", WebServices.Json.Object(WebServices.Json.Str("role", "staff"), WebServices.Json.Str("email", "ann@firm.example"), WebServices.Json.Str("password", "pw")));
         Firm.Add("users", WebServices.Json.Object(WebServices.Json.Str("role", "client"), WebServices.Json.Str("email", "carl@client.example")));
-        Execute("UPDATE tblMyCompanyInfo2 SET prodCode = " + Account,
-            "UPDATE tblMyCompanyInfo SET fldCompanyName = 'Test Company " + Account + "'",
-            "INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldEmailAddress, fldCurrentEmployee, fldPortalEmailAddress, fldPortalPassword, fldPortalUserID) VALUES (0, 'Ann', 'Staff', 'ann@firm.example', 1, 'ann@firm.example', 'pw', 1)",
+        Scalar("UPDATE tblMyCompanyInfo2 SET prodCode = @p0; UPDATE tblMyCompanyInfo SET fldCompanyName = @p1", Account, "Test Company " + Account);
+        Execute("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldEmailAddress, fldCurrentEmployee, fldPortalEmailAddress, fldPortalPassword, fldPortalUserID) VALUES (0, 'Ann', 'Staff', 'ann@firm.example', 1, 'ann@firm.example', 'pw', 1)",
             "INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldPrintAs, fldEmailAddress, fldFEIN) VALUES (0, 1, 'Carl', 'Client', 'Client Co', 'Client Co', 'carl@client.example', '12-3456789')",
             "INSERT INTO ContactInformation (ContactID, PortalUserID) VALUES (1, 2)",
             "INSERT INTO tblInvoice (fldContactID, fldInvoiceDate, fldInvoiceAmount, fldInvoiceNumber) VALUES (1, '2026-12-01', 120.00, 1001)");
@@ -119,11 +118,13 @@ public sealed class CytelorSystem : IDisposable
         }
     }
 
-    public object Scalar(string sql)
+    /// <summary>Runs the SQL with the values as @p0, @p1, ...</summary>
+    public object Scalar(string sql, params object[] values)
     {
         using (var connection = new SqlConnection(ConnectionString))
         using (var command = new SqlCommand(sql, connection))
         {
+            for (var i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
             connection.Open();
             return command.ExecuteScalar();
         }

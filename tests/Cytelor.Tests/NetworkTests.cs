@@ -34,8 +34,8 @@ public class NetworkTests
             var request = system.Firm.Add("schedule_requests", Json.Object(Json.Num("user_id", 2), Json.Num("start", 1893456000), Json.Num("duration", 30),
                 Json.Str("subject", "Old subject"), Json.Num("origin", 1), Json.Bool("confirmed", true)));
             var requestID = int.Parse(Json.Get(request, "id"));
-            system.Execute("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, PortalRequestID, PortalRequestOrigin) " +
-                "VALUES (1, 1, '2030-01-01 10:00:00', '2030-01-01 11:00:00', 'Moved review', " + requestID + ", 1)");
+            system.Scalar("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs, PortalRequestID, PortalRequestOrigin) " +
+                "VALUES (1, 1, '2030-01-01 10:00:00', '2030-01-01 11:00:00', 'Moved review', @p0, 1)", requestID);
             var scheduleID = (int)system.Scalar("SELECT max(fldScheduleID) FROM tblSchedule");
             system.Firm.Update("schedule_requests", requestID, Json.Object(Json.Num("schedule_id", scheduleID)));
             Network.GeneralRoom.Post((int)Client.Notifications.ScheduleChanged,

@@ -27,14 +27,14 @@ public class QueueTests
         system.Queue("/schedule_request/created", "{\"id\":" + id + "}");
         system.WaitFor(() => Json.Get(system.Firm.Get("schedule_requests", id), "schedule_id") != null, "the portal's request to get the event");
         var scheduleID = int.Parse(Json.Get(system.Firm.Get("schedule_requests", id), "schedule_id"));
-        Assert.Equal(id, system.Scalar("SELECT PortalRequestID FROM tblSchedule WHERE fldScheduleID = " + scheduleID));
-        Assert.Equal("Tax review", system.Scalar("SELECT fldDisplayAs FROM tblSchedule WHERE fldScheduleID = " + scheduleID));
+        Assert.Equal(id, system.Scalar("SELECT PortalRequestID FROM tblSchedule WHERE fldScheduleID = @p0", scheduleID));
+        Assert.Equal("Tax review", system.Scalar("SELECT fldDisplayAs FROM tblSchedule WHERE fldScheduleID = @p0", scheduleID));
 
         system.Queue("/schedule_request/confirmed", "{\"id\":" + id + "}");
-        system.WaitFor(() => Equals(system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = " + scheduleID), true), "the event to be confirmed");
+        system.WaitFor(() => Equals(system.Scalar("SELECT fldScheduleConfirmed FROM tblSchedule WHERE fldScheduleID = @p0", scheduleID), true), "the event to be confirmed");
 
         system.Queue("/schedule_request/cancelled", "{\"id\":" + id + "}");
-        system.WaitFor(() => Equals(system.Scalar("SELECT fldScheduleCancelled FROM tblSchedule WHERE fldScheduleID = " + scheduleID), true), "the event to be cancelled");
+        system.WaitFor(() => Equals(system.Scalar("SELECT fldScheduleCancelled FROM tblSchedule WHERE fldScheduleID = @p0", scheduleID), true), "the event to be cancelled");
     }
 
     [Fact]
