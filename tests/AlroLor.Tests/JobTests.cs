@@ -69,14 +69,30 @@ public class JobTests
         {
             AlroLorService.WaitFor(() => HasContactJob(employee), "the contact sync job");
 
+            // A job that stops itself (as its run does once the sync is off) stays listed; while the sync is on, the watcher starts a new one.
+            var stopped = (ContactSyncJob)Job(employee, "_contactSyncJobs");
+            stopped.Stop();
+            AlroLorService.WaitFor(() => !stopped.HasJobStarted, "the job to stop itself");
+            Watch(() => Job(employee, "_contactSyncJobs") != stopped && HasContactJob(employee), "the watcher to start a new contact sync job");
+
+            // With the sync off, the watcher stops and removes a job that has already stopped itself.
+            stopped = (ContactSyncJob)Job(employee, "_contactSyncJobs");
+            stopped.Stop();
+            AlroLorService.WaitFor(() => !stopped.HasJobStarted, "the new job to stop itself");
             service.Scalar("UPDATE tblEmployees SET fldExchangeContactSettings = NULL WHERE fldEmployeeID = @id", ("@id", employee));
-            var watcher = new CheckSyncJobsJob(kernel.Get<ILoggerFactoryAdapter>(), kernel.Get<Func<AlneBex.Jobs.IJob>>(),
-                kernel.Get<IEmployeeService>(), kernel.Get<IExchangeJobScheduler>());
-            watcher.Start();
-            AlroLorService.WaitFor(() => !HasContactJob(employee), "the watcher to stop the contact sync job");
-            watcher.Stop();
+            Watch(() => Job(employee, "_contactSyncJobs") == null, "the watcher to remove the contact sync job");
         }
         finally { module.Uninitialize(); }
+    }
+
+    /// <summary>Runs a sync watcher (its first run is at once) until the condition holds.</summary>
+    private void Watch(Func<bool> condition, string what)
+    {
+        var watcher = new CheckSyncJobsJob(kernel.Get<ILoggerFactoryAdapter>(), kernel.Get<Func<AlneBex.Jobs.IJob>>(),
+            kernel.Get<IEmployeeService>(), kernel.Get<IExchangeJobScheduler>());
+        watcher.Start();
+        try { AlroLorService.WaitFor(condition, what); }
+        finally { watcher.Stop(); }
     }
 
     [Fact]
@@ -328,7 +344,7 @@ public class JobTests
         Assert.True(Send(new ToggleContactSyncMessage { EmployeeID = employee, ContactSyncEnabled = true }));
         AlroLorService.WaitFor(() => HasContactJob(employee), "the toggled contact sync job");
         Assert.True(Send(new ToggleContactSyncMessage { EmployeeID = employee, ContactSyncEnabled = false }));
-        AlroLorService.WaitFor(() => !HasContactJob(employee), "the contact sync job to stop");
+        AlroLorService.WaitFor(() => Job(employee, "_contactSyncJobs") == null, "the contact sync job to be removed");
         Assert.True(Send(new ToggleCalendarSyncMessage { EmployeeID = employee, CalendarSyncEnabled = false }));
         Assert.True(Send(new ToggleMailSyncMessage { EmployeeID = employee, MailSyncEnabled = false }));
         Assert.True(Send(new ToggleTaskSyncMessage { EmployeeID = employee, TaskSyncEnabled = false }));

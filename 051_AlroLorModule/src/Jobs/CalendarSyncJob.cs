@@ -163,9 +163,9 @@ namespace AlroLor.Module.Jobs
         public void Stop()
         {
             _logger.Trace(String.Format("[OMX] [{0}] Cancel Requested.", _syncJobName));
-            // Throws a null reference if Start was never called, or if a cancel has already
-            // completed, because _calendarSyncJob is null then.
-            _calendarSyncJob.Cancel();
+            // Does nothing if Start was never called, or if a cancel has already completed,
+            // because _calendarSyncJob is null then.
+            _calendarSyncJob?.Cancel();
         }
 
         /// <summary>

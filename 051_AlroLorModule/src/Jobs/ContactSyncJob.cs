@@ -156,8 +156,8 @@ namespace AlroLor.Module.Jobs
         public void Stop()
         {
             _logger.Trace(string.Format("[OMX] [{0}] Cancel Requested.", _syncJobName));
-            // Throws if Start has never run or a canceled job has already cleared the field.
-            _contactSyncJob.Cancel();
+            // Does nothing once a canceled job has cleared the field (say, the job stopped itself).
+            _contactSyncJob?.Cancel();
         }
 
         /// <summary>

@@ -224,7 +224,8 @@ namespace AlroLor.Module.Jobs
 
         /// <summary>
         /// The job is created and added on a new thread, after this method returns. That thread
-        /// adds none when the employee already has one (say, the start-up thread added it since).
+        /// adds none when the employee already has a running one (say, the start-up thread added it
+        /// since); one that stopped itself is replaced.
         /// </summary>
         public void StartNewContactSyncJob(int employeeID)
         {
@@ -242,7 +243,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_contactSyncJobs.IsInCollection(employeeID)) return;
+                    if (_contactSyncJobs.IsInCollection(employeeID) && _contactSyncJobs[employeeID].HasJobStarted) return;
                     var contactSyncJob = new ContactSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeContactModule, employeeID);
                     _contactSyncJobs.AddToCollection(employeeID, contactSyncJob);
 
@@ -266,7 +267,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_calendarSyncJobs.IsInCollection(employeeID)) return;
+                    if (_calendarSyncJobs.IsInCollection(employeeID) && _calendarSyncJobs[employeeID].HasJobStarted) return;
                     var calendarSyncJob = new CalendarSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeCalendarModule, employeeID);
                     _calendarSyncJobs.AddToCollection(employeeID, calendarSyncJob);
 
@@ -290,7 +291,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_mailSyncJobs.IsInCollection(employeeID)) return;
+                    if (_mailSyncJobs.IsInCollection(employeeID) && _mailSyncJobs[employeeID].HasJobStarted) return;
                     var mailSyncJob = new MailSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeEmailModule, employeeID);
                     _mailSyncJobs.AddToCollection(employeeID, mailSyncJob);
 
@@ -314,7 +315,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_taskSyncJobs.IsInCollection(employeeID)) return;
+                    if (_taskSyncJobs.IsInCollection(employeeID) && _taskSyncJobs[employeeID].HasJobStarted) return;
                     var taskSyncJob = new TaskSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeTaskModule, employeeID);
                     _taskSyncJobs.AddToCollection(employeeID, taskSyncJob);
 
@@ -489,7 +490,7 @@ namespace AlroLor.Module.Jobs
 
         /// <summary>
         /// Brings this employee's jobs in line with their four sync flags: it starts any job that
-        /// is missing and stops any job whose flag is off. Calling it repeatedly is harmless once
+        /// is missing or has stopped itself and stops any job whose flag is off. Calling it repeatedly is harmless once
         /// the started jobs have been added.
         /// </summary>
         public void CheckJobsForEmployee(EmployeeModel employee)
@@ -498,7 +499,7 @@ namespace AlroLor.Module.Jobs
 
             if (employee.ExchangeContactSyncEnabled)
             {
-                if (!_contactSyncJobs.IsInCollection(employeeID))
+                if (!_contactSyncJobs.IsInCollection(employeeID) || !_contactSyncJobs[employeeID].HasJobStarted)
                 {
                     _logger.Trace($"[Job Scheduler] Creating contact sync job for employee with ID: {employeeID}.");
                     StartNewContactSyncJob(employeeID);
@@ -515,7 +516,7 @@ namespace AlroLor.Module.Jobs
 
             if (employee.ExchangeCalendarSyncEnabled)
             {
-                if (!_calendarSyncJobs.IsInCollection(employeeID))
+                if (!_calendarSyncJobs.IsInCollection(employeeID) || !_calendarSyncJobs[employeeID].HasJobStarted)
                 {
                     _logger.Trace($"[Job Scheduler] Creating calendar sync job for employee with ID: {employeeID}.");
                     StartNewCalendarSyncJob(employeeID);
@@ -532,7 +533,7 @@ namespace AlroLor.Module.Jobs
 
             if (employee.ExchangeMailSyncEnabled)
             {
-                if (!_mailSyncJobs.IsInCollection(employeeID))
+                if (!_mailSyncJobs.IsInCollection(employeeID) || !_mailSyncJobs[employeeID].HasJobStarted)
                 {
                     _logger.Trace($"[Job Scheduler] Creating mail sync job for employee with ID: {employeeID}.");
                     StartNewMailSyncJob(employeeID);
@@ -549,7 +550,7 @@ namespace AlroLor.Module.Jobs
 
             if (employee.ExchangeTaskSyncEnabled)
             {
-                if (!_taskSyncJobs.IsInCollection(employeeID))
+                if (!_taskSyncJobs.IsInCollection(employeeID) || !_taskSyncJobs[employeeID].HasJobStarted)
                 {
                     _logger.Trace($"[Job Scheduler] Creating task sync job for employee with ID: {employeeID}.");
                     StartNewTaskSyncJob(employeeID);

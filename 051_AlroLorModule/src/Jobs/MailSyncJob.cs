@@ -147,7 +147,7 @@ namespace AlroLor.Module.Jobs
 		public void Stop()
 		{
 			_logger.Trace($"[OMX] [{_syncJobName}] Cancel Requested.");
-			_mailSyncJob.Cancel();
+			_mailSyncJob?.Cancel();
 		}
 
 		public void JobTask()

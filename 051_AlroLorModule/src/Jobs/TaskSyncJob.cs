@@ -142,9 +142,8 @@ namespace AlroLor.Module.Jobs
         public void Stop()
         {
             _logger.Trace(string.Format("[OMX] [{0}] Cancel Requested.", _syncJobName));
-            // Requires Start() to have been called first; _taskSyncJob is null before Start and
-            // after a cancel completes.
-            _taskSyncJob.Cancel();
+            // Does nothing before Start() and after a cancel completes; _taskSyncJob is null then.
+            _taskSyncJob?.Cancel();
         }
 
         //runs the task sync job
