@@ -770,9 +770,9 @@ Public Class MainForm
                     "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & _
                     "\del64.exe")).FullName, True)
 
-        Call C(Application.StartupPath & REMOVEDLL_NAME, (New FileInfo(m_szBootupDrive & _
+        Call C(Application.StartupPath & "\" & REMOVEDLL_NAME, (New FileInfo(m_szBootupDrive & _
                     "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & _
-                    "BuPRmvNT.DLL")).FullName, True)
+                    "\BuPRmvNT.DLL")).FullName, True)
 
 
         ' Creates or opens the uninstall entry under the fixed GUID, which Uninstall deletes.
