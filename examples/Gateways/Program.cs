@@ -2,7 +2,10 @@
 // mono Gateways.exe [stand-in host URL, default http://127.0.0.1:8095]
 // with the stand-in web services running on that address (stubs/WebServices).
 using System;
+using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Net;
 using System.Reflection;
 using System.Threading;
 using com.intuit.talredex.applications.adg.ADGCore.Exceptions;
@@ -32,14 +35,14 @@ namespace Gateways
             Console.WriteLine("logging adapter: " + Common.Logging.LogManager.Adapter.GetType().Name);
             Console.WriteLine("Spring context: " + ContextRegistry.GetContext("Spring.ADG").Name + ", gateway " + gateway.GatewayRestTemplate.BaseAddress);
 
-            Identity(gateway, "ada" + run);
+            Identity(gateway, "ada" + run, host);
             GZip();
             Authentication(host, "ada" + run);
             RestServices.Run(host, "ada" + run);
             return 0;
         }
 
-        private static void Identity(IOIIGateway gateway, string userName)
+        private static void Identity(IOIIGateway gateway, string userName, string host)
         {
             const string question = "What was the name of your first pet?";
             Console.WriteLine("== 016 identity gateway");
@@ -57,6 +60,7 @@ namespace Gateways
             Console.WriteLine("forgot password: " + gateway.ForgotPassword(userName, "Secret-2", question, "Rex", "EMAIL"));
             gateway.Logout();
             Console.WriteLine("login with the new password: " + gateway.Login(userName, "Secret-2", null));
+            Realms(gateway, userName, host);
             gateway.Logout();
 
             Console.WriteLine("== 036 exception policy");
@@ -84,6 +88,45 @@ namespace Gateways
             {
                 Console.WriteLine("same user again: " + e.Message + " (" + e.Error.ResponseCode + ")");
             }
+        }
+
+        private static void Realms(IOIIGateway gateway, string userName, string host)
+        {
+            Console.WriteLine("== 016 realms, tickets, join request, hydration");
+            string userId = gateway.GetAuthenticatedUser().UserId;
+            var books = gateway.CreateRealmForAuthenticatedUser("Lovelace Books", new List<OIIProduct> { new OIIProduct { ProductId = "Example.Bookkeeping" } });
+            Console.WriteLine("create realm: " + books.RealmId + " " + books.DisplayName[0] + " (" + books.RealmType + ")");
+            var tax = gateway.CreateTALREDEXRealmForAuthenticatedUser("Lovelace Tax");
+            Console.WriteLine("create TALREDEX realm: " + tax.RealmId + " " + tax.DisplayName[0]);
+            Console.WriteLine("TALREDEX realms the user holds as admin: " + string.Join(", ", gateway.ListRealmsForUser(userId, "admin").Select(r => r.DisplayName[0])));
+            OIIIAMTicket ticket = gateway.SignIn(OIIDomainFactory.CreateLogin(userName, "Secret-2", null));
+            Console.WriteLine("sign in: ticket " + ticket.Ticket + " of user " + ticket.UserId);
+            ticket = gateway.BindToRealm(ticket, tax.RealmId);
+            Console.WriteLine("bind to the TALREDEX realm: " + ticket.RealmId + " as " + ticket.Roles[0].Name);
+            try
+            {
+                gateway.BindToRealm(ticket, "no-such-realm");
+            }
+            catch (OIIException e)
+            {
+                Console.WriteLine("bind to an unknown realm: " + e.Message + " (" + e.Error.ResponseCode + ")");
+            }
+            Console.WriteLine("verify ticket: realm " + gateway.VerifyTicket(ticket.Ticket).RealmId);
+            Console.WriteLine("sign out: " + gateway.SignOut(ticket.Ticket));
+            try
+            {
+                gateway.VerifyTicket(ticket.Ticket);
+            }
+            catch (OIIException e)
+            {
+                Console.WriteLine("verify the signed-out ticket: " + e.Message + " (" + e.Error.ResponseCode + ")");
+            }
+            Console.WriteLine("request to join " + books.DisplayName[0] + ": " + gateway.RequestToJoinRealm(userId, null, books.RealmId, host + "/admin", "Please add me"));
+            string hydration = gateway.GetHydrationURL(host + "/srs/TALREDEX/40/Release/setup.txt");
+            var request = (HttpWebRequest)WebRequest.Create(hydration);
+            request.AllowAutoRedirect = false;
+            using (var response = request.GetResponse())
+                Console.WriteLine("hydration URL: " + hydration + " -> " + response.Headers["Location"]);
         }
 
         private static void GZip()

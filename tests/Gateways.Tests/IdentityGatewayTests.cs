@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using com.intuit.talredex.applications.adg.OIIGateway.Domain;
@@ -48,6 +49,40 @@ namespace Gateways.Tests
             Assert.ThrowsAny<Exception>(() => gateway.Login(name, "Pw-1", null));
             Assert.True(gateway.Login(name, "Pw-2", null));
             gateway.Logout();
+        }
+
+        [Fact]
+        public void CreatesAndListsRealmsSignsInBindsAndSignsOutTicketsAsksToJoinAndHydrates()
+        {
+            IOIIGateway gateway = standIns.Gateway;
+            string name = "rl" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            string userId = gateway.CreateNewUser(OIIDomainFactory.CreateUser(name, "Pw-1")).UserId;
+            Assert.True(gateway.Login(name, "Pw-1", null));
+            try
+            {
+                var other = gateway.CreateRealmForAuthenticatedUser("Other Co", new List<OIIProduct> { new OIIProduct { ProductId = "other" } });
+                var realm = gateway.CreateTALREDEXRealmForAuthenticatedUser("Tax Co");
+                Assert.Equal(new[] { realm.RealmId }, gateway.ListRealmsForUser(userId, "admin").Select(r => r.RealmId));
+                Assert.Empty(gateway.ListRealmsForUser(userId, "employee"));
+
+                Assert.Throws<OIIException>(() => gateway.SignIn(OIIDomainFactory.CreateLogin(name, "Pw-2", null)));
+                OIIIAMTicket ticket = gateway.SignIn(OIIDomainFactory.CreateLogin(name, "Pw-1", null));
+                Assert.Throws<OIIException>(() => gateway.BindToRealm(ticket, "unknown"));
+                Assert.Equal("admin", gateway.BindToRealm(ticket, realm.RealmId).Roles[0].Name);
+                Assert.Equal(realm.RealmId, gateway.VerifyTicket(ticket.Ticket).RealmId);
+                Assert.True(gateway.SignOut(ticket.Ticket));
+                Assert.Throws<OIIException>(() => gateway.VerifyTicket(ticket.Ticket));
+
+                Assert.Throws<OIIException>(() => gateway.RequestToJoinRealm(userId, null, "unknown", null, null));
+                Assert.True(gateway.RequestToJoinRealm(userId, null, other.RealmId, "http://127.0.0.1/admin", "Please add me"));
+                Assert.Contains(Directory.GetFiles(Path.Combine(standIns.Host.DataFolder, "oii", "invitations")).Select(File.ReadAllText),
+                    j => j.Contains(other.RealmId) && j.Contains("Please add me") && j.Contains(userId));
+                Assert.StartsWith(standIns.Url + "/oii/v1/hydration/", gateway.GetHydrationURL("http://127.0.0.1/home?a=1"));
+            }
+            finally
+            {
+                gateway.Logout();
+            }
         }
     }
 }
