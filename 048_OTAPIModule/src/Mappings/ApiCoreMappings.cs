@@ -182,17 +182,17 @@ namespace OTAPI.Module.Mappings
                         y.TimeCardDate.Year,
                         y.TimeCardDate.Month,
                         y.TimeCardDate.Day,
-                        y.StartTime.Value.Hour,
-                        y.StartTime.Value.Minute,
-                        y.StartTime.Value.Second).ToUniversalTime()))
+                        y.StartTime.GetValueOrDefault().Hour,
+                        y.StartTime.GetValueOrDefault().Minute,
+                        y.StartTime.GetValueOrDefault().Second).ToUniversalTime()))
                 .ForMember(x => x.EndDateTime, opt =>
                     opt.ResolveUsing(y => new DateTime(
                         y.TimeCardDate.Year,
                         y.TimeCardDate.Month,
                         y.TimeCardDate.Day,
-                        y.EndTime.Value.Hour,
-                        y.EndTime.Value.Minute,
-                        y.EndTime.Value.Second).ToUniversalTime()))
+                        y.EndTime.GetValueOrDefault().Hour,
+                        y.EndTime.GetValueOrDefault().Minute,
+                        y.EndTime.GetValueOrDefault().Second).ToUniversalTime()))
                 .ForMember(x => x.Id, opt => opt.MapFrom(y => y.TimeCardID))
                 .ForMember(x => x.ContactId, opt => opt.MapFrom(y => y.TimeCardTable.fldTimeCardContactID))
                 .ForMember(x => x.EmployeeId, opt => opt.MapFrom(y => y.TimeCardTable.fldTimeCardEmployeeID ?? 0))
