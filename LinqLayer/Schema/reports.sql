@@ -177,17 +177,17 @@ IF OBJECT_ID('dbo.tblChecklist') IS NULL CREATE TABLE dbo.tblChecklist (fldCheck
 
 -- Activities: calls, to-dos and appointments
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallTime') ALTER TABLE dbo.tblCalls ADD fldCallTime datetime NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallEmployeeID') ALTER TABLE dbo.tblCalls ADD fldCallEmployeeID int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldFor') ALTER TABLE dbo.tblCalls ADD fldFor int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallAssignedByID') ALTER TABLE dbo.tblCalls ADD fldCallAssignedByID int NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallNote') ALTER TABLE dbo.tblCalls ADD fldCallNote nvarchar(max) NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallCompleted') ALTER TABLE dbo.tblCalls ADD fldCallCompleted bit NOT NULL DEFAULT 0;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallCompletedDate') ALTER TABLE dbo.tblCalls ADD fldCallCompletedDate datetime NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallPriority') ALTER TABLE dbo.tblCalls ADD fldCallPriority int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldNotes') ALTER TABLE dbo.tblCalls ADD fldNotes nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCompleted') ALTER TABLE dbo.tblCalls ADD fldCompleted bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldCallDateCompleted') ALTER TABLE dbo.tblCalls ADD fldCallDateCompleted datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldPriority') ALTER TABLE dbo.tblCalls ADD fldPriority int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoDate') ALTER TABLE dbo.tblToDos ADD fldToDoDate datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoAssignedByID') ALTER TABLE dbo.tblToDos ADD fldToDoAssignedByID int NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoNote') ALTER TABLE dbo.tblToDos ADD fldToDoNote nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoNotes') ALTER TABLE dbo.tblToDos ADD fldToDoNotes nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoCompleted') ALTER TABLE dbo.tblToDos ADD fldToDoCompleted bit NOT NULL DEFAULT 0;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoCompletedDate') ALTER TABLE dbo.tblToDos ADD fldToDoCompletedDate datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoDateCompleted') ALTER TABLE dbo.tblToDos ADD fldToDoDateCompleted datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoPriority') ALTER TABLE dbo.tblToDos ADD fldToDoPriority int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleSubject') ALTER TABLE dbo.tblSchedule ADD fldScheduleSubject nvarchar(255) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleNote') ALTER TABLE dbo.tblSchedule ADD fldScheduleNote nvarchar(max) NULL;

@@ -55,6 +55,8 @@ INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionI
     VALUES (1, 2, 1, 2, 1, '2024-03-01', '2024-04-05', 1, 'Prepare the return');
 INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusLocationID, fldStatusBeginDate, fldStatusDueDate, fldStatusAssignedByID, fldStatusNote)
     VALUES (2, 1, 2, 1, 1, '2024-03-10', '2024-04-20', 2, 'Review payroll filings');
+INSERT INTO tblProjectStatusRelations (fldProjectStatusID, fldProjectID) VALUES (1, 1);
+INSERT INTO tblProjectStatusRelations (fldProjectStatusID, fldProjectID) VALUES (2, 2);
 INSERT INTO tblProjectNotes (fldProjectID, fldProjectNoteDate, fldProjectNote) VALUES (1, '2024-03-04', 'Client sent brokerage statements');
 INSERT INTO tblChecklist (fldProjectID, fldStatusID, fldItem, fldDone, fldMissingInfo) VALUES (1, 1, 'Organizer received', 1, 0);
 INSERT INTO tblChecklist (fldProjectID, fldStatusID, fldItem, fldDone, fldMissingInfo) VALUES (1, 1, 'K-1 from partnership', 0, 1);
@@ -90,5 +92,5 @@ INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldT
 INSERT INTO tblTimeCardMileage (fldTCMileageTimeCardID, fldTCMileageStart, fldTCMileageStop, fldTCMileageTotal, fldTCMileageCostPerMile, fldTCMileageFlatRate, fldTCMileageBillable, fldTCMileageReimbursable)
     VALUES (3, 1200, 1240, 40, 0.5, 0, 1, 1);
 
-INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldCallEmployeeID, fldCallAssignedByID, fldCallNote, fldCallPriority) VALUES (1, '2024-03-04', 'Call about K-1 status', 1, 2, 'Left a message', 2);
-INSERT INTO tblToDos (fldToDoContactID, fldToDoEmployeeID, fldToDoSubject, fldToDoDate, fldToDoAssignedByID, fldToDoNote) VALUES (2, 2, 'Send payroll forms', '2024-03-12', 1, 'Forms 941 and W-3');
+INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldFor, fldCallAssignedByID, fldNotes, fldPriority) VALUES (1, '2024-03-04', 'Call about K-1 status', 1, 2, 'Left a message', 2);
+INSERT INTO tblToDos (fldToDoContactID, fldToDoEmployeeID, fldToDoSubject, fldToDoDate, fldToDoAssignedByID, fldToDoNotes) VALUES (2, 2, 'Send payroll forms', '2024-03-12', 1, 'Forms 941 and W-3');

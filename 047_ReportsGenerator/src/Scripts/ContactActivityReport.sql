@@ -4,10 +4,10 @@ select c.fldContactID, c.fldCompanyName, a.Activity, a.Date, a.Time, a.Type, a.D
     s.FullName as Staff, ab.FullName as AssignedBy, pd.fldProjectDesc as Project
 from (
     select 'Call' as Activity, fldContactID as ContactID, fldCallDate as Date, fldCallTime as Time, 'Call' as Type, fldSubject as Description,
-        fldCallNote as Notes, fldCallCompleted as Done, fldCallEmployeeID as fldEmployeeID, fldCallAssignedByID as AssignedByID, null as ProjectID
+        fldNotes as Notes, fldCompleted as Done, fldFor as fldEmployeeID, fldCallAssignedByID as AssignedByID, null as ProjectID
     from tblCalls
     union all
-    select 'To-Do', fldToDoContactID, fldToDoDate, null, 'To-Do', fldToDoSubject, fldToDoNote, fldToDoCompleted, fldToDoEmployeeID, fldToDoAssignedByID, null
+    select 'To-Do', fldToDoContactID, fldToDoDate, null, 'To-Do', fldToDoSubject, fldToDoNotes, fldToDoCompleted, fldToDoEmployeeID, fldToDoAssignedByID, null
     from tblToDos
     union all
     select 'Assignment', pj.fldProjectContactID, ps.fldStatusBeginDate, null, vps.fldProjectStatusDesc, vps.fldProjectStatusDesc, ps.fldStatusNote,

@@ -6,12 +6,12 @@ select a.event_type_id, a.activity_type, a.activity_date, a.completed, a.complet
     pd.fldProjectDesc as project, e1.FullName as employee, e2.FullName as assigned_by, isnull(e3.FullName, 'None Assigned') as acct_mgr,
     isnull(e3.fldEmployeeID, 0) as acct_mgr_id, isnull(p.fldProjectBudgetHours, 0) as budget_hours
 from (
-    select 1 as event_type_id, 'Call' as activity_type, fldCallDate as activity_date, fldCallCompleted as completed, fldCallCompletedDate as completed_date,
-        fldSubject as description, fldCallNote as Notes, fldCallPriority as fldPriority, fldContactID as contact_id, fldCallEmployeeID as employee_id,
+    select 1 as event_type_id, 'Call' as activity_type, fldCallDate as activity_date, fldCompleted as completed, fldCallDateCompleted as completed_date,
+        fldSubject as description, fldNotes as Notes, fldPriority, fldContactID as contact_id, fldFor as employee_id,
         fldCallAssignedByID as assigned_by_id, null as project_id, 1 as EventTypeID
     from tblCalls
     union all
-    select 2, 'To-Do', fldToDoDate, fldToDoCompleted, fldToDoCompletedDate, fldToDoSubject, fldToDoNote, fldToDoPriority, fldToDoContactID, fldToDoEmployeeID,
+    select 2, 'To-Do', fldToDoDate, fldToDoCompleted, fldToDoDateCompleted, fldToDoSubject, fldToDoNotes, fldToDoPriority, fldToDoContactID, fldToDoEmployeeID,
         fldToDoAssignedByID, null, 2
     from tblToDos
     union all
