@@ -623,18 +623,22 @@ namespace SqlServer
             var a = e[0];
             if (inCase)
             {
-                int th = e.FindIndex(x => x.Is("THEN"));
-                if (th < 0) return null;
-                int end = th + 1, dd = 0, cs = 0;
-                for (; end < e.Count; end++)
+                // the branch (THEN or ELSE) of highest precedence types the CASE, as in SQL Server
+                var branches = new List<SqlType>();
+                int start = -1, dd = 0, cs = 0;
+                for (int end = 1; end < e.Count; end++)
                 {
                     if (e[end].IsOp("(")) dd++;
                     else if (e[end].IsOp(")")) dd--;
                     else if (e[end].Is("CASE")) cs++;
-                    else if (dd == 0 && cs == 0 && (e[end].Is("WHEN") || e[end].Is("ELSE") || e[end].Is("END"))) break;
+                    else if (dd == 0 && cs == 0 && (e[end].Is("WHEN") || e[end].Is("THEN") || e[end].Is("ELSE") || e[end].Is("END")))
+                    {
+                        if (start > 0) branches.Add(TypeOf(e.GetRange(start, end - start)));
+                        start = e[end].Is("THEN") || e[end].Is("ELSE") ? end + 1 : -1;
+                    }
                     else if (e[end].Is("END")) cs--;
                 }
-                return TypeOf(e.GetRange(th + 1, end - th - 1));
+                return branches.Where(x => x != null).OrderByDescending(x => x.Precedence).FirstOrDefault();
             }
             if (e.Count == 1)
             {
