@@ -1,7 +1,10 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Net;
+using System.Text;
 using Newtonsoft.Json.Linq;
+using ReportsGenerator;
 using Xunit;
 
 /// <summary>048's routes as 020 serves them over its relay, one test a job.</summary>
@@ -117,6 +120,35 @@ public class OtapiTests
 
         Assert.Equal(HttpStatusCode.NoContent, host.Call("DELETE", route + "/" + id, token).Status);
         Assert.DoesNotContain(List(token, route), x => (int)x["Id"] == id);
+    }
+
+    [Fact]
+    public void TimeCardsWithoutStartAndEndTimesAreListedFromTheirDate()
+    {
+        // as the desktop program enters hours only
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Hours Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var card = Convert.ToInt32(host.Sql("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardDate, fldTimeCardTotalTime) VALUES (@p0, '2024-03-05', 2.5); SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var listed = List(host.Login(), "timecards").Single(x => (int)x["Id"] == card);
+        Assert.Equal(new DateTime(2024, 3, 5).ToUniversalTime(), (DateTime)listed["BeginDateTime"]);
+    }
+
+    [Fact]
+    public void ACallEnteredOnThePhoneShowsWithItsNoteInItsStaffActivityReport()
+    {
+        var token = host.Login();
+        var staff = Convert.ToInt32(host.Sql("SELECT fldEmployeeID FROM tblEmployees WHERE fldEmailAddress = @p0", OtapiHost.Email));
+        var call = new JObject { ["ContactExtId"] = NewContact(token, "Phone Co"), ["EmployeeId"] = staff, ["DueDate"] = "2024-03-07T10:00:00", ["Subject"] = "Extension request", ["Notes"] = "Wants to file an extension", ["CreatedDate"] = Created };
+        Assert.Equal(HttpStatusCode.OK, host.Call("POST", "calls", token, new JObject { ["Call"] = call }).Status);
+
+        // 047 as 007 runs it: the staff member's calls of March, with notes
+        var report = ReportGenerator.LoadStaffActivityReport(false, 0, new DateTime(2024, 3, 1), new DateTime(2024, 3, 31), false, true, false, false, false, false, false, false, staff.ToString(),
+            "", "", "", "", "", "", "", true, "", "", "", "", false, "", false, "Date", false, "Sample Company", "1", 0, "", "", "", "", "", true, false, false, "", false, false);
+        var pdf = Path.GetTempFileName();
+        ReportGenerator.ExportReport(report, Common.Logging.LogManager.GetLogger("tests"), pdf);
+        var text = File.ReadAllText(pdf, Encoding.GetEncoding(1252));
+        File.Delete(pdf);
+        Assert.Contains("(Extension request)", text);
+        Assert.Contains("(Wants to file an extension)", text);
     }
 
     [Fact]

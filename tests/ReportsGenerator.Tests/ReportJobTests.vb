@@ -51,5 +51,6 @@ Public Class ReportJobTests
         Dim pdf = db.Export(holder, "timesheet")
         Assert.Contains("(Bob Baker)", pdf)
         Assert.Contains("(03/05/2024)", pdf)
+        Assert.Contains("(9.50)", pdf)   ' the day's hours, summed as the hours are kept (not whole hours)
     End Sub
 End Class
