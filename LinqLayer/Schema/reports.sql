@@ -189,9 +189,12 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToD
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoCompleted') ALTER TABLE dbo.tblToDos ADD fldToDoCompleted bit NOT NULL DEFAULT 0;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoDateCompleted') ALTER TABLE dbo.tblToDos ADD fldToDoDateCompleted datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldToDoPriority') ALTER TABLE dbo.tblToDos ADD fldToDoPriority int NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleSubject') ALTER TABLE dbo.tblSchedule ADD fldScheduleSubject nvarchar(255) NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleNote') ALTER TABLE dbo.tblSchedule ADD fldScheduleNote nvarchar(max) NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleEventTypeID') ALTER TABLE dbo.tblSchedule ADD fldScheduleEventTypeID int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldDisplayAs') ALTER TABLE dbo.tblSchedule ADD fldDisplayAs nvarchar(255) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleNotes') ALTER TABLE dbo.tblSchedule ADD fldScheduleNotes nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleTypeID') ALTER TABLE dbo.tblSchedule ADD fldScheduleTypeID int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleCompleted') ALTER TABLE dbo.tblSchedule ADD fldScheduleCompleted bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleCompletedDate') ALTER TABLE dbo.tblSchedule ADD fldScheduleCompletedDate datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldPriority') ALTER TABLE dbo.tblSchedule ADD fldPriority int NULL;
 
 -- Delivery schedule of automated custom reports (LinqLayer/ReportsGenerator/ReportsCustom.vb)
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.ReportsCustom') AND name = 'DeliveryRecurrenceType') ALTER TABLE dbo.ReportsCustom ADD DeliveryRecurrenceType int NOT NULL DEFAULT 0;

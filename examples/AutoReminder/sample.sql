@@ -17,11 +17,11 @@ IF NOT EXISTS (SELECT * FROM dbo.tblContacts WHERE fldCompanyID = 0 AND fldCompa
     VALUES (0, 1, 'Robin', 'Reed', 'Reed, Robin', 'robin@client.example', '555-0142');
 
 IF NOT EXISTS (SELECT * FROM dbo.tblSchedule s INNER JOIN dbo.tblContacts c ON c.fldContactID = s.fldScheduleContactID
-               WHERE c.fldCompanyName = 'Reed, Robin' AND s.fldScheduleSubject = 'Annual review')
-    INSERT INTO dbo.tblSchedule (fldScheduleContactID, fldScheduleTypeID, fldScheduleSubject)
+               WHERE c.fldCompanyName = 'Reed, Robin' AND s.fldDisplayAs = 'Annual review')
+    INSERT INTO dbo.tblSchedule (fldScheduleContactID, fldScheduleTypeID, fldDisplayAs)
     SELECT c.fldContactID, e.fldScheduleColorID, 'Annual review' FROM dbo.tblContacts c, dbo.valTblScheduleColor e
     WHERE c.fldCompanyID = 0 AND c.fldCompanyName = 'Reed, Robin' AND e.fldScheduleColorDescription = 'Reminder sample';
 
 UPDATE dbo.tblSchedule SET fldScheduleBegin = DATEADD(minute, 1, DATEADD(day, 1, GETDATE())), fldScheduleEnd = DATEADD(minute, 61, DATEADD(day, 1, GETDATE()))
-WHERE fldScheduleSubject = 'Annual review'
+WHERE fldDisplayAs = 'Annual review'
   AND fldScheduleContactID IN (SELECT fldContactID FROM dbo.tblContacts WHERE fldCompanyID = 0 AND fldCompanyName = 'Reed, Robin');

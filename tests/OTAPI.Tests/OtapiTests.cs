@@ -141,14 +141,30 @@ public class OtapiTests
         Assert.Equal(HttpStatusCode.OK, host.Call("POST", "calls", token, new JObject { ["Call"] = call }).Status);
 
         // 047 as 007 runs it: the staff member's calls of March, with notes
-        var report = ReportGenerator.LoadStaffActivityReport(false, 0, new DateTime(2024, 3, 1), new DateTime(2024, 3, 31), false, true, false, false, false, false, false, false, staff.ToString(),
-            "", "", "", "", "", "", "", true, "", "", "", "", false, "", false, "Date", false, "Sample Company", "1", 0, "", "", "", "", "", true, false, false, "", false, false);
-        var pdf = Path.GetTempFileName();
-        ReportGenerator.ExportReport(report, Common.Logging.LogManager.GetLogger("tests"), pdf);
-        var text = File.ReadAllText(pdf, Encoding.GetEncoding(1252));
-        File.Delete(pdf);
+        var text = Pdf(ReportGenerator.LoadStaffActivityReport(false, 0, new DateTime(2024, 3, 1), new DateTime(2024, 3, 31), false, true, false, false, false, false, false, false, staff.ToString(),
+            "", "", "", "", "", "", "", true, "", "", "", "", false, "", false, "Date", false, "Sample Company", "1", 0, "", "", "", "", "", true, false, false, "", false, false));
         Assert.Contains("(Extension request)", text);
         Assert.Contains("(Wants to file an extension)", text);
+    }
+
+    [Fact]
+    public void AnAppointmentEnteredOnThePhoneShowsWithItsSubjectAndNoteInTheActivityReports()
+    {
+        var token = host.Login();
+        var staff = Convert.ToInt32(host.Sql("SELECT fldEmployeeID FROM tblEmployees WHERE fldEmailAddress = @p0", OtapiHost.Email));
+        var appointment = new JObject { ["ContactExtId"] = NewContact(token, "Meeting Co"), ["EmployeeId"] = staff, ["BeginDateTime"] = "2024-03-08T10:00:00", ["EndDateTime"] = "2024-03-08T11:00:00", ["Subject"] = "Planning meeting", ["Note"] = "Bring the prior return", ["CreatedDate"] = Created };
+        Assert.Equal(HttpStatusCode.OK, host.Call("POST", "appointments", token, new JObject { ["Appointment"] = appointment }).Status);
+
+        // 047 as 007 runs them: the staff member's appointments of March, and the contacts' activities of March, with notes
+        var staffReport = Pdf(ReportGenerator.LoadStaffActivityReport(false, 0, new DateTime(2024, 3, 1), new DateTime(2024, 3, 31), false, false, false, true, false, false, false, false, staff.ToString(),
+            "", "", "", "", "", "", "", true, "", "", "", "", false, "", false, "Date", false, "Sample Company", "1", 0, "", "", "", "", "", true, false, false, "", false, false));
+        var contactReport = Pdf(ReportGenerator.LoadContactActivityReport(new DateTime(2024, 3, 1), new DateTime(2024, 3, 31), "", "", "", "", 0, "", 0, "", true, true, true, true, true, true, true, true,
+            "Date", "Sample Company", "1", "", "", "", "", "", true, ""));
+        foreach (var text in new[] { staffReport, contactReport })
+        {
+            Assert.Contains("(Planning meeting)", text);
+            Assert.Contains("(Bring the prior return)", text);
+        }
     }
 
     [Fact]
@@ -236,6 +252,15 @@ public class OtapiTests
         var added = host.Call("POST", "contacts", token, new JObject { ["Contact"] = contact });
         Assert.Equal(HttpStatusCode.OK, added.Status);
         return (string)JObject.Parse(added.Body)["ExternalIdentifier"];
+    }
+
+    private static string Pdf(ReportDataHolder report)
+    {
+        var pdf = Path.GetTempFileName();
+        ReportGenerator.ExportReport(report, Common.Logging.LogManager.GetLogger("tests"), pdf);
+        var text = File.ReadAllText(pdf, Encoding.GetEncoding(1252));
+        File.Delete(pdf);
+        return text;
     }
 
     private JArray List(string token, string route)

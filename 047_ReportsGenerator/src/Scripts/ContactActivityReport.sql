@@ -18,8 +18,8 @@ from (
     select 'Project', fldProjectContactID, fldProjectDueDate, null, 'Project', fldProjectNote, fldProjectNote, fldProjectCompleted, fldProjectEmployeeID, null, fldProjectID
     from tblProject
     union all
-    select 'Schedule', fldScheduleContactID, fldScheduleBegin, fldScheduleBegin, 'Appointment', fldScheduleSubject, fldScheduleNote,
-        case when fldScheduleEnd < getdate() then 1 else 0 end, fldScheduleEmployeeID, null, null
+    select 'Schedule', fldScheduleContactID, fldScheduleBegin, fldScheduleBegin, 'Appointment', fldDisplayAs, fldScheduleNotes,
+        fldScheduleCompleted, fldScheduleEmployeeID, null, null
     from tblSchedule
     union all
     select 'Time Card', fldTimeCardContactID, fldTimeCardDate, fldTimeCardStartTime, 'Time Card', fldTimeCardNote, fldTimeCardNote, 1,

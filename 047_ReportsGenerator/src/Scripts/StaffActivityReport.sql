@@ -1,7 +1,8 @@
 -- Staff activity: calls (1), to-dos (2), appointments (3), project steps (5), notes (7), projects (8), time cards (9)
 -- and documents (17), with contact, project, staff, assigning staff and account manager; #0 = 1 puts the account
 -- number before the contact. The caller adds WHERE (on a, c, p, e1, e3) and ORDER BY.
-select a.event_type_id, a.activity_type, a.activity_date, a.completed, a.completed_date, a.description, a.Notes, isnull(a.fldPriority, 3) as priority,
+select a.event_type_id, a.activity_type, a.activity_date, a.completed as Done, a.completed_date as CompletedDate, a.description, a.Notes,
+    isnull(a.fldPriority, 3) as priority, isnull(a.fldPriority, 3) as Priority1,
     a.contact_id, case when {0} = 1 and isnull(c.fldAccountNumber, '') <> '' then c.fldAccountNumber + ' - ' + c.fldCompanyName else c.fldCompanyName end as contact,
     pd.fldProjectDesc as project, e1.FullName as employee, e2.FullName as assigned_by, isnull(e3.FullName, 'None Assigned') as acct_mgr,
     isnull(e3.fldEmployeeID, 0) as acct_mgr_id, isnull(p.fldProjectBudgetHours, 0) as budget_hours
@@ -15,8 +16,8 @@ from (
         fldToDoAssignedByID, null, 2
     from tblToDos
     union all
-    select 3, 'Appointment', fldScheduleBegin, case when fldScheduleEnd < getdate() then 1 else 0 end, fldScheduleEnd, fldScheduleSubject, fldScheduleNote, null,
-        fldScheduleContactID, fldScheduleEmployeeID, null, null, isnull(fldScheduleEventTypeID, 3)
+    select 3, 'Appointment', fldScheduleBegin, fldScheduleCompleted, fldScheduleCompletedDate, fldDisplayAs, fldScheduleNotes, fldPriority,
+        fldScheduleContactID, fldScheduleEmployeeID, null, null, isnull(fldScheduleTypeID, 3)
     from tblSchedule
     union all
     select 5, 'Assignment', ps.fldStatusBeginDate, ps.fldStatusCompleted, ps.fldStatusCompletedDate, vps.fldProjectStatusDesc, ps.fldStatusNote, null,
