@@ -376,7 +376,7 @@ Partial Public Class ContactUpdate
             Return Row.FYEnding
         End Get
         Set(value As DateTime?)
-            Row.FYEnding = value
+            Row.FYEnding = If(value = DateTime.MinValue, Nothing, value)
         End Set
     End Property
     Public Property FEIN As String

@@ -57,6 +57,15 @@ public class ApiTests
     }
 
     [Fact]
+    public void ContactUpdate_WithoutAFiscalYearEnd_IsQueuedWithoutOne()
+    {
+        string answer;
+        Assert.True(HttpStatusCode.NoContent == Call("PUT", "contacts/1", "client", "2", "{\"id\":1,\"company_name\":\"Client Co Ltd\",\"print_as\":\"Client Co Ltd\",\"email\":\"carl@client.example\"}", out answer), answer);
+        Assert.Equal("Client Co Ltd", system.Scalar("SELECT CompanyName FROM tblContactUpdateQueue WHERE ContactID = 1"));
+        Assert.Equal(System.DBNull.Value, system.Scalar("SELECT FYEnding FROM tblContactUpdateQueue WHERE ContactID = 1"));
+    }
+
+    [Fact]
     public void ScheduleEvent_IsConfirmedByItsClientWithPatch_AndNotByAnother()
     {
         system.Execute("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs) VALUES (1, 1, '2031-03-01 10:00:00', '2031-03-01 11:00:00', 'Patched review')");
