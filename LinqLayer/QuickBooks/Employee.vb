@@ -1,7 +1,8 @@
 ' The staff fields that 043 QuickBooksOnline sends to QuickBooks Online as an employee, and the employee's id and
-' sync token there (DDL in Schema/quickbooks.sql; the name, phone and e-mail columns are 048's, FullName 047's).
+' sync token there (DDL in Schema/quickbooks.sql; the name, phone and e-mail columns are 048's, FullName 047's,
+' built from first and last name in Schema/reports.sql).
 Partial Public Class tblEmployee
-    <Column(DbType:="NVarChar(101) NULL")>
+    <Column(DbType:="NVarChar(101) NULL", IsDbGenerated:=True)>
     Public Property FullName As String
     <Column(DbType:="NVarChar(10) NULL")>
     Public Property fldWorkPhoneExt As String

@@ -14,7 +14,6 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCon
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldTaxRegionID') ALTER TABLE dbo.tblContacts ADD fldTaxRegionID int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'QBOCustomerId') ALTER TABLE dbo.tblContacts ADD QBOCustomerId nvarchar(50) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'QBOSyncToken') ALTER TABLE dbo.tblContacts ADD QBOSyncToken nvarchar(50) NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'FullName') ALTER TABLE dbo.tblEmployees ADD FullName nvarchar(101) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldWorkPhoneExt') ALTER TABLE dbo.tblEmployees ADD fldWorkPhoneExt nvarchar(10) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldFax') ALTER TABLE dbo.tblEmployees ADD fldFax nvarchar(30) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldSocialSecurityNum') ALTER TABLE dbo.tblEmployees ADD fldSocialSecurityNum nvarchar(255) NULL;

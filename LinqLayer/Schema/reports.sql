@@ -76,7 +76,7 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblNot
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblNotes') AND name = 'fldNoteMemo') ALTER TABLE dbo.tblNotes ADD fldNoteMemo nvarchar(max) NULL;
 
 -- Staff
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'FullName') ALTER TABLE dbo.tblEmployees ADD FullName nvarchar(101) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'FullName') ALTER TABLE dbo.tblEmployees ADD FullName AS (CAST(LTRIM(RTRIM(ISNULL(fldFirstName, '') + ' ' + ISNULL(fldLastName, ''))) AS nvarchar(101)));
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldSortOrder') ALTER TABLE dbo.tblEmployees ADD fldSortOrder int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldIsSalary') ALTER TABLE dbo.tblEmployees ADD fldIsSalary bit NOT NULL DEFAULT 0;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldCurrentEmployee') ALTER TABLE dbo.tblEmployees ADD fldCurrentEmployee bit NOT NULL DEFAULT 1;

@@ -24,8 +24,8 @@ UPDATE tblMyCompanyInfo SET fldCustom1Label = 'Referral', fldPayPeriodID = 1, fl
     fldTimeCardNote = 'I certify these hours are correct.' WHERE fldCompanyID = 0;
 UPDATE tblMyCompanyInfo2 SET fldCompanyCountryID = 1 WHERE fldCompanyID = 0;
 
-INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, FullName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Ann', 'Able', 'Ann Able', 1, 1, 150, 60);
-INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, FullName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Bob', 'Baker', 'Bob Baker', 2, 0, 100, 40);
+INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Ann', 'Able', 1, 1, 150, 60);
+INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldSortOrder, fldIsSalary, fldBillingRate, fldCostRate) VALUES (0, 'Bob', 'Baker', 2, 0, 100, 40);
 
 INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldAccountNumber, fldAddressLine1, fldCity, fldState, fldZipCode, fldCountry,
     fldEmailAddress, fldMainPhone, fldWorkPhone, fldMobilePhone, fldContactTypeID, fldEntityTypeID, fldProfessionID, fldAssignedEmpID, fldBillingManagerID, fldFYEnding, fldDOB, fldCustom1)

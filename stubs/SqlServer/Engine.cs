@@ -483,7 +483,7 @@ namespace SqlServer
         {
             if (columns.TryGetValue(table, out var c)) return c;
             c = new Dictionary<string, SqlType>(StringComparer.OrdinalIgnoreCase);
-            using (var cmd = new SqliteCommand("SELECT name, type FROM pragma_table_info(@t)", db))
+            using (var cmd = new SqliteCommand("SELECT name, type FROM pragma_table_xinfo(@t) WHERE hidden <> 1", db))
             {
                 cmd.Parameters.AddWithValue("@t", table);
                 using (var r = cmd.ExecuteReader())
@@ -680,7 +680,15 @@ namespace SqlServer
             var name = new Tok(K.Name, el[0].Text);
             int k = 1;
             if (k < el.Count && el[k].Is("AS"))
-                return name.Sql() + " GENERATED ALWAYS AS " + TSql.Text(new Rewriter(this).Rewrite(el.Skip(k + 1).TakeWhile(x => !x.Is("PERSISTED")).ToList()));
+            {
+                // a computed column AS (CAST(expr AS type)) is declared with that type (as SQL Server infers it) over expr
+                var expr = el.Skip(k + 1).TakeWhile(x => !x.Is("PERSISTED")).ToList();
+                int cast = expr.Count > 3 && expr[0].IsOp("(") && expr[1].Is("CAST") ? expr.FindLastIndex(x => x.Is("AS")) : -1;
+                if (cast < 0)
+                    return name.Sql() + " GENERATED ALWAYS AS " + TSql.Text(new Rewriter(this).Rewrite(expr));
+                return name.Sql() + " " + string.Concat(expr.Skip(cast + 1).Take(expr.Count - cast - 3).Select(x => x.Text)) +
+                    " GENERATED ALWAYS AS (" + TSql.Text(new Rewriter(this).Rewrite(expr.Skip(3).Take(cast - 3).ToList())) + ")";
+            }
             int typeEnd = k + 1;
             if (typeEnd < el.Count && el[typeEnd].IsOp("(")) typeEnd = TSql.Close(el, typeEnd) + 1;
             var type = SqlType.Parse(string.Concat(el.Skip(k).Take(typeEnd - k).Select(x => x.Text)))
@@ -923,7 +931,7 @@ namespace SqlServer
 
         private const string Objects = "SELECT name, rowid AS object_id, NULL, 1, 0, CASE type WHEN 'table' THEN 'U' ELSE 'V' END, CASE type WHEN 'table' THEN 'USER_TABLE' ELSE 'VIEW' END, NULL, NULL, 0 FROM main.sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'";
         private const string ObjectCols = "name NVARCHAR(128), object_id INT, principal_id INT, schema_id INT, parent_object_id INT, type CHAR(2), type_desc NVARCHAR(60), create_date DATETIME, modify_date DATETIME, is_ms_shipped BIT";
-        private const string ColumnTypes = "SELECT m.rowid AS oid, m.name AS tname, m.type AS ttype, p.cid, p.name AS cname, COALESCE(i.type, p.type) AS t, p.\"notnull\" OR p.pk > 0 AS nn, i.col IS NOT NULL AS ident, p.dflt_value AS dflt FROM main.sqlite_master m JOIN pragma_table_info(m.name) p LEFT JOIN main.__identity i ON i.tbl = m.name AND i.col = p.name WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\\_\\_%' ESCAPE '\\'";
+        private const string ColumnTypes = "SELECT m.rowid AS oid, m.name AS tname, m.type AS ttype, p.cid, p.name AS cname, COALESCE(i.type, p.type) AS t, p.\"notnull\" OR p.pk > 0 AS nn, i.col IS NOT NULL AS ident, p.dflt_value AS dflt, p.hidden > 1 AS computed FROM main.sqlite_master m JOIN pragma_table_xinfo(m.name) p LEFT JOIN main.__identity i ON i.tbl = m.name AND i.col = p.name WHERE p.hidden <> 1 AND m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT LIKE '\\_\\_%' ESCAPE '\\'";
 
         private void RefreshView(string view)
         {
@@ -936,7 +944,7 @@ namespace SqlServer
                 case "sys.schemas": cols = "name NVARCHAR(128), schema_id INT, principal_id INT"; select = "VALUES ('dbo', 1, 1), ('INFORMATION_SCHEMA', 3, 3), ('sys', 4, 4)"; break;
                 case "sys.columns":
                     cols = "object_id INT, name NVARCHAR(128), column_id INT, system_type_id TINYINT, user_type_id INT, max_length SMALLINT, precision TINYINT, scale TINYINT, collation_name NVARCHAR(128), is_nullable BIT, is_identity BIT, is_computed BIT, default_object_id INT";
-                    select = "SELECT oid, cname, cid + 1, tsql_typeinfo(t, 'id'), tsql_typeinfo(t, 'id'), tsql_typeinfo(t, 'max_length'), tsql_typeinfo(t, 'precision'), tsql_typeinfo(t, 'scale'), tsql_typeinfo(t, 'collation'), NOT nn, ident, 0, 0 FROM (" + ColumnTypes + ")";
+                    select = "SELECT oid, cname, cid + 1, tsql_typeinfo(t, 'id'), tsql_typeinfo(t, 'id'), tsql_typeinfo(t, 'max_length'), tsql_typeinfo(t, 'precision'), tsql_typeinfo(t, 'scale'), tsql_typeinfo(t, 'collation'), NOT nn, ident, computed, 0 FROM (" + ColumnTypes + ")";
                     break;
                 case "sys.types":
                     cols = "name NVARCHAR(128), system_type_id TINYINT, user_type_id INT, schema_id INT, max_length SMALLINT, precision TINYINT, scale TINYINT, is_nullable BIT, is_user_defined BIT";
