@@ -43,6 +43,8 @@ namespace otSvcHost
         {
             updateTimer?.Dispose();
             AssemblyManager.Instance.Exit(AssemblyManager.SHUTDOWN_USER);
+            // the log pipe's loop ends with the host (under Mono the exit's abort can miss it, and the process stays)
+            PipeClient.Running = false;
         }
 
         protected override void OnShutdown()

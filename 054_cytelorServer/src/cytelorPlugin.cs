@@ -49,6 +49,7 @@ namespace cytelor.Server
         }
 
         bool isUpdating = false;
+        int shutdownReason;
 
         cytelor.Server.Management.ManagementService mService;
 
@@ -115,9 +116,14 @@ namespace cytelor.Server
         {
         }
 
-        /// <summary>The host leaves the plug-in's AppDomain to it: unloaded once this call has returned.</summary>
+        /// <summary>
+        /// The host leaves the plug-in's AppDomain to it: unloaded once this call has returned, unless the host is
+        /// exiting (the domain then ends with the process; an unload still running at the exit keeps Mono's process).
+        /// </summary>
         public void Unload()
         {
+            if (shutdownReason == AssemblyManager.SHUTDOWN_USER || shutdownReason == AssemblyManager.SHUTDOWN_OS)
+                return;
             System.Threading.ThreadPool.QueueUserWorkItem(_ => AppDomain.Unload(AppDomain.CurrentDomain));
         }
 
@@ -213,6 +219,7 @@ namespace cytelor.Server
 
         public void Shutdown(int reason)
         {
+            shutdownReason = reason;
             this.StopAndWait();
             this.StopService();
             State = AssemblyManager.STATE_SHUTDOWN;

@@ -150,7 +150,6 @@ public sealed class CytelorSystem : IDisposable
         // A key stops the host; it stops the plug-in, which stops the workers.
         var workers = System.Text.RegularExpressions.Regex.Matches(Output, @"Process created for \w+ with ID: (\d+)").Cast<System.Text.RegularExpressions.Match>().Select(m => int.Parse(m.Groups[1].Value)).ToList();
         try { host.StandardInput.WriteLine(); } catch (IOException) { }
-        // Under Mono the host at times stays after "Services stopped." (its Main has returned).
         for (var i = 0; i < 600 && !host.HasExited && !Output.Contains("Services stopped."); i++) Thread.Sleep(100);
         if (!host.WaitForExit(5000)) host.Kill();
         foreach (var id in workers)
