@@ -25,6 +25,8 @@ namespace Cytelor.Example
             var contacts = new ContactManager(x => x.tblContacts.Where(c => c.fldCurrent && c.fldEmailAddress == "carl@client.example"));
             var contact = contacts.First();
 
+            // On the company's otpnet network as the desktop program (the worker relays its signals to the portal's hub).
+            Job("otpnet: join", () => otpnet.Network.Join(otpnet.Domain.From(Utility.GetSQLConnectionString()), "practice", employee.EmployeeID).Wait(TimeSpan.FromSeconds(30)));
             Job("employees: sign in", () => { portal.SignIn(employee, email, password); return portal.IsAuthenticated(); });
             Job("employees: update or add", () => { portal.UpdateOrAddEmployee(employee); return "ok"; });
             Job("contacts: update or add", () => { portal.UpdateOrAddContact(contact); return "portal user " + portal.ContactExists(contact); });
@@ -43,14 +45,19 @@ namespace Cytelor.Example
                 using (var invoices = new InvoiceManager(contact.ContactID))
                 {
                     var invoice = invoices.FirstOrDefault();
-                    return invoice == null ? "no invoice" : portal.UploadInvoice(invoice, () => new MemoryStream(Encoding.UTF8.GetBytes("%PDF-1.4"))).ToString();
+                    if (invoice == null) return "no invoice";
+                    // The desktop keeps the invoice's portal ID: the portal's payments are booked against it.
+                    invoice.PortalID = portal.UploadInvoice(invoice, () => new MemoryStream(Encoding.UTF8.GetBytes("%PDF-1.4")));
+                    invoice.Save();
+                    return invoice.PortalID + " (saved as the invoice's portal ID)";
                 }
             });
             Job("payments: new on the portal", () => portal.GetAllNewPayments().Count);
             Job("questionnaires: preview", () => portal.PreviewQuestionnaire(1));
             Job("APX: merchant", () => { portal.UploadAPXAccountInfo("profile-1", "merchant-1"); return "ok"; });
             Job("APX: toggle", () => { portal.ToggleAPXPortal(true); return "ok"; });
-            Job("schedule requests: notify change", () => { portal.NotifyScheduleChange(1, false); return "ok"; });
+            Job("schedule requests: notify change", () => { portal.NotifyScheduleChange(1, false); return otpnet.Network.Connected ? "posted to the worker" : "not sent: not on the otpnet network"; });
+            otpnet.Network.Leave();
         }
 
         private static void Job(string name, Func<object> job)
