@@ -27,6 +27,8 @@ namespace Cytelor.Example
 
             // On the company's otpnet network as the desktop program (the worker relays its signals to the portal's hub).
             Job("otpnet: join", () => otpnet.Network.Join(otpnet.Domain.From(Utility.GetSQLConnectionString()), "practice", employee.EmployeeID).Wait(TimeSpan.FromSeconds(30)));
+            // Posted early: the post goes out in the background while the other jobs run, before the example leaves.
+            Job("schedule requests: notify change", () => { portal.NotifyScheduleChange(1, false); return otpnet.Network.Connected ? "posted to the worker" : "not sent: not on the otpnet network"; });
             Job("employees: sign in", () => { portal.SignIn(employee, email, password); return portal.IsAuthenticated(); });
             Job("employees: update or add", () => { portal.UpdateOrAddEmployee(employee); return "ok"; });
             Job("contacts: update or add", () => { portal.UpdateOrAddContact(contact); return "portal user " + portal.ContactExists(contact); });
@@ -56,7 +58,6 @@ namespace Cytelor.Example
             Job("questionnaires: preview", () => portal.PreviewQuestionnaire(1));
             Job("APX: merchant", () => { portal.UploadAPXAccountInfo("profile-1", "merchant-1"); return "ok"; });
             Job("APX: toggle", () => { portal.ToggleAPXPortal(true); return "ok"; });
-            Job("schedule requests: notify change", () => { portal.NotifyScheduleChange(1, false); return otpnet.Network.Connected ? "posted to the worker" : "not sent: not on the otpnet network"; });
             otpnet.Network.Leave();
         }
 
