@@ -521,6 +521,7 @@ namespace SqlServer
                 if (d[k].Is("TABLE"))
                 {
                     tableVars.Add(name);
+                    columns.Clear();
                     CreateTable(new Tok(K.Name, name), d.Skip(k + 1).ToList(), true);
                     continue;
                 }

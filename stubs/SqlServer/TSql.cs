@@ -402,6 +402,7 @@ namespace SqlServer
             }
             Derived(r);
             Concat(r);
+            IsNulls(r);
             Compares(r);
             return r;
         }
@@ -420,6 +421,17 @@ namespace SqlServer
                 t.InsertRange(st, repl);
             }
             return t;
+        }
+
+        /// <summary>ISNULL takes the type of its first argument: a string second argument is converted to it (date, number or bit).</summary>
+        private void IsNulls(List<Tok> r)
+        {
+            for (int i = 0; i + 1 < r.Count; i++)
+            {
+                if (!r[i].Is("ifnull") || !r[i + 1].IsOp("(")) continue;
+                var args = TSql.SplitCommas(r.GetRange(i + 2, TSql.Close(r, i + 1) - i - 2));
+                if (args.Count == 2) Coerce(r, i + 3 + args[0].Count, i + 2 + args[0].Count + args[1].Count, TypeOf(args[0]));
+            }
         }
 
         private static bool IsCompare(Tok t) => t.Kind == K.Op && (t.Text == "=" || t.Text == "<>" || t.Text == "!=" || t.Text == "<" || t.Text == ">" || t.Text == "<=" || t.Text == ">=");
@@ -526,7 +538,7 @@ namespace SqlServer
             for (int i = 0; i < t.Count; i++)
             {
                 if (!(t[i].Is("FROM") || t[i].Is("JOIN") || t[i].Is("UPDATE") || t[i].Is("INTO") || t[i].IsOp(",") && InFrom(t, i))) continue;
-                if (i + 1 >= t.Count || !t[i + 1].IsId) continue;
+                if (i + 1 >= t.Count || !t[i + 1].IsId && t[i + 1].Kind != K.Var) continue;
                 string table = t[i + 1].Text;
                 Aliases[table] = table;
                 int j = i + 2;
@@ -600,6 +612,8 @@ namespace SqlServer
         {
             while (e.Count >= 2 && e[0].IsOp("(") && TSql.Close(e, 0) == e.Count - 1) e = e.GetRange(1, e.Count - 2);
             if (e.Count == 0) return null;
+            // a scalar subquery has the type of its one column
+            if (e[0].Is("SELECT")) { var one = Items(e); return one != null && one.Count == 1 ? TypeOf(one[0].Expr) : null; }
             // split on binary operators outside parentheses: the operand of highest precedence wins
             var operands = new List<List<Tok>> { new List<Tok>() };
             int d = 0;

@@ -57,6 +57,15 @@ public class ApiTests
     }
 
     [Fact]
+    public void Staff_ListsAStaffMemberWhoseAvailabilityHasNoEndDate()
+    {
+        system.Execute("INSERT INTO StaffAvailability (EmployeeID, PatternStartDate, PatternEndDate) SELECT fldEmployeeID, '2020-01-01', NULL FROM tblEmployees WHERE fldPortalEmailAddress = 'ann@firm.example'");
+        string answer;
+        Assert.True(HttpStatusCode.OK == Call("GET", "staff", "staff", "1", null, out answer), answer);
+        Assert.Contains("\"name\":\"Ann Staff\"", answer);
+    }
+
+    [Fact]
     public void ContactUpdate_WithoutAFiscalYearEnd_IsQueuedWithoutOne()
     {
         string answer;

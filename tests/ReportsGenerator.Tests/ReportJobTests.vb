@@ -22,6 +22,7 @@ Public Class ReportJobTests
         Assert.Contains("(-150.00)", pdf)
         Assert.Contains("(350.00)", pdf)
         Assert.Contains("(Acme Tax LLC)", pdf)
+        Assert.DoesNotContain("(0)", pdf)   ' the "Over 90" column (a CASE of the aging's money columns) prints 0.00 as the others
     End Sub
 
     <Fact>
@@ -52,5 +53,19 @@ Public Class ReportJobTests
         Assert.Contains("(Bob Baker)", pdf)
         Assert.Contains("(03/05/2024)", pdf)
         Assert.Contains("(9.50)", pdf)   ' the day's hours, summed as the hours are kept (not whole hours)
+    End Sub
+
+    <Fact>
+    Public Sub StaffMultiStaffTimeSheetMergesTheStaffMembersReimbursables()
+        ' Bob's parking on Mar 6 (12.75, reimbursable) is merged with Ann's days, which have no expense.
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (3, 1, 'Parking', 12.75, 0, 1)", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim pdf = db.Export(LoadTimeSheetMultiStaffSummaryReport(New List(Of Integer) From {1, 2}, New Date(2024, 3, 3), New Date(2024, 3, 9), False, False, 0, 0, "Sample Company", "1"), "multistaff")
+        Assert.Contains("(Ann Able)", pdf)
+        Assert.Contains("(12.75)", pdf)
     End Sub
 End Class
