@@ -59,7 +59,7 @@ public class ApiTests
     [Fact]
     public void Staff_ListsAStaffMemberWhoseAvailabilityHasNoEndDate()
     {
-        system.Execute("INSERT INTO StaffAvailability (EmployeeID, PatternStartDate, PatternEndDate) SELECT fldEmployeeID, '2020-01-01', NULL FROM tblEmployees WHERE fldPortalEmailAddress = 'ann@firm.example'");
+        system.Scalar("INSERT INTO StaffAvailability (EmployeeID, PatternStartDate, PatternEndDate) SELECT fldEmployeeID, @p0, NULL FROM tblEmployees WHERE fldPortalEmailAddress = @p1", new System.DateTime(2020, 1, 1), "ann@firm.example");
         string answer;
         Assert.True(HttpStatusCode.OK == Call("GET", "staff", "staff", "1", null, out answer), answer);
         Assert.Contains("\"name\":\"Ann Staff\"", answer);

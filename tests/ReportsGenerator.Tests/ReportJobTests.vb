@@ -60,7 +60,10 @@ Public Class ReportJobTests
         ' Bob's parking on Mar 6 (12.75, reimbursable) is merged with Ann's days, which have no expense.
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
-            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (3, 1, 'Parking', 12.75, 0, 1)", conn)
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (@card, 1, @desc, @amount, 0, 1)", conn)
+                cmd.Parameters.AddWithValue("@card", 3)
+                cmd.Parameters.AddWithValue("@desc", "Parking")
+                cmd.Parameters.AddWithValue("@amount", 12.75D)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
