@@ -2,8 +2,8 @@
 -- Every table and column is guarded, as other files may add it too (with the same definition).
 -- valTblStates, valTblCountries, valTblProjectDescriptions and valTblProjectStatus come from reports.sql/profile.sql.
 
--- Contacts: the mobile app's key (external identifier), title, type, address, phones and dates; their picture and links.
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldExternalIdentifier') ALTER TABLE dbo.tblContacts ADD fldExternalIdentifier uniqueidentifier NULL;
+-- Contacts: the mobile app's key (external identifier: a new GUID on every row, rows already there too), title, type, address, phones and dates; their picture and links.
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldExternalIdentifier') ALTER TABLE dbo.tblContacts ADD fldExternalIdentifier uniqueidentifier NULL DEFAULT (newid()) WITH VALUES;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldTitle') ALTER TABLE dbo.tblContacts ADD fldTitle nvarchar(50) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldContactTypeID') ALTER TABLE dbo.tblContacts ADD fldContactTypeID int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldAddressLine1') ALTER TABLE dbo.tblContacts ADD fldAddressLine1 nvarchar(100) NULL;

@@ -133,6 +133,19 @@ public class OtapiTests
     }
 
     [Fact]
+    public void ATimeCardSentBackAsListedKeepsItsContact()
+    {
+        // a contact and card as the sample data enters them: no external identifier given
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Round Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var card = Convert.ToInt32(host.Sql("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardTotalTime) VALUES (@p0, 1, '2024-03-05', 2.5); SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var token = host.Login();
+        var listed = List(token, "timecards").Single(x => (int)x["Id"] == card);
+        listed["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "timecards/" + card, token, new JObject { ["TimeCardId"] = card, ["TimeCard"] = listed }).Status);
+        Assert.Equal(contact, Convert.ToInt32(host.Sql("SELECT fldTimeCardContactID FROM tblTimeCard WHERE fldTimeCardID = @p0", card)));
+    }
+
+    [Fact]
     public void ACallEnteredOnThePhoneShowsWithItsNoteInItsStaffActivityReport()
     {
         var token = host.Login();
