@@ -136,8 +136,8 @@ public class OtapiTests
     public void ATimeCardSentBackAsListedKeepsItsContact()
     {
         // a contact and card as the sample data enters them: no external identifier given
-        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Round Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
-        var card = Convert.ToInt32(host.Sql("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardTotalTime) VALUES (@p0, 1, '2024-03-05', 2.5); SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, @p0); SELECT CONVERT(int, SCOPE_IDENTITY())", "Round Co"));
+        var card = Convert.ToInt32(host.Sql("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardTotalTime) VALUES (@p0, 1, @p1, @p2); SELECT CONVERT(int, SCOPE_IDENTITY())", contact, new DateTime(2024, 3, 5), 2.5m));
         var token = host.Login();
         var listed = List(token, "timecards").Single(x => (int)x["Id"] == card);
         listed["ModifiedDate"] = Modified;
