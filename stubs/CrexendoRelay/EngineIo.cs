@@ -1,6 +1,10 @@
 // Stand-in for the phone system's notification relay (not part of the product): the server side of
 // socket.io as SocketIoClientDotNet 1.0.5 speaks it (engine.io protocol 3: HTTP long-polling with
 // text or binary payloads, then the upgrade to a WebSocket; socket.io packets "40", "41", "42[...]").
+// The client's upgrade stops polling for good when the poll in flight ends while it pauses polling,
+// so the probe is answered only while a poll waits here, and that poll ends once the client has
+// handled the answer (the pong to a ping sent after it); "40" waits for the upgrade, so the client
+// sends nothing meanwhile.
 // A plain TcpListener on 127.0.0.1 serves both transports on one port, as Mono's HttpListener has no
 // WebSockets; other HTTP paths go to Handle. Relay.cs says what the relay does with the events.
 using System;
@@ -26,8 +30,10 @@ namespace CrexendoRelay
         public Account Account { get; set; }
         internal Stream WebSocket;
         internal bool Closed;
-        /// <summary>Set by a WebSocket's probe: polls are then answered at once, so the client can pause polling and upgrade.</summary>
-        internal bool Probing;
+        /// <summary>Set by the pong after the probe's answer: the client has paused polling, so polls are answered at once and it can upgrade.</summary>
+        internal bool Probed;
+        /// <summary>A poll waits for packets.</summary>
+        private bool polling;
         private readonly Queue<string> queue = new Queue<string>();
 
         public void Send(string packet)
@@ -45,7 +51,10 @@ namespace CrexendoRelay
         {
             lock (queue)
             {
-                if (queue.Count == 0 && !Closed && WebSocket == null) Monitor.Wait(queue, Probing ? 100 : EngineIoServer.PingInterval);
+                polling = true;
+                Monitor.PulseAll(queue);
+                if (queue.Count == 0 && !Closed && WebSocket == null && !Probed) Monitor.Wait(queue, EngineIoServer.PingInterval);
+                polling = false;
                 var packets = queue.Count == 0 ? new List<string> { Closed ? "1" : "6" } : queue.ToList();
                 queue.Clear();
                 return packets;
@@ -58,13 +67,25 @@ namespace CrexendoRelay
             {
                 WebSocket = webSocket;
                 while (queue.Count > 0) Send(queue.Dequeue());
+                Send("40");
                 Monitor.PulseAll(queue);
             }
         }
 
-        internal void Probe()
+        /// <summary>Answers a WebSocket's "2probe" once a poll waits, then pings: the client answers the ping after the probe's answer.</summary>
+        internal void Probe(Stream webSocket, string answer)
         {
-            lock (queue) { Probing = true; Monitor.PulseAll(queue); }
+            lock (queue)
+            {
+                while (!polling && !Closed) Monitor.Wait(queue);
+                EngineIoServer.WriteFrame(webSocket, 1, Encoding.UTF8.GetBytes(answer));
+                EngineIoServer.WriteFrame(webSocket, 9, new byte[0]);
+            }
+        }
+
+        internal void Pong()
+        {
+            lock (queue) { Probed = true; Monitor.PulseAll(queue); }
         }
 
         internal void Close()
@@ -155,7 +176,7 @@ namespace CrexendoRelay
                 var handshake = Encoding.ASCII.GetBytes("HTTP/1.1 101 Switching Protocols\r\nUpgrade: websocket\r\nConnection: Upgrade\r\nSec-WebSocket-Accept: " + accept + "\r\n\r\n");
                 stream.Write(handshake, 0, handshake.Length);
                 if (session == null) session = Open(stream);
-                for (var frame = ReadFrame(stream); frame != null; frame = ReadFrame(stream))
+                for (var frame = ReadFrame(stream, session.Pong); frame != null; frame = ReadFrame(stream, session.Pong))
                     OnPacket(session, Encoding.UTF8.GetString(frame), stream);
                 if (session.WebSocket == stream) Close(session);
                 return;
@@ -178,7 +199,7 @@ namespace CrexendoRelay
             sessions[session.Id] = session;
             var upgrades = webSocket == null ? new JArray("websocket") : new JArray();
             session.Send("0" + new JObject { ["sid"] = session.Id, ["upgrades"] = upgrades, ["pingInterval"] = PingInterval, ["pingTimeout"] = 60000 }.ToString(Formatting.None));
-            session.Send("40");
+            if (webSocket != null) session.Send("40");
             return session;
         }
 
@@ -196,12 +217,8 @@ namespace CrexendoRelay
             {
                 case '1': Close(session); break;
                 case '2':
-                    // A ping; "2probe" on a new WebSocket is answered there, and polls end at once until the upgrade.
-                    if (webSocket != null && session.WebSocket != webSocket)
-                    {
-                        WriteFrame(webSocket, 1, Encoding.UTF8.GetBytes("3" + packet.Substring(1)));
-                        session.Probe();
-                    }
+                    // A ping; "2probe" on a new WebSocket is answered there.
+                    if (webSocket != null && session.WebSocket != webSocket) session.Probe(webSocket, "3" + packet.Substring(1));
                     else session.Send("3" + packet.Substring(1));
                     break;
                 case '5': session.Upgrade(webSocket); break;
@@ -269,8 +286,8 @@ namespace CrexendoRelay
             return data;
         }
 
-        /// <summary>Reads one WebSocket message (unmasked, continuations joined; pings answered); null when closed.</summary>
-        private static byte[] ReadFrame(Stream stream)
+        /// <summary>Reads one WebSocket message (unmasked, continuations joined; pings answered, pongs told); null when closed.</summary>
+        private static byte[] ReadFrame(Stream stream, Action pong)
         {
             var message = new MemoryStream();
             while (true)
@@ -288,7 +305,7 @@ namespace CrexendoRelay
                 var opcode = head[0] & 15;
                 if (opcode == 8) return null;
                 if (opcode == 9) { WriteFrame(stream, 10, data); continue; }
-                if (opcode == 10) continue;
+                if (opcode == 10) { pong(); continue; }
                 message.Write(data, 0, data.Length);
                 if ((head[0] & 128) != 0) return message.ToArray();
             }
