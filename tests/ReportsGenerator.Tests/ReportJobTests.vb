@@ -53,4 +53,12 @@ Public Class ReportJobTests
         Assert.Contains("(03/05/2024)", pdf)
         Assert.Contains("(9.50)", pdf)   ' the day's hours, summed as the hours are kept (not whole hours)
     End Sub
+
+    <Fact>
+    Public Sub AllStaffTimeSheetHoldsEachEmployeesReimbursableExpenses()
+        ' Bob's overnight mail (25, reimbursable) on Mar 5 is his Reimb. column; this sheet lists no expenses. (25 while
+        ' the SQL stand-in types a sum of money from its values, 25.00 once it types it as money.)
+        Dim pdf = db.Export(LoadTimeSheetSummaryReport(True, 0, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, False, 0, 0, "Sample Company", "1"), "allstaff")
+        Assert.Matches("\(25(\.00)?\)", pdf)
+    End Sub
 End Class

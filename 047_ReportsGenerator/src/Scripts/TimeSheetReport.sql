@@ -1,6 +1,7 @@
--- The time cards of employee @emp from @beg to @end, one row each, split into billable, no-charge and paid time off.
+-- The time cards of employee @emp from @beg to @end, one row each (start and end as hh:mi), split into billable,
+-- no-charge and paid time off.
 select tc.fldTimeCardID, tc.fldTimeCardDate, e.FullName as Name, wc.fldWorkCodeDesc as WorkCode, pd.fldProjectDesc as Project, tc.fldTimeCardNote as Note,
-    tc.fldTimeCardStartTime as StartTime, tc.fldTimeCardEndTime as EndTime, isnull(tc.fldTimeCardTotalTime, 0) as TotalTime,
+    convert(nvarchar(5), tc.fldTimeCardStartTime, 108) as StartTime, convert(nvarchar(5), tc.fldTimeCardEndTime, 108) as EndTime, isnull(tc.fldTimeCardTotalTime, 0) as TotalTime,
     case when wc.fldPaidTimeOff = 1 then 0 else isnull(tc.fldTimeCardBillableTime, 0) end as Billable,
     case when wc.fldPaidTimeOff = 1 then 0 else isnull(tc.fldTimeCardTotalTime, 0) - isnull(tc.fldTimeCardBillableTime, 0) end as NoCharge,
     case when wc.fldPaidTimeOff = 1 then isnull(tc.fldTimeCardTotalTime, 0) else 0 end as PTO,
