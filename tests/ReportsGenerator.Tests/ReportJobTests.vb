@@ -56,19 +56,35 @@ Public Class ReportJobTests
     End Sub
 
     <Fact>
+    <Fact>
     Public Sub StaffMultiStaffTimeSheetMergesTheStaffMembersReimbursables()
-        ' Bob's parking on Mar 6 (12.75, reimbursable) is merged with Ann's days, which have no expense.
+        ' Bob's parking on Mar 6 (12.75, reimbursable) is merged with Ann's days, which have no expense; taken out again after.
+        Dim expense As Integer
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
-            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (@card, 1, @desc, @amount, 0, 1)", conn)
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (@card, 1, @desc, @amount, 0, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", conn)
                 cmd.Parameters.AddWithValue("@card", 3)
                 cmd.Parameters.AddWithValue("@desc", "Parking")
                 cmd.Parameters.AddWithValue("@amount", 12.75D)
-                cmd.ExecuteNonQuery()
+                expense = CInt(cmd.ExecuteScalar())
             End Using
+            Try
+                Dim pdf = db.Export(LoadTimeSheetMultiStaffSummaryReport(New List(Of Integer) From {1, 2}, New Date(2024, 3, 3), New Date(2024, 3, 9), False, False, 0, 0, "Sample Company", "1"), "multistaff")
+                Assert.Contains("(Ann Able)", pdf)
+                Assert.Contains("(12.75)", pdf)
+            Finally
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblTimeCardExpense WHERE fldTCExpenseID = @id", conn)
+                    cmd.Parameters.AddWithValue("@id", expense)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Try
         End Using
-        Dim pdf = db.Export(LoadTimeSheetMultiStaffSummaryReport(New List(Of Integer) From {1, 2}, New Date(2024, 3, 3), New Date(2024, 3, 9), False, False, 0, 0, "Sample Company", "1"), "multistaff")
-        Assert.Contains("(Ann Able)", pdf)
-        Assert.Contains("(12.75)", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub AllStaffTimeSheetHoldsEachEmployeesReimbursableExpenses()
+        ' Bob's overnight mail (25, reimbursable) on Mar 5 is his Reimb. column; this sheet lists no expenses.
+        Dim pdf = db.Export(LoadTimeSheetSummaryReport(True, 0, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, False, 0, 0, "Sample Company", "1"), "allstaff")
+        Assert.Contains("(25.00)", pdf)
     End Sub
 End Class
