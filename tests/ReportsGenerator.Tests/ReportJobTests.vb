@@ -56,7 +56,6 @@ Public Class ReportJobTests
     End Sub
 
     <Fact>
-    <Fact>
     Public Sub StaffMultiStaffTimeSheetMergesTheStaffMembersReimbursables()
         ' Bob's parking on Mar 6 (12.75, reimbursable) is merged with Ann's days, which have no expense; taken out again after.
         Dim expense As Integer
