@@ -28,16 +28,29 @@ namespace AlneBex.Jobs
 
         public IJob Enqueue()
         {
-            if (!Canceled)
-                _queue.Add(this);
+            lock (this)
+            {
+                if (!Canceled)
+                {
+                    _queue.Add(this);
+                    return this;
+                }
+            }
+            // Canceled after its last run, before it was put back (say, while its OnAnyResult ran): it ends here.
+            Finish(Task.FromCanceled(new System.Threading.CancellationToken(true)));
             return this;
         }
 
         public void Cancel()
         {
-            Canceled = true;
+            bool waiting;
+            lock (this)
+            {
+                Canceled = true;
+                waiting = _queue.Remove(this);
+            }
             // A job still waiting ends here; one that is running ends when its work returns.
-            if (_queue.Remove(this))
+            if (waiting)
                 Finish(Task.FromCanceled(new System.Threading.CancellationToken(true)));
         }
 
@@ -47,10 +60,15 @@ namespace AlneBex.Jobs
             return !Canceled && _condition();
         }
 
-        /// <summary>Runs the work on its own task; the queue has already taken the job out.</summary>
+        /// <summary>Runs the work on its own task, and then the callbacks on the same thread; the queue has already taken the job out.</summary>
         internal Task Run()
         {
-            return Task.Run(_work).ContinueWith(task => Finish(Canceled && !task.IsFaulted ? Task.FromCanceled(new System.Threading.CancellationToken(true)) : task));
+            return Task.Run(() =>
+            {
+                var task = new Task(_work);
+                task.RunSynchronously();
+                Finish(Canceled && !task.IsFaulted ? Task.FromCanceled(new System.Threading.CancellationToken(true)) : task);
+            });
         }
 
         private void Finish(Task task)

@@ -25,6 +25,11 @@ namespace AlroLor.Module
         protected static object processingLockObj = new object();
 
         /// <summary>
+        /// The thread whose processing holds the pause
+        /// </summary>
+        private static System.Threading.Thread pauseHolder;
+
+        /// <summary>
         /// Indicates whether or not we are pausing drop processing
         /// </summary>
         internal static bool IsProcessingPaused
@@ -45,15 +50,18 @@ namespace AlroLor.Module
         {
             // Setting the current value again returns early, so waiting threads are not woken for
             // nothing. Taking the pause waits while another processor holds it, so that the check
-            // and the take are one step and two processors never hold it at once.
+            // and the take are one step and two processors never hold it at once. Only the thread
+            // that took it releases it (a job's run ends on its own thread): a job canceled before
+            // it ran ends elsewhere, and its result handler releases nothing.
             lock (processingLockObj)
             {
                 while (pauseProcessing && isProcessingPaused)
                     System.Threading.Monitor.Wait(processingLockObj);
-                if (isProcessingPaused == pauseProcessing)
+                if (isProcessingPaused == pauseProcessing || !pauseProcessing && pauseHolder != System.Threading.Thread.CurrentThread)
                     return;
 
                 isProcessingPaused = pauseProcessing;
+                pauseHolder = pauseProcessing ? System.Threading.Thread.CurrentThread : null;
 
                 // Wake up the sleepers
                 System.Threading.Monitor.PulseAll(processingLockObj);

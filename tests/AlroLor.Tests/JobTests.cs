@@ -252,7 +252,8 @@ public class JobTests
             foreach (var folder in new[] { WellKnownFolderName.Contacts, WellKnownFolderName.Calendar, WellKnownFolderName.Tasks })
                 AlroLorService.WaitFor(() => link(exchange(folder)) != null, "Exchange's item of " + folder + " linked");
             string xena = link(exchange(WellKnownFolderName.Contacts)), meeting = link(exchange(WellKnownFolderName.Calendar)), task = link(exchange(WellKnownFolderName.Tasks));
-            Assert.True(inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Xena' AND fldContactID = @id", xena));
+            // The import links the new contact before it writes Xena's details to it.
+            AlroLorService.WaitFor(() => inDatabase("SELECT COUNT(*) FROM tblContacts WHERE fldFirstName = 'Xena' AND fldContactID = @id", xena), "Xena's details in the database");
 
             // The database's items go (the review moves an hour on), and Exchange's are deleted there, once the first runs are over.
             AlroLorService.WaitFor(() => (Job(employee, "_contactSyncJobs") as ContactSyncJob)?.IsJobCurrentlyRunning == false && (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false
