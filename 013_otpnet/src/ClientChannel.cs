@@ -16,6 +16,7 @@ namespace otpnet
         private readonly IContextChannel Channel;
         private readonly object SyncRoot = new object();
         private int closed;
+        private readonly ManualResetEvent Ended = new ManualResetEvent(false);
 
         public event Action<ClientChannel> Closed;
 
@@ -55,9 +56,24 @@ namespace otpnet
             }
         }
 
-        public void Close()
+        /// <summary>
+        /// Gives the client until then to end the session itself, as NotifyOffline asks: a Mono client
+        /// never learns that the server closed its session, and a NotifyOffline still on its way when
+        /// the session closes is lost, so the client stayed on the dead session. Never throws.
+        /// </summary>
+        public void Close(DateTime until)
         {
-            Channel.Close();
+            var left = until - DateTime.UtcNow;
+            Ended.WaitOne(left > TimeSpan.Zero ? left : TimeSpan.Zero);
+            try
+            {
+                Channel.Close();
+            }
+            catch (Exception ex)
+            {
+                Abort();
+                Network.Log(LogLevel.Trace, "Failed to disconnect from client gracefully: {0}", ex);
+            }
         }
 
         /// <summary>
@@ -82,6 +98,7 @@ namespace otpnet
                 return;
             }
 
+            Ended.Set();
             var handler = Closed;
             if (handler != null)
             {

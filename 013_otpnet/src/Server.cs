@@ -170,8 +170,6 @@ namespace otpnet
                         {
                             x.NotifyOffline();
                         });
-
-                        client.Close();
                     }
                     catch (Exception ex)
                     {
@@ -179,6 +177,11 @@ namespace otpnet
                         Network.Log(LogLevel.Trace, "Failed to disconnect from client gracefully: {0}", ex);
                     }
                 }
+
+                // All are told before any is closed, so that they leave together, within 5 seconds
+                // (see ClientChannel.Close).
+                var until = DateTime.UtcNow.AddSeconds(5);
+                clients.ForEach(x => x.Close(until));
 
                 try
                 {
