@@ -272,6 +272,8 @@ namespace SqlServer
                 int n = r.FieldCount;
                 var decl = new SqlType[n];
                 DataTable schema = null;
+                // SQLite declares a compound query's column as one branch's (the first; a derived table's, the last)
+                bool compound = q.Any(x => x.Is("UNION") || x.Is("EXCEPT") || x.Is("INTERSECT"));
                 for (int i = 0; i < n; i++)
                 {
                     string d = r.GetDataTypeName(i);
@@ -286,7 +288,7 @@ namespace SqlServer
                     }
                     else decl[i] = SqlType.Parse(d);
                     var item = items != null && items.Count == n ? items[i] : null;
-                    if (decl[i] == null && item != null) decl[i] = rw.TypeOf(item.Expr);
+                    if (item != null && (decl[i] == null || compound)) decl[i] = rw.ItemType(q, i) ?? decl[i];
                     bool isColumn = item == null || item.Name != null || !string.IsNullOrEmpty(d);
                     cols.Add(new Column { Name = isColumn ? r.GetName(i) : "", Type = decl[i] });
                 }

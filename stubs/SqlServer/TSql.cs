@@ -688,6 +688,25 @@ namespace SqlServer
             return null;
         }
 
+        /// <summary>The T-SQL type of a query's column i: the type of highest precedence among its UNION/EXCEPT/INTERSECT
+        /// branches (an untyped NULL has none), as in SQL Server; null where none can be told.</summary>
+        public SqlType ItemType(List<Tok> q, int i)
+        {
+            var types = new List<SqlType>();
+            for (int start = 0, j = 0, d = 0; j <= q.Count; j++)
+            {
+                if (j < q.Count && q[j].IsOp("(")) d++;
+                else if (j < q.Count && q[j].IsOp(")")) d--;
+                else if (j == q.Count || d == 0 && (q[j].Is("UNION") || q[j].Is("EXCEPT") || q[j].Is("INTERSECT")))
+                {
+                    var items = Items(q.GetRange(start, j - start));
+                    if (items != null && i < items.Count) types.Add(TypeOf(items[i].Expr));
+                    start = j + 1;
+                }
+            }
+            return types.Where(x => x != null).OrderByDescending(x => x.Precedence).FirstOrDefault();
+        }
+
         public sealed class Item { public List<Tok> Expr; public string Name; }
 
         /// <summary>Select-list items of the query's first SELECT: expression and output name (null when unnamed);
@@ -738,9 +757,9 @@ namespace SqlServer
         {
             if (alias != null && derived.TryGetValue(alias, out var inner))
             {
-                var item = Items(inner)?.FirstOrDefault(x => string.Equals(x.Name, column, StringComparison.OrdinalIgnoreCase));
-                if (item == null || !visiting.Add(alias)) return null;
-                try { return TypeOf(item.Expr); }
+                int k = Items(inner)?.FindIndex(x => string.Equals(x.Name, column, StringComparison.OrdinalIgnoreCase)) ?? -1;
+                if (k < 0 || !visiting.Add(alias)) return null;
+                try { return ItemType(inner, k); }
                 finally { visiting.Remove(alias); }
             }
             IEnumerable<string> tables = alias == null ? Aliases.Values.Distinct() : Aliases.TryGetValue(alias, out string t) ? new[] { t } : new string[0];
