@@ -19,9 +19,9 @@ from (
                 where pi.fldPIInvoiceID = i.fldInvoiceID and p.fldPaymentDate <= '{0}'), 0) as amount
         from tblInvoice i where i.fldInvoiceDate <= '{0}'
         union all
-        select p.fldPaymentContactID, 'Retainer', p.fldPaymentReference, p.fldPaymentDate, 0,
+        select p.fldPaymentContactID, case p.fldPaymentTypeID when 1 then 'Retainer' when 2 then 'Credit Memo' else 'Discount' end, p.fldPaymentReference, p.fldPaymentDate, 0,
             -(isnull(p.fldPaymentAmount, 0) - isnull((select sum(pi.fldPIAmount) from tblPaymentInvoice pi where pi.fldPIPaymentID = p.fldPaymentID), 0))
-        from tblPayment p where p.fldPaymentDate <= '{0}' and p.fldPaymentTypeID = 1 and {1} = 1
+        from tblPayment p where p.fldPaymentDate <= '{0}' and p.fldPaymentTypeID in (1, 2, 3) and {1} = 1
     ) t
 ) a
 inner join tblContacts C on C.fldContactID = a.ContactID
