@@ -601,7 +601,7 @@ Partial Public Class dsFullContactReport
         End Property
         Private Sub InitClass()
             Dim names As String() = {"fldContactID", "fldNoteDate", "fldNoteTime", "fldNoteSubject", "fldNoteMemo", "fldNoteID"}
-            Dim types As Type() = {GetType(String), GetType(String), GetType(String), GetType(String), GetType(String), GetType(String)}
+            Dim types As Type() = {GetType(String), GetType(Date), GetType(Date), GetType(String), GetType(String), GetType(String)}
             For i = 0 To names.Length - 1
                 MyBase.Columns.Add(names(i), types(i))
             Next
