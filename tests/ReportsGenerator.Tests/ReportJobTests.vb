@@ -86,4 +86,42 @@ Public Class ReportJobTests
         Dim pdf = db.Export(LoadTimeSheetSummaryReport(True, 0, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, False, 0, 0, "Sample Company", "1"), "allstaff")
         Assert.Contains("(25.00)", pdf)
     End Sub
+
+    ' Wrong values on good input (issue 40): dates and per-contact totals as the billing and contact reports print them.
+
+    <Fact>
+    Public Sub BillingReconciliationPrintsTransactionDatesAsDates()
+        ' TransDate is NULL in the UNION's first branch (the beginning balances) and a datetime in the invoice rows.
+        Dim pdf = db.Export(LoadARReconciliationFull("", "", "", "", All, All, False, "Contact", q1Begin, q1End, True, 0, "", False, "", "Sample Company", "1"), "reconciliation")
+        Assert.Contains("(01/15/2024)", pdf)
+        Assert.DoesNotContain("00:00:00", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub BillingAgingByTransactionAddsUpToTheSummaryForEachContact()
+        ' Birch & Co: invoice 1002's open 500.00, the unapplied retainer (-100.00) and courtesy discount (-50.00) rows make 350.00.
+        Dim rows = PdfLines(db.Export(loadARAgingPartial(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, "", True, 0, False, "", "", "Sample Company", "1"), "agingpartial"))
+        Dim totals = PdfLines(db.Export(LoadARAgingSummary(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, False, False, True, 0, False, "", "", "Sample Company", "1"), "agingtotals"))
+        Dim byTransaction = rows.Where(Function(l) l.Count = 9 AndAlso IsNumeric(l(4))).GroupBy(Function(l) l(0)).ToDictionary(Function(g) g.Key, Function(g) g.Sum(Function(l) CDec(l(4))))
+        Dim summary = totals.Where(Function(l) l.Count = 6 AndAlso IsNumeric(l(5))).ToDictionary(Function(l) l(0), Function(l) CDec(l(5)))
+        Assert.Equal(350D, summary("Birch & Co"))
+        Assert.Equal(summary.OrderBy(Function(x) x.Key), byTransaction.OrderBy(Function(x) x.Key))
+        Assert.Contains(rows, Function(l) l.Take(3).SequenceEqual({"Birch & Co", "Discount", "Courtesy discount"}))
+    End Sub
+
+    <Fact>
+    Public Sub ContactFullReportPrintsNoteDatesAsDates()
+        Dim pdf = db.Export(LoadFullContactReport("", "", "", "", "", 0, "", -1, "Contact", True, "", "1"), "fullcontact")
+        Assert.Contains("(02/05/2024)", pdf)   ' the engagement letter's note
+    End Sub
+
+    ''' <summary>The strings of each line the PDF draws (a line starts where the text moves down or up).</summary>
+    Private Shared Function PdfLines(pdf As String) As List(Of List(Of String))
+        Dim lines As New List(Of List(Of String))
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(pdf, "\S+ (\S+) Td \((.*)\) Tj")
+            If m.Groups(1).Value <> "0" OrElse lines.Count = 0 Then lines.Add(New List(Of String))
+            lines.Last().Add(m.Groups(2).Value)
+        Next
+        Return lines
+    End Function
 End Class
