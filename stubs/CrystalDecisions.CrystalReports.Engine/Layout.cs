@@ -10,7 +10,8 @@
 //     <Subreport name="x.rpt" table="..."> Parameters and Sections as above </Subreport>
 //   </Report>
 // Positions are in twips (1440 an inch). An object without left follows the one before it (120 apart), without
-// width it is 1440 wide, without height 240 high. A section without kind takes it from its name.
+// width it is 1440 wide, without height 240 high. A section without kind takes it from its name. An object with
+// suppress="true" is suppressed (ObjectFormat.EnableSuppress) until the code clears it.
 using System;
 using System.IO;
 using System.Linq;
@@ -77,6 +78,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                     obj.Height = (int?)o.Attribute("height") ?? (obj is LineObject ? 20 : 240);
                     obj.ObjectFormat.CssClass = (string)o.Attribute("class") ?? "";
                     obj.SuppressWhen = (string)o.Attribute("suppress");
+                    obj.ObjectFormat.EnableSuppress = obj.SuppressWhen == "true";
                     next = obj.Left + obj.Width + 120;
                     section.Objects.Add(obj);
                 }

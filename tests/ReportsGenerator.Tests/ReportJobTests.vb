@@ -86,4 +86,18 @@ Public Class ReportJobTests
         Dim pdf = db.Export(LoadTimeSheetSummaryReport(True, 0, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, False, 0, 0, "Sample Company", "1"), "allstaff")
         Assert.Contains("(25.00)", pdf)
     End Sub
+
+    <Fact>
+    Public Sub CustomFieldReportPrintsOnlyTheChosenFieldsWithTheirValues()
+        ' The example's fields: Referral (the sample's fldCustom1) in the custom3 slot; the slots no field was given stay out.
+        Dim fields As New List(Of LinqLayer.CustomReports.ContactField) From {
+            New LinqLayer.CustomReports.ContactField With {.Name = "Contact", .ColumnName = "Contact", .SqlField = "c.fldCompanyName", .CssClass = "custom1", .MinWidth = 2000, .Resizable = True},
+            New LinqLayer.CustomReports.ContactField With {.Name = "City", .ColumnName = "City", .SqlField = "c.fldCity", .CssClass = "custom2", .MinWidth = 1440, .Resizable = False},
+            New LinqLayer.CustomReports.ContactField With {.Name = "Referral", .ColumnName = "Referral", .SqlField = "c.fldCustom1", .CssClass = "custom3", .MinWidth = 1440, .Resizable = True}}
+        Dim pdf = db.Export(LoadCustomFieldReport(fields, 1, "", 0, "Sample Company", "1", 0, "", ""), "customfield")
+        Assert.Contains("(Web)", pdf)
+        Assert.Contains("(Springfield)", pdf)
+        Assert.DoesNotContain("(Account)", pdf)
+        Assert.DoesNotContain("(F8)", pdf)
+    End Sub
 End Class
