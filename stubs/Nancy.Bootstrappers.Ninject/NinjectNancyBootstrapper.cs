@@ -23,7 +23,9 @@ namespace Nancy.Bootstrappers.Ninject
 
         protected override void RegisterBootstrapperTypes(IKernel applicationContainer)
         {
-            applicationContainer.Rebind<INancyModuleCatalog>().ToConstant(this);
+            // Transient, so the kernel does not cache the bootstrapper and dispose it (and through it the kernel
+            // again) when the application disposes its kernel.
+            applicationContainer.Rebind<INancyModuleCatalog>().ToMethod(context => this);
         }
 
         protected override void RegisterTypes(IKernel container, IEnumerable<TypeRegistration> typeRegistrations)

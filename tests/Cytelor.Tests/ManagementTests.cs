@@ -67,7 +67,15 @@ public class ManagementTests
             Assert.Equal(ConfigStatus.ConnectionsEstablished, client.GetConfigStatus("pelrinor"));
 
             // A restart stops the worker, which exits (Stopped twice: its own report, then the host's on its
-            // exit code 0), and starts it again.
+            // exit code 0) also after its API has answered, and starts it again.
+            using (var web = new System.Net.WebClient())
+            {
+                web.Headers["Application-Role"] = "staff";
+                web.Headers["Application-User"] = "1";
+                web.Headers["Application-Scope"] = "*";
+                web.Headers["Accept"] = "application/json";
+                web.DownloadString(system.ApiUrl + "staff");
+            }
             client.RestartService();
             system.WaitFor(() => callback.Count("pelrinor Stopped") == 2 && client.GetConfigStatus("pelrinor") == ConfigStatus.ConnectionsEstablished, "the company to restart");
             client.Unsubscribe();
