@@ -22,7 +22,7 @@ from (
         fldScheduleCompleted, fldScheduleEmployeeID, null, null
     from tblSchedule
     union all
-    select 'Time Card', fldTimeCardContactID, fldTimeCardDate, fldTimeCardStartTime, 'Time Card', fldTimeCardNote, fldTimeCardNote, 1,
+    select 'Time Card', fldTimeCardContactID, fldTimeCardDate, fldTimeCardStartTime, 'Time Card', fldTimeCardNote, fldTimeCardNote, cast(1 as bit),
         fldTimeCardEmployeeID, null, fldTimeCardProjectID
     from tblTimeCard
 ) a

@@ -25,18 +25,18 @@ from (
     from tblProjectStatus ps inner join tblProject pj on pj.fldProjectID = ps.fldProjectID
     left join valTblProjectStatus vps on vps.fldProjectStatusID = ps.fldStatusDescriptionID
     union all
-    select 7, 'Note', fldNoteDate, 1, fldNoteDate, fldNoteSubject, fldNoteMemo, null, fldContactID, null, null, null, 7
+    select 7, 'Note', fldNoteDate, cast(1 as bit), fldNoteDate, fldNoteSubject, fldNoteMemo, null, fldContactID, null, null, null, 7
     from tblNotes
     union all
     select 8, 'Project', fldProjectDueDate, fldProjectCompleted, fldProjectCompleteDate, fldProjectNote, fldProjectNote, null, fldProjectContactID,
         fldProjectEmployeeID, null, fldProjectID, 8
     from tblProject
     union all
-    select 9, 'Time Card', fldTimeCardDate, 1, fldTimeCardDate, fldTimeCardNote, fldTimeCardNote, null, fldTimeCardContactID, fldTimeCardEmployeeID, null,
+    select 9, 'Time Card', fldTimeCardDate, cast(1 as bit), fldTimeCardDate, fldTimeCardNote, fldTimeCardNote, null, fldTimeCardContactID, fldTimeCardEmployeeID, null,
         fldTimeCardProjectID, 9
     from tblTimeCard
     union all
-    select 17, 'Document', fldDocumentDate, 1, fldDocumentDate, fldDocumentFileName, fldDocumentNote, null, fldDocumentCompanyID, fldDocumentStaffID, null,
+    select 17, 'Document', fldDocumentDate, cast(1 as bit), fldDocumentDate, fldDocumentFileName, fldDocumentNote, null, fldDocumentCompanyID, fldDocumentStaffID, null,
         fldDocumentProjectID, 17
     from tblDocuments
 ) a
