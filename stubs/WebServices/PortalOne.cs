@@ -269,7 +269,7 @@ namespace WebServices
     public class PortalFirm
     {
         private readonly Dictionary<string, SortedDictionary<int, XElement>> collections = new Dictionary<string, SortedDictionary<int, XElement>>();
-        private int lastID;
+        private readonly Dictionary<string, int> lastIDs = new Dictionary<string, int>();
         private XElement settings = Json.Object();
 
         public PortalFirm(int account)
@@ -309,13 +309,15 @@ namespace WebServices
             }
         }
 
-        /// <summary>Stores a new record under a new id (its created_at set) and returns it.</summary>
+        /// <summary>Stores a new record under the collection's next id (its created_at set) and returns it.</summary>
         public XElement Add(string collection, XElement record)
         {
             lock (this)
             {
                 record = new XElement(record ?? Json.Object());
-                var id = ++lastID;
+                int id;
+                lastIDs.TryGetValue(collection, out id);
+                lastIDs[collection] = ++id;
                 Json.Set(record, Json.Num("id", id));
                 if (record.Element("created_at") == null)
                     Json.Set(record, Json.Num("created_at", (int)(DateTime.UtcNow - new DateTime(1970, 1, 1)).TotalSeconds));
