@@ -220,7 +220,7 @@ Partial Public Module ReportGenerator
             If Not fld.Resizable OrElse table.contacts.Rows.Count = 0 Then
                 maxWidth.Add(0)
             Else
-                maxWidth.Add(CDbl(table.contacts.Rows.Cast(Of DataRow).Max(Function(x) x(fld.Name).ToString.Length)))
+                maxWidth.Add(CDbl(table.contacts.Rows.Cast(Of DataRow).Max(Function(x) x(fld.ColumnName).ToString.Length)))
             End If
         Next
 

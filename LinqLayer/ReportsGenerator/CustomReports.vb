@@ -80,7 +80,7 @@ Partial Public Class CustomReports
 
     ''' <summary>A contact column of a custom field report: its SQL, heading, width and layout class.</summary>
     Public Class ContactField
-        ''' <summary>Heading of the column, and the name of its field in the report's data.</summary>
+        ''' <summary>Heading of the column.</summary>
         Public Property Name As String
         ''' <summary>SQL of the value over the report's query (tblContacts c and its joins).</summary>
         Public Property SqlField As String
