@@ -43,7 +43,7 @@ Partial Public Class dsWIP
         End Property
         Private Sub InitClass()
             Dim names As String() = {"fldTCMileageID", "fldTCMileageTimeCardID", "fldTCMileageStart", "fldTCMileageStop", "fldTCMileageTotal", "fldTCMileageCostPerMile", "fldTCMileageFlatRate", "Amount"}
-            Dim types As Type() = {GetType(String), GetType(String), GetType(String), GetType(String), GetType(String), GetType(String), GetType(String), GetType(String)}
+            Dim types As Type() = {GetType(Integer), GetType(Integer), GetType(Double), GetType(Double), GetType(Double), GetType(Decimal), GetType(Decimal), GetType(Double)}
             For i = 0 To names.Length - 1
                 MyBase.Columns.Add(names(i), types(i))
             Next
