@@ -289,6 +289,8 @@ namespace SqlServer
                     else decl[i] = SqlType.Parse(d);
                     var item = items != null && items.Count == n ? items[i] : null;
                     if (item != null && (decl[i] == null || compound)) decl[i] = rw.ItemType(q, i) ?? decl[i];
+                    // a "*" list: a computed column takes its type from the derived table (or table) that names it
+                    if (items == null && decl[i] == null) decl[i] = rw.ColumnType(null, r.GetName(i));
                     bool isColumn = item == null || item.Name != null || !string.IsNullOrEmpty(d);
                     cols.Add(new Column { Name = isColumn ? r.GetName(i) : "", Type = decl[i] });
                 }
