@@ -9,7 +9,7 @@ select isnull(e.fldEmployeeID, 0) as AcctMgrID, isnull(e.FullName, 'None Assigne
 from (
     select m.fldTimeCardContactID, m.fldTimeCardEmployeeID, m.fldTimeCardWorkCodeID, case when m.fldTimeCardDate < '{0}' and (m.BilledDate is null or m.BilledDate >= '{0}') then m.Value else 0 end as Beginning,
         case when m.fldTimeCardDate between '{0}' and '{1}' then m.Value else 0 end as NewTime,
-        case when m.BilledDate between '{0}' and '{1}' then m.Value else 0 end as Billed,
+        case when m.BilledDate between '{0}' and '{1}' then m.BilledAmount else 0 end as Billed,
         case when {3} = 1 and m.BilledDate between '{0}' and '{1}' then m.BilledAmount - m.Value
              when {3} = 1 and m.fldTimeCardInvoiceCodeID = 4 and m.fldTimeCardDate between '{0}' and '{1}' then -m.Value else 0 end as Adjustments,
         case when m.fldTimeCardDate <= '{1}' and isnull(m.fldTimeCardInvoiceCodeID, 1) <> 4 and (m.BilledDate is null or m.BilledDate > '{1}') then m.Value else 0 end as Ending
