@@ -309,7 +309,7 @@ Partial Module ReportGenerator
 
         script &= "order by " & If(type = 2, "fldContactID,", String.Empty) & "GroupSort "
 
-        Dim contact As String = If(type = 2, "fldContactID, (select cn.fldCompanyName from tblContacts cn where cn.fldContactID = x.fldContactID) as Contact,", String.Empty)
+        Dim contact As String = If(type = 2, "fldContactID,", String.Empty)
 
         ' The script is a String.Format template: {0} grouping label, {1} begin date, {2} end
         ' bound with time, {3} extra conditions, {4} contact column prefix. Any other brace in the

@@ -195,7 +195,7 @@ Partial Public Module ReportGenerator
         ScalarConnection.DTable(query, ds.Expenses)
         ' Amount is miles times rate plus the flat rate. Example: 120 miles at 0.50 plus a 10
         ' flat rate gives 70.
-        query = "SELECT fldTCMileageID, fldTCMileageTimeCardID, fldTCMileageStart, fldTCMileageStop, fldTCMileageTotal, fldTCMileageCostPerMile, fldTCMileageFlatRate, isnull(fldTCMileageTotal, 0) * isnull(fldTCMileageCostPerMile, 0) + isnull(fldTCMileageFlatRate, 0) AS [Amount] FROM tblTimeCardMileage where fldTCMileageBillable = 1"
+        query = "SELECT fldTCMileageID, fldTCMileageTimeCardID, fldTCMileageStart, fldTCMileageStop, fldTCMileageTotal, fldTCMileageCostPerMile, fldTCMileageFlatRate, isnull(fldTCMileageTotal, 0) * isnull(fldTCMileageCostPerMile, 0) + fldTCMileageFlatRate AS [Amount] FROM tblTimeCardMileage where fldTCMileageBillable = 1"
         ScalarConnection.DTable(query, ds.Mileage)
 
         ' The history script reads @end, which only this prefix declares. It gets the same

@@ -82,9 +82,10 @@ Public Class ReportJobTests
 
     <Fact>
     Public Sub AllStaffTimeSheetHoldsEachEmployeesReimbursableExpenses()
-        ' Bob's overnight mail (25, reimbursable) on Mar 5 is his Reimb. column; this sheet lists no expenses.
+        ' Bob's overnight mail (25, reimbursable) on Mar 5 is his Reimb. column; this sheet lists no expenses and no dates.
         Dim pdf = db.Export(LoadTimeSheetSummaryReport(True, 0, New Date(2024, 3, 3), New Date(2024, 3, 9), True, True, False, False, 0, 0, "Sample Company", "1"), "allstaff")
         Assert.Contains("(25.00)", pdf)
+        Assert.DoesNotContain("Date", PdfLines(pdf).First(Function(l) l.Contains("Name")))   ' its rows have no date (the staff sheet's have)
     End Sub
 
     ' Wrong values on good input (issue 40): dates and per-contact totals as the billing and contact reports print them.
@@ -98,15 +99,39 @@ Public Class ReportJobTests
     End Sub
 
     <Fact>
-    Public Sub BillingAgingByTransactionAddsUpToTheSummaryForEachContact()
-        ' Birch & Co: invoice 1002's open 500.00, the unapplied retainer (-100.00) and courtesy discount (-50.00) rows make 350.00.
-        Dim rows = PdfLines(db.Export(loadARAgingPartial(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, "", True, 0, False, "", "", "Sample Company", "1"), "agingpartial"))
-        Dim totals = PdfLines(db.Export(LoadARAgingSummary(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, False, False, True, 0, False, "", "", "Sample Company", "1"), "agingtotals"))
-        Dim byTransaction = rows.Where(Function(l) l.Count = 9 AndAlso IsNumeric(l(4))).GroupBy(Function(l) l(0)).ToDictionary(Function(g) g.Key, Function(g) g.Sum(Function(l) CDec(l(4))))
-        Dim summary = totals.Where(Function(l) l.Count = 6 AndAlso IsNumeric(l(5))).ToDictionary(Function(l) l(0), Function(l) CDec(l(5)))
-        Assert.Equal(350D, summary("Birch & Co"))
-        Assert.Equal(summary.OrderBy(Function(x) x.Key), byTransaction.OrderBy(Function(x) x.Key))
-        Assert.Contains(rows, Function(l) l.Take(3).SequenceEqual({"Birch & Co", "Discount", "Courtesy discount"}))
+    Public Sub BillingAgingByTransactionAddsUpToTheSummaryForEachContactAndBucket()
+        ' The sample's Birch & Co: invoice 1002's open 500.00, the unapplied retainer (-100.00) and courtesy discount (-50.00).
+        ' Added: Birch & Co, a 15.00 finance charge of Feb 15 (over 30); Acme: a 25.00 debit memo of Jan 20 (over 60); Cedar Family
+        ' Trust: a 200.00 retainer of Mar 30 applied to its invoice of Apr 5, so still unapplied on Mar 31. Taken out again after.
+        Dim rows = "INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2024-02-15', 15, 'Late fee', 4), (1, '2024-01-20', 25, 'Filing fee', 5), (3, '2024-03-30', 200, 'Check 3301', 1); " &
+            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (3, 3, 1004, '2024-04-05', 200, 1, 2); " &
+            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, 200 FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 3301' AND i.fldInvoiceNumber = 1004"
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Using cmd As New Data.SqlClient.SqlCommand(rows, conn)
+                cmd.ExecuteNonQuery()
+            End Using
+            Try
+                Dim lines = PdfLines(db.Export(loadARAgingPartial(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, "", True, 0, False, "", "", "Sample Company", "1"), "agingtransactions"))
+                Dim totals = PdfLines(db.Export(LoadARAgingSummary(q1End, True, "Contact", False, All, All, 0, New List(Of Object), "", "", "", "", False, False, False, False, True, 0, False, "", "", "Sample Company", "1"), "agingsummary"))
+                ' contact -> Current, Over 30, Over 60, Over 90 (by transaction: each row's buckets added up)
+                Dim byTransaction = lines.Where(Function(l) l.Count = 9 AndAlso IsNumeric(l(4))).GroupBy(Function(l) l(0)).
+                    ToDictionary(Function(g) g.Key, Function(g) String.Join(" ", Enumerable.Range(5, 4).Select(Function(i) g.Sum(Function(l) CDec(l(i))).ToString("0.00"))))
+                Dim summary = totals.Where(Function(l) l.Count = 6 AndAlso IsNumeric(l(5))).ToDictionary(Function(l) l(0), Function(l) String.Join(" ", l.Skip(1).Take(4)))
+                Assert.Equal("300.00 0.00 25.00 0.00", summary("Acme Tax LLC"))
+                Assert.Equal("-150.00 515.00 0.00 0.00", summary("Birch & Co"))
+                Assert.Equal("-200.00 0.00 0.00 0.00", summary("Cedar Family Trust"))
+                Assert.Equal(summary.OrderBy(Function(x) x.Key), byTransaction.OrderBy(Function(x) x.Key))
+                Assert.Contains(lines, Function(l) l.Take(3).SequenceEqual({"Birch & Co", "Finance Charge", "Late fee"}))
+                Assert.Contains(lines, Function(l) l.Take(3).SequenceEqual({"Acme Tax LLC", "Debit Memo", "Filing fee"}))
+                Assert.Contains(lines, Function(l) l.Take(3).SequenceEqual({"Birch & Co", "Discount", "Courtesy discount"}))
+            Finally
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber = 1004); " &
+                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber = 1004; DELETE FROM tblPayment WHERE fldPaymentReference IN ('Late fee', 'Filing fee', 'Check 3301')", conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Try
+        End Using
     End Sub
 
     <Fact>
@@ -117,25 +142,19 @@ Public Class ReportJobTests
 
     <Fact>
     Public Sub CustomFieldReportPrintsOnlyTheChosenFieldsWithTheirValues()
-        ' The example's fields: Referral (the sample's fldCustom1) in the custom3 slot; the slots no field was given stay out.
+        ' The example's fields: Referral (the sample's fldCustom1) in the custom3 slot, and a resizable field in custom7 (bound to
+        ' the column F7) under its own name; the slots no field was given stay out.
         Dim fields As New List(Of LinqLayer.CustomReports.ContactField) From {
             New LinqLayer.CustomReports.ContactField With {.Name = "Contact", .ColumnName = "Contact", .SqlField = "c.fldCompanyName", .CssClass = "custom1", .MinWidth = 2000, .Resizable = True},
             New LinqLayer.CustomReports.ContactField With {.Name = "City", .ColumnName = "City", .SqlField = "c.fldCity", .CssClass = "custom2", .MinWidth = 1440, .Resizable = False},
-            New LinqLayer.CustomReports.ContactField With {.Name = "Referral", .ColumnName = "Referral", .SqlField = "c.fldCustom1", .CssClass = "custom3", .MinWidth = 1440, .Resizable = True}}
+            New LinqLayer.CustomReports.ContactField With {.Name = "Referral", .ColumnName = "Referral", .SqlField = "c.fldCustom1", .CssClass = "custom3", .MinWidth = 1440, .Resizable = True},
+            New LinqLayer.CustomReports.ContactField With {.Name = "Phone", .ColumnName = "F7", .SqlField = "c.fldMainPhone", .CssClass = "custom7", .MinWidth = 1440, .Resizable = True}}
         Dim pdf = db.Export(LoadCustomFieldReport(fields, 1, "", 0, "Sample Company", "1", 0, "", ""), "customfield")
         Assert.Contains("(Web)", pdf)
+        Assert.Contains("(Phone)", pdf)      ' custom7's heading is its field's name, its column F7
+        Assert.Contains("(555-0110)", pdf)   ' Acme Tax LLC's main phone
         Assert.Contains("(Springfield)", pdf)
         Assert.DoesNotContain("(Account)", pdf)
         Assert.DoesNotContain("(F8)", pdf)
     End Sub
-
-    ''' <summary>The strings of each line the PDF draws (a line starts where the text moves down or up).</summary>
-    Private Shared Function PdfLines(pdf As String) As List(Of List(Of String))
-        Dim lines As New List(Of List(Of String))
-        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(pdf, "\S+ (\S+) Td \((.*)\) Tj")
-            If m.Groups(1).Value <> "0" OrElse lines.Count = 0 Then lines.Add(New List(Of String))
-            lines.Last().Add(m.Groups(2).Value)
-        Next
-        Return lines
-    End Function
 End Class

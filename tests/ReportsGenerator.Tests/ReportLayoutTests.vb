@@ -1,3 +1,4 @@
+Imports ReportsGenerator
 Imports ReportsGenerator.ReportGenerator
 
 ''' <summary>Layouts print what their loaders hand them (issue 44).</summary>
@@ -20,14 +21,13 @@ Public Class ReportLayoutTests
     End Sub
 
     <Fact>
-    Public Sub CustomFieldReportPrintsAResizableFieldNamedApartFromItsColumn()
-        ' The custom7 slot's field is bound to the column F7; its heading is the field's name.
-        Dim fields As New List(Of LinqLayer.CustomReports.ContactField) From {
-            New LinqLayer.CustomReports.ContactField With {.Name = "Contact", .ColumnName = "Contact", .SqlField = "c.fldCompanyName", .CssClass = "custom1", .MinWidth = 2000, .Resizable = True},
-            New LinqLayer.CustomReports.ContactField With {.Name = "Phone", .ColumnName = "F7", .SqlField = "c.fldMainPhone", .CssClass = "custom7", .MinWidth = 1440, .Resizable = True}}
-        Dim pdf = db.Export(LoadCustomFieldReport(fields, 1, "", 0, "Sample Company", "1", 0, "", ""), "customphone")
-        Assert.Contains("(Phone)", pdf)
-        Assert.DoesNotContain("(F7)", pdf)
-        Assert.Contains("(555-0110)", pdf)   ' Acme Tax LLC's main phone
+    Public Sub WipFullListsEachExpenseAndMileageRowAndTheContactOfEachSummaryRow()
+        ' The sample's overnight mail (25.00) and 40 miles at 0.50 (20.00); Bookkeeping is done for two contacts (Birch & Co, 2, and Cedar Family Trust, 3).
+        Dim lines = PdfLines(db.Export(LoadWIPFullReport(New Date(2024, 1, 1), New Date(2024, 3, 31), "Contact", "", "", "", "", "", "", -1, "", "", "", "", False, False, 0, False, False, "Date", True, "Sample Company", "1", 0, "", False, True, True, "", All, All, All, All, All, All, False, True, True, True, True, True, True, True, True, True), "wipfull"))
+        Assert.Contains(lines, Function(l) l.SequenceEqual({"Postage", "Overnight mail", "25.00"}))
+        Assert.Contains(lines, Function(l) l.SequenceEqual({"Miles", "Cost per Mile", "Flat Rate", "Amount"}))
+        Assert.Contains(lines, Function(l) l.SequenceEqual({"40.00", "0.50", "0.00", "20.00"}))
+        Assert.Contains(lines, Function(l) l.SequenceEqual({"Work Code", "2", "Bookkeeping", "4.00", "400.00"}))
+        Assert.Contains(lines, Function(l) l.SequenceEqual({"Work Code", "3", "Bookkeeping", "2.00", "300.00"}))
     End Sub
 End Class

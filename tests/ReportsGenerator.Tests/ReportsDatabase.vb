@@ -42,3 +42,15 @@ End Class
 Public Class ReportsCollection
     Implements ICollectionFixture(Of ReportsDatabase)
 End Class
+
+Public Module PdfText
+    ''' <summary>The strings of each line the PDF draws (a line starts where the text moves down or up).</summary>
+    Public Function PdfLines(pdf As String) As List(Of List(Of String))
+        Dim lines As New List(Of List(Of String))
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(pdf, "\S+ (\S+) Td \((.*)\) Tj")
+            If m.Groups(1).Value <> "0" OrElse lines.Count = 0 Then lines.Add(New List(Of String))
+            lines.Last().Add(m.Groups(2).Value)
+        Next
+        Return lines
+    End Function
+End Module

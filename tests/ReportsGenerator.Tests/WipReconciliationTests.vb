@@ -55,14 +55,4 @@ Public Class WipReconciliationTests
             Assert.Equal(CDec(r(first + 4)), CDec(r(first)) + CDec(r(first + 1)) + CDec(r(first + 3)) - CDec(r(first + 2)))
         Next
     End Sub
-
-    ''' <summary>The strings of each line the PDF draws (a line starts where the text moves down or up).</summary>
-    Private Shared Function PdfLines(pdf As String) As List(Of List(Of String))
-        Dim lines As New List(Of List(Of String))
-        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(pdf, "\S+ (\S+) Td \((.*)\) Tj")
-            If m.Groups(1).Value <> "0" OrElse lines.Count = 0 Then lines.Add(New List(Of String))
-            lines.Last().Add(m.Groups(2).Value)
-        Next
-        Return lines
-    End Function
 End Class

@@ -8,7 +8,7 @@ select isnull(E.fldEmployeeID, 0) as AcctMgrID, isnull(E.FullName, 'None Assigne
     r.fldTimeCardDate, bc.fldCompanyName as Contact, s.FullName as Staff, wc.fldWorkCodeDesc,
     r.Beginning, r.NewTime, r.Billed, r.Adjustments, r.Ending
 from (
-    select m.fldTimeCardContactID, m.fldTimeCardEmployeeID, m.fldTimeCardWorkCodeID, m.fldTimeCardDate, case when m.fldTimeCardDate < '{0}' and (m.BilledDate is null or m.BilledDate >= '{0}') then m.Value else 0 end as Beginning,
+    select m.fldTimeCardContactID, m.fldTimeCardEmployeeID, m.fldTimeCardWorkCodeID, m.fldTimeCardDate, case when m.fldTimeCardDate < '{0}' and isnull(m.fldTimeCardInvoiceCodeID, 1) <> 4 and (m.BilledDate is null or m.BilledDate >= '{0}') then m.Value else 0 end as Beginning,
         case when m.fldTimeCardDate between '{0}' and '{1}' then m.Value else 0 end as NewTime,
         case when m.BilledDate between '{0}' and '{1}' then m.BilledAmount else 0 end as Billed,
         case when {3} = 1 and m.BilledDate between '{0}' and '{1}' then m.BilledAmount - m.Value

@@ -3,7 +3,7 @@
 select bc.fldContactID, bc.fldCompanyName, bc.fldAccountNumber, sum(r.Beginning) as Beginning, sum(r.NewTime) as NewTime, sum(r.Billed) as Billed,
     sum(r.Adjustments) as Adjustments, sum(r.Ending) as Ending
 from (
-    select m.fldTimeCardContactID, case when m.fldTimeCardDate < '{0}' and (m.BilledDate is null or m.BilledDate >= '{0}') then m.Value else 0 end as Beginning,
+    select m.fldTimeCardContactID, case when m.fldTimeCardDate < '{0}' and isnull(m.fldTimeCardInvoiceCodeID, 1) <> 4 and (m.BilledDate is null or m.BilledDate >= '{0}') then m.Value else 0 end as Beginning,
         case when m.fldTimeCardDate between '{0}' and '{1}' then m.Value else 0 end as NewTime,
         case when m.BilledDate between '{0}' and '{1}' then m.BilledAmount else 0 end as Billed,
         case when {2} = 1 and m.BilledDate between '{0}' and '{1}' then m.BilledAmount - m.Value
