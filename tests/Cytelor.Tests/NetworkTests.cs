@@ -21,9 +21,10 @@ public class NetworkTests
     [Fact]
     public void DesktopSignal_ReachesTheHub_AndAJobIsLeasedToAWorkerThatFinishesIt()
     {
-        // As the desktop program: on the company's network, it signals a change of availability.
+        // As the desktop program: on the company's network, it signals a change of availability (a first connection that
+        // fails is retried after 0.25, 0.5, 1, 2 ... 16 s: on a loaded machine the join can take longer than 30 s).
         PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;
-        Assert.True(Network.Join(Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "practice", 1).Wait(TimeSpan.FromSeconds(30)));
+        Assert.True(Network.Join(Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "practice", 1).Wait(TimeSpan.FromSeconds(90)));
         var room = new Room("CytelorWorkerRoom");
         try
         {
