@@ -274,8 +274,9 @@ namespace ProFilePlugIn
         {
             double totalHours = 0;
 
-            // A picker at its MinDate counts as no time entered, so the typed total is used as is.
-            if (dtpStartTime.Value == dtpStartTime.MinDate || dtpEndTime.Value == dtpEndTime.MinDate)
+            // A picker at its MinDate, or hidden pickers (only the total is saved then), count as no time entered, so
+            // the typed total is used as is.
+            if (dtpStartTime.Value == dtpStartTime.MinDate || dtpEndTime.Value == dtpEndTime.MinDate || !tsSettings.showStartEnd)
                 return (double)nudTotalHours.Value;
 
             // Both times are placed on the chosen date with seconds dropped, so only hours and
