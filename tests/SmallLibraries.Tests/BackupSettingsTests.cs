@@ -56,6 +56,16 @@ public class BackupSettingsTests : IDisposable
 
     private XElement File1 => XElement.Load(SettingsFile);
 
+    static BackupSettingsTests()
+    {
+        // libgdiplus opens and closes a display connection when GDI+ starts; WinForms' own connection, opened in the
+        // same moment, is at times dropped by Xvfb during its set-up ("Could not open display" for every test after):
+        // GDI+ starts first, and WinForms a moment later.
+        new System.Drawing.Bitmap(1, 1).Dispose();
+        System.Threading.Thread.Sleep(500);
+        new Control().Dispose();
+    }
+
     [Fact]
     public void LoadsEachSettingSavesEachChangeAndReportsTheServiceStopped()
     {
