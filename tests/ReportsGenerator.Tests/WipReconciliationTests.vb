@@ -28,10 +28,14 @@ Public Class WipReconciliationTests
         ' A written-down card: Ann's 03/21 for Birch & Co, worth 300.00, billed at 240.00 on an own invoice; taken out again after.
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
-            Dim run = Function(sql As String) New Data.SqlClient.SqlCommand(sql, conn).ExecuteScalar()
-            Dim invoice = CInt(run("INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (2, 2, 1099, '2024-03-22', 240, 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            Dim run = Function(sql As String, id As Integer)
+                          Dim cmd As New Data.SqlClient.SqlCommand(sql, conn)
+                          cmd.Parameters.AddWithValue("@id", id)
+                          Return cmd.ExecuteScalar()
+                      End Function
+            Dim invoice = CInt(run("INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (2, 2, 1099, '2024-03-22', 240, 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", 0))
             Dim card = CInt(run("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardWorkCodeID, fldTimeCardTotalTime, fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID, fldTimeCardInvoiceID, fldTimeCardBilledAmount) " &
-                                "VALUES (2, 1, '2024-03-21', 2, 2, 2, 150, 2, " & invoice & ", 240); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+                                "VALUES (2, 1, '2024-03-21', 2, 2, 2, 150, 2, @id, 240); SELECT CAST(SCOPE_IDENTITY() AS int)", invoice))
             Try
                 Dim byContact = PdfLines(db.Export(LoadWIPReconciliationPartial("Contact", "", "", "", 0, "", q1Begin, q1End, True, False, True, "Sample Company", "1", "", False, "", All, All, True), "wiprecpartial"))
                 Assert.Contains(byContact, Function(l) l.SequenceEqual({"Bob Baker", "Birch & Co", "0.00", "700.00", "240.00", "-60.00", "400.00"}))
@@ -41,8 +45,8 @@ Public Class WipReconciliationTests
                 Assert.Contains(byCard, Function(l) l.SequenceEqual({"Ann Able", "03/21/2024", "Birch & Co", "Ann Able", "Bookkeeping", "0.00", "300.00", "240.00", "-60.00", "0.00"}))
                 AssertRowsReconcile(byCard, 5)
             Finally
-                run("DELETE FROM tblTimeCard WHERE fldTimeCardID = " & card)
-                run("DELETE FROM tblInvoice WHERE fldInvoiceID = " & invoice)
+                run("DELETE FROM tblTimeCard WHERE fldTimeCardID = @id", card)
+                run("DELETE FROM tblInvoice WHERE fldInvoiceID = @id", invoice)
             End Try
         End Using
     End Sub
