@@ -7,7 +7,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Threading.Tasks;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2
 {

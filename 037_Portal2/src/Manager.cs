@@ -8,7 +8,7 @@ using Portal2.Bootstrapper;
 using Portal2.Services;
 using PortalServiceModel.ViewModels;
 using static LinqLayer.PortalPaymentUtility;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2
 {

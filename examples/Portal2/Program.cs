@@ -10,7 +10,7 @@ using LinqLayer;
 using Portal2;
 using PortalServiceModel.Validators;
 using PortalServiceModel.ViewModels;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2.Example
 {
@@ -50,6 +50,7 @@ namespace Portal2.Example
                 contact.ContactTable.fldPrintAs = "Jane Roe";
                 contact.ContactTable.fldEmailAddress = "jane@roe.example";
                 contact.ContactTable.fldWorkPhone = "(555) 123-4567";
+                contact.ContactTable.fldAPXPayerID = "payer-roe";
                 contact.ContactTable.fldCurrent = true;
                 contacts.Save();
             }
@@ -57,8 +58,23 @@ namespace Portal2.Example
 
             Console.WriteLine("J2 APX card payments");
             Console.WriteLine($"  upload APX info: {portal.UploadAPXInfo("profile-1", "merchant-1", true)}, enabled: {portal.IsAPXEnabled()}, surcharge: {portal.UpdateAPXSurchargeClient(true)}, merchant: {portal.UpdateAPXFields("merchant-2")}");
-            int method = portal.CreateAPXPaymentMethod(contact.TaxEntityID, new APXPaymentInfo { ID = 1, payment_method_id = "pm-1" });
-            Console.WriteLine($"  card method {method}; methods: {portal.GetAllAPXPaymentMethods().Count}; delete: {portal.DeleteAPXPaymentMethod(method)}; APX info deleted: {portal.DeleteAPXInfo()}");
+            // The payer's card as APX reported it, kept in tblAPXPayment.
+            APXPaymentInfo card;
+            using (var cards = new APXPaymentInfoManager())
+            {
+                card = cards.AddNew();
+                card.PaymentMethodID = Guid.NewGuid().ToString();
+                card.PaymentType = "Visa";
+                card.FourDigitNum = "4242";
+                card.ExpirationDate = "12/27";
+                card.AccountName = "Jane Roe";
+                card.PayerID = contact.APXPayerID;
+                cards.Save();
+            }
+            int method = portal.CreateAPXPaymentMethod(contact.TaxEntityID, card);
+            APXPaymentMethodDTO held = portal.GetAllAPXPaymentMethods().Single(x => x.ID == method);
+            Console.WriteLine($"  card method {method} on the portal: {held.PaymentType} {held.FourDigitNum}, expires {held.ExpirationDate}, {held.AccountName}, payer {held.PayerID}");
+            Console.WriteLine($"  methods: {portal.GetAllAPXPaymentMethods().Count}; delete: {portal.DeleteAPXPaymentMethod(method)}; APX info deleted: {portal.DeleteAPXInfo()}");
 
             Console.WriteLine("J5 portal users, J4 tax-entity users");
             Console.WriteLine($"  create user: {portal.CreateUser("jane@roe.example", "Jane", "Roe")}; firm users: {portal.GetAllUsersByFirm().Count}");

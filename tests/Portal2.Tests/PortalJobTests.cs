@@ -10,7 +10,7 @@ using Portal2.Bootstrapper;
 using Portal2.Services;
 using PortalServiceModel.ViewModels;
 using Xunit;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 /// <summary>The jobs of 037 Portal2, each through Manager.Instance as the desktop program calls it.</summary>
 [Collection("Portal2")]
@@ -48,8 +48,21 @@ public class PortalJobTests
         Assert.True(Portal.UpdateAPXSurchargeClient(true));
         Assert.Contains("\"APXSurchargeClient\":true", f.Stored("firms", 100001));
 
-        int method = Portal.CreateAPXPaymentMethod(contact.TaxEntityID, new APXPaymentInfo { ID = 7 });
-        Assert.Contains(Portal.GetAllAPXPaymentMethods(), m => m.ID == method && m.TaxEntityID == contact.TaxEntityID);
+        APXPaymentInfo card;
+        using (var cards = new APXPaymentInfoManager())
+        {
+            card = cards.AddNew();
+            card.PaymentMethodID = "pm-7";
+            card.PaymentType = "Visa";
+            card.FourDigitNum = "4242";
+            card.ExpirationDate = "12/27";
+            card.AccountName = "Carl Card";
+            card.PayerID = "payer-7";
+            cards.Save();
+        }
+        int method = Portal.CreateAPXPaymentMethod(contact.TaxEntityID, card);
+        Assert.Contains(Portal.GetAllAPXPaymentMethods(), m => m.ID == method && m.TaxEntityID == contact.TaxEntityID && m.PaymentMethodID == "pm-7"
+            && m.PaymentType == "Visa" && m.FourDigitNum == "4242" && m.ExpirationDate == "12/27" && m.AccountName == "Carl Card" && m.PayerID == "payer-7");
         Assert.True(Portal.DeleteAPXPaymentMethod(method));
         Assert.DoesNotContain(Portal.GetAllAPXPaymentMethods(), m => m.ID == method);
 

@@ -5,7 +5,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2.Mappings
 {

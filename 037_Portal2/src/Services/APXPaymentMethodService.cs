@@ -8,7 +8,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Net;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2.Services
 {

@@ -6,7 +6,7 @@ using System.Net.Http;
 using RestSharp;
 using Newtonsoft.Json;
 using NLog;
-using APXPaymentInfo = PortalServiceModel.ViewModels.APXPaymentInfo;
+using APXPaymentInfo = LinqLayer.APXPaymentInfo;
 
 namespace Portal2.Services
 {
