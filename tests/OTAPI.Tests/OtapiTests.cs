@@ -72,6 +72,19 @@ public class OtapiTests
         Assert.Equal(image, (string)images.Single(x => (string)x["ExternalIdentifier"] == id)["ContactImage"]);
     }
 
+    [Fact]
+    public void AContactSentBackAsListedWithItsAlternatesIsUpdated()
+    {
+        var token = host.Login();
+        var id = NewContact(token, "Round Co");
+        host.Call("POST", "alternates", token, new JObject { ["AltContact"] = new JObject { ["ContactExtId"] = id, ["FirstName"] = "Al", ["CreatedDate"] = Created } });
+        var contact = JArray.Parse(host.Call("GET", "contacts?$filter=fldCompanyName eq 'Round Co'", token).Body).Single();
+        Assert.Single(contact["AltContacts"]);
+        contact["Email"] = "office@round.example";
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "contacts/" + id, token, new JObject { ["ContactExtId"] = id, ["Contact"] = contact }).Status);
+        Assert.Equal("office@round.example", host.Sql("SELECT fldEmailAddress FROM tblContacts WHERE fldCompanyName = @p0", "Round Co"));
+    }
+
     [Theory]
     [InlineData("alternates", "AltContact", "AltContactExtId")]
     [InlineData("dependents", "Dependent", "DependentExtId")]

@@ -124,9 +124,11 @@ namespace OTAPI.Module.Mappings
                 .ForMember(x => x.AltContacts, opt => opt.MapFrom(y => y.ContactTable.tblAltContacts))
                 .ForMember(x => x.Dependents, opt => opt.MapFrom(y => y.ContactTable.tblFamilyInfos));
 
+            // AltContacts only names the contact's alternates (kept through otapi/alternates); nothing of them is written here.
             CreateMap<ContactModel, Contact>()
                 .ForMember(x => x.ContactImage, opt =>
                    opt.MapFrom(y => y.ContactImage == null ? null : new Binary(y.ContactImage)))
+                .ForMember(x => x.AltContacts, opt => opt.Ignore())
                 .AfterMap((y, x) =>
                 {
                     var row = x.ContactTable;
