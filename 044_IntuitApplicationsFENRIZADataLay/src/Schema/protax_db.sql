@@ -644,7 +644,7 @@ CREATE VIEW efview AS
            r.efsnxtstep AS Efsnxtstep1, c.lockstaind AS Lockstaind, c.pshash AS Pshash, c.ssnein AS Ssnein,
            c.fidostaind AS Fidostaind, c.obirstaind AS Obirstaind, ec.fefmclhpho AS Fefmclhpho,
            ec.fefmfrtype AS Fefmfrtype, t.aaststaind AS Aaststaind, r.efattchind AS Efattchind,
-           t.fefdmeth AS Fefdmeth, t.fefcpbd AS Fefcpbd, t.fefhdclst AS Fefhdclst, t.fefhdeefin AS Fefhdeefin,
+           t.fefdmeth AS Fefdmeth, ep.fefcpbd AS Fefcpbd, t.fefhdclst AS Fefhdclst, t.fefhdeefin AS Fefhdeefin,
            t.fefhdpay AS Fefhdpay, t.fefhdrit AS Fefhdrit, t.fefrefund AS Fefrefund, t.formsetid AS Formsetid,
            t.rtntype AS Rtntype, t.schdistnum AS Schdistnum, t.statecode AS Statecode, r.rectype AS Rectype,
            s.status AS Status, s.statusdate AS Statusdate, c.datafile AS Datafile
@@ -652,6 +652,7 @@ CREATE VIEW efview AS
     JOIN efilingtype t ON t.id = r.efilingtype
     JOIN efilableclient ec ON ec.id = t.efilableclient
     JOIN Client c ON c.id = ec.client
+    LEFT JOIN efestimatedpayments ep ON ep.efilingtype = t.id
     LEFT JOIN eflateststate l ON l.efilingrectype = r.id
     LEFT JOIN efstate s ON s.id = l.efstate;
 
