@@ -1,7 +1,7 @@
 // Does the tax program's part for the data access service (023): the tax program creates
 // DataAccessService through COM, configures it and calls its access objects. Here it is created
 // directly. Usage: TaxData.exe <database file> <job>..., jobs: bootstrap clients efile returns taxlaw
-// appointments repair (or all).
+// appointments repair eflookups (or all).
 using System;
 using System.IO;
 using System.Linq;
@@ -23,11 +23,11 @@ namespace TaxData
         {
             if (args.Length < 2)
             {
-                Console.WriteLine("usage: TaxData.exe <database file> bootstrap|clients|efile|returns|taxlaw|appointments|repair|all ...");
+                Console.WriteLine("usage: TaxData.exe <database file> bootstrap|clients|efile|returns|taxlaw|appointments|repair|eflookups|all ...");
                 return 2;
             }
             string db = Path.GetFullPath(args[0]);
-            var jobs = args.Skip(1).SelectMany(j => j == "all" ? new[] { "bootstrap", "clients", "efile", "returns", "taxlaw", "appointments", "repair" } : new[] { j });
+            var jobs = args.Skip(1).SelectMany(j => j == "all" ? new[] { "bootstrap", "clients", "efile", "returns", "taxlaw", "appointments", "repair", "eflookups" } : new[] { j });
             foreach (var job in jobs)
             {
                 Console.WriteLine("== " + job);
@@ -40,6 +40,7 @@ namespace TaxData
                     case "taxlaw": TaxLaw(db); break;
                     case "appointments": Appointments(db); break;
                     case "repair": Repair(db); break;
+                    case "eflookups": EFileLookups.Run(db); break;
                     default: Console.WriteLine("unknown job " + job); return 2;
                 }
             }
