@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using Intuit.Applications.FENRIZA.DatabaseService.DTOs;
+using Intuit.Applications.FENRIZA.DatabaseService.Enums;
 using Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects;
 using Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.AppointmentDB;
 using Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core;
@@ -81,6 +83,39 @@ namespace TaxData.Tests
 
             ef.RemoveStatuses(filing.Id);
             Assert.Null(ef.GetCurrentStatus(filing.Id));
+        }
+
+        [Fact]
+        public void EFileGridViews_ListAllPendingAndAcceptedRecTypes()
+        {
+            var layer = EFileLookups.Open(Db);
+            EFileLookups.AddClients(layer);
+            Assert.Equal(5, layer.GetEFViewDataCoreAll().Count());
+            Assert.Equal(4, layer.GetEFViewDataCorePending(EFileLookups.Accepted).Count());
+            var accepted = layer.GetEFViewDataCoreAccepted(EFileLookups.Accepted).Cast<CoreEFView>().Single();
+            Assert.Equal(new object[] { "5001", "US", "Return", 1L }, new object[] { accepted.CLIENTID, accepted.STATECODE, accepted.RECTYPE, accepted.FEFCPBD });
+        }
+
+        [Fact]
+        public void EFileLookups_FindClientsAndTheStateReturn_AndRollBackToTheLastAcceptedStatus()
+        {
+            var layer = EFileLookups.Open(Db);
+            EFileLookups.AddClients(layer);
+            Assert.Equal(new[] { "5001", "5002" }, layer.GetEfilableClientsViaSSNEIN("123-45-6789", "US", DBRecTypeEnum.Return).Select(c => c.ClientId).OrderBy(c => c));
+            Assert.Equal("5002", layer.GetEfilableClientsViaSSNEINAndFormSetId("123-45-6789", "USNR", "US", DBRecTypeEnum.Return).Single().ClientId);
+            Assert.Equal("5001", layer.GetClientViaTaxClientId("TX-5001", "US", DBRecTypeEnum.Return).Single().Clientid);
+            Assert.True(layer.IsDuplicateSSN("5001", "US") && layer.HadAnotherDuplicateSSNEfiled("5001", "US", DBRecTypeEnum.Return));
+            Assert.False(layer.IsDuplicateSSN("5003", "US") || layer.HadAnotherDuplicateSSNEfiled("5003", "US", DBRecTypeEnum.Return));
+            Assert.Equal("Rejected", layer.GetEfBatchItemInfo("5001", "CA", DBRecTypeEnum.Return).CurrentEFStatus);
+            Assert.Equal(new[] { 2, 3 }, new[] { layer.GetEfDbKey("5001", true).Count, layer.GetEfDbKey("5001", false).Count });
+            Assert.Equal("Lovelace", layer.GetEfilingTypeData("5001", "CA", DBRecTypeEnum.Return).ClientLastName);
+            Assert.Equal(4, layer.GetEfilingRecTypeByRecType("5001", "CA", DBRecTypeEnum.Return).EfStates.Count);
+
+            layer.RollbackToLastAcceptedStatus("5001", "CA", DBRecTypeEnum.Return, new[] { EFileLookups.Accepted });
+            Assert.Equal("Accepted", layer.GetEfCurrentStatusForRecType("5001", "CA", DBRecTypeEnum.Return).Status);
+            Assert.Equal(2, layer.GetEfilingRecTypeByRecType("5001", "CA", DBRecTypeEnum.Return).EfStates.Count);
+            layer.RollbackToLastAcceptedStatus("5002", "US", DBRecTypeEnum.Return, new[] { EFileLookups.Accepted });   // none accepted: kept
+            Assert.Equal("Transmitted", layer.GetEfCurrentStatusForRecType("5002", "US", DBRecTypeEnum.Return).Status);
         }
 
         [Theory]
