@@ -58,6 +58,10 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCon
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldCustom3') ALTER TABLE dbo.tblContacts ADD fldCustom3 nvarchar(100) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldCustom4') ALTER TABLE dbo.tblContacts ADD fldCustom4 nvarchar(100) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldCustom5') ALTER TABLE dbo.tblContacts ADD fldCustom5 nvarchar(100) NULL;
+-- Which reports go with the contact's invoices: source 1 the company's settings, otherwise the contact's own.
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldIncludeInvoiceReportsSource') ALTER TABLE dbo.tblContacts ADD fldIncludeInvoiceReportsSource int NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldIncludeStatementOnInvoice') ALTER TABLE dbo.tblContacts ADD fldIncludeStatementOnInvoice bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblContacts') AND name = 'fldIncludeWipReportOnInvoice') ALTER TABLE dbo.tblContacts ADD fldIncludeWipReportOnInvoice bit NOT NULL DEFAULT 0;
 IF OBJECT_ID('dbo.ContactGroupContact') IS NULL CREATE TABLE dbo.ContactGroupContact (ContactGroupContactID int IDENTITY(1,1) NOT NULL PRIMARY KEY, ContactGroupID int NOT NULL, ContactID int NOT NULL, ContactTypeID int NOT NULL DEFAULT 1);
 -- SensitiveInfo holds <SensitiveInfo><FEIN/><SocialSecurityNum/><StateID/><StateBoardNumber/></SensitiveInfo>, each value encrypted (otCryptoProvider).
 IF OBJECT_ID('dbo.ContactInformation') IS NULL CREATE TABLE dbo.ContactInformation (ContactID int NOT NULL PRIMARY KEY, PortalUserID int NULL, SensitiveInfo nvarchar(max) NULL);
@@ -82,6 +86,7 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmp
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldCurrentEmployee') ALTER TABLE dbo.tblEmployees ADD fldCurrentEmployee bit NOT NULL DEFAULT 1;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldBillingRate') ALTER TABLE dbo.tblEmployees ADD fldBillingRate money NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'fldCostRate') ALTER TABLE dbo.tblEmployees ADD fldCostRate money NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblEmployees') AND name = 'LastFirstName') ALTER TABLE dbo.tblEmployees ADD LastFirstName AS (CAST(LTRIM(RTRIM(ISNULL(fldLastName, '') + ', ' + ISNULL(fldFirstName, ''))) AS nvarchar(102)));
 
 -- Company settings read by the reports
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblMyCompanyInfo') AND name = 'fldCustom1Label') ALTER TABLE dbo.tblMyCompanyInfo ADD fldCustom1Label nvarchar(50) NULL;
@@ -144,10 +149,23 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInv
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceStatusID') ALTER TABLE dbo.tblInvoice ADD fldInvoiceStatusID int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceNote') ALTER TABLE dbo.tblInvoice ADD fldInvoiceNote nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceCompanyName') ALTER TABLE dbo.tblInvoice ADD fldInvoiceCompanyName nvarchar(100) NULL;
+-- Invoice layout: invoice type (InvoiceManager.InvoiceType), level of detail (InvoiceDetailLevel), what prints, and its texts.
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceLevelOfDetail') ALTER TABLE dbo.tblInvoice ADD fldInvoiceLevelOfDetail int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoicePrintAmounts') ALTER TABLE dbo.tblInvoice ADD fldInvoicePrintAmounts bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceShowSubtotal') ALTER TABLE dbo.tblInvoice ADD fldInvoiceShowSubtotal bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceDefaultPrintHours') ALTER TABLE dbo.tblInvoice ADD fldInvoiceDefaultPrintHours bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceDefaultPrintRates') ALTER TABLE dbo.tblInvoice ADD fldInvoiceDefaultPrintRates bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceDefaultPrintStaff') ALTER TABLE dbo.tblInvoice ADD fldInvoiceDefaultPrintStaff bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoicePrintTimeCardNotes') ALTER TABLE dbo.tblInvoice ADD fldInvoicePrintTimeCardNotes bit NOT NULL DEFAULT 1;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBillingHeading') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBillingHeading nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBillingDesc') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBillingDesc nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBillingClosing') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBillingClosing nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBodyPageHeader') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBodyPageHeader nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPayment') AND name = 'fldPaymentTypeID') ALTER TABLE dbo.tblPayment ADD fldPaymentTypeID int NOT NULL DEFAULT 1;
 IF OBJECT_ID('dbo.valTblInvoiceStatus') IS NULL CREATE TABLE dbo.valTblInvoiceStatus (fldInvoiceStatusID int NOT NULL PRIMARY KEY, fldInvoiceStatus nvarchar(50) NULL);
 IF OBJECT_ID('dbo.InvoiceLineItems') IS NULL CREATE TABLE dbo.InvoiceLineItems (LineItemID int IDENTITY(1,1) NOT NULL PRIMARY KEY, InvoiceID int NOT NULL, LineItemTypeID int NULL, Description nvarchar(max) NULL,
     ProjectID int NULL, WorkCodeID int NULL, EmployeeID int NULL, ServiceDate datetime NULL, Quantity float NULL, Amount money NULL, SortOrder float NULL, ShowQuantity bit NOT NULL DEFAULT 0);
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.InvoiceLineItems') AND name = 'Rate') ALTER TABLE dbo.InvoiceLineItems ADD Rate money NULL;
 
 -- Projects: due dates, status assignments (the project's current step), checklists, notes
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProject') AND name = 'fldProjectYear') ALTER TABLE dbo.tblProject ADD fldProjectYear int NULL;
