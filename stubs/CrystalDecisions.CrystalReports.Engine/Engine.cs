@@ -82,6 +82,8 @@ namespace CrystalDecisions.CrystalReports.Engine
     {
         public override ReportObjectKind Kind => ReportObjectKind.SubreportObject;
         public string SubreportName { get; set; }
+        /// <summary>Suppress Blank Subreport: the subreport is left out when its detail table has no rows.</summary>
+        internal bool SuppressIfBlank;
         internal ReportDocument Owner;
         public ReportDocument OpenSubreport(string name) => Owner.Subreports[name];
     }

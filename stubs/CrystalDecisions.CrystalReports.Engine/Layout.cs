@@ -6,6 +6,9 @@
 //       <Text name left top width height class suppress>text, may hold {?Parameter}</Text>
 //       <Field name source="table.column|column|{?Parameter}|PageNofM|PageNumber|PrintDate" .../>
 //       <Picture name source="table.column" .../>  <Line name .../>  <Box name .../>  <Subreport name report="subreport name" .../>
+//       (a Subreport object with suppressBlank="true" is left out when its subreport has no rows: Suppress Blank Subreport;
+//       a Field's source "x % y" is Crystal's percentage operator, x as a percentage of y, each a column or {?Parameter};
+//       a suppress condition "{?Parameter}=value" or "{?Parameter}<>value" compares the parameter with the text)
 //     </Section>
 //     <Subreport name="x.rpt" table="..."> Parameters and Sections as above </Subreport>
 //   </Report>
@@ -68,7 +71,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                         case "Picture": obj = new BlobFieldObject { DataSource = (string)o.Attribute("source") ?? "" }; break;
                         case "Line": obj = new LineObject(); break;
                         case "Box": obj = new BoxObject(); break;
-                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report") }; break;
+                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report"), SuppressIfBlank = (bool?)o.Attribute("suppressBlank") ?? false }; break;
                         default: throw new LoadSaveReportException("Unknown report object " + o.Name.LocalName);
                     }
                     obj.Name = (string)o.Attribute("name");

@@ -69,6 +69,8 @@ namespace CrystalDecisions.CrystalReports.Engine
         private static bool Flag(ReportDocument r, string when)
         {
             if (string.IsNullOrEmpty(when)) return false;
+            var compare = Regex.Match(when, @"^\{\?(\w+)\}\s*(<>|=)\s*(.*)$");
+            if (compare.Success) return (Format(Parameter(r, compare.Groups[1].Value)) == compare.Groups[3].Value.Trim()) == (compare.Groups[2].Value == "=");
             var negate = when.StartsWith("!");
             var value = Parameter(r, when.TrimStart('!').Trim('{', '}', '?'));
             var set = value is bool b ? b : value != null && value.ToString() == "1";
@@ -123,7 +125,7 @@ namespace CrystalDecisions.CrystalReports.Engine
             foreach (var so in subreports)
             {
                 var sub = r.SubreportList.FirstOrDefault(x => string.Equals(x.Name, so.SubreportName, StringComparison.OrdinalIgnoreCase));
-                if (sub == null) continue;
+                if (sub == null || so.SuppressIfBlank && (DetailTable(sub)?.Rows.Count ?? 0) == 0) continue;
                 foreach (var ss in Visible(sub).Where(x => x.Kind == AreaSectionKind.ReportHeader)) Band(sub, ss, null, offset + so.Left);
                 Details(sub, offset + so.Left);
                 foreach (var ss in Visible(sub).Where(x => x.Kind == AreaSectionKind.ReportFooter)) Band(sub, ss, null, offset + so.Left);
@@ -161,6 +163,13 @@ namespace CrystalDecisions.CrystalReports.Engine
                 case "PageNofM": return "Page {page} of {pages}";
                 case "PageNumber": return "{page}";
                 case "PrintDate": return DateTime.Today.ToString("d", CultureInfo.CurrentCulture);
+            }
+            var percent = source.Split(new[] { " % " }, StringSplitOptions.None);
+            if (percent.Length == 2)
+            {
+                double x, y;
+                var ok = double.TryParse(Value(r, percent[0], row), NumberStyles.Any, CultureInfo.CurrentCulture, out x) & double.TryParse(Value(r, percent[1], row), NumberStyles.Any, CultureInfo.CurrentCulture, out y);
+                return ok && y != 0 ? (x * 100 / y).ToString("N2", CultureInfo.CurrentCulture) + "%" : "";
             }
             if (source.StartsWith("{?")) return Format(Parameter(r, source.Trim('{', '}', '?')));
             var dot = source.IndexOf('.');
