@@ -77,6 +77,16 @@ Module Program
         Export(output, ReportGenerator.StaffTimeSheetReportFileName & "_MultiStaff", Function() ReportGenerator.LoadTimeSheetMultiStaffSummaryReport(New List(Of Integer) From {1, 2}, period(0), period(1), False, False, 0, 0, company, Version))
         Export(output, "ExpenseReport", Function() ReportGenerator.LoadExpenseReport(period(0), period(1), New List(Of Integer) From {1, 2}, 0, company, Version))
 
+        Console.WriteLine("Invoices")
+        Dim invoices = {(1, 1004, "Date_SummaryLineItems"), (1, 1005, "Date_PartialLineItems"), (1, 1006, "Date_FullLineItems"),
+            (2, 1007, "Full_SummaryDetail"), (2, 1008, "Partial_PartialLineItems"), (2, 1009, "StaffPartial_PartialLineItems"),
+            (3, 1010, "BillingDetail_FullLineItems"), (1, 1011, "Custom"), (2, 1012, "Summary"), (1, 1013, "LegalLetter")}
+        For Each i In invoices
+            ExportInvoice(output, "Invoice" & i.Item2 & "_" & i.Item3, New InvoiceManager(i.Item1).First(Function(x) CInt(x.InvoiceNumber) = i.Item2))
+        Next
+        Export(output, "CustomFieldCompanyListing", Function() ReportGenerator.LoadCustomFieldCompanyListingReport(0, "", 0, "", 0, "", "", "", company, Version, "", "Referral", "Custom 2", "Custom 3", "Custom 4", "Custom 5"))
+        Export(output, "CustomFieldPercentage", Function() ReportGenerator.LoadCustomFieldPercentageReport(company, Version, "", "fldCustom1", "Detail"))
+
         Console.WriteLine("Automation dates (now {0:yyyy-MM-dd HH:mm})", Date.Now)
         Dim schedules = {
             ("daily, every 2 days at 07:00", Utility.AutomationRecurType.Daily, 2, 1, 0, Utility.AutomationDaysOfWeek.None, 0),
@@ -94,6 +104,20 @@ Module Program
     End Function
 
     Private failures As Integer
+
+    ''' <summary>Writes the invoice's PDF as the desktop program gets it (GetReportStream) to name.pdf; a failure is printed and counted.</summary>
+    Private Sub ExportInvoice(folder As String, name As String, invoice As Invoice)
+        Dim path = IO.Path.Combine(folder, name & ".pdf")
+        Try
+            Using pdf = ReportGenerator.GetReportStream(invoice), file = IO.File.Create(path)
+                pdf.CopyTo(file)
+            End Using
+            Console.WriteLine("  {0} ({1:N0} bytes)", path, New FileInfo(path).Length)
+        Catch ex As Exception
+            failures += 1
+            Console.WriteLine("  {0} FAILED: {1}", name, ex.GetBaseException().Message)
+        End Try
+    End Sub
 
     ''' <summary>Loads the report's data and exports it as name.pdf in the folder; a failure is printed and counted.</summary>
     Private Sub Export(folder As String, name As String, load As Func(Of ReportDataHolder))
