@@ -1,0 +1,54 @@
+Imports ReportsGenerator.ReportGenerator
+
+''' <summary>Invoices as the desktop program prints them (GetReportStream), and the custom field listing and percentage reports.</summary>
+<Collection("Reports")>
+Public Class InvoiceTests
+    Private ReadOnly db As ReportsDatabase
+
+    Public Sub New(db As ReportsDatabase)
+        Me.db = db
+    End Sub
+
+    ''' <summary>Each line of the PDF as its strings joined by spaces.</summary>
+    Private Shared Function Lines(pdf As String) As List(Of String)
+        Return PdfLines(pdf).Select(Function(l) String.Join(" ", l)).ToList()
+    End Function
+
+    Private Shared Function InvoicePdf(contactID As Integer, number As Integer) As List(Of String)
+        Dim invoice = New LinqLayer.InvoiceManager(contactID).First(Function(x) CInt(x.InvoiceNumber) = number)
+        Using pdf = GetReportStream(invoice), reader As New StreamReader(pdf, System.Text.Encoding.GetEncoding(1252))
+            Return Lines(reader.ReadToEnd())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub InvoicesPrintTheirLineItemsAsTheirTypeAndLevelOfDetailLayThemOut()
+        ' Date invoice, full line items: each time card, then the card's expense and mileage (40 miles at the company's 0.67).
+        Dim dateFull = InvoicePdf(1, 1006)
+        Assert.Contains("Invoice Number 1006", dateFull)
+        Assert.Contains("Springfield, IL 62701", dateFull)
+        Assert.Contains("04/04/2024 Ann Able Tax Preparation Organized tax documents 2.00 150.00 300.00", dateFull)
+        Assert.Contains("04/04/2024 Mileage Mileage 40.00 0.67 26.80", dateFull)
+        Assert.Contains("Total This Invoice 876.80", dateFull)
+        Assert.Contains("2,826.80 0.00 0.00 0.00 2,826.80", dateFull)   ' aging: 1003, 1004, 1005 and this one
+        ' Staff partial: one line for each staff member and line item.
+        Assert.Contains("Bob Baker Monthly bookkeeping 3.00 100.00 300.00", InvoicePdf(2, 1009))
+        ' Billing detail at full line items: the line item's total after its cards; Cedar's settings add the statement and the billing detail.
+        Dim billingDetail = InvoicePdf(3, 1010)
+        Assert.Contains("04/09/2024 Total Tax return preparation 3.50 150.00 525.00", billingDetail)
+        Assert.Contains("04/14/2024 Invoice 1010 876.80 0.00", billingDetail)
+        Assert.Contains("B. Baker 04/08/2024 Bookkeeping 3.00 100.00 300.00", billingDetail)
+        ' Acme's invoices carry neither.
+        Assert.DoesNotContain("Statement", dateFull)
+        Assert.DoesNotContain("Billing Detail", dateFull)
+    End Sub
+
+    <Fact>
+    Public Sub CustomFieldReportsListTheContactsValuesAndEachValuesShare()
+        Dim listing = Lines(db.Export(LoadCustomFieldCompanyListingReport(0, "", 0, "", 0, "", "", "", "Sample Company", "1", "", "Referral", "", "", "", ""), "listing"))
+        Assert.Contains("Acme Tax Llc 555-0110 Web", listing)
+        Dim percentage = Lines(db.Export(LoadCustomFieldPercentageReport("Sample Company", "1", "", "fldCustom1", "Detail"), "percentage"))
+        Assert.Contains("Birch & Co Referral 1 50.00%", percentage)
+        Assert.Contains("Contacts with a value 2", percentage)
+    End Sub
+End Class
