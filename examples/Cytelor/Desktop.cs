@@ -12,7 +12,7 @@ namespace Cytelor.Example
 {
     internal static class Desktop
     {
-        public static void Run(string email, string password)
+        public static void Run(string email, string password, string[] job)
         {
             var folder = ServiceRegistryHelper.RegistryHelper.CompanyRegistryFolders().OrderBy(x => x).First();
             PortalConfig.PortalEndpointFunc = () => ServiceRegistryHelper.RegistryHelper.CheckPortalEndpoingFromRegistry(folder);
@@ -24,6 +24,12 @@ namespace Cytelor.Example
             RegistrySettings.EmployeeID = employee.EmployeeID;
             var contacts = new ContactManager(x => x.tblContacts.Where(c => c.fldCurrent && c.fldEmailAddress == "carl@client.example"));
             var contact = contacts.First();
+            if (job.Length > 0)
+            {
+                Job("employees: sign in", () => { portal.SignIn(employee, email, password); return portal.IsAuthenticated(); });
+                Run(portal, contact, job);
+                return;
+            }
 
             // On the company's otpnet network as the desktop program (the worker relays its signals to the portal's hub).
             Job("otpnet: join", () => otpnet.Network.Join(otpnet.Domain.From(Utility.GetSQLConnectionString()), "practice", employee.EmployeeID).Wait(TimeSpan.FromSeconds(30)));
@@ -59,6 +65,42 @@ namespace Cytelor.Example
             Job("APX: merchant", () => { portal.UploadAPXAccountInfo("profile-1", "merchant-1"); return "ok"; });
             Job("APX: toggle", () => { portal.ToggleAPXPortal(true); return "ok"; });
             otpnet.Network.Leave();
+        }
+
+        /// <summary>One job of the desktop on the client: the words after the sign-in.</summary>
+        private static void Run(IPortalManager portal, Contact contact, string[] job)
+        {
+            using (var projects = new ProjectManager(contact.ContactID, true))
+                switch (job[0])
+                {
+                    case "project":
+                        // The client's first project: added to the portal (its portal ID saved), then its due date changed.
+                        var project = projects.OrderBy(x => x.ProjectID).First();
+                        Job("projects: update or add", () => { portal.UpdateOrAddProject(project); projects.Save(); return "portal project " + project.PortalID + " (saved as the project's portal ID)"; });
+                        Job("projects: update", () => { project.DueDateManage = new DateTime(2027, 4, 15); portal.UpdateOrAddProject(project); projects.Save(); return "due 2027-04-15"; });
+                        break;
+                    case "upload":
+                        // Into the client's first project not yet on the portal: the upload adds it there.
+                        var newProject = projects.OrderBy(x => x.ProjectID).First(x => x.PortalID == 0);
+                        Job("files: upload into project " + newProject.ProjectID, () => "portal file " + portal.UploadAsync(new FileInfo(job[1]), contact.ContactID, newProject.ProjectID, null, 0, true).Result);
+                        Job("projects: portal ID", () => new ProjectManager(newProject.ProjectID, (byte)1).First().PortalID);
+                        break;
+                    case "questionnaire":
+                        // Sent to each name given, as recipients of the client (reference_id: the contact).
+                        Job("questionnaires: send remote", () => string.Join(" ", portal.SendRemoteQuestionnaire(int.Parse(job[1]), job.Skip(2)
+                            .Select(x => new PortalService.ServiceModel.RemoteQuestionnaireRecipientInformation { recipient_name = x, reference_id = contact.ContactID }).ToList())
+                            .Select(x => x.recipient_name + ": " + x.recipient_url)));
+                        break;
+                    case "esignature":
+                        Job("e-signatures: download", () =>
+                        {
+                            using (var stream = portal.DownloadESignatureFile(int.Parse(job[1])))
+                            using (var file = File.Create(job[2]))
+                                stream.CopyTo(file);
+                            return new FileInfo(job[2]).Length + " bytes to " + job[2];
+                        });
+                        break;
+                }
         }
 
         private static void Job(string name, Func<object> job)

@@ -3,6 +3,8 @@
 //   Cytelor.Example.exe [host] list | add <name> <server> <instance> <database> <user> <password> [endpoint]
 //                       | remove <name> | start [name] | stop [name] | restart | status <name> | watch <seconds>
 //   Cytelor.Example.exe desktop <portal e-mail> <password>: the desktop program's PortalManager jobs.
+//   Cytelor.Example.exe desktop <portal e-mail> <password> project | upload <file> | questionnaire <id> <name>...
+//                       | esignature <id> <file>: signs in and runs that one job (see Desktop.cs).
 //   Cytelor.Example.exe queue <account> <label> <json>: puts an event on the firm's portal queue (the
 //   portal's part; the queue stand-in is a folder under the temp folder).
 using System;
@@ -25,9 +27,9 @@ namespace Cytelor.Example
     {
         private static int Main(string[] args)
         {
-            if (args.Length == 3 && args[0] == "desktop")
+            if (args.Length >= 3 && args[0] == "desktop")
             {
-                Desktop.Run(args[1], args[2]);
+                Desktop.Run(args[1], args[2], args.Skip(3).ToArray());
                 return 0;
             }
             if (args.Length == 4 && args[0] == "queue")

@@ -1,7 +1,8 @@
 // Stand-in for the client portal's REST API (the portal 052 cytelor and 054 cytelor.Server talk to),
 // at the host's root as the portal has it: /token and /me/... (portal endpoint http://127.0.0.1:<port>/). Each firm (its account number, the office's product code) has its own store in
 // memory: users, projects, schedule requests, files, messages, invoices, payments, APX payment
-// methods, e-mails sent, file and invoice contents. Sign-in: POST /portalone/token with the firm's
+// methods, e-mails sent, file and invoice contents, remote questionnaire recipients, e-signatures
+// (fed with their signed document, base64 in "document"). Sign-in: POST /portalone/token with the firm's
 // API key (the server) or a staff user's e-mail and password (the desktop program); the bearer token
 // then stands for that firm. The service-bus routes name a relay on 127.0.0.1 (a free port kept
 // per firm) and a queue of the Microsoft.ServiceBus stand-in ("sb://portal<account>.servicebus/events").
@@ -170,6 +171,32 @@ namespace WebServices
                     else
                         Reply(call, firm.Get("apx_payment_method", id));
                     return;
+                case "questionnaire":
+                    if (s.Length == 2 && s[1] == "remote" && call.Method == "POST")
+                    {
+                        // A remote questionnaire: each recipient kept with the questionnaire sent, and answered with the link the portal mails.
+                        var request = call.Json;
+                        call.Reply(200, Json.Array("root", Json.Items(request, "recipients").Select(r =>
+                        {
+                            var uuid = Guid.NewGuid().ToString("N");
+                            var recipient = firm.Add("questionnaire_remote", Json.Object(Json.Str("recipient_name", Json.Get(r, "recipient_name")),
+                                Json.Num("reference_id", Json.Get(r, "reference_id")), Json.Str("uuid", uuid), Json.Str("questionnaire", Json.Get(request, "questionnaire"))));
+                            return Json.Object(Json.Str("recipient_name", Json.Get(r, "recipient_name")), Json.Num("recipient_id", Json.Get(recipient, "id")),
+                                Json.Str("recipient_url", call.Host.BaseUrl + "questionnaire/remote/" + uuid));
+                        }).ToList()));
+                        return;
+                    }
+                    break;
+                case "esignature":
+                    if (hasID && call.Method == "GET")
+                    {
+                        // A signature's signed document: the content fed with its record (member "document", base64).
+                        var signature = firm.Get("esignature", id);
+                        if (Json.Get(signature, "document") == null) call.Reply(404, Json.Object(Json.Str("message", "No signed document.")));
+                        else Host.Reply(call.Context, 200, "application/octet-stream", Convert.FromBase64String(Json.Get(signature, "document")));
+                        return;
+                    }
+                    break;
                 case "apx_payment_method":
                     if (call.Method == "POST")
                         call.Reply(200, Json.Num("root", Json.Get(firm.Add("apx_payment_method", call.Json), "id")));
