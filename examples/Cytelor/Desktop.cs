@@ -87,7 +87,7 @@ namespace Cytelor.Example
                         break;
                     case "questionnaire":
                         // Sent to each name given, as recipients of the client (reference_id: the contact).
-                        Job("questionnaires: send remote", () => string.Join(" ", portal.SendRemoteQuestionnaire(int.Parse(job[1]), job.Skip(2)
+                        Job("questionnaires: send remote", () => string.Join("; ", portal.SendRemoteQuestionnaire(int.Parse(job[1]), job.Skip(2)
                             .Select(x => new PortalService.ServiceModel.RemoteQuestionnaireRecipientInformation { recipient_name = x, reference_id = contact.ContactID }).ToList())
                             .Select(x => x.recipient_name + ": " + x.recipient_url)));
                         break;
