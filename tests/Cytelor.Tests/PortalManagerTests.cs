@@ -1,8 +1,11 @@
+using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
 using cytelor;
 using LinqLayer;
+using PortalService.ServiceModel;
 using WebServices;
 using Xunit;
 
@@ -40,5 +43,65 @@ public class PortalManagerTests
 
         portal.ToggleAPXPortal(true);
         Assert.Equal("true", Json.Get(system.Firm.Settings(null), "apx_enabled"));
+    }
+
+    [Fact]
+    public void ProjectWithPhases_FileUploadAddsIt_ThenUpdated()
+    {
+        var portal = SignedIn();
+        // A description's phases: sent in their order, without the one hidden from the portal.
+        var description = Insert("INSERT INTO valTblProjectDescriptions (fldProjectDesc) VALUES (@p0)", "Audit");
+        var status = 0;
+        foreach (var phase in new[] { Tuple.Create("Planning", 2, true), Tuple.Create("Fieldwork", 1, true), Tuple.Create("Partner review", 3, false) })
+        {
+            status = Insert("INSERT INTO valTblProjectStatuses (fldProjectStatusDesc, AllowViewOnPortal) VALUES (@p0, @p1)", phase.Item1, phase.Item3);
+            system.Scalar("INSERT INTO tblProjectDescriptionStatusRelationships (fldProjectDescriptionID, fldProjectStatusID, fldSortOrder) VALUES (@p0, @p1, @p2)", description, status, phase.Item2);
+        }
+        var projectID = Insert("INSERT INTO tblProject (fldProjectContactID, fldProjectDescriptionID, fldYear, fldCurrentStatusID) VALUES (1, @p0, 2026, @p1)", description, status);
+        var file = Path.Combine(system.Folder, "audit.txt");
+        File.WriteAllText(file, "Trial balance");
+
+        var fileID = portal.UploadAsync(new FileInfo(file), 1, projectID, null, 0, true).Result;
+
+        var projects = new ProjectManager(projectID, (byte)1);
+        var project = projects.First();
+        Assert.Equal(project.PortalID.ToString(), Json.Get(system.Firm.Get("files", fileID), "project_id"));
+        Assert.Equal("Fieldwork,Planning", Json.Get(system.Firm.Get("projects", project.PortalID), "phases"));
+        project.DueDateManage = new DateTime(2027, 4, 15);
+        portal.UpdateOrAddProject(project);
+        Assert.Equal("1807747200", Json.Get(system.Firm.Get("projects", project.PortalID), "due_date"));
+    }
+
+    [Fact]
+    public void RemoteQuestionnaire_GetsALinkPerRecipient_AndASignedDocumentDownloads()
+    {
+        var portal = SignedIn();
+        var links = portal.SendRemoteQuestionnaire(1, new List<RemoteQuestionnaireRecipientInformation> {
+            new RemoteQuestionnaireRecipientInformation { recipient_name = "Carl Client", reference_id = 1 },
+            new RemoteQuestionnaireRecipientInformation { recipient_name = "Cora Client", reference_id = 1 } });
+        Assert.Equal(new[] { "Carl Client", "Cora Client" }, links.Select(x => x.recipient_name));
+        Assert.All(links, x => Assert.StartsWith(system.Web.BaseUrl + "questionnaire/remote/", x.recipient_url));
+        Assert.NotEqual(links[0].recipient_url, links[1].recipient_url);
+
+        var signed = Encoding.UTF8.GetBytes("%PDF-1.4 signed");
+        var signature = system.Firm.Add("esignature", Json.Object(Json.Str("document", Convert.ToBase64String(signed))));
+        var copy = new MemoryStream();
+        using (var stream = portal.DownloadESignatureFile(int.Parse(Json.Get(signature, "id"))))
+            stream.CopyTo(copy);
+        Assert.Equal(signed, copy.ToArray());
+    }
+
+    private IPortalManager SignedIn()
+    {
+        PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;
+        var employee = new EmployeeManager(true).First();
+        RegistrySettings.EmployeeID = employee.EmployeeID;
+        PortalManager.Instance.SignIn(employee, "ann@firm.example", "pw");
+        return PortalManager.Instance;
+    }
+
+    private int Insert(string sql, params object[] values)
+    {
+        return Convert.ToInt32(system.Scalar(sql + "; SELECT SCOPE_IDENTITY()", values));
     }
 }
