@@ -1,4 +1,9 @@
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Runtime.Serialization;
+using otpnet.Discovery;
 
 namespace otpnet
 {
@@ -47,6 +52,22 @@ namespace otpnet
         public T GetData<T>()
         {
             return (T)Body;
+        }
+
+        /// <summary>
+        /// For a stream message (MessageType.Stream), whose body is the sender's endpoint: connects back to
+        /// the sender, allows the transfer and makes Body the incoming data. The caller disposes it.
+        /// </summary>
+        internal Stream Open()
+        {
+            var endpoint = (ProbeEndpoint)Body;
+            var socket = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            socket.Connect(endpoint.IPAddresses.Select(IPAddress.Parse).ToArray(), endpoint.Port);
+            socket.Send(new byte[] { 1 });
+
+            var stream = new NetworkStream(socket, true);
+            body = stream;
+            return stream;
         }
     }
 }

@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Threading;
+using System.Threading.Tasks;
 using Microsoft.Win32;
 using otpnet;
 using otpnet.Remoting;
@@ -20,7 +21,9 @@ namespace otpnetDemo
     ///   setup ROOT                          settings: otpnet and the file server on 127.0.0.1, stored files under ROOT
     ///   chat NAME EMPLOYEE                  join the network and room "Demo", print what arrives, run the commands
     ///                                       read from standard input: all TEXT | to NAME TEXT | emp EMPLOYEE TEXT |
-    ///                                       list | call NAME | lock NAME | unlock NAME | wait SECONDS
+    ///                                       list | call NAME | lock NAME | unlock NAME | wait SECONDS |
+    ///                                       file PATH (to everyone) | send NAME PATH (to one client);
+    ///                                       a file that arrives is saved as NAME-MESSAGEID in the temp folder
     ///   fileserver                          run the file server (MainFileSystem) until standard input ends
     ///   upload FILE CONNECTION              record a messenger message and send FILE, its attachment
     ///   download NAME ID CONNECTION [silent] fetch the attachment NAME of message ID (Save As dialog unless silent)
@@ -85,7 +88,20 @@ namespace otpnetDemo
             Network.Join(Domain.From(ConnectionString()), name, employee).Wait();
 
             var room = new Room("Demo");
-            room.MessageReceived += message => Console.WriteLine("[{0}] got \"{1}\" from {2}", name, message.Body, message.Sender.Application);
+            room.MessageReceived += message =>
+            {
+                if (message.Type == MessageType.Stream)
+                {
+                    var copy = Path.Combine(Path.GetTempPath(), name + "-" + message.ID);
+                    using (var file = File.Create(copy))
+                    {
+                        message.GetData<Stream>().CopyTo(file);
+                    }
+                    Console.WriteLine("[{0}] got a file from {1}, saved as {2} ({3} bytes)", name, message.Sender.Application, copy, new FileInfo(copy).Length);
+                    return;
+                }
+                Console.WriteLine("[{0}] got \"{1}\" from {2}", name, message.Body, message.Sender.Application);
+            };
             room.ClientJoin += client => Console.WriteLine("[{0}] {1} joined", name, client.Application);
             room.Join().Wait();
 
@@ -127,10 +143,23 @@ namespace otpnetDemo
                     case "wait":
                         Thread.Sleep(TimeSpan.FromSeconds(double.Parse(words[1])));
                         break;
+                    case "file":
+                        SendFile(line.Substring(5), x => room.Post(x));
+                        break;
+                    case "send":
+                        SendFile(words[2], x => room.Respond(x, client(words[1])));
+                        break;
                 }
             }
 
             room.Leave();
+        }
+
+        private static void SendFile(string path, Func<Func<Stream>, Task> send)
+        {
+            var watch = Stopwatch.StartNew();
+            send(() => File.OpenRead(path)).Wait();
+            Console.WriteLine("[{0}] sent {1} in {2:0.0} s", Name, path, watch.Elapsed.TotalSeconds);
         }
 
         private static void FileServer()
