@@ -52,6 +52,26 @@ namespace otpnet.Tests
         }
 
         [Fact]
+        public void StreamReachesEveryOtherClientAndAResponseOnlyTheAddressedOne()
+        {
+            var alice = Start("alice", 7);
+            var bob = Start("bob", 8);
+            var carol = Start("carol", 9);
+            var posted = new byte[300000];
+            var answer = new byte[200000];
+            new Random(1).NextBytes(posted);
+            new Random(2).NextBytes(answer);
+
+            Assert.True(alice.PostStream(posted));
+            Assert.True(alice.PostStream(answer, bob.ID));
+            Peer.Until(() => bob.Received.Length == 2 && carol.Received.Length == 1, 30);
+
+            Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)), Peer.Hash(new MemoryStream(answer)) }, bob.Received);
+            Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)) }, carol.Received);
+            Assert.Empty(alice.Received);
+        }
+
+        [Fact]
         public void ClientListsTheOthersAndTheirVersions()
         {
             using (var bob = Demo("bob", 8))

@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Security.Cryptography;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.Win32;
@@ -89,9 +90,11 @@ namespace otpnet.Tests
             room = new Room(roomName);
             room.MessageReceived += message =>
             {
+                var stream = message.Body as Stream;
+                var text = stream != null ? Hash(stream) : message.Body.ToString();
                 lock (received)
                 {
-                    received.Add(message.Body.ToString());
+                    received.Add(text);
                 }
             };
             room.Join().Wait(20000);
@@ -118,6 +121,24 @@ namespace otpnet.Tests
             scope.ClientID = to;
             scope.EmployeeID = employee;
             room.Post(type, body, scope).Wait(20000);
+        }
+
+        /// <summary>
+        /// Sends data as a stream to the room, or to one client as a response; true when every receiver
+        /// has fetched it within 30 s (the sender waits a minute for each).
+        /// </summary>
+        public bool PostStream(byte[] data, int? to = null)
+        {
+            Func<Stream> provider = () => new MemoryStream(data);
+            return (to == null ? room.Post(provider) : room.Respond(provider, room.GetClients().First(x => x.ID == to))).Wait(30000);
+        }
+
+        public static string Hash(Stream stream)
+        {
+            using (var sha = SHA256.Create())
+            {
+                return "sha256 " + BitConverter.ToString(sha.ComputeHash(stream));
+            }
         }
 
         /// <summary>
