@@ -745,23 +745,26 @@ namespace SqlServer
                 if (!(r[i].Is("FROM") || r[i].Is("JOIN")) || !r[i + 1].IsOp("(") || !r[i + 2].Is("SELECT")) continue;
                 int close = TSql.Close(r, i + 1), a = close + 1;
                 if (a < r.Count && r[a].Is("AS")) a++;
-                if (a < r.Count && r[a].IsId) derived[r[a].Text] = r.GetRange(i + 2, close - i - 2);
+                if (a < r.Count && r[a].IsId) derived.Add(new KeyValuePair<string, List<Tok>>(r[a].Text, r.GetRange(i + 2, close - i - 2)));
             }
         }
 
-        private readonly Dictionary<string, List<Tok>> derived = new Dictionary<string, List<Tok>>(StringComparer.OrdinalIgnoreCase);
-        private readonly HashSet<string> visiting = new HashSet<string>(StringComparer.OrdinalIgnoreCase); // derived tables being typed
+        // an alias may name more than one derived table (a nested query's own "b" inside an outer "( ... ) b")
+        private readonly List<KeyValuePair<string, List<Tok>>> derived = new List<KeyValuePair<string, List<Tok>>>();
+        private readonly HashSet<List<Tok>> visiting = new HashSet<List<Tok>>(); // derived tables being typed
 
         /// <summary>Declared type of alias.column (or of column in any table of the statement).</summary>
         public SqlType ColumnType(string alias, string column)
         {
-            if (alias != null && derived.TryGetValue(alias, out var inner))
+            var named = derived.Where(x => string.Equals(x.Key, alias, StringComparison.OrdinalIgnoreCase)).Select(x => x.Value).ToList();
+            foreach (var inner in named)
             {
                 int k = Items(inner)?.FindIndex(x => string.Equals(x.Name, column, StringComparison.OrdinalIgnoreCase)) ?? -1;
-                if (k < 0 || !visiting.Add(alias)) return null;
-                try { return ItemType(inner, k); }
-                finally { visiting.Remove(alias); }
+                if (k < 0 || !visiting.Add(inner)) continue;
+                try { var type = ItemType(inner, k); if (type != null) return type; }
+                finally { visiting.Remove(inner); }
             }
+            if (named.Count > 0) return null;
             IEnumerable<string> tables = alias == null ? Aliases.Values.Distinct() : Aliases.TryGetValue(alias, out string t) ? new[] { t } : new string[0];
             foreach (var table in tables)
             {
@@ -769,7 +772,7 @@ namespace SqlServer
                 if (c != null && c.TryGetValue(column, out SqlType type)) return type;
             }
             // a column named without its alias may be a derived table's
-            return alias == null ? derived.Keys.Select(d => ColumnType(d, column)).FirstOrDefault(x => x != null) : null;
+            return alias == null ? derived.Select(d => d.Key).Distinct(StringComparer.OrdinalIgnoreCase).Select(d => ColumnType(d, column)).FirstOrDefault(x => x != null) : null;
         }
     }
 }
