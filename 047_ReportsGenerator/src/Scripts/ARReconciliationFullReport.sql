@@ -1,4 +1,4 @@
--- AR reconciliation, full: each billed contact's beginning balance (before #0), every invoice, payment and memo
+-- AR reconciliation, full: each billed or paying contact's beginning balance (before #0), every invoice, payment and memo
 -- from #0 to #1, and the ending balance; Section orders the three parts. The caller adds WHERE and ORDER BY.
 select x.Section, c.fldContactID, c.fldCompanyName, c.fldAccountNumber, isnull(E.FullName, 'None Assigned') as AcctMgr,
     x.TransDate, x.TransType, x.Reference, x.Amount
@@ -7,7 +7,7 @@ from (
         isnull((select sum(fldInvoiceAmount) from tblInvoice where fldInvoiceContactID = b.fldInvoiceContactID and fldInvoiceDate < '{0}'), 0)
         - isnull((select sum(case when fldPaymentTypeID in (4, 5) then -fldPaymentAmount else fldPaymentAmount end) from tblPayment
                   where fldPaymentContactID = b.fldInvoiceContactID and fldPaymentDate < '{0}'), 0) as Amount
-    from (select distinct fldInvoiceContactID from tblInvoice where fldInvoiceDate <= '{1}') b
+    from (select fldInvoiceContactID from tblInvoice where fldInvoiceDate <= '{1}' union select fldPaymentContactID from tblPayment where fldPaymentDate <= '{1}') b
     union all
     select 2, i.fldInvoiceContactID, i.fldInvoiceDate, 'Invoice', convert(nvarchar(20), i.fldInvoiceNumber), i.fldInvoiceAmount
     from tblInvoice i where i.fldInvoiceDate between '{0}' and '{1}'
@@ -21,7 +21,7 @@ from (
         isnull((select sum(fldInvoiceAmount) from tblInvoice where fldInvoiceContactID = b.fldInvoiceContactID and fldInvoiceDate <= '{1}'), 0)
         - isnull((select sum(case when fldPaymentTypeID in (4, 5) then -fldPaymentAmount else fldPaymentAmount end) from tblPayment
                   where fldPaymentContactID = b.fldInvoiceContactID and fldPaymentDate <= '{1}'), 0)
-    from (select distinct fldInvoiceContactID from tblInvoice where fldInvoiceDate <= '{1}') b
+    from (select fldInvoiceContactID from tblInvoice where fldInvoiceDate <= '{1}' union select fldPaymentContactID from tblPayment where fldPaymentDate <= '{1}') b
 ) x
 inner join tblContacts c on c.fldContactID = x.ContactID
 left join tblEmployees E on E.fldEmployeeID = c.fldAssignedEmpID
