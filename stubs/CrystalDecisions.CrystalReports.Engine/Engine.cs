@@ -82,6 +82,7 @@ namespace CrystalDecisions.CrystalReports.Engine
     {
         public override ReportObjectKind Kind => ReportObjectKind.SubreportObject;
         public string SubreportName { get; set; }
+        internal string Link; // "column=subreport column": the subreport prints the rows whose column holds the row's value
         internal ReportDocument Owner;
         public ReportDocument OpenSubreport(string name) => Owner.Subreports[name];
     }

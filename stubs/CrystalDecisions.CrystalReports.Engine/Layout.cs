@@ -6,6 +6,8 @@
 //       <Text name left top width height class suppress>text, may hold {?Parameter}</Text>
 //       <Field name source="table.column|column|{?Parameter}|PageNofM|PageNumber|PrintDate" .../>
 //       <Picture name source="table.column" .../>  <Line name .../>  <Box name .../>  <Subreport name report="subreport name" .../>
+//       <Subreport name report="..." link="column=subreport column" .../>   (in a Detail section: Crystal's subreport
+//         link; for each row the subreport prints only its rows whose column holds the row's value, nothing when none)
 //     </Section>
 //     <Subreport name="x.rpt" table="..."> Parameters and Sections as above </Subreport>
 //   </Report>
@@ -68,7 +70,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                         case "Picture": obj = new BlobFieldObject { DataSource = (string)o.Attribute("source") ?? "" }; break;
                         case "Line": obj = new LineObject(); break;
                         case "Box": obj = new BoxObject(); break;
-                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report") }; break;
+                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report"), Link = (string)o.Attribute("link") }; break;
                         default: throw new LoadSaveReportException("Unknown report object " + o.Name.LocalName);
                     }
                     obj.Name = (string)o.Attribute("name");

@@ -1,7 +1,7 @@
 // Stand-in for the Crystal Reports print engine (not served): lays a loaded report out in bands (report header,
 // page header, one detail band per row of the detail table, report footer, page footer; subreports inline after
-// the band that holds them) and draws them onto Letter pages with PDFsharp. Suppressed sections and objects are
-// left out; fields show their column, parameter or page value.
+// the band that holds them, a linked one with the band's row's rows only) and draws them onto Letter pages with
+// PDFsharp. Suppressed sections and objects are left out; fields show their column, parameter or page value.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -87,16 +87,18 @@ namespace CrystalDecisions.CrystalReports.Engine
             return r.DetailTable != null && r.Data.Tables.Contains(r.DetailTable) ? r.Data.Tables[r.DetailTable] : r.Data.Tables[0];
         }
 
-        private void Details(ReportDocument r, int offset)
+        private void Details(ReportDocument r, int offset, List<DataRow> rows = null)
         {
             var sections = Visible(r).ToList();
-            var table = DetailTable(r);
-            var rows = table?.Rows.Cast<DataRow>().Where(x => x.RowState != DataRowState.Deleted).ToList() ?? new List<DataRow>();
+            rows = rows ?? Rows(r);
             foreach (var s in sections.Where(s => s.Kind == AreaSectionKind.GroupHeader)) Band(r, s, rows.FirstOrDefault(), offset);
             foreach (var row in rows)
                 foreach (var s in sections.Where(s => s.Kind == AreaSectionKind.Detail)) Band(r, s, row, offset);
             foreach (var s in sections.Where(s => s.Kind == AreaSectionKind.GroupFooter)) Band(r, s, rows.LastOrDefault(), offset);
         }
+
+        private static List<DataRow> Rows(ReportDocument r) =>
+            DetailTable(r)?.Rows.Cast<DataRow>().Where(x => x.RowState != DataRowState.Deleted).ToList() ?? new List<DataRow>();
 
         private void Band(ReportDocument r, Section s, DataRow row, int offset, bool paging = true)
         {
@@ -124,8 +126,16 @@ namespace CrystalDecisions.CrystalReports.Engine
             {
                 var sub = r.SubreportList.FirstOrDefault(x => string.Equals(x.Name, so.SubreportName, StringComparison.OrdinalIgnoreCase));
                 if (sub == null) continue;
+                var rows = Rows(sub);
+                var link = so.Link?.Split('=');
+                if (link != null && row != null)
+                {
+                    var key = Convert.ToString(row[link[0]], CultureInfo.InvariantCulture);
+                    rows = rows.Where(x => Convert.ToString(x[link[1]], CultureInfo.InvariantCulture) == key).ToList();
+                    if (rows.Count == 0) continue;
+                }
                 foreach (var ss in Visible(sub).Where(x => x.Kind == AreaSectionKind.ReportHeader)) Band(sub, ss, null, offset + so.Left);
-                Details(sub, offset + so.Left);
+                Details(sub, offset + so.Left, rows);
                 foreach (var ss in Visible(sub).Where(x => x.Kind == AreaSectionKind.ReportFooter)) Band(sub, ss, null, offset + so.Left);
             }
         }
