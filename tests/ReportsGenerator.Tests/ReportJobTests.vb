@@ -40,6 +40,7 @@ Public Class ReportJobTests
         Assert.Contains("(Tax Return 2023)", pdf)
         Assert.Contains("(04/05/2024)", pdf)
         Assert.Contains("(K-1 from partnership)", pdf)
+        Assert.Contains("(1,500.00)", pdf)   ' the budget's money (ISNULL of a money column, selected from a derived table)
     End Sub
 
     <Fact>
@@ -128,6 +129,36 @@ Public Class ReportJobTests
             Finally
                 Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber = 1004); " &
                         "DELETE FROM tblInvoice WHERE fldInvoiceNumber = 1004; DELETE FROM tblPayment WHERE fldPaymentReference IN ('Late fee', 'Filing fee', 'Check 3301')", conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BillingReconciliationCountsAnApplicationFromItsInvoicesDate()
+        ' Added: Birch's 135.00 retainer of 2023-12-27, 60.00 of it applied to its invoice of Mar 18; Cedar's 250.00 retainer of
+        ' Mar 12 applied to its invoice of Apr 10, so still unapplied on Mar 31. Taken out again after.
+        Dim rows = "INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2023-12-27', 135, 'Check 2712', 1), (3, '2024-03-12', 250, 'Check 3312', 1); " &
+            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (2, 2, 1006, '2024-03-18', 60, 1, 2), (3, 3, 1007, '2024-04-10', 250, 1, 2); " &
+            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, i.fldInvoiceAmount FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 2712' AND i.fldInvoiceNumber = 1006 OR p.fldPaymentReference = 'Check 3312' AND i.fldInvoiceNumber = 1007"
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Using cmd As New Data.SqlClient.SqlCommand(rows, conn)
+                cmd.ExecuteNonQuery()
+            End Using
+            Try
+                Dim summary = PdfLines(db.Export(LoadARReconciliationSummary("", q1Begin, q1End, "Sample Company", "1", 0, "", "", True), "reconciliationapplied"))
+                For Each figure In {"Beginning AR|0.00", "Beginning Unapplied Payments|135.00", "Payments|1,150.00", "Applied Payments|860.00", "Unapplied Payments|290.00"}
+                    Assert.Contains(summary, Function(l) l.SequenceEqual(figure.Split("|"c)))
+                Next
+                Dim hideApplied = PdfLines(db.Export(LoadARReconciliationSummaryHideApplied("", q1Begin, q1End, "Sample Company", "1", 0, "", "", True), "reconciliationhideapplied"))
+                Assert.Contains(hideApplied, Function(l) l.SequenceEqual({"03/12/2024", "Cedar Family Trust", "Check 3312", "250.00", "250.00"}))
+                Dim full = PdfLines(db.Export(LoadARReconciliationFull("", "", "", "", All, All, False, "Contact", q1Begin, q1End, True, 0, "", False, "", "Sample Company", "1"), "reconciliationcontacts"))
+                Assert.Contains(full, Function(l) l.SequenceEqual({"Cedar Family Trust", "Ann Able", "Ending Balance", "-250.00"}))
+            Finally
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber IN (1006, 1007)); " &
+                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber IN (1006, 1007); DELETE FROM tblPayment WHERE fldPaymentReference IN ('Check 2712', 'Check 3312')", conn)
                     cmd.ExecuteNonQuery()
                 End Using
             End Try

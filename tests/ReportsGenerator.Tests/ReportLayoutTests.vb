@@ -1,7 +1,7 @@
 Imports ReportsGenerator
 Imports ReportsGenerator.ReportGenerator
 
-''' <summary>Layouts print what their loaders hand them (issue 44).</summary>
+''' <summary>Layouts print what their loaders hand them (issue 44), subreport rows under their own row (issue 50).</summary>
 <Collection("Reports")>
 Public Class ReportLayoutTests
     Private ReadOnly db As ReportsDatabase
@@ -30,4 +30,38 @@ Public Class ReportLayoutTests
         Assert.Contains(lines, Function(l) l.SequenceEqual({"Work Code", "2", "Bookkeeping", "4.00", "400.00"}))
         Assert.Contains(lines, Function(l) l.SequenceEqual({"Work Code", "3", "Bookkeeping", "2.00", "300.00"}))
     End Sub
+
+    <Fact>
+    Public Sub SubreportRowsPrintUnderTheirOwnRow()
+        ' Added: an expense on Ann's 01/10 card (billed on 1001) and 33 miles at 0.65 on an unbilled card of 2023-12-20; taken out again after.
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Dim run = Function(sql As String, id As Integer)
+                          Dim cmd As New Data.SqlClient.SqlCommand(sql, conn)
+                          cmd.Parameters.AddWithValue("@id", id)
+                          Return cmd.ExecuteScalar()
+                      End Function
+            run("INSERT INTO tblTimeCardExpense (fldTCExpenseTimeCardID, fldTCExpenseCodeID, fldTCExpenseDesc, fldTCExpenseAmount, fldTCExpenseBillable, fldTCExpenseReimburse) VALUES (@id, 1, 'Billed courier', 18, 1, 0)", 1)
+            Dim card = CInt(run("INSERT INTO tblTimeCard (fldTimeCardContactID, fldTimeCardEmployeeID, fldTimeCardDate, fldTimeCardWorkCodeID, fldTimeCardTotalTime, fldTimeCardBillableTime, fldTimeCardBillableRate, fldTimeCardInvoiceCodeID) " &
+                                "VALUES (2, 2, '2023-12-20', 2, 1, 1, 100, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", 0))
+            run("INSERT INTO tblTimeCardMileage (fldTCMileageTimeCardID, fldTCMileageTotal, fldTCMileageCostPerMile, fldTCMileageFlatRate, fldTCMileageBillable) VALUES (@id, 33, 0.65, 0, 1)", card)
+            Try
+                Dim pdf = db.Export(LoadWIPFullReport(New Date(2024, 1, 1), New Date(2024, 3, 31), "Contact", "", "", "", "", "", "", -1, "", "", "", "", False, False, 0, False, False, "Date", True, "Sample Company", "1", 0, "", False, True, True, "", All, All, All, All, All, All, False, True, True, True, True, True, True, True, True, True), "wipfulllinked")
+                Dim lines = PdfLines(pdf)
+                Assert.Equal(Row(lines, "03/05/2024") + 3, Row(lines, "Postage"))   ' under Bob's card, after the list's title and headings
+                Assert.Equal(Row(lines, "03/06/2024") + 3, Row(lines, "40.00"))
+                Assert.DoesNotContain("Billed courier", pdf)
+                Assert.DoesNotContain("(0.65)", pdf)
+            Finally
+                run("DELETE FROM tblTimeCardExpense WHERE fldTCExpenseDesc = 'Billed courier'; DELETE FROM tblTimeCardMileage WHERE fldTCMileageTimeCardID = @id; DELETE FROM tblTimeCard WHERE fldTimeCardID = @id", card)
+            End Try
+        End Using
+        Dim contacts = PdfLines(db.Export(LoadFullContactReport("", "", "", "", "", 0, "", -1, "Contact", True, "", "1"), "fullcontactlinked"))
+        Assert.Equal(Row(contacts, "Acme Tax LLC") + 3, Row(contacts, "Amy Assistant"))
+        Assert.Equal(Row(contacts, "Birch & Co") + 3, Row(contacts, "Beth Birch"))
+    End Sub
+
+    Private Shared Function Row(lines As List(Of List(Of String)), first As String) As Integer
+        Return lines.FindIndex(Function(l) l(0) = first)
+    End Function
 End Class
