@@ -84,6 +84,7 @@ namespace CrystalDecisions.CrystalReports.Engine
         public string SubreportName { get; set; }
         /// <summary>Suppress Blank Subreport: the subreport is left out when its detail table has no rows.</summary>
         internal bool SuppressIfBlank;
+        internal string Link; // "column=subreport column": the subreport prints the rows whose column holds the row's value
         internal ReportDocument Owner;
         public ReportDocument OpenSubreport(string name) => Owner.Subreports[name];
     }

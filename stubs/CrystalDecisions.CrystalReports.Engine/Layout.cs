@@ -9,6 +9,8 @@
 //       (a Subreport object with suppressBlank="true" is left out when its subreport has no rows: Suppress Blank Subreport;
 //       a Field's source "x % y" is Crystal's percentage operator, x as a percentage of y, each a column or {?Parameter};
 //       a suppress condition "{?Parameter}=value" or "{?Parameter}<>value" compares the parameter with the text)
+//       <Subreport name report="..." link="column=subreport column" .../>   (in a Detail section: Crystal's subreport
+//         link; for each row the subreport prints only its rows whose column holds the row's value, nothing when none)
 //     </Section>
 //     <Subreport name="x.rpt" table="..."> Parameters and Sections as above </Subreport>
 //   </Report>
@@ -71,7 +73,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                         case "Picture": obj = new BlobFieldObject { DataSource = (string)o.Attribute("source") ?? "" }; break;
                         case "Line": obj = new LineObject(); break;
                         case "Box": obj = new BoxObject(); break;
-                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report"), SuppressIfBlank = (bool?)o.Attribute("suppressBlank") ?? false }; break;
+                        case "Subreport": obj = new SubreportObject { SubreportName = (string)o.Attribute("report"), SuppressIfBlank = (bool?)o.Attribute("suppressBlank") ?? false, Link = (string)o.Attribute("link") }; break;
                         default: throw new LoadSaveReportException("Unknown report object " + o.Name.LocalName);
                     }
                     obj.Name = (string)o.Attribute("name");
