@@ -99,6 +99,32 @@ Partial Public Class Contact
         End Get
     End Property
 
+    ''' <summary>The name of the contact's profession (valTblProfessions), or "".</summary>
+    Public Property Profession As String
+        Get
+            If Row.fldProfessionID Is Nothing Then Return ""
+            Dim found = ScalarConnection.DRow("SELECT fldProfession FROM valTblProfessions WHERE fldProfessionID = @id", New SqlParameter("@id", Row.fldProfessionID.Value))
+            Return If(found Is Nothing, "", CStr(Utility.nz(found(0), "")))
+        End Get
+        Set(value As String)
+            Dim found = If(String.IsNullOrEmpty(value), Nothing, ScalarConnection.DRow("SELECT fldProfessionID FROM valTblProfessions WHERE fldProfession = @name", New SqlParameter("@name", value)))
+            Row.fldProfessionID = If(found Is Nothing, CType(Nothing, Integer?), CInt(found(0)))
+        End Set
+    End Property
+
+    Public ReadOnly Property Email As String
+        Get
+            Return EmailAddress
+        End Get
+    End Property
+
+    ''' <summary>Where the contact's picture comes from (ContactInformation); not 0: its own, kept over Exchange's.</summary>
+    Public ReadOnly Property ImageSource As Integer?
+        Get
+            Return Information(False)?.ImageSource
+        End Get
+    End Property
+
     Public Property ModifiedDate As DateTime
         Get
             Return If(Row.fldModifiedDate, Utility.NullDate)

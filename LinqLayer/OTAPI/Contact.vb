@@ -127,10 +127,13 @@ Partial Public Class Contact
         End Set
     End Property
 
-    Public ReadOnly Property WorkExtension As String
+    Public Property WorkExtension As String
         Get
             Return If(Row.fldWorkExtension, "")
         End Get
+        Set(value As String)
+            Row.fldWorkExtension = value
+        End Set
     End Property
 
     ''' <summary>The contact's row of ContactInformation, added to the contact when create is set and it has none.</summary>

@@ -81,12 +81,16 @@ Partial Public Class Contact
     End Property
 
     ''' <summary>The name of the contact's state (valTblStates), or "".</summary>
-    Public ReadOnly Property StateName As String
+    Public Property StateName As String
         Get
             If Row.fldState Is Nothing Then Return ""
             Dim state = ScalarConnection.DRow("SELECT fldStateName FROM valTblStates WHERE StateID = @id", New SqlParameter("@id", Row.fldState.Value))
             Return If(state Is Nothing, "", CStr(Utility.nz(state(0), "")))
         End Get
+        Set(value As String)
+            Dim state = If(String.IsNullOrEmpty(value), Nothing, ScalarConnection.DRow("SELECT StateID FROM valTblStates WHERE fldStateName = @name", New SqlParameter("@name", value)))
+            Row.fldState = If(state Is Nothing, CType(Nothing, Integer?), CInt(state(0)))
+        End Set
     End Property
 
     Public Property EmailAddress As String
@@ -98,10 +102,13 @@ Partial Public Class Contact
         End Set
     End Property
 
-    Public ReadOnly Property WebAddress As String
+    Public Property WebAddress As String
         Get
             Return If(Row.fldWebAddress, "")
         End Get
+        Set(value As String)
+            Row.fldWebAddress = value
+        End Set
     End Property
 
     Public ReadOnly Property FacebookPage As String
@@ -122,34 +129,49 @@ Partial Public Class Contact
         End Get
     End Property
 
-    Public ReadOnly Property WorkPhone As String
+    Public Property WorkPhone As String
         Get
             Return If(Row.fldWorkPhone, "")
         End Get
+        Set(value As String)
+            Row.fldWorkPhone = value
+        End Set
     End Property
 
-    Public ReadOnly Property HomePhone As String
+    Public Property HomePhone As String
         Get
             Return If(Row.fldHomePhone, "")
         End Get
+        Set(value As String)
+            Row.fldHomePhone = value
+        End Set
     End Property
 
-    Public ReadOnly Property FaxPhone As String
+    Public Property FaxPhone As String
         Get
             Return If(Row.fldFaxPhone, "")
         End Get
+        Set(value As String)
+            Row.fldFaxPhone = value
+        End Set
     End Property
 
-    Public ReadOnly Property MobilePhone As String
+    Public Property MobilePhone As String
         Get
             Return If(Row.fldMobilePhone, "")
         End Get
+        Set(value As String)
+            Row.fldMobilePhone = value
+        End Set
     End Property
 
-    Public ReadOnly Property ExtraPhone1 As String
+    Public Property ExtraPhone1 As String
         Get
             Return If(Row.fldExtraPhone1, "")
         End Get
+        Set(value As String)
+            Row.fldExtraPhone1 = value
+        End Set
     End Property
 
     Public ReadOnly Property IntPhone As String

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 ' The contact fields that 043 QuickBooksOnline sends to QuickBooks Online as a customer, and the customer's id and
 ' sync token there (DDL in Schema/quickbooks.sql; the title, address and main phone columns are 048's).
 Partial Public Class tblContact
@@ -131,13 +132,17 @@ Partial Public Class Contact
     End Property
 
     ''' <summary>The description of the contact's tax region, or "".</summary>
-    Public ReadOnly Property TaxRegionDescription As String
+    Public Property TaxRegionDescription As String
         Get
             If TaxRegionID Is Nothing Then Return ""
             Using regions As New TaxRegionManager(TaxRegionID.Value)
                 Return If(regions.FirstOrDefault()?.Description, "")
             End Using
         End Get
+        Set(value As String)
+            Dim region = If(String.IsNullOrEmpty(value), Nothing, ScalarConnection.DRow("SELECT fldTaxRegionID FROM valTblTaxRegions WHERE fldTaxRegionDesc = @description", New SqlParameter("@description", value)))
+            TaxRegionID = If(region Is Nothing, CType(Nothing, Integer?), CInt(region(0)))
+        End Set
     End Property
 
     ''' <summary>The contact's customer in QuickBooks Online; empty until it has been synced.</summary>

@@ -13,10 +13,13 @@ Partial Public Class Contact
         End Get
     End Property
 
-    Public ReadOnly Property Country As String
+    Public Property Country As String
         Get
-            Return CStr(If(Value("fldCountry"), ""))
+            Return If(Row.fldCountry, "")
         End Get
+        Set(value As String)
+            Row.fldCountry = value
+        End Set
     End Property
 
     ''' <summary>1: the company's settings decide which reports go with an invoice; otherwise the contact's own.</summary>
