@@ -30,6 +30,28 @@ Partial Public Class tblAltContact
     Public Property fldFax As String
     <Column(DbType:="NVarChar(100) NULL")>
     Public Property fldProfession As String
+    <Column(DbType:="NVarChar(100) NULL")>
+    Public Property fldCompanyName As String
+    <Column(DbType:="NVarChar(5) NULL")>
+    Public Property fldMiddleInitial As String
+    <Column(DbType:="NVarChar(255) NULL")>
+    Public Property fldWebAddress As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel1LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel1Type As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel2LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel2Type As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel3LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel3Type As String
+    <Column(DbType:="VarBinary(MAX) NULL", UpdateCheck:=UpdateCheck.Never)>
+    Public Property fldContactImage As Binary
+    <Column(DbType:="NVarChar(255) NULL")>
+    Public Property fldContactImageUniqueID As String
 End Class
 
 Partial Public Class tblFamilyInfo
@@ -45,6 +67,26 @@ Partial Public Class tblFamilyInfo
     Public Property fldWorkPhoneExt As String
     <Column(DbType:="NVarChar(255) NULL")>
     Public Property fldUniqueID As String
+    <Column(DbType:="NVarChar(100) NULL")>
+    Public Property fldCompanyName As String
+    <Column(DbType:="NVarChar(255) NULL")>
+    Public Property fldWebAddress As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel1LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel1Type As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel2LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel2Type As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel3LabelCustom As String
+    <Column(DbType:="NVarChar(50) NULL")>
+    Public Property fldTel3Type As String
+    <Column(DbType:="VarBinary(MAX) NULL", UpdateCheck:=UpdateCheck.Never)>
+    Public Property fldContactImage As Binary
+    <Column(DbType:="NVarChar(255) NULL")>
+    Public Property fldContactImageUniqueID As String
 End Class
 
 ''' <summary>The states of valTblStates by their abbreviation.</summary>
@@ -353,6 +395,82 @@ Partial Public Class AltContact
             Row.fldProfession = value
         End Set
     End Property
+
+    Public Property CompanyName As String
+        Get
+            Return Row.fldCompanyName
+        End Get
+        Set(value As String)
+            Row.fldCompanyName = value
+        End Set
+    End Property
+
+    ''' <summary>The company name of the main contact.</summary>
+    Public ReadOnly Property MainCompanyName As String
+        Get
+            Return Row.tblContact?.fldCompanyName
+        End Get
+    End Property
+
+    Public ReadOnly Property ContactMiddleInitial As String
+        Get
+            Return Row.fldMiddleInitial
+        End Get
+    End Property
+
+    Public ReadOnly Property WebAddress As String
+        Get
+            Return Row.fldWebAddress
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel1LabelCustom As String
+        Get
+            Return Row.fldTel1LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel1Type As String
+        Get
+            Return Row.fldTel1Type
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel2LabelCustom As String
+        Get
+            Return Row.fldTel2LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel2Type As String
+        Get
+            Return Row.fldTel2Type
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel3LabelCustom As String
+        Get
+            Return Row.fldTel3LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel3Type As String
+        Get
+            Return Row.fldTel3Type
+        End Get
+    End Property
+
+    Public ReadOnly Property AlternateContactImage As Binary
+        Get
+            Return Row.fldContactImage
+        End Get
+    End Property
+
+    Public ReadOnly Property AlternateContactImageUniqueID As String
+        Get
+            Return Row.fldContactImageUniqueID
+        End Get
+    End Property
 End Class
 
 Partial Public Class ContactDependant
@@ -518,6 +636,76 @@ Partial Public Class ContactDependant
     Public ReadOnly Property ProfessionID As Integer
         Get
             Return If(Row.fldProfessionID, 0)
+        End Get
+    End Property
+
+    Public Property CompanyName As String
+        Get
+            Return Row.fldCompanyName
+        End Get
+        Set(value As String)
+            Row.fldCompanyName = value
+        End Set
+    End Property
+
+    ''' <summary>The company name of the main contact.</summary>
+    Public ReadOnly Property MainCompanyName As String
+        Get
+            Return Row.tblContact?.fldCompanyName
+        End Get
+    End Property
+
+    Public ReadOnly Property WebAddress As String
+        Get
+            Return Row.fldWebAddress
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel1LabelCustom As String
+        Get
+            Return Row.fldTel1LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel1Type As String
+        Get
+            Return Row.fldTel1Type
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel2LabelCustom As String
+        Get
+            Return Row.fldTel2LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel2Type As String
+        Get
+            Return Row.fldTel2Type
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel3LabelCustom As String
+        Get
+            Return Row.fldTel3LabelCustom
+        End Get
+    End Property
+
+    Public ReadOnly Property Tel3Type As String
+        Get
+            Return Row.fldTel3Type
+        End Get
+    End Property
+
+    Public ReadOnly Property DependentImage As Binary
+        Get
+            Return Row.fldContactImage
+        End Get
+    End Property
+
+    Public ReadOnly Property DependentImageUniqueID As String
+        Get
+            Return Row.fldContactImageUniqueID
         End Get
     End Property
 End Class

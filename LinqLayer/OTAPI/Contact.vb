@@ -153,6 +153,8 @@ Partial Public Class Contact
             Return If(info Is Nothing, Nothing, info.ContactImage)
         End Get
         Set(value As Binary)
+            ' No picture given (an empty one is what a null byte array becomes) keeps the contact's own (ImageSource not 0).
+            If (value Is Nothing OrElse value.Length = 0) AndAlso ImageSource.GetValueOrDefault() <> 0 Then Return
             Dim info = Information(value IsNot Nothing)
             If info IsNot Nothing Then info.ContactImage = value
         End Set

@@ -40,6 +40,27 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFam
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldFaxNumber') ALTER TABLE dbo.tblFamilyInfo ADD fldFaxNumber nvarchar(30) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldWorkPhoneExt') ALTER TABLE dbo.tblFamilyInfo ADD fldWorkPhoneExt nvarchar(10) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldUniqueID') ALTER TABLE dbo.tblFamilyInfo ADD fldUniqueID nvarchar(255) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldCompanyName') ALTER TABLE dbo.tblAltContacts ADD fldCompanyName nvarchar(100) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldMiddleInitial') ALTER TABLE dbo.tblAltContacts ADD fldMiddleInitial nvarchar(5) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldWebAddress') ALTER TABLE dbo.tblAltContacts ADD fldWebAddress nvarchar(255) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel1LabelCustom') ALTER TABLE dbo.tblAltContacts ADD fldTel1LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel1Type') ALTER TABLE dbo.tblAltContacts ADD fldTel1Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel2LabelCustom') ALTER TABLE dbo.tblAltContacts ADD fldTel2LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel2Type') ALTER TABLE dbo.tblAltContacts ADD fldTel2Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel3LabelCustom') ALTER TABLE dbo.tblAltContacts ADD fldTel3LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTel3Type') ALTER TABLE dbo.tblAltContacts ADD fldTel3Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldContactImage') ALTER TABLE dbo.tblAltContacts ADD fldContactImage varbinary(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldContactImageUniqueID') ALTER TABLE dbo.tblAltContacts ADD fldContactImageUniqueID nvarchar(255) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldCompanyName') ALTER TABLE dbo.tblFamilyInfo ADD fldCompanyName nvarchar(100) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldWebAddress') ALTER TABLE dbo.tblFamilyInfo ADD fldWebAddress nvarchar(255) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel1LabelCustom') ALTER TABLE dbo.tblFamilyInfo ADD fldTel1LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel1Type') ALTER TABLE dbo.tblFamilyInfo ADD fldTel1Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel2LabelCustom') ALTER TABLE dbo.tblFamilyInfo ADD fldTel2LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel2Type') ALTER TABLE dbo.tblFamilyInfo ADD fldTel2Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel3LabelCustom') ALTER TABLE dbo.tblFamilyInfo ADD fldTel3LabelCustom nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldTel3Type') ALTER TABLE dbo.tblFamilyInfo ADD fldTel3Type nvarchar(50) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldContactImage') ALTER TABLE dbo.tblFamilyInfo ADD fldContactImage varbinary(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldContactImageUniqueID') ALTER TABLE dbo.tblFamilyInfo ADD fldContactImageUniqueID nvarchar(255) NULL;
 IF OBJECT_ID('dbo.ContactGroupContact') IS NULL CREATE TABLE dbo.ContactGroupContact (ContactGroupContactID int IDENTITY(1,1) NOT NULL PRIMARY KEY, ContactGroupID int NOT NULL, ContactID int NOT NULL, ContactTypeID int NOT NULL DEFAULT 1);
 
 -- Calls, to-dos and project assignments as the task sync writes them into Exchange tasks and reads them back.
