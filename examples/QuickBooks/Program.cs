@@ -43,6 +43,10 @@ namespace QuickBooksExample
             // J2: customers.
             var contacts = new ContactController();
             var ada = Desktop.NewContact("Ada", "Lovelace " + run, "Analytical Engines", "ada@example.com");
+            var row = ada.ContactTable;
+            (row.fldExtraPhone1, row.fldFaxPhone, row.fldWebAddress, row.fldCountry) = ("555-0101", "555-0103", "www.engines.example", "UK");
+            row.fldTaxRegionID = Desktop.Insert("INSERT INTO valTblTaxRegions (fldTaxRegionDesc) VALUES (@p0)", "Region " + run);
+            row.fldState = Desktop.Insert("INSERT INTO valTblStates ([State/Province], fldStateName) VALUES ('NF', @p0)", "Norfolk " + run);
             var created = contacts.CreateContactAsync(ada).Result;
             Desktop.SaveSync(ada, created);
             Console.WriteLine("J2 customer created: " + Show(created));
@@ -54,6 +58,8 @@ namespace QuickBooksExample
             Console.WriteLine("J2 by id: " + full.DisplayName + ", mobile " + full.Mobile + ", e-mail " + full.PrimaryEmailAddr + ", balance " + full.Balance);
             var byName = contacts.GetContact(ada).Result;
             Console.WriteLine("J2 by name: " + byName.FirstName + " " + byName.LastName + " is customer " + byName.QBOCustomerId);
+            Console.WriteLine("J2 by name: phone 2 " + byName.ExtraPhone1 + ", mobile " + byName.MobilePhone + ", fax " + byName.FaxPhone + ", web " + byName.WebAddress
+                + ", tax region " + byName.TaxRegionDescription + ", state " + byName.StateName + ", country " + byName.Country);
             contacts.GetAllContactsForSync().Result.ForEach(c => Console.WriteLine("J2 for sync: " + c.Id + " " + c.DisplayName + " (" + c.FirstName + " " + c.LastName + ")"));
 
             // J3: employees.

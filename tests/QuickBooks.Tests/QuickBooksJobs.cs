@@ -91,6 +91,22 @@ public class QuickBooksJobs
     }
 
     [Fact]
+    public void J2_ACustomerLookedUpAsAContactKeepsItsPhonesSiteTaxRegionStateAndCountry()
+    {
+        var contact = Desktop.NewContact("Ada", Unique("Lovelace"), "Analytical Engines", "ada@example.com");
+        var row = contact.ContactTable;
+        (row.fldExtraPhone1, row.fldMobilePhone, row.fldFaxPhone, row.fldWebAddress, row.fldCountry) = ("555-0101", "555-0102", "555-0103", "www.engines.test", "UK");
+        string region = Unique("Region"), state = Unique("Norfolk");
+        row.fldTaxRegionID = Desktop.Insert("INSERT INTO valTblTaxRegions (fldTaxRegionDesc) VALUES (@p0)", region);
+        row.fldState = Desktop.Insert("INSERT INTO valTblStates ([State/Province], fldStateName) VALUES ('NF', @p0)", state);
+        Desktop.SaveSync(contact, new ContactController().CreateContactAsync(contact).Result);
+
+        var found = new ContactController().GetContact(contact).Result;
+        Assert.Equal(("555-0101", "555-0102", "555-0103", "www.engines.test", region, state, "UK"),
+            (found.ExtraPhone1, found.MobilePhone, found.FaxPhone, found.WebAddress, found.TaxRegionDescription, found.StateName, found.Country));
+    }
+
+    [Fact]
     public void J3_EmployeesAreCreatedUpdatedAndFound()
     {
         var staff = new EmployeeController();
