@@ -206,8 +206,9 @@ namespace AlroLor.Module.Services
 
                     // Update entity
                     _mapper.Map(ewsContactDetails, contact);
-                    // The picture is assigned after mapping, so it always replaces any image the
-                    // mapper set, including with null.
+                    // The picture is assigned after mapping, so it replaces any image the mapper
+                    // set, including with none; for a contact with its own picture (ImageSource
+                    // not 0) none is given, and the mapped one (the copy Exchange carries) stays.
                     contact.ContactImage = ewsContactPicture;
 
                     // Save it
