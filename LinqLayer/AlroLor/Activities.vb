@@ -1,7 +1,13 @@
+Imports System.Data.SqlClient
+
 ' The call, to-do and project assignment columns and members that 051 AlroLor's task sync reads and writes (DDL in
 ' Schema/alrolor.sql). ID is the link the Exchange task carries; Priority is the name an Exchange task's importance
 ' has ("High", "Normal" or "Low") over the 1 (urgent) to 5 (for your information) of the database.
 Partial Public Class tblCall
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldCallTime As DateTime?
+    <Column(DbType:="Int NULL")>
+    Public Property fldCallProjectID As Integer?
     <Column(DbType:="DateTime NULL")>
     Public Property fldRemind As DateTime?
     <Column(DbType:="Bit NOT NULL")>
@@ -22,6 +28,10 @@ End Class
 
 Partial Public Class tblToDo
     <Column(DbType:="DateTime NULL")>
+    Public Property fldToDoTime As DateTime?
+    <Column(DbType:="Int NULL")>
+    Public Property fldToDoProjectID As Integer?
+    <Column(DbType:="DateTime NULL")>
     Public Property fldRemind As DateTime?
     <Column(DbType:="NVarChar(255) NULL")>
     Public Property fldUniqueID As String
@@ -29,13 +39,17 @@ End Class
 
 Partial Public Class tblProjectStatus
     <Column(DbType:="DateTime NULL")>
-    Public Property fldBeginDate As DateTime?
-    <Column(DbType:="Bit NOT NULL")>
-    Public Property fldCompleted As Boolean
+    Public Property fldStatusBeginDate As DateTime?
     <Column(DbType:="DateTime NULL")>
-    Public Property fldCompletedDate As DateTime?
+    Public Property fldStatusDueDate As DateTime?
+    <Column(DbType:="Bit NOT NULL")>
+    Public Property fldStatusCompleted As Boolean
+    <Column(DbType:="DateTime NULL")>
+    Public Property fldStatusCompletedDate As DateTime?
     <Column(DbType:="NVarChar(MAX) NULL")>
-    Public Property fldNote As String
+    Public Property fldStatusNote As String
+    <Column(DbType:="Int NULL")>
+    Public Property fldStatusLocationID As Integer?
     <Column(DbType:="Bit NOT NULL")>
     Public Property fldPopup As Boolean
     <Column(DbType:="Int NULL")>
@@ -60,6 +74,21 @@ Friend NotInheritable Class TaskPriority
             Case "Low" : Return 4
             Case Else : Return 3
         End Select
+    End Function
+End Class
+
+' What a task shows of the rows an activity names: its contact's name, project, event type, location.
+Friend NotInheritable Class ActivityLookup
+    Public Const Contact = "SELECT fldCompanyName FROM tblContacts WHERE fldContactID = @id"
+    Public Const Project = "SELECT ProjectDesc FROM tblProjectDescriptions WHERE fldProjectID = @id"
+    Public Const EventType = "SELECT fldScheduleColorDescription FROM valTblScheduleColor WHERE fldScheduleColorID = @id"
+    Public Const Location = "SELECT fldLocationDesc FROM valTblLocations WHERE fldLocationID = @id"
+
+    ''' <summary>The query's value for the id, or Nothing (no id, no row).</summary>
+    Public Shared Function Value(sql As String, id As Integer?) As Object
+        If id Is Nothing Then Return Nothing
+        Dim row = ScalarConnection.DRow(sql, New SqlParameter("@id", id.Value))
+        Return If(row Is Nothing OrElse IsDBNull(row(0)), Nothing, row(0))
     End Function
 End Class
 
@@ -252,6 +281,55 @@ Partial Public Class Calls
         End Set
     End Property
 
+    ''' <summary>The call's time of day (fldCallTime; a call without one keeps it in fldCallDate).</summary>
+    Public ReadOnly Property CallTime As DateTime
+        Get
+            Return If(Row.fldCallTime, CallDate)
+        End Get
+    End Property
+
+    Public ReadOnly Property ReminderDateTime As DateTime
+        Get
+            Return Row.fldRemind.GetValueOrDefault()
+        End Get
+    End Property
+
+    Public ReadOnly Property ReminderUnit As Integer
+        Get
+            Return If(Row.fldCallReminderUnit, 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property ReminderValue As Integer
+        Get
+            Return If(Row.fldCallReminderValue, 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property CallFrom As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Contact, Row.fldContactID)
+        End Get
+    End Property
+
+    Public ReadOnly Property PhoneNumber As String
+        Get
+            Return Row.fldPhoneNumber
+        End Get
+    End Property
+
+    Public ReadOnly Property CallProjectString As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Project, Row.fldCallProjectID)
+        End Get
+    End Property
+
+    Public ReadOnly Property EventTypeDescription As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.EventType, Row.fldEventTypeID)
+        End Get
+    End Property
+
     Public ReadOnly Property CheckListItems As CheckListManager
         Get
             Return If(checkList, (Function() As CheckListManager
@@ -397,6 +475,43 @@ Partial Public Class ToDo
         End Set
     End Property
 
+    ''' <summary>The to-do's time of day (fldToDoTime; a to-do without one keeps it in fldToDoDate).</summary>
+    Public ReadOnly Property ToDoTime As DateTime
+        Get
+            Return If(Row.fldToDoTime, ToDoDate)
+        End Get
+    End Property
+
+    Public ReadOnly Property ReminderDateTime As DateTime
+        Get
+            Return Row.fldRemind.GetValueOrDefault()
+        End Get
+    End Property
+
+    Public ReadOnly Property ToDoFor As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Contact, Row.fldToDoContactID)
+        End Get
+    End Property
+
+    Public ReadOnly Property PhoneNumber As String
+        Get
+            Return Row.fldPhoneNumber
+        End Get
+    End Property
+
+    Public ReadOnly Property ProjectString As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Project, Row.fldToDoProjectID)
+        End Get
+    End Property
+
+    Public ReadOnly Property EventTypeDescription As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.EventType, Row.fldEventTypeID)
+        End Get
+    End Property
+
     Public ReadOnly Property CheckListItems As CheckListManager
         Get
             Return If(checkList, (Function() As CheckListManager
@@ -433,37 +548,37 @@ Partial Public Class ProjectAssignment
 
     Public Property BeginDate As DateTime?
         Get
-            Return Row.fldBeginDate
+            Return Row.fldStatusBeginDate
         End Get
         Set(value As DateTime?)
-            Row.fldBeginDate = value
+            Row.fldStatusBeginDate = value
         End Set
     End Property
 
     Public Property Completed As Boolean
         Get
-            Return Row.fldCompleted
+            Return Row.fldStatusCompleted
         End Get
         Set(value As Boolean)
-            Row.fldCompleted = value
+            Row.fldStatusCompleted = value
         End Set
     End Property
 
     Public Property CompletedDate As DateTime?
         Get
-            Return Row.fldCompletedDate
+            Return Row.fldStatusCompletedDate
         End Get
         Set(value As DateTime?)
-            Row.fldCompletedDate = value
+            Row.fldStatusCompletedDate = value
         End Set
     End Property
 
     Public Property Note As String
         Get
-            Return Row.fldNote
+            Return Row.fldStatusNote
         End Get
         Set(value As String)
-            Row.fldNote = value
+            Row.fldStatusNote = value
         End Set
     End Property
 
@@ -510,6 +625,57 @@ Partial Public Class ProjectAssignment
         Set(value As Double?)
             Row.fldTimeEstimate = value
         End Set
+    End Property
+
+    Public ReadOnly Property ProjectID As Integer
+        Get
+            Return Row.fldProjectID
+        End Get
+    End Property
+
+    ''' <summary>The project's contact.</summary>
+    Public ReadOnly Property ContactID As Integer
+        Get
+            Return If(ActivityLookup.Value("SELECT fldProjectContactID FROM tblProject WHERE fldProjectID = @id", Row.fldProjectID), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property ContactCompanyName As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Contact, ContactID)
+        End Get
+    End Property
+
+    Public ReadOnly Property ModifiedDate As DateTime?
+        Get
+            Return Row.ModifiedDate
+        End Get
+    End Property
+
+    ''' <summary>The step's due date.</summary>
+    Public ReadOnly Property EndDate As DateTime?
+        Get
+            Return Row.fldStatusDueDate
+        End Get
+    End Property
+
+    ''' <summary>The step keeps its times with its begin and due dates.</summary>
+    Public ReadOnly Property BeginTime As DateTime?
+        Get
+            Return Row.fldStatusBeginDate
+        End Get
+    End Property
+
+    Public ReadOnly Property EndTime As DateTime?
+        Get
+            Return Row.fldStatusDueDate
+        End Get
+    End Property
+
+    Public ReadOnly Property LocationDesc As String
+        Get
+            Return ActivityLookup.Value(ActivityLookup.Location, Row.fldStatusLocationID)
+        End Get
     End Property
 
     Public ReadOnly Property AssignmentCheckListManager As CheckListManager

@@ -231,4 +231,20 @@ Partial Public Class Schedule
             Return If(Row.fldMaker, 0)
         End Get
     End Property
+
+    ''' <summary>The appointment's staff group (tblScheduleMultipleStaff), 0 when it is one staff member's.</summary>
+    Public ReadOnly Property ScheduleMultipleID As Integer
+        Get
+            Return If(Row.fldScheduleMultipleID, 0)
+        End Get
+    End Property
+
+    ''' <summary>The staff members of the appointment's staff group.</summary>
+    Public ReadOnly Property ScheduleMultipleStaffIDs As List(Of Integer)
+        Get
+            If Row.fldScheduleMultipleID Is Nothing Then Return New List(Of Integer)
+            Return ScalarConnection.DTable("SELECT fldStaffID FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = @id",
+                                           New System.Data.SqlClient.SqlParameter("@id", Row.fldScheduleMultipleID.Value)).Rows.Cast(Of DataRow)().Select(Function(x) CInt(x(0))).ToList()
+        End Get
+    End Property
 End Class

@@ -53,10 +53,12 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCal
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblCalls') AND name = 'fldOutGoing') ALTER TABLE dbo.tblCalls ADD fldOutGoing bit NOT NULL DEFAULT 0;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldRemind') ALTER TABLE dbo.tblToDos ADD fldRemind datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblToDos') AND name = 'fldUniqueID') ALTER TABLE dbo.tblToDos ADD fldUniqueID nvarchar(255) NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldBeginDate') ALTER TABLE dbo.tblProjectStatus ADD fldBeginDate datetime NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldCompleted') ALTER TABLE dbo.tblProjectStatus ADD fldCompleted bit NOT NULL DEFAULT 0;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldCompletedDate') ALTER TABLE dbo.tblProjectStatus ADD fldCompletedDate datetime NULL;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldNote') ALTER TABLE dbo.tblProjectStatus ADD fldNote nvarchar(max) NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusLocationID') ALTER TABLE dbo.tblProjectStatus ADD fldStatusLocationID int NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusBeginDate') ALTER TABLE dbo.tblProjectStatus ADD fldStatusBeginDate datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusDueDate') ALTER TABLE dbo.tblProjectStatus ADD fldStatusDueDate datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusCompleted') ALTER TABLE dbo.tblProjectStatus ADD fldStatusCompleted bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusCompletedDate') ALTER TABLE dbo.tblProjectStatus ADD fldStatusCompletedDate datetime NULL;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldStatusNote') ALTER TABLE dbo.tblProjectStatus ADD fldStatusNote nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldPopup') ALTER TABLE dbo.tblProjectStatus ADD fldPopup bit NOT NULL DEFAULT 0;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldPriority') ALTER TABLE dbo.tblProjectStatus ADD fldPriority int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblProjectStatus') AND name = 'fldReminder') ALTER TABLE dbo.tblProjectStatus ADD fldReminder datetime NULL;

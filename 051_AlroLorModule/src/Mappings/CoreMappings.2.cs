@@ -356,6 +356,9 @@ namespace AlroLor.Module.Mappings
             
             //Convert Exchange Appointment to Reporting Services Schedule
             CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => (int)(60 * src.ScheduleHours)))
+                .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.ScheduleTable.fldLocation))
+                .ForMember(dest => dest.LocationDescription, opt => opt.MapFrom(src => src.Location))
+                .ForMember(dest => dest.AssociatedEmployees, opt => opt.MapFrom(src => src.ScheduleMultipleStaffIDs))
                 .AfterMap((source, dest) =>
                 {
                     // A reminder counts only when the flag is true and at least one of minutes or
@@ -395,6 +398,8 @@ namespace AlroLor.Module.Mappings
             // without any conversion here.
             CreateMap<AppointmentModel, Schedule>().ForMember(dest => dest.ScheduleID, opt => opt.MapFrom(src => src.ID))
                 .ForMember(dest => dest.ModifiedDate, opt => opt.MapFrom(src => src.ModifiedDateUTC))
+                .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.LocationDescription))
+                .ForMember(dest => dest.AssociatedEmployees, opt => opt.Ignore())
                 // The row's begin has no setter of its own: the begin and end are set together.
                 .AfterMap((source, dest) => dest.SetBeginEndTime(source.ScheduleBegin, source.ScheduleEnd, source.IsAllDay));
 
@@ -490,7 +495,7 @@ namespace AlroLor.Module.Mappings
 
             //Convert Reporting Services Calendar into Exchange Appointment to update
             CreateMap<AppointmentModel, global::Microsoft.Exchange.WebServices.Data.Appointment>().ForMember(dest => dest.Body, opt => opt.MapFrom(src => src.Notes))
-                .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.Location))
+                .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.LocationDescription))
                 .AfterMap((src, dest) =>
                 {
                     SetEWSTimes(dest, src.ScheduleBegin, src.Duration, src.IsAllDay);
@@ -866,10 +871,13 @@ namespace AlroLor.Module.Mappings
                     }
                 }))
                 .ForMember(x => x.IsReminderSet, p => p.MapFrom(q => q.ReminderTime != null))
+                .ForMember(x => x.StartDate, p => p.MapFrom(q => q.BeginDate))
+                .ForMember(x => x.DueDate, p => p.MapFrom(q => q.EndDate ?? q.BeginDate))
+                .ForMember(x => x.Subject, p => p.MapFrom(q => string.Format("ASSIGN: {0} ~ {1}", q.ContactCompanyName, q.Subject)))
                 .AfterMap((source, dest) =>
                 {
-                    // Unlike calls and to-dos, no DueDate or StartDate member is mapped here. The
-                    // reminder rules are the same.
+                    // The task is due on the step's due date, else on its begin date. The
+                    // reminder rules are those of calls and to-dos.
                     if (source.ReminderIsSet != null && source.ReminderIsSet > 1 && dest.ReminderDueBy < DateTime.Now) dest.IsReminderSet = false; // Fail-safe in the case a date is historic and is missed when a reminder is about to be submitted.
                     else if (dest.ReminderDueBy == null)
                     {
