@@ -148,6 +148,13 @@ Partial Public Class Schedule
         End Set
     End Property
 
+    ''' <summary>The location's name: as Exchange gave it, else the name of the appointment's location (valTblLocations).</summary>
+    Public ReadOnly Property LocationDescription As String
+        Get
+            Return If(Row.fldLocationName, ActivityLookup.Value(ActivityLookup.Location, Row.fldLocation))
+        End Get
+    End Property
+
     Public Property LocationID As Integer
         Get
             Return If(Row.fldLocation, 0)

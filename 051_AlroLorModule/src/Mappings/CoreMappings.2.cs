@@ -357,7 +357,6 @@ namespace AlroLor.Module.Mappings
             //Convert Exchange Appointment to Reporting Services Schedule
             CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => (int)(60 * src.ScheduleHours)))
                 .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.ScheduleTable.fldLocation))
-                .ForMember(dest => dest.LocationDescription, opt => opt.MapFrom(src => src.Location))
                 .ForMember(dest => dest.AssociatedEmployees, opt => opt.MapFrom(src => src.ScheduleMultipleStaffIDs))
                 .AfterMap((source, dest) =>
                 {
