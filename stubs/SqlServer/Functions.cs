@@ -15,6 +15,9 @@ namespace SqlServer
 
         public static string DateText(DateTime d) => d.ToString("yyyy-MM-dd HH:mm:ss.fff", Inv);
 
+        // SQL Server's datetime keeps 1/300 s: GETDATE() so equals the same value sent back as a datetime parameter.
+        private static DateTime Now300(DateTime d) => d.Date.AddTicks((long)Math.Round(Math.Round(d.TimeOfDay.Ticks * 300m / TimeSpan.TicksPerSecond) * TimeSpan.TicksPerSecond / 300m));
+
         private static readonly string[] DateFormats =
         {
             "yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF",
@@ -208,8 +211,8 @@ namespace SqlServer
             for (int i = 0; i < a.Length; i++) if (a[i] is DBNull) a[i] = null;
             switch (name)
             {
-                case "getdate": return DateText(DateTime.Now);
-                case "getutcdate": return DateText(DateTime.UtcNow);
+                case "getdate": return DateText(Now300(DateTime.Now));
+                case "getutcdate": return DateText(Now300(DateTime.UtcNow));
                 case "newid": return Guid.NewGuid().ToString().ToUpperInvariant();
                 case "len": return a[0] == null ? null : (object)(long)Convert.ToString(a[0], Inv).TrimEnd(' ').Length;
                 case "charindex":
