@@ -105,8 +105,8 @@ Public Class ReportJobTests
         ' Added: Birch & Co, a 15.00 finance charge of Feb 15 (over 30); Acme: a 25.00 debit memo of Jan 20 (over 60); Cedar Family
         ' Trust: a 200.00 retainer of Mar 30 applied to its invoice of Apr 5, so still unapplied on Mar 31. Taken out again after.
         Dim rows = "INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2024-02-15', 15, 'Late fee', 4), (1, '2024-01-20', 25, 'Filing fee', 5), (3, '2024-03-30', 200, 'Check 3301', 1); " &
-            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (3, 3, 1004, '2024-04-05', 200, 1, 2); " &
-            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, 200 FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 3301' AND i.fldInvoiceNumber = 1004"
+            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (3, 3, 9004, '2024-04-05', 200, 1, 2); " &
+            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, 200 FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 3301' AND i.fldInvoiceNumber = 9004"
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
             Using cmd As New Data.SqlClient.SqlCommand(rows, conn)
@@ -127,8 +127,8 @@ Public Class ReportJobTests
                 Assert.Contains(lines, Function(l) l.Take(3).SequenceEqual({"Acme Tax LLC", "Debit Memo", "Filing fee"}))
                 Assert.Contains(lines, Function(l) l.Take(3).SequenceEqual({"Birch & Co", "Discount", "Courtesy discount"}))
             Finally
-                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber = 1004); " &
-                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber = 1004; DELETE FROM tblPayment WHERE fldPaymentReference IN ('Late fee', 'Filing fee', 'Check 3301')", conn)
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber = 9004); " &
+                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber = 9004; DELETE FROM tblPayment WHERE fldPaymentReference IN ('Late fee', 'Filing fee', 'Check 3301')", conn)
                     cmd.ExecuteNonQuery()
                 End Using
             End Try
@@ -140,8 +140,8 @@ Public Class ReportJobTests
         ' Added: Birch's 135.00 retainer of 2023-12-27, 60.00 of it applied to its invoice of Mar 18; Cedar's 250.00 retainer of
         ' Mar 12 applied to its invoice of Apr 10, so still unapplied on Mar 31. Taken out again after.
         Dim rows = "INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentReference, fldPaymentTypeID) VALUES (2, '2023-12-27', 135, 'Check 2712', 1), (3, '2024-03-12', 250, 'Check 3312', 1); " &
-            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (2, 2, 1006, '2024-03-18', 60, 1, 2), (3, 3, 1007, '2024-04-10', 250, 1, 2); " &
-            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, i.fldInvoiceAmount FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 2712' AND i.fldInvoiceNumber = 1006 OR p.fldPaymentReference = 'Check 3312' AND i.fldInvoiceNumber = 1007"
+            "INSERT INTO tblInvoice (fldContactID, fldInvoiceContactID, fldInvoiceNumber, fldInvoiceDate, fldInvoiceAmount, fldInvoiceTypeNewID, fldInvoiceStatusID) VALUES (2, 2, 9006, '2024-03-18', 60, 1, 2), (3, 3, 9007, '2024-04-10', 250, 1, 2); " &
+            "INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) SELECT p.fldPaymentID, i.fldInvoiceID, i.fldInvoiceAmount FROM tblPayment p, tblInvoice i WHERE p.fldPaymentReference = 'Check 2712' AND i.fldInvoiceNumber = 9006 OR p.fldPaymentReference = 'Check 3312' AND i.fldInvoiceNumber = 9007"
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
             Using cmd As New Data.SqlClient.SqlCommand(rows, conn)
@@ -157,8 +157,8 @@ Public Class ReportJobTests
                 Dim full = PdfLines(db.Export(LoadARReconciliationFull("", "", "", "", All, All, False, "Contact", q1Begin, q1End, True, 0, "", False, "", "Sample Company", "1"), "reconciliationcontacts"))
                 Assert.Contains(full, Function(l) l.SequenceEqual({"Cedar Family Trust", "Ann Able", "Ending Balance", "-250.00"}))
             Finally
-                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber IN (1006, 1007)); " &
-                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber IN (1006, 1007); DELETE FROM tblPayment WHERE fldPaymentReference IN ('Check 2712', 'Check 3312')", conn)
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (SELECT fldInvoiceID FROM tblInvoice WHERE fldInvoiceNumber IN (9006, 9007)); " &
+                        "DELETE FROM tblInvoice WHERE fldInvoiceNumber IN (9006, 9007); DELETE FROM tblPayment WHERE fldPaymentReference IN ('Check 2712', 'Check 3312')", conn)
                     cmd.ExecuteNonQuery()
                 End Using
             End Try
