@@ -77,6 +77,9 @@ namespace SqlServer
             if (!Catalog.Equals(loginCatalog, StringComparison.OrdinalIgnoreCase) && tranCount == 0) Use(loginCatalog, null);
             noCount = false;
             identity = null;
+            // a session's temporary tables go with the reset, as in SQL Server
+            if (Scalar("SELECT group_concat('DROP TABLE temp.\"' || name || '\"', '; ') FROM sqlite_temp_master WHERE type = 'table' AND name LIKE '#%'") is string drops) Run(drops);
+            tempIdentity.Clear();
         }
 
         public void Dispose()
@@ -394,13 +397,26 @@ namespace SqlServer
             w.Done((ushort)(TdsWriter.DoneMore | (noCount ? 0 : TdsWriter.DoneCount)), cmdCode, n, rpc ? (byte)0xFF : (byte)0xFD);
         }
 
-        /// <summary>String literals inserted into date columns are stored in the date form.</summary>
+        /// <summary>String literals inserted into date columns (VALUES rows, SELECT items) are stored in the date form.</summary>
         private void InsertDates(List<Tok> q, string table)
         {
             var types = Columns(table);
             int values = q.FindIndex(x => x.Is("VALUES"));
-            if (types == null || values < 0) return;
+            if (types == null) return;
             var names = q[3].IsOp("(") ? q.GetRange(4, TSql.Close(q, 3) - 4).Where(x => x.IsId).Select(x => x.Text).ToList() : types.Keys.ToList();
+            // INSERT ... SELECT: the items of each SELECT of the query (a UNION's branches)
+            for (int i = 3, d = 0; values < 0 && i < q.Count; i++)
+            {
+                if (q[i].IsOp("(")) d++;
+                else if (q[i].IsOp(")")) d--;
+                else if (d == 0 && q[i].Is("SELECT"))
+                {
+                    var items = Rewriter.Items(q.GetRange(i, q.Count - i)) ?? new List<Rewriter.Item>();
+                    for (int col = 0; col < items.Count && col < names.Count; col++)
+                        if (items[col].Expr.Count == 1 && items[col].Expr[0].Kind == K.Str && types.TryGetValue(names[col], out var ty) && ty != null && ty.IsDate)
+                            q[q.IndexOf(items[col].Expr[0])] = Rewriter.DateLiteral(items[col].Expr[0]);
+                }
+            }
             for (int i = values + 1; i < q.Count && q[i].IsOp("(");)
             {
                 int close = TSql.Close(q, i), at = i + 1, col = 0;

@@ -149,6 +149,28 @@ GO
     }
 
     [Fact]
+    public void APooledConnectionsResetDropsItsTempTablesAndInsertSelectStoresATextDateAsADate()
+    {
+        using (var db = new Db(PeopleSchema))
+        {
+            // the pool resets the connection for its next use: its #table is gone (047's billing statement creates #ContactIDs)
+            for (int i = 0; i < 2; i++)
+                using (var c = db.Open())
+                    new SqlCommand("CREATE TABLE #ContactIDs (ID int); INSERT INTO #ContactIDs SELECT ID FROM dbo.Dept", c).ExecuteNonQuery();
+            using (var c = db.Open())
+                new SqlCommand("INSERT INTO dbo.Person (Name, Age, Born) SELECT Title, 30, '2026-09-30' FROM dbo.Dept WHERE ID = 1", c).ExecuteNonQuery();
+            PeopleContext.Connection = db.ConnectionString;
+            using (var ctx = new PeopleContext())
+            {
+                var p = ctx.People.Single();
+                Assert.Equal(new DateTime(2026, 9, 30), p.Born);
+                p.Age = 31;
+                ctx.SubmitChanges(); // its WHERE compares Born with the date read
+            }
+        }
+    }
+
+    [Fact]
     public void AWrongStatementRaisesSqlExceptionWithItsMessage()
     {
         using (var db = new Db(PeopleSchema))
