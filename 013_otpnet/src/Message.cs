@@ -56,14 +56,14 @@ namespace otpnet
 
         /// <summary>
         /// For a stream message (MessageType.Stream), whose body is the sender's endpoint: connects back to
-        /// the sender, allows the transfer and makes Body the incoming data. The caller disposes it.
+        /// the sender, allows the transfer (else declines it) and makes Body the incoming data. The caller disposes it.
         /// </summary>
-        internal Stream Open()
+        internal Stream Open(bool allow)
         {
             var endpoint = (ProbeEndpoint)Body;
             var socket = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
             socket.Connect(endpoint.IPAddresses.Select(IPAddress.Parse).ToArray(), endpoint.Port);
-            socket.Send(new byte[] { 1 });
+            socket.Send(new byte[] { (byte)(allow ? 1 : 0) });
 
             var stream = new NetworkStream(socket, true);
             body = stream;

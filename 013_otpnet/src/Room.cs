@@ -429,11 +429,22 @@ namespace otpnet
 
         private static void ClientService_MessageReceived(Message message, string room, string region)
         {
-            foreach (var x in GetRooms().Where(x => x.Name == room && x.Region == region))
+            var handlers = GetRooms().Where(x => x.Name == room && x.Region == region).Select(x => x.MessageReceived).Where(x => x != null).ToList();
+
+            // The sender of a stream waits for each receiver: fetched when a handler takes it (they read it as Body),
+            // else declined; what the handlers leave unread is read off so that the sender's write completes.
+            using (var stream = message.Type == MessageType.Stream ? message.Open(handlers.Count > 0) : null)
             {
-                if (x.MessageReceived != null)
+                try
                 {
-                    x.MessageReceived(message);
+                    handlers.ForEach(x => x(message));
+                }
+                finally
+                {
+                    if (stream != null)
+                    {
+                        stream.CopyTo(Stream.Null);
+                    }
                 }
             }
         }

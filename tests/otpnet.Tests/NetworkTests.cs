@@ -26,9 +26,9 @@ namespace otpnet.Tests
             server.Stop();
         }
 
-        private Peer Start(string name, int employee)
+        private Peer Start(string name, int employee, bool? reads = true)
         {
-            var peer = Peer.Start(name, employee);
+            var peer = Peer.Start(name, employee, reads: reads);
             peers.Add(peer);
             return peer;
         }
@@ -69,6 +69,25 @@ namespace otpnet.Tests
             Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)), Peer.Hash(new MemoryStream(answer)) }, bob.Received);
             Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)) }, carol.Received);
             Assert.Empty(alice.Received);
+        }
+
+        [Fact]
+        public void StreamStillReachesTheReadersWhenAMemberDeclinesItOrLeavesItUnread()
+        {
+            var alice = Start("alice", 7);
+            var bob = Start("bob", 8);
+            var carol = Start("carol", 9);
+            Start("dave", 10, reads: null);
+            var erin = Start("erin", 11, reads: false);
+            var posted = new byte[2000000];
+            new Random(3).NextBytes(posted);
+
+            Assert.True(alice.PostStream(posted));
+            Peer.Until(() => bob.Received.Length == 1 && carol.Received.Length == 1 && erin.Received.Length == 1, 30);
+
+            Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)) }, bob.Received);
+            Assert.Equal(new[] { Peer.Hash(new MemoryStream(posted)) }, carol.Received);
+            Assert.Equal(new[] { "unread" }, erin.Received);
         }
 
         [Fact]

@@ -33,12 +33,13 @@ namespace otpnet.Tests
 
         public AppDomain Home { get; set; }
 
-        public static Peer Start(string name, int employee, string roomName = "Demo")
+        /// <param name="reads">A stream's body is read (its hash received), left unread (false) or, with no message handler, not taken (null).</param>
+        public static Peer Start(string name, int employee, string roomName = "Demo", bool? reads = true)
         {
             var domain = AppDomain.CreateDomain(name, null, AppDomain.CurrentDomain.SetupInformation);
             var peer = (Peer)domain.CreateInstanceAndUnwrap(typeof(Peer).Assembly.FullName, typeof(Peer).FullName);
             peer.Home = domain;
-            peer.Join(name, employee, roomName);
+            peer.Join(name, employee, roomName, reads);
             return peer;
         }
 
@@ -84,14 +85,14 @@ namespace otpnet.Tests
             return port;
         }
 
-        public void Join(string name, int employee, string roomName)
+        public void Join(string name, int employee, string roomName, bool? reads)
         {
             Network.Join(Domain.From(string.Format(Connection, 0)), name, employee).Wait(20000);
             room = new Room(roomName);
-            room.MessageReceived += message =>
+            room.MessageReceived += reads == null ? (MessageReceivedHandler)null : message =>
             {
                 var stream = message.Body as Stream;
-                var text = stream != null ? Hash(stream) : message.Body.ToString();
+                var text = stream == null ? message.Body.ToString() : reads.Value ? Hash(stream) : "unread";
                 lock (received)
                 {
                     received.Add(text);

@@ -77,14 +77,7 @@ namespace otpnet.Service
 
         public void PostMessage(Message message, string room)
         {
-            Raise(() => MessageReceived, x =>
-            {
-                // The sender of a stream waits for each receiver to fetch it; the handlers read it as Body.
-                using (message.Type == MessageType.Stream ? message.Open() : null)
-                {
-                    x(message, room, Channel.Region);
-                }
-            });
+            Raise(() => MessageReceived, x => x(message, room, Channel.Region));
         }
 
         public void NotifyOffline()
