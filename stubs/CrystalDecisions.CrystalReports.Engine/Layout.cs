@@ -8,7 +8,10 @@
 //       <Picture name source="table.column" .../>  <Line name .../>  <Box name .../>  <Subreport name report="subreport name" .../>
 //       (a Subreport object with suppressBlank="true" is left out when its subreport has no rows: Suppress Blank Subreport;
 //       a Field's source "x % y" is Crystal's percentage operator, x as a percentage of y, each a column or {?Parameter};
-//       a suppress condition "{?Parameter}=value" or "{?Parameter}<>value" compares the parameter with the text)
+//       a Field's source "Sum(table.column)" is Crystal's summary of the column over the report's rows, and
+//       "Sum(table.column; table.other=value)" a running total of the rows whose other column holds value;
+//       a suppress condition "{?Parameter}=value" or "{?Parameter}<>value" compares the parameter with the text,
+//       "PageNumber=n" or "PageNumber<>n" the page the object prints on with n)
 //       <Subreport name report="..." link="column=subreport column" .../>   (in a Detail section: Crystal's subreport
 //         link; for each row the subreport prints only its rows whose column holds the row's value, nothing when none)
 //     </Section>

@@ -1,7 +1,7 @@
 // Stand-in for the Crystal Reports print engine (not served): lays a loaded report out in bands (report header,
 // page header, one detail band per row of the detail table, report footer, page footer; subreports inline after
 // the band that holds them, a linked one with the band's row's rows only) and draws them onto Letter pages with
-// PDFsharp. Suppressed sections and objects are left out; fields show their column, parameter or page value.
+// PDFsharp. Suppressed sections and objects are left out; fields show their column, parameter, summary or page value.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -61,14 +61,16 @@ namespace CrystalDecisions.CrystalReports.Engine
             Draw(stream);
         }
 
-        private static IEnumerable<Section> Visible(ReportDocument r) =>
+        private IEnumerable<Section> Visible(ReportDocument r) =>
             r.ReportDefinition.SectionList.Where(s => !s.SectionFormat.EnableSuppress && !Flag(r, s.SuppressWhen));
 
-        private static bool Shows(ReportDocument r, ReportObject o) => !o.ObjectFormat.EnableSuppress && !Flag(r, o.SuppressWhen);
+        private bool Shows(ReportDocument r, ReportObject o) => !o.ObjectFormat.EnableSuppress && !Flag(r, o.SuppressWhen);
 
-        private static bool Flag(ReportDocument r, string when)
+        private bool Flag(ReportDocument r, string when)
         {
             if (string.IsNullOrEmpty(when)) return false;
+            var onPage = Regex.Match(when, @"^PageNumber\s*(<>|=)\s*(\d+)$");
+            if (onPage.Success) return (pages.Count == int.Parse(onPage.Groups[2].Value)) == (onPage.Groups[1].Value == "=");
             var compare = Regex.Match(when, @"^\{\?(\w+)\}\s*(<>|=)\s*(.*)$");
             if (compare.Success) return (Format(Parameter(r, compare.Groups[1].Value)) == compare.Groups[3].Value.Trim()) == (compare.Groups[2].Value == "=");
             var negate = when.StartsWith("!");
@@ -174,6 +176,10 @@ namespace CrystalDecisions.CrystalReports.Engine
                 case "PageNumber": return "{page}";
                 case "PrintDate": return DateTime.Today.ToString("d", CultureInfo.CurrentCulture);
             }
+            var sum = Regex.Match(source, @"^Sum\((\S+?)(?:;\s*(\S+?)=(.*))?\)$");
+            if (sum.Success)
+                return Format(Rows(r).Where(x => !sum.Groups[2].Success || Convert.ToString(x[Column(sum.Groups[2].Value)], CultureInfo.InvariantCulture) == sum.Groups[3].Value)
+                    .Select(x => x[Column(sum.Groups[1].Value)]).Where(v => !(v is DBNull)).Sum(v => Convert.ToDecimal(v, CultureInfo.InvariantCulture)));
             var percent = source.Split(new[] { " % " }, StringSplitOptions.None);
             if (percent.Length == 2)
             {
@@ -189,6 +195,8 @@ namespace CrystalDecisions.CrystalReports.Engine
             if (t != null && t.Columns.Contains(column) && t.Rows.Count > 0) return Format(t.Rows[0][column]);
             return "";
         }
+
+        private static string Column(string source) => source.Substring(source.IndexOf('.') + 1);
 
         private static string Format(object value)
         {
