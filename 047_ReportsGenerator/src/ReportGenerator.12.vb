@@ -158,7 +158,8 @@ Partial Public Module ReportGenerator
             LoadPartialLineItems(inv, ds)
             If ds.PartialLineItems.Count > 0 Then
                 r.Subreports("rptInvoicePartialSub.rpt").SetDataSource(ds)
-                FormatPartialInvoice(inv, r.Subreports("rptInvoicePartialSub.rpt"))
+                ' Only the staff partial script gives its rows a rate (GetPartDetailItemsTable fills none).
+                FormatPartialInvoice(inv, r.Subreports("rptInvoicePartialSub.rpt"), ds.PartialLineItems.Columns.Contains("Rate"))
             Else
                 Elements(r, "#rptPartial").Suppress(True)
             End If

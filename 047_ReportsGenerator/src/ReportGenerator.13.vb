@@ -212,9 +212,11 @@ Partial Public Module ReportGenerator
         FormatColumns(inv, rpt, "fldDescription", "fldQuantity", "fldRate", "fldAmount")
         ApplyMargin(inv, rpt)
     End Sub
-    Private Sub FormatPartialInvoice(inv As LinqLayer.Invoice, rpt As CrystalDecisions.CrystalReports.Engine.ReportDocument)
+    Private Sub FormatPartialInvoice(inv As LinqLayer.Invoice, rpt As CrystalDecisions.CrystalReports.Engine.ReportDocument, hasRates As Boolean)
+        ' Staff partial invoices (InvoiceStaffPartialLineItems.sql) put the staff member in GroupLabel.
+        If inv.InvoiceTypeNew = LinqLayer.InvoiceManager.InvoiceType.StaffPartialInvoice Then Elements(rpt, "#lblGroupLabel").Text("Staff")
         FormatLines(inv, rpt)
-        FormatColumns(inv, rpt, "fldDescription", "fldQuantity", "fldRate", "fldAmount")
+        FormatColumns(inv, rpt, "fldDescription", "fldQuantity", "fldRate", "fldAmount", hasRates)
         ApplyMargin(inv, rpt)
     End Sub
     ''' <summary>
@@ -222,7 +224,7 @@ Partial Public Module ReportGenerator
     ''' moves and growth add up. For example, hiding both rates and hours widens desc by both
     ''' offsets.
     ''' </summary>
-    Private Sub FormatColumns(inv As LinqLayer.Invoice, rpt As CrystalDecisions.CrystalReports.Engine.ReportDocument, descID As String, hoursID As String, rateID As String, amountID As String)
+    Private Sub FormatColumns(inv As LinqLayer.Invoice, rpt As CrystalDecisions.CrystalReports.Engine.ReportDocument, descID As String, hoursID As String, rateID As String, amountID As String, Optional hasRates As Boolean = True)
         Dim hours = Elements(rpt, ".hours")
         Dim rate = Elements(rpt, ".rate")
         Dim desc = Elements(rpt, ".desc")
@@ -251,7 +253,7 @@ Partial Public Module ReportGenerator
 
                 ' This runs only when amounts, rates and hours are all hidden. Hours and rate move
                 ' right by the rate-to-amount right edge distance, which frees space for desc.
-                If inv.DefaultPrintRates = False AndAlso inv.DefaultPrintHours = False Then
+                If (inv.DefaultPrintRates = False OrElse Not hasRates) AndAlso inv.DefaultPrintHours = False Then
                     'make room for create new offset for the Rates and Hours 
                     'this is calculated from the right of the amount field but thats fine because this box should only happen the Date formats
                     Dim Offset = Measure(rpt, "#" & rateID, "#" & amountID).RightToRight
@@ -269,8 +271,8 @@ Partial Public Module ReportGenerator
         End If
 
         'rate related stuff
-        'formats without rates ?
-        If inv.DefaultPrintRates = False Then
+        'formats without rates ? (or rows without them)
+        If inv.DefaultPrintRates = False OrElse Not hasRates Then
             ' In the amount step above, hours and rate are moved by the same offset, so this
             ' distance is the same whether or not that step ran.
             Dim Offset = Measure(rpt, "#" & hoursID, "#" & rateID).RightToRight
