@@ -172,6 +172,8 @@ Partial Public Module ReportGenerator
             ' The letterhead section is sized to the top margin less 360, for example 1440 gives
             ' 1080.
             Elements(r, "#fldLetterHeadGraphic2").Height(inv.TopMargin - 360)
+            ' The paper carries the letterhead, so the company name is not printed on it.
+            Elements(r, "#fldLetterheadCompany").Suppress(True)
             r.ReportDefinition.Sections.Item("LetterheadGraphic").Height = inv.TopMargin - 360
         End If
 

@@ -161,6 +161,19 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInv
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBillingDesc') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBillingDesc nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBillingClosing') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBillingClosing nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceBodyPageHeader') ALTER TABLE dbo.tblInvoice ADD fldInvoiceBodyPageHeader nvarchar(max) NULL;
+-- Letterhead: made from the company's text, or letterhead paper (PrintOnLetterhead) printed with the company's graphic or,
+-- pre-printed, left blank down to the top margin (twips); page margin (InvoiceManager.PageMargin), footer size
+-- (InvoiceManager.FooterSize), totals, and the staff names' form (1 initials, 2 first initial and last name, 3 full name).
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoicePrintOnLetterhead') ALTER TABLE dbo.tblInvoice ADD fldInvoicePrintOnLetterhead bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceUseLetterheadGraphic') ALTER TABLE dbo.tblInvoice ADD fldInvoiceUseLetterheadGraphic bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoicePageMargin') ALTER TABLE dbo.tblInvoice ADD fldInvoicePageMargin int NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceTopMargin') ALTER TABLE dbo.tblInvoice ADD fldInvoiceTopMargin int NOT NULL DEFAULT 1440;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceFooterSize') ALTER TABLE dbo.tblInvoice ADD fldInvoiceFooterSize int NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceHideZeroTimeCards') ALTER TABLE dbo.tblInvoice ADD fldInvoiceHideZeroTimeCards bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceUnderlineTotal') ALTER TABLE dbo.tblInvoice ADD fldInvoiceUnderlineTotal bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceAlwaysPrintAmountInTotals') ALTER TABLE dbo.tblInvoice ADD fldInvoiceAlwaysPrintAmountInTotals bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoicePrintGrandSubtotal') ALTER TABLE dbo.tblInvoice ADD fldInvoicePrintGrandSubtotal bit NOT NULL DEFAULT 0;
+IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblInvoice') AND name = 'fldInvoiceDefaultPrintStaffOptions') ALTER TABLE dbo.tblInvoice ADD fldInvoiceDefaultPrintStaffOptions int NOT NULL DEFAULT 3;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblPayment') AND name = 'fldPaymentTypeID') ALTER TABLE dbo.tblPayment ADD fldPaymentTypeID int NOT NULL DEFAULT 1;
 IF OBJECT_ID('dbo.valTblInvoiceStatus') IS NULL CREATE TABLE dbo.valTblInvoiceStatus (fldInvoiceStatusID int NOT NULL PRIMARY KEY, fldInvoiceStatus nvarchar(50) NULL);
 IF OBJECT_ID('dbo.InvoiceLineItems') IS NULL CREATE TABLE dbo.InvoiceLineItems (LineItemID int IDENTITY(1,1) NOT NULL PRIMARY KEY, InvoiceID int NOT NULL, LineItemTypeID int NULL, Description nvarchar(max) NULL,
