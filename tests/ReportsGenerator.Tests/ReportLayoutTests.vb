@@ -1,7 +1,8 @@
 Imports ReportsGenerator
 Imports ReportsGenerator.ReportGenerator
 
-''' <summary>Layouts print what their loaders hand them (issue 44), subreport rows under their own row (issue 50).</summary>
+''' <summary>Layouts print what their loaders hand them (issue 44), subreport rows under their own row (issue 50), invoice totals,
+''' headings, letterhead and footer and the partial due date report's checklists (issue 58).</summary>
 <Collection("Reports")>
 Public Class ReportLayoutTests
     Private ReadOnly db As ReportsDatabase
@@ -60,6 +61,50 @@ Public Class ReportLayoutTests
         Assert.Equal(Row(contacts, "Acme Tax LLC") + 3, Row(contacts, "Amy Assistant"))
         Assert.Equal(Row(contacts, "Birch & Co") + 3, Row(contacts, "Beth Birch"))
     End Sub
+
+    <Fact>
+    Public Sub InvoiceTotalsHeadingsAndFirstPageFooterPrintWhereTheyBelong()
+        ' Issue 58: billing detail totals (time cards, then all rows), partial headings, letterhead paper and the first page footer.
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Dim run = Sub(sql As String, value As Object)
+                          Dim cmd As New Data.SqlClient.SqlCommand(sql, conn)
+                          cmd.Parameters.AddWithValue("@v", value)
+                          cmd.ExecuteNonQuery()
+                      End Sub
+            run("UPDATE tblMyCompanyInfo SET fldInvoiceFirstPageFooter = @v WHERE fldCompanyID = 0", "Remit to Sample Company")
+            run("UPDATE tblInvoice SET fldInvoicePrintOnLetterhead = 1 WHERE fldInvoiceNumber = @v", 1010)
+            Try
+                Dim billingDetail = InvoicePdf(3, 1010)   ' two pages: the billing detail goes on to the second
+                Dim lines = PdfLines(billingDetail).Select(Function(l) String.Join(" ", l)).ToList()
+                Assert.Contains("6.50 Time 825.00", lines)
+                Assert.Contains(lines, Function(l) l.EndsWith("6.50 Total 876.80"))
+                Assert.DoesNotContain("Sample Company", lines(0))   ' pre-printed letterhead paper
+                Assert.Single(Text.RegularExpressions.Regex.Matches(billingDetail, "Remit to Sample Company"))
+                Assert.Contains("(Page 2 of 2)", billingDetail)
+            Finally
+                run("UPDATE tblMyCompanyInfo SET fldInvoiceFirstPageFooter = NULL WHERE fldCompanyID = @v", 0)
+                run("UPDATE tblInvoice SET fldInvoicePrintOnLetterhead = 0 WHERE fldInvoiceNumber = @v", 1010)
+            End Try
+        End Using
+        Assert.Contains(PdfLines(InvoicePdf(2, 1009)), Function(l) l.SequenceEqual({"Staff", "Description", "Hours", "Rate", "Amount"}))
+        Assert.Contains(PdfLines(InvoicePdf(2, 1008)), Function(l) l.SequenceEqual({"Service", "Description", "Hours", "Amount"}))
+    End Sub
+
+    <Fact>
+    Public Sub DueDatePartialPrintsEachChecklistUnderItsProject()
+        Dim none = nullDate
+        Dim lines = PdfLines(db.Export(LoadDueDatePartialDetail("", "", "", "", "", "", "", "", none, none, none, none, "", "", "", New Date(2024, 1, 1), New Date(2024, 6, 30), False, "Due Date", "Contact", True, True, "Sample Company", "1", 0, "", False, False, False, "", All, All, All, All, All, All, All, All), "duedatepartial"))
+        Dim project = Function(due As String) lines.FindIndex(Function(l) l.Contains(due))
+        Assert.Equal(project("04/05/2024") + 1, Row(lines, "Checklist"))   ' project 1's checklists, before project 2's row
+        Assert.True(Row(lines, "Current Status Checklist") < project("04/20/2024"))
+    End Sub
+
+    Private Shared Function InvoicePdf(contactID As Integer, number As Integer) As String
+        Using pdf = GetReportStream(New LinqLayer.InvoiceManager(contactID).First(Function(x) CInt(x.InvoiceNumber) = number)), reader As New IO.StreamReader(pdf, Text.Encoding.GetEncoding(1252))
+            Return reader.ReadToEnd()
+        End Using
+    End Function
 
     Private Shared Function Row(lines As List(Of List(Of String)), first As String) As Integer
         Return lines.FindIndex(Function(l) l(0) = first)
