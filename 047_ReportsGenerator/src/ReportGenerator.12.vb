@@ -158,7 +158,8 @@ Partial Public Module ReportGenerator
             LoadPartialLineItems(inv, ds)
             If ds.PartialLineItems.Count > 0 Then
                 r.Subreports("rptInvoicePartialSub.rpt").SetDataSource(ds)
-                FormatPartialInvoice(inv, r.Subreports("rptInvoicePartialSub.rpt"))
+                ' Only the staff partial script gives its rows a rate (GetPartDetailItemsTable fills none).
+                FormatPartialInvoice(inv, r.Subreports("rptInvoicePartialSub.rpt"), ds.PartialLineItems.Columns.Contains("Rate"))
             Else
                 Elements(r, "#rptPartial").Suppress(True)
             End If
@@ -171,6 +172,8 @@ Partial Public Module ReportGenerator
             ' The letterhead section is sized to the top margin less 360, for example 1440 gives
             ' 1080.
             Elements(r, "#fldLetterHeadGraphic2").Height(inv.TopMargin - 360)
+            ' The paper carries the letterhead, so the company name is not printed on it.
+            Elements(r, "#fldLetterheadCompany").Suppress(True)
             r.ReportDefinition.Sections.Item("LetterheadGraphic").Height = inv.TopMargin - 360
         End If
 
