@@ -55,10 +55,11 @@ namespace AlroLor.Module.Models
         /// </summary>
         public string OTLinkID { get; set; }
     
-        // When the call starts and is due, and when and how its reminder is set, as an Exchange task takes them.
+        // When the call starts and is due, and when and how its reminder is set, as an Exchange task takes them
+        // (a call whose popup is off has no reminder time: the no-date, which the map's rules leave unset).
         public DateTime OTStartDate => CallDate.Date + CallTime.TimeOfDay;
         public DateTime OTTargetDate => OTStartDate;
-        public DateTime ReminderTime => ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
-        public int? ReminderIsSet => Popup ? ReminderUnit : (int?)null;
+        public DateTime ReminderTime => !Popup ? nullDate : ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
+        public int? ReminderIsSet => Popup ? 1 : (int?)null;
 }
 }

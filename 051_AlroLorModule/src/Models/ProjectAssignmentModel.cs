@@ -42,8 +42,9 @@ namespace AlroLor.Module.Models
         public CheckListManager AssignmentCheckListManager { get; set; }
         public string OTLinkID { get; set; }
     
-        // When the assignment's reminder is due (PopupReminderValue days before it begins) and how it is set.
-        public DateTime ReminderTime => (BeginDate ?? DateTime.Today).AddDays(-PopupReminderValue);
-        public int? ReminderIsSet => Popup ? PopupUnit : (int?)null;
+        // When the assignment's reminder is due (PopupReminderValue days before it begins; the no-date when its popup is
+        // off) and how it is set.
+        public DateTime ReminderTime => Popup ? (BeginDate ?? DateTime.Today).AddDays(-PopupReminderValue) : nullDate;
+        public int? ReminderIsSet => Popup ? 1 : (int?)null;
 }
 }

@@ -176,10 +176,11 @@ namespace AlroLor.Module.Models
             set { _OTLinkID = value; }
         }
     
-        // When the to-do starts and is due, and when and how its reminder is set, as an Exchange task takes them.
+        // When the to-do starts and is due, and when and how its reminder is set, as an Exchange task takes them
+        // (a to-do whose reminder is off has no reminder time: the no-date, which the map's rules leave unset).
         public DateTime OTStartDate => ToDoDate.Date + ToDoTime.TimeOfDay;
         public DateTime OTTargetDate => OTStartDate;
-        public DateTime ReminderTime => ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
-        public int? ReminderIsSet => Popup ? ReminderUnit : (int?)null;
+        public DateTime ReminderTime => !Popup ? OMXUtility.nullDate : ReminderDateTime == default(DateTime) ? OTStartDate : ReminderDateTime;
+        public int? ReminderIsSet => Popup ? 1 : (int?)null;
 }
 }
