@@ -312,6 +312,13 @@ Partial Public Class Calls
         End Get
     End Property
 
+    ''' <summary>The contact's name under the name the task sync matches Exchange tasks by.</summary>
+    Public ReadOnly Property CallContactString As String
+        Get
+            Return CallFrom
+        End Get
+    End Property
+
     Public ReadOnly Property PhoneNumber As String
         Get
             Return Row.fldPhoneNumber
@@ -491,6 +498,13 @@ Partial Public Class ToDo
     Public ReadOnly Property ToDoFor As String
         Get
             Return ActivityLookup.Value(ActivityLookup.Contact, Row.fldToDoContactID)
+        End Get
+    End Property
+
+    ''' <summary>The contact's name under the name the task sync matches Exchange tasks by.</summary>
+    Public ReadOnly Property ContactNameString As String
+        Get
+            Return ToDoFor
         End Get
     End Property
 
