@@ -693,6 +693,8 @@ namespace AlroLor.Module.Mappings
                     // -1 becomes null, and any other value, including null, passes through
                     // unchanged.
                     dest.OTReminderMinutes = source.OTReminderMinutes != -1 ? source.OTReminderMinutes : null;
+                    // The row's begin has no setter of its own: the master's begin and end are set together.
+                    dest.SetBeginEndTime(source.Start, source.Start.AddMinutes(source.Duration), source.IsAllDay);
                 });
 
             //Convert Exchange Email to Reporting Services Mail

@@ -350,9 +350,10 @@ namespace AlroLor.Module.Services
                             UpdateAppointment(newOTID, otRepeatGroup.Master, OMXUtility.AppointmentType.RepeatAppointmentModel);
                             
                             var newOTAppointment = GetAppointment(x => x.ScheduleID == newOTID);
-                            // AddOccurrence supplies the start date; the end is left as mapped
-                            // from the master.
+                            // AddOccurrence supplies the start date; the end follows at the length
+                            // mapped from the master.
                             newOTAppointment.ScheduleBegin = otRecurrenceModel.AddOccurrence(newOTAppointment);
+                            newOTAppointment.ScheduleEnd = newOTAppointment.ScheduleBegin.AddMinutes(newOTAppointment.Duration);
 
                             UpdateAppointment(newOTID, newOTAppointment, OMXUtility.AppointmentType.OTAppointmentModel);
                         }
