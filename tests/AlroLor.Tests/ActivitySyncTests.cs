@@ -59,6 +59,62 @@ public class ActivitySyncTests
     }
 
     [Fact]
+    public void RemindersGoWithTheItemsWhateverTheirUnit()
+    {
+        int step = Insert("INSERT INTO valTblProjectStatus (fldProjectStatusDesc) VALUES ('Sign engagement')");
+        int employee = service.AddEmployee(out var login, taskSettings: $"<Settings>{Sync}<Folder>tasks</Folder><Calls>True</Calls><ToDos>True</ToDos><Assignments>True</Assignments><ProjectAssignments>{step}</ProjectAssignments></Settings>");
+        int contact = Insert("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName, fldPrintAs) VALUES (0, 1, 'Reminder Client', 'Reminder Client')");
+        var at = DateTime.Today.AddDays(2).AddHours(9).AddMinutes(5);
+        string calls = @"INSERT INTO tblCalls (fldContactID, fldCallDate, fldCallTime, fldSubject, fldFor, fldCompleted, fldTaskList, fldCallPopup, fldCallReminderUnit, fldCallReminderValue, fldRemind)
+            VALUES (@c, @date, @time, @subject, @e, 0, 1, @popup, @unit, @value, @remind)";
+        // A call without reminder, and one reminded an hour before (unit 2, hours).
+        int quiet = Insert(calls, ("@c", contact), ("@date", at.Date), ("@time", new DateTime(1899, 12, 30).Add(at.TimeOfDay)), ("@subject", "Hat order"), ("@e", employee), ("@popup", 0), ("@unit", null), ("@value", null), ("@remind", null));
+        int hour = Insert(calls, ("@c", contact), ("@date", at.Date), ("@time", new DateTime(1899, 12, 30).Add(at.TimeOfDay)), ("@subject", "Fee question"), ("@e", employee), ("@popup", 1), ("@unit", 2), ("@value", 1), ("@remind", at.AddHours(-1)));
+        // A to-do reminded a day before, and a step without reminder.
+        int todo = Insert(@"INSERT INTO tblToDos (fldToDoContactID, fldToDoEmployeeID, fldToDoDate, fldToDoTime, fldToDoSubject, fldToDoReminderOn, fldRemind)
+            VALUES (@c, @e, @date, @time, 'Collect receipts', 1, @remind)", ("@c", contact), ("@e", employee), ("@date", at.Date), ("@time", new DateTime(1899, 12, 30).Add(at.TimeOfDay)), ("@remind", at.AddDays(-1)));
+        int project = Insert("INSERT INTO tblProject (fldProjectContactID) VALUES (@c)", ("@c", contact));
+        int assignment = Insert(@"INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusBeginDate, fldStatusDueDate, fldCreatedDate, ModifiedDate)
+            VALUES (@p, @e, @s, @e, @begin, @begin, @now, @now)", ("@p", project), ("@e", employee), ("@s", step), ("@begin", at.Date), ("@now", DateTime.Now));
+
+        var mailbox = service.Mailbox(login);
+        var module = Start();
+        try
+        {
+            Task Of(string link) { AlroLorService.WaitFor(() => Find<Task>(mailbox, WellKnownFolderName.Tasks, link) != null, link + " in Exchange"); return Find<Task>(mailbox, WellKnownFolderName.Tasks, link); }
+            Assert.False(Of("OTCall-" + quiet).IsReminderSet);
+            Assert.False(Of("OTProjectAssignment-" + assignment).IsReminderSet);
+            // The map sets a task's reminder 10 minutes before the item's reminder time.
+            var reminded = Of("OTCall-" + hour);
+            Assert.Equal((true, at.AddMinutes(-70)), (reminded.IsReminderSet, reminded.ReminderDueBy));
+            reminded = Of("OTToDo-" + todo);
+            Assert.Equal((true, at.AddDays(-1).AddMinutes(-10)), (reminded.IsReminderSet, reminded.ReminderDueBy));
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
+    public void CallTakesTheExchangeTaskOfItsOwnContact()
+    {
+        int employee = service.AddEmployee(out var login, taskSettings: $"<Settings>{Sync}<Folder>tasks</Folder><Calls>True</Calls></Settings>");
+        int contact = Insert("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName, fldPrintAs) VALUES (0, 1, 'Match Dental', 'Match Dental')");
+        var day = DateTime.Today.AddDays(3);
+        int call = Insert("INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldFor, fldCompleted, fldTaskList) VALUES (@c, @date, 'Notice reply', @e, 0, 1)", ("@c", contact), ("@date", day), ("@e", employee));
+        // Two unlinked Exchange tasks of that day and subject, the other contact's first.
+        var mailbox = service.Mailbox(login);
+        var tasks = new[] { "Other Dental", "Match Dental" }.Select(name => new Task(mailbox) { Subject = "Call: " + name + " ~ Notice reply", StartDate = day }).ToList();
+        tasks.ForEach(t => t.Save(WellKnownFolderName.Tasks));
+
+        var module = Start();
+        try
+        {
+            AlroLorService.WaitFor(() => Find<Task>(mailbox, WellKnownFolderName.Tasks, "OTCall-" + call) != null, "the call linked to a task");
+            Assert.Equal(tasks[1].Id.UniqueId, Find<Task>(mailbox, WellKnownFolderName.Tasks, "OTCall-" + call).Id.UniqueId);
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
     public void AppointmentOfTwoStaffReachesBothCalendarsWithItsLocation()
     {
         string calendar = $"<Settings>{Sync}<Folder>calendar</Folder></Settings>";

@@ -219,6 +219,40 @@ public class JobTests
     }
 
     [Fact]
+    public void EndlessExchangeSeriesIsToppedUpAtTheMastersTimes()
+    {
+        int employee = service.AddEmployee(out var login, calendarSettings: "<Settings><SyncEnabled>True</SyncEnabled><Folder>calendar</Folder>"
+            + "<Add>True</Add><Update>True</Update><Delete>True</Delete><SyncFrom>2000-01-01T00:00:00</SyncFrom></Settings>");
+        // Exchange's endless monthly series: the 10th, 15:00 to 15:45, from two months ago.
+        var mailbox = service.Mailbox(login);
+        var first = new DateTime(DateTime.Today.AddMonths(-2).Year, DateTime.Today.AddMonths(-2).Month, 10, 15, 0, 0);
+        var close = new Appointment(mailbox) { Subject = "Monthly close", Start = first, End = first.AddMinutes(45) };
+        close.Recurrence = new Recurrence.MonthlyPattern(first.Date, 1, 10);
+        close.Save(WellKnownFolderName.Calendar);
+        const string last = "FROM tblSchedule WHERE fldScheduleID = (SELECT MAX(fldScheduleID) FROM tblSchedule WHERE fldDisplayAs = 'Monthly close')";
+        Func<int> rows = () => (int)service.Scalar("SELECT COUNT(*) FROM tblSchedule WHERE fldDisplayAs = 'Monthly close'");
+
+        var module = Start();
+        try
+        {
+            AlroLorService.WaitFor(() => rows() >= 4 && (Job(employee, "_calendarSyncJobs") as CalendarSyncJob)?.IsJobCurrentlyRunning == false, "the series in the database");
+            // A month on, the last occurrence is not there yet, and the series is edited in Exchange: the next run adds it.
+            int count = rows();
+            service.Scalar("DELETE " + last);
+            close = Appointment.Bind(mailbox, close.Id);
+            close.Location = "Room 2";
+            close.Update(ConflictResolutionMode.AlwaysOverwrite);
+            var scheduler = kernel.Get<IExchangeJobScheduler>();
+            scheduler.StopCalendarSyncJob(employee);
+            scheduler.StartNewCalendarSyncJob(employee);
+            AlroLorService.WaitFor(() => rows() == count, "the series topped up");
+            var begin = (DateTime)service.Scalar("SELECT fldScheduleBegin " + last);
+            Assert.Equal((first.TimeOfDay, first.AddMinutes(45).TimeOfDay), (begin.TimeOfDay, ((DateTime)service.Scalar("SELECT fldScheduleEnd " + last)) - begin.Date));
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
     public void DeletesOnEitherSideAndDatabaseChangesReachTheOtherSide()
     {
         const string sync = "<SyncEnabled>True</SyncEnabled><Add>True</Add><Update>True</Update><Delete>True</Delete><SyncFrom>2000-01-01T00:00:00</SyncFrom>";
