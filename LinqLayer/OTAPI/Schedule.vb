@@ -16,9 +16,6 @@ Partial Public Class tblSchedule
     Public Property fldLocation As Integer?
     <Column(DbType:="Bit NOT NULL")>
     Public Property fldScheduleAllDay As Boolean
-    ''' <summary>The other staff members of a multi-staff appointment, as comma-separated employee IDs.</summary>
-    <Column(DbType:="NVarChar(1000) NULL")>
-    Public Property fldAssociatedEmployeeIDs As String
     ''' <summary>The appointment is on the activity list.</summary>
     <Column(DbType:="Bit NOT NULL")>
     Public Property fldScheduleReminderOn As Boolean
@@ -99,13 +96,19 @@ Partial Public Class Schedule
         Row.fldScheduleEnd = If(allDay, [end].Date.AddDays(1).AddMinutes(-1), [end])
     End Sub
 
-    ''' <summary>The other staff members who share the appointment.</summary>
+    ''' <summary>The staff members who share the appointment: its staff group (fldScheduleMultipleID, tblScheduleMultipleStaff).</summary>
     Public Property AssociatedEmployees As List(Of Integer)
         Get
-            Return If(Row.fldAssociatedEmployeeIDs, "").Split({","c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) CInt(x)).ToList()
+            Return ScheduleMultipleStaffIDs
         End Get
         Set(value As List(Of Integer))
-            Row.fldAssociatedEmployeeIDs = If(value Is Nothing OrElse value.Count = 0, Nothing, String.Join(",", value))
+            If value Is Nothing OrElse value.Count = 0 Then Row.fldScheduleMultipleID = Nothing : Return
+            Dim group = If(Row.fldScheduleMultipleID, CInt(ScalarConnection.DRow("SELECT ISNULL(MAX(fldScheduleMultipleID), 0) + 1 FROM tblScheduleMultipleStaff")(0)))
+            ScalarConnection.RunSQL("DELETE FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = @g", New System.Data.SqlClient.SqlParameter("@g", group))
+            For Each staff In value
+                ScalarConnection.RunSQL("INSERT INTO tblScheduleMultipleStaff (fldScheduleMultipleID, fldStaffID) VALUES (@g, @s)", New System.Data.SqlClient.SqlParameter("@g", group), New System.Data.SqlClient.SqlParameter("@s", staff))
+            Next
+            Row.fldScheduleMultipleID = group
         End Set
     End Property
 

@@ -123,7 +123,6 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSch
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleNotes') ALTER TABLE dbo.tblSchedule ADD fldScheduleNotes nvarchar(max) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldLocation') ALTER TABLE dbo.tblSchedule ADD fldLocation int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleAllDay') ALTER TABLE dbo.tblSchedule ADD fldScheduleAllDay bit NOT NULL DEFAULT 0;
-IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldAssociatedEmployeeIDs') ALTER TABLE dbo.tblSchedule ADD fldAssociatedEmployeeIDs nvarchar(1000) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleReminderOn') ALTER TABLE dbo.tblSchedule ADD fldScheduleReminderOn bit NOT NULL DEFAULT 0;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleReminderValue') ALTER TABLE dbo.tblSchedule ADD fldScheduleReminderValue int NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblSchedule') AND name = 'fldScheduleReminderUnit') ALTER TABLE dbo.tblSchedule ADD fldScheduleReminderUnit int NULL;
