@@ -370,6 +370,7 @@ namespace OTAPI.Module.Mappings
                     ContactId = row.fldContactID,
                     ContactExtId = row.tblContact?.fldExternalIdentifier ?? Guid.Empty,
                     FileAs = row.tblContact?.fldCompanyName,
+                    ProjectId = row.fldCallProjectID,
                     PhoneNumber = Phone(PhoneType.PrimaryNumber, row.fldPhoneNumber),
                     Subject = row.fldSubject,
                     EventTypeId = row.fldEventTypeID ?? 0,
@@ -378,7 +379,7 @@ namespace OTAPI.Module.Mappings
                     AddtoActivityList = row.fldTaskList,
                     AddToActivityListValue = row.fldCallActivityValue ?? 0,
                     AddToActivityListUnitType = row.fldCallActivityUnit ?? 0,
-                    DueDate = row.fldCallDate ?? DateTime.MinValue,
+                    DueDate = (row.fldCallDate ?? DateTime.MinValue).Date + x.CallTime.TimeOfDay,
                     PopUpReminder = row.fldCallPopup,
                     PopUpReminderValue = row.fldCallReminderValue ?? 0,
                     PopUpReminderUnitType = row.fldCallReminderUnit ?? 0,
@@ -406,6 +407,8 @@ namespace OTAPI.Module.Mappings
                 row.fldCallActivityValue = y.AddToActivityListValue;
                 row.fldCallActivityUnit = y.AddToActivityListUnitType;
                 row.fldCallDate = y.DueDate;
+                row.fldCallTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
+                row.fldCallProjectID = y.ProjectId;
                 row.fldCallPopup = y.PopUpReminder;
                 row.fldCallReminderValue = y.PopUpReminderValue;
                 row.fldCallReminderUnit = y.PopUpReminderUnitType;
@@ -468,6 +471,7 @@ namespace OTAPI.Module.Mappings
                     ContactId = row.fldToDoContactID,
                     ContactExtId = row.tblContact?.fldExternalIdentifier ?? Guid.Empty,
                     FileAs = row.tblContact?.fldCompanyName,
+                    ProjectId = row.fldToDoProjectID,
                     PhoneNumber = Phone(PhoneType.PrimaryNumber, row.fldPhoneNumber),
                     Subject = row.fldToDoSubject,
                     EventTypeId = row.fldEventTypeID ?? 0,
@@ -476,7 +480,7 @@ namespace OTAPI.Module.Mappings
                     AddToActivityList = row.fldToDoReminderOn,
                     AddToActivityListValue = row.fldActivityValue ?? 0,
                     AddToActivityListUnitType = row.fldActivityUnit ?? 0,
-                    DueDate = row.fldToDoDate ?? DateTime.MinValue,
+                    DueDate = (row.fldToDoDate ?? DateTime.MinValue).Date + x.ToDoTime.TimeOfDay,
                     BudgetHours = row.fldBudgetHours ?? 0,
                     ActualHours = row.fldActualHours ?? 0,
                     Priority = row.fldToDoPriority ?? 0,
@@ -501,6 +505,8 @@ namespace OTAPI.Module.Mappings
                 row.fldActivityValue = y.AddToActivityListValue;
                 row.fldActivityUnit = y.AddToActivityListUnitType;
                 row.fldToDoDate = y.DueDate;
+                row.fldToDoTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
+                row.fldToDoProjectID = y.ProjectId;
                 row.fldBudgetHours = y.BudgetHours;
                 row.fldActualHours = y.ActualHours;
                 row.fldToDoPriority = y.Priority;
