@@ -114,6 +114,7 @@ namespace OTAPI.Module.Services.Contacts
                 }
                 contact.IsOTApiRequest = true;
                 _mapper.Map(contactDetails, contact);
+                contact._otApiModifedDate = DateTime.Now;   // a change through OTAPI is a change for the Exchange sync
                 repo.Save(contact);
             }
         }
