@@ -118,6 +118,15 @@ Partial Public Class Contact
         End Get
     End Property
 
+    ''' <summary>The name of the contact's entity type (valTblEntityTypes), Nothing when it has none.</summary>
+    Public ReadOnly Property EntityType As String
+        Get
+            If Row.fldEntityTypeID Is Nothing Then Return Nothing
+            Dim type = ScalarConnection.DRow("SELECT fldEntityType FROM valTblEntityTypes WHERE fldEntityTypeID = @id", New System.Data.SqlClient.SqlParameter("@id", Row.fldEntityTypeID.Value))
+            Return If(type Is Nothing, Nothing, TryCast(type(0), String))
+        End Get
+    End Property
+
     Public Property MainPhone As String
         Get
             Return If(Row.fldMainPhone, "")
