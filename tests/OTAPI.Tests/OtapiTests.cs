@@ -64,9 +64,12 @@ public class OtapiTests
         var edit = new JObject { ["FileAs"] = "Filter Co", ["FirstName"] = "Anne", ["ContactImage"] = image, ["CreatedDate"] = Created, ["ModifiedDate"] = Modified };
         Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "contacts/" + id, token, new JObject { ["ContactExtId"] = id, ["Contact"] = edit }).Status);
 
+        host.Sql("INSERT INTO valTblEntityTypes (fldEntityType) VALUES ('Estate'); UPDATE tblContacts SET fldEntityTypeID = SCOPE_IDENTITY() WHERE fldCompanyName = 'Filter Co'");
+
         var listed = JArray.Parse(host.Call("GET", "contacts?$filter=fldCompanyName eq 'Filter Co'", token).Body).Single();
         Assert.Equal(id, (string)listed["ExternalIdentifier"]);
         Assert.Equal("Anne", (string)listed["FirstName"]);
+        Assert.Equal("Estate", (string)listed["EntityType"]);
         Assert.Contains(JArray.Parse(host.Call("GET", "contacts/titles", token).Body), t => (string)t["Description"] == "Dr");
         var images = JArray.Parse(host.Call("GET", "contacts/images", token).Body);
         Assert.Equal(image, (string)images.Single(x => (string)x["ExternalIdentifier"] == id)["ContactImage"]);
@@ -81,8 +84,10 @@ public class OtapiTests
         var contact = JArray.Parse(host.Call("GET", "contacts?$filter=fldCompanyName eq 'Round Co'", token).Body).Single();
         Assert.Single(contact["AltContacts"]);
         contact["Email"] = "office@round.example";
+        var before = DateTime.Now.AddSeconds(-1);
         Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "contacts/" + id, token, new JObject { ["ContactExtId"] = id, ["Contact"] = contact }).Status);
         Assert.Equal("office@round.example", host.Sql("SELECT fldEmailAddress FROM tblContacts WHERE fldCompanyName = @p0", "Round Co"));
+        Assert.True((DateTime)host.Sql("SELECT fldModifiedDate FROM tblContacts WHERE fldCompanyName = @p0", "Round Co") >= before);   // a change for AlroLor's sync
     }
 
     [Theory]
@@ -133,6 +138,44 @@ public class OtapiTests
 
         Assert.Equal(HttpStatusCode.NoContent, host.Call("DELETE", route + "/" + id, token).Status);
         Assert.DoesNotContain(List(token, route), x => (int)x["Id"] == id);
+    }
+
+    [Fact]
+    public void AnAppointmentsStaffAreItsStaffGroup()
+    {
+        var token = host.Login();
+        var contact = NewContact(token, "Group Co");
+        // shared as the desktop program does: a staff group in tblScheduleMultipleStaff
+        var shared = Convert.ToInt32(host.Sql("INSERT INTO tblScheduleMultipleStaff (fldScheduleMultipleID, fldStaffID) VALUES (900, 1); INSERT INTO tblScheduleMultipleStaff (fldScheduleMultipleID, fldStaffID) VALUES (900, 2); " +
+            "INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldScheduleMultipleID) SELECT fldContactID, 1, '2024-03-08 10:00', '2024-03-08 11:00', 900 FROM tblContacts WHERE fldCompanyName = 'Group Co'; SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var listed = List(token, "appointments").Single(x => (int)x["Id"] == shared);
+        Assert.Equal(new[] { 1, 2 }, listed["AssociatedEmployeeIds"].Select(x => (int)x).OrderBy(x => x));
+        Assert.True((bool)listed["IsMultiAppointment"]);
+
+        var posted = new JObject { ["ContactExtId"] = contact, ["EmployeeId"] = 1, ["AssociatedEmployeeIds"] = new JArray(3), ["IsMultiAppointment"] = true, ["BeginDateTime"] = "2024-03-09T10:00:00", ["EndDateTime"] = "2024-03-09T11:00:00", ["CreatedDate"] = Created };
+        var id = (int)JObject.Parse(host.Call("POST", "appointments", token, new JObject { ["Appointment"] = posted }).Body)["Id"];
+        // where 051's calendar sync and 054 look for the appointment's staff
+        Assert.Equal(3, Convert.ToInt32(host.Sql("SELECT m.fldStaffID FROM tblSchedule s JOIN tblScheduleMultipleStaff m ON m.fldScheduleMultipleID = s.fldScheduleMultipleID WHERE s.fldScheduleID = @p0", id)));
+    }
+
+    [Theory]
+    [InlineData("calls", "Call", "tblCalls", "fldCall", "INSERT INTO tblCalls (fldContactID, fldCallDate, fldCallTime, fldCallProjectID, fldFor) VALUES (@p0, '2024-03-07', '1899-12-30 14:35', 3, 1)")]
+    [InlineData("todos", "ToDo", "tblToDos", "fldToDo", "INSERT INTO tblToDos (fldToDoContactID, fldToDoDate, fldToDoTime, fldToDoProjectID, fldToDoEmployeeID) VALUES (@p0, '2024-03-07', '1899-12-30 14:35', 3, 1)")]
+    public void CallsAndToDosKeepTheirTimeAndProject(string route, string member, string table, string column, string insert)
+    {
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Time Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        var id = Convert.ToInt32(host.Sql(insert + "; SELECT CONVERT(int, SCOPE_IDENTITY())", contact));
+        var token = host.Login();
+        var listed = List(token, route).Single(x => (int)x["Id"] == id);
+        Assert.Equal(new DateTime(2024, 3, 7, 14, 35, 0), (DateTime)listed["DueDate"]);
+        Assert.Equal(3, (int)listed["ProjectId"]);
+
+        listed["DueDate"] = "2024-03-07T15:45:00";
+        listed["ProjectId"] = 2;
+        listed["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "Id"] = id, [member] = listed }).Status);
+        Assert.Equal(new TimeSpan(15, 45, 0), ((DateTime)host.Sql($"SELECT {column}Time FROM {table} WHERE {column}ID = @p0", id)).TimeOfDay);
+        Assert.Equal(2, Convert.ToInt32(host.Sql($"SELECT {column}ProjectID FROM {table} WHERE {column}ID = @p0", id)));
     }
 
     [Fact]
