@@ -355,7 +355,7 @@ Partial Public Module ReportGenerator
                 Return
         End Select
 
-        ScalarConnection.DTable(cmdTxt, ds.DateLineItems)
+        ScalarConnection.DTable(cmdTxt, ds.DateLineItems, New SqlParameter("@printStaff", inv.DefaultPrintStaff), New SqlParameter("@printStaffOptions", inv.DefaultPrintStaffOptions))
         ReplaceMergeFields(inv, ds.DateLineItems, "WorkCode")
     End Sub
 

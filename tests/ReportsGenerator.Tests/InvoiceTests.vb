@@ -31,6 +31,10 @@ Public Class InvoiceTests
         Assert.Contains("04/04/2024 Mileage Mileage 40.00 0.67 26.80", dateFull)
         Assert.Contains("Total This Invoice 876.80", dateFull)
         Assert.Contains("2,826.80 0.00 0.00 0.00 2,826.80", dateFull)   ' aging: 1003, 1004, 1005 and this one
+        ' Date invoice, summary line items: a day's hours under each of its work codes.
+        Dim dateSummary = InvoicePdf(1, 1004)
+        Assert.Contains("04/02/2024 Bookkeeping 3.00 300.00", dateSummary)
+        Assert.Contains("04/02/2024 Tax Preparation 2.00 300.00", dateSummary)
         ' Staff partial: one line for each staff member and line item.
         Assert.Contains("Bob Baker Monthly bookkeeping 3.00 100.00 300.00", InvoicePdf(2, 1009))
         ' Billing detail at full line items: the line item's total after its cards; Cedar's settings add the statement and the billing detail.
@@ -41,6 +45,27 @@ Public Class InvoiceTests
         ' Acme's invoices carry neither.
         Assert.DoesNotContain("Statement", dateFull)
         Assert.DoesNotContain("Billing Detail", dateFull)
+    End Sub
+
+    <Fact>
+    Public Sub DateInvoicesSetNotToPrintStaffPrintNoStaff()
+        ' Invoices 1005 (partial) and 1006 (full line items) set not to print staff; set back after.
+        Dim printStaff = Sub(value As Integer)
+                             Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString()), cmd As New Data.SqlClient.SqlCommand("UPDATE tblInvoice SET fldInvoiceDefaultPrintStaff = @v WHERE fldInvoiceNumber IN (1005, 1006)", conn)
+                                 conn.Open()
+                                 cmd.Parameters.AddWithValue("@v", value)
+                                 cmd.ExecuteNonQuery()
+                             End Using
+                         End Sub
+        printStaff(0)
+        Try
+            Dim datePartial = InvoicePdf(1, 1005), dateFull = InvoicePdf(1, 1006)
+            Assert.Contains("04/03/2024 Tax Preparation 2.00 150.00 300.00", datePartial)
+            Assert.Contains("04/04/2024 Tax Preparation Organized tax documents 2.00 150.00 300.00", dateFull)
+            Assert.DoesNotContain(datePartial.Concat(dateFull), Function(l) l.Contains("Ann Able") OrElse l.Contains("Bob Baker"))
+        Finally
+            printStaff(1)
+        End Try
     End Sub
 
     <Fact>
