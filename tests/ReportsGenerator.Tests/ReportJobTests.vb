@@ -152,6 +152,10 @@ Public Class ReportJobTests
                 For Each figure In {"Beginning AR|0.00", "Beginning Unapplied Payments|135.00", "Payments|1,150.00", "Applied Payments|860.00", "Unapplied Payments|290.00"}
                     Assert.Contains(summary, Function(l) l.SequenceEqual(figure.Split("|"c)))
                 Next
+                ' Its payments list's Applied column adds up to Applied Payments, in Q1 and in Q2 (Cedar's retainer applied to its April invoice).
+                For Each quarter In {summary, PdfLines(db.Export(LoadARReconciliationSummary("", New Date(2024, 4, 1), New Date(2024, 6, 30), "Sample Company", "1", 0, "", "", True), "reconciliationq2"))}
+                    Assert.Equal(CDec(quarter.First(Function(l) l(0) = "Applied Payments")(1)), quarter.Where(Function(l) l.Count = 6 AndAlso IsDate(l(0))).Sum(Function(l) CDec(l(5))))
+                Next
                 Dim hideApplied = PdfLines(db.Export(LoadARReconciliationSummaryHideApplied("", q1Begin, q1End, "Sample Company", "1", 0, "", "", True), "reconciliationhideapplied"))
                 Assert.Contains(hideApplied, Function(l) l.SequenceEqual({"03/12/2024", "Cedar Family Trust", "Check 3312", "250.00", "250.00"}))
                 Dim full = PdfLines(db.Export(LoadARReconciliationFull("", "", "", "", All, All, False, "Contact", q1Begin, q1End, True, 0, "", False, "", "Sample Company", "1"), "reconciliationcontacts"))
