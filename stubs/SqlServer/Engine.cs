@@ -70,11 +70,16 @@ namespace SqlServer
             }
         }
 
-        /// <summary>The client reused the connection from its pool: back to the login's catalog, no open transaction.</summary>
+        /// <summary>The client reused the connection from its pool: back to the login's catalog, no open transaction, no #temp tables.</summary>
         public void Reset(bool rollback, TdsWriter writer)
         {
             if (tranCount > 0 && rollback) { Run("ROLLBACK"); tranCount = 0; }
             if (!Catalog.Equals(loginCatalog, StringComparison.OrdinalIgnoreCase) && tranCount == 0) Use(loginCatalog, null);
+            var temps = new List<string>();
+            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_temp_master WHERE type = 'table' AND name NOT LIKE 'sqlite%'", db))
+            using (var r = cmd.ExecuteReader()) while (r.Read()) temps.Add(r.GetString(0));
+            foreach (var t in temps) Try("DROP TABLE temp.\"" + t.Replace("\"", "\"\"") + "\"");
+            tempIdentity.Clear();
             noCount = false;
             identity = null;
         }
