@@ -69,6 +69,15 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub BillingStatementsLeaveOutContactsInvoicedWithinTheDays()
+        ' May 2024's statements without the contacts invoiced in the 46 days to May 31: Acme (04/17) and Birch (04/16) go, Cedar (04/14) stays.
+        Dim rows = LinqLayer.ScalarConnection.DTable(getBillingStatementsQuery(BillinStatementType.WithInvoiceWithinNDays, "46", "", "", New Date(2024, 5, 1), New Date(2024, 5, 31), True, "Print As", "", True, "")).Rows.Cast(Of Data.DataRow)().Select(Function(r) CStr(r("fldCompanyName"))).ToList()
+        Assert.Contains("Cedar Family Trust", rows)
+        Assert.DoesNotContain("Acme Tax LLC", rows)
+        Assert.DoesNotContain("Birch & Co", rows)
+    End Sub
+
+    <Fact>
     Public Sub CustomFieldReportsListTheContactsValuesAndEachValuesShare()
         Dim listing = Lines(db.Export(LoadCustomFieldCompanyListingReport(0, "", 0, "", 0, "", "", "", "Sample Company", "1", "", "Referral", "", "", "", ""), "listing"))
         Assert.Contains("Acme Tax Llc 555-0110 Web", listing)

@@ -2,8 +2,9 @@
 -- #2 to #3, with its address and its aging at #3. #0 and #1 declare and fill the aging table variables @aging and
 -- @balfwd; #4 counts unapplied payments (retainers) in the balance forward; #5 lists the payments' applications;
 -- #6 fills #ContactIDs with the contacts to print, and #7 comments that filter out when none is given; #8 is
--- the further filter and the ORDER BY.
+-- the further filter and the ORDER BY (@end is #3).
 create table #ContactIDs (ContactID int)
+declare @end as datetime set @end = '{3}'
 {6}
 {0}
 {1}
