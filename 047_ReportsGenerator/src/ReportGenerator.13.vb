@@ -168,6 +168,9 @@ Partial Public Module ReportGenerator
         If inv.DefaultPrintStaff = False OrElse inv.LevelOfDetail = InvoiceDetailLevel.SummaryOnly Then
             Dim Offset = Measure(rpt, "#fldStaff", "#fldWorkCode").LeftToLeft
             Elements(rpt, "#fldWorkCode").Move(-Offset).Grow(Offset)
+            ' The headings follow: no staff heading, the work code heading over its column.
+            Elements(rpt, "#lblStaff").Suppress(True)
+            Elements(rpt, "#lblWorkCode").Move(-Offset).Grow(Offset)
         End If
 
         ' ApplyMargin runs last here and in every formatter, so the column offsets are measured on

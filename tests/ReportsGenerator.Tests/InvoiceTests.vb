@@ -62,6 +62,7 @@ Public Class InvoiceTests
             Dim datePartial = InvoicePdf(1, 1005), dateFull = InvoicePdf(1, 1006)
             Assert.Contains("04/03/2024 Tax Preparation 2.00 150.00 300.00", datePartial)
             Assert.Contains("04/04/2024 Tax Preparation Organized tax documents 2.00 150.00 300.00", dateFull)
+            Assert.Contains("Date Work Code Description Hours Rate Amount", dateFull)
             Assert.DoesNotContain(datePartial.Concat(dateFull), Function(l) l.Contains("Ann Able") OrElse l.Contains("Bob Baker"))
         Finally
             printStaff(1)
