@@ -162,12 +162,12 @@ Partial Public Class Invoice
         End Get
     End Property
 
-    ''' <summary>The contact's balance before this invoice: invoices dated earlier less the payments made before it.</summary>
+    ''' <summary>The contact's balance before this invoice: invoices dated earlier and the finance charges and debit memos (payment types 4 and 5) before it, less the other payments before it.</summary>
     Public ReadOnly Property PreviousBalance As Decimal
         Get
             Dim row = ScalarConnection.DRow("SELECT (SELECT ISNULL(SUM(fldInvoiceAmount), 0) FROM tblInvoice WHERE fldInvoiceContactID = @c AND fldInvoiceDate < @d) - " &
-                                            "(SELECT ISNULL(SUM(fldPaymentAmount), 0) FROM tblPayment WHERE fldPaymentContactID = @c AND fldPaymentDate < @d)",
-                                            New SqlParameter("@c", ContactID), New SqlParameter("@d", InvoiceDate))
+                                            "(SELECT ISNULL(SUM(CASE WHEN fldPaymentTypeID IN (@fc, @dm) THEN -fldPaymentAmount ELSE fldPaymentAmount END), 0) FROM tblPayment WHERE fldPaymentContactID = @c AND fldPaymentDate < @d)",
+                                            New SqlParameter("@c", ContactID), New SqlParameter("@d", InvoiceDate), New SqlParameter("@fc", 4), New SqlParameter("@dm", 5))
             Return CDec(Utility.nz(row(0), 0D))
         End Get
     End Property

@@ -70,6 +70,31 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub FinanceChargesAndDebitMemosCountInThePreviousBalanceAsInTheStatementsBalanceForward()
+        ' A 20.00 finance charge (type 4) and a 15.00 debit memo (type 5) for Cedar before invoice 1010 (04/14/2024); removed after.
+        Dim payment = Sub(sql As String, type As Integer, amount As Decimal)
+                          Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString()), cmd As New Data.SqlClient.SqlCommand(sql, conn)
+                              conn.Open()
+                              cmd.Parameters.AddWithValue("@t", type)
+                              cmd.Parameters.AddWithValue("@a", amount)
+                              cmd.ExecuteNonQuery()
+                          End Using
+                      End Sub
+        Const add = "INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount, fldPaymentTypeID) VALUES (3, '2024-04-01', @a, @t)"
+        Const remove = "DELETE FROM tblPayment WHERE fldPaymentContactID = 3 AND fldPaymentTypeID = @t AND fldPaymentAmount = @a"
+        payment(add, 4, 20D)
+        payment(add, 5, 15D)
+        Try
+            Dim billingDetail = InvoicePdf(3, 1010)
+            Assert.Contains("Previous Balance 35.00", billingDetail)
+            Assert.Contains("04/13/2024 Balance Forward 35.00 0.00", billingDetail)
+        Finally
+            payment(remove, 4, 20D)
+            payment(remove, 5, 15D)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BillingStatementsLeaveOutContactsInvoicedWithinTheDays()
         ' May 2024's statements without the contacts invoiced in the 46 days to May 31: Acme (04/17) and Birch (04/16) go, Cedar (04/14) stays.
         Dim rows = LinqLayer.ScalarConnection.DTable(getBillingStatementsQuery(BillinStatementType.WithInvoiceWithinNDays, "46", "", "", New Date(2024, 5, 1), New Date(2024, 5, 31), True, "Print As", "", True, "")).Rows.Cast(Of Data.DataRow)().Select(Function(r) CStr(r("fldCompanyName"))).ToList()
