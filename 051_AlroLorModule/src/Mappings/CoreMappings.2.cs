@@ -355,7 +355,7 @@ namespace AlroLor.Module.Mappings
                 .ForMember(dest => dest.UniqueID, opt => opt.MapFrom(src => src.UniqueID));
             
             //Convert Exchange Appointment to Reporting Services Schedule
-            CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => (int)(60 * src.ScheduleHours)))
+            CreateMap<Schedule, AppointmentModel>().ForMember(dest => dest.Duration, opt => opt.MapFrom(src => (int)Math.Round(60 * src.ScheduleHours)))
                 .ForMember(dest => dest.Location, opt => opt.MapFrom(src => src.ScheduleTable.fldLocation))
                 .ForMember(dest => dest.AssociatedEmployees, opt => opt.MapFrom(src => src.ScheduleMultipleStaffIDs))
                 .AfterMap((source, dest) =>
