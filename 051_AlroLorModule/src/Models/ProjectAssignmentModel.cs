@@ -42,9 +42,14 @@ namespace AlroLor.Module.Models
         public CheckListManager AssignmentCheckListManager { get; set; }
         public string OTLinkID { get; set; }
     
-        // When the assignment's reminder is due (PopupReminderValue days before it begins; the no-date when its popup is
-        // off) and how it is set.
-        public DateTime ReminderTime => Popup ? (BeginDate ?? DateTime.Today).AddDays(-PopupReminderValue) : nullDate;
+        /// <summary>
+        /// The step's own reminder time (tblProjectStatus.fldReminder; the no-date when it has none).
+        /// </summary>
+        public DateTime Reminder { get; set; }
+    
+        // When the assignment's reminder is due (its reminder time, else its begin; the no-date when its popup is off)
+        // and how it is set.
+        public DateTime ReminderTime => !Popup ? nullDate : Reminder > nullDate ? Reminder : (BeginDate ?? DateTime.Today);
         public int? ReminderIsSet => Popup ? 1 : (int?)null;
 }
 }
