@@ -205,7 +205,7 @@ Partial Public Class Calls
             Return TaskPriority.Name(Row.fldPriority)
         End Get
         Set(value As String)
-            Row.fldPriority = TaskPriority.Value(value)
+            If value <> TaskPriority.Name(Row.fldPriority) Then Row.fldPriority = TaskPriority.Value(value)
         End Set
     End Property
 
@@ -460,7 +460,7 @@ Partial Public Class ToDo
             Return TaskPriority.Name(Row.fldToDoPriority)
         End Get
         Set(value As String)
-            Row.fldToDoPriority = TaskPriority.Value(value)
+            If value <> TaskPriority.Name(Row.fldToDoPriority) Then Row.fldToDoPriority = TaskPriority.Value(value)
         End Set
     End Property
 
@@ -610,7 +610,7 @@ Partial Public Class ProjectAssignment
             Return TaskPriority.Name(Row.fldPriority)
         End Get
         Set(value As String)
-            Row.fldPriority = TaskPriority.Value(value)
+            If value <> TaskPriority.Name(Row.fldPriority) Then Row.fldPriority = TaskPriority.Value(value)
         End Set
     End Property
 
