@@ -76,6 +76,9 @@ public class ActivitySyncTests
         int project = Insert("INSERT INTO tblProject (fldProjectContactID) VALUES (@c)", ("@c", contact));
         int assignment = Insert(@"INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusBeginDate, fldStatusDueDate, fldCreatedDate, ModifiedDate)
             VALUES (@p, @e, @s, @e, @begin, @begin, @now, @now)", ("@p", project), ("@e", employee), ("@s", step), ("@begin", at.Date), ("@now", DateTime.Now));
+        // A step with its popup on, reminded at its own reminder time.
+        int popup = Insert(@"INSERT INTO tblProjectStatus (fldProjectID, fldEmployeeID, fldStatusDescriptionID, fldStatusEmployeeID, fldStatusBeginDate, fldStatusDueDate, fldPopup, fldReminder, fldCreatedDate, ModifiedDate)
+            VALUES (@p, @e, @s, @e, @begin, @begin, 1, @remind, @now, @now)", ("@p", project), ("@e", employee), ("@s", step), ("@begin", at.AddDays(2)), ("@remind", at.AddMinutes(35)), ("@now", DateTime.Now));
 
         var mailbox = service.Mailbox(login);
         var module = Start();
@@ -89,6 +92,8 @@ public class ActivitySyncTests
             Assert.Equal((true, at.AddMinutes(-70)), (reminded.IsReminderSet, reminded.ReminderDueBy));
             reminded = Of("OTToDo-" + todo);
             Assert.Equal((true, at.AddDays(-1).AddMinutes(-10)), (reminded.IsReminderSet, reminded.ReminderDueBy));
+            reminded = Of("OTProjectAssignment-" + popup);
+            Assert.Equal((true, at.AddMinutes(25)), (reminded.IsReminderSet, reminded.ReminderDueBy));
         }
         finally { module.Uninitialize(); }
     }
@@ -170,6 +175,41 @@ public class ActivitySyncTests
             scheduler.StopTaskSyncJob(employee);
             scheduler.StartNewTaskSyncJob(employee);
             AlroLorService.WaitFor(() => Convert.ToBoolean(service.Scalar("SELECT fldStatusCompleted FROM tblProjectStatus WHERE fldStatusID = @id", ("@id", assignment))), "the step completed");
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
+    public void OutlookEditLeavesThePrioritiesItsImportanceStillNames()
+    {
+        int employee = service.AddEmployee(out var login, taskSettings: $"<Settings>{Sync}<Folder>tasks</Folder><Calls>True</Calls><ToDos>True</ToDos></Settings>");
+        int contact = Insert("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName, fldPrintAs) VALUES (0, 1, 'Priority Client', 'Priority Client')");
+        var day = DateTime.Today.AddDays(2);
+        int call = Insert("INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldFor, fldCompleted, fldTaskList, fldPriority) VALUES (@c, @date, 'Urgent call', @e, 0, 1, 1)", ("@c", contact), ("@date", day), ("@e", employee));
+        int todo = Insert("INSERT INTO tblToDos (fldToDoContactID, fldToDoEmployeeID, fldToDoDate, fldToDoSubject, fldToDoPriority) VALUES (@c, @e, @date, 'FYI filing', 5)", ("@c", contact), ("@e", employee), ("@date", day));
+
+        var mailbox = service.Mailbox(login);
+        var module = Start();
+        try
+        {
+            foreach (var link in new[] { "OTCall-" + call, "OTToDo-" + todo })
+                AlroLorService.WaitFor(() => Find<Task>(mailbox, WellKnownFolderName.Tasks, link) != null, link + " in Exchange");
+            AlroLorService.WaitFor(() => (((System.Collections.IDictionary)typeof(ExchangeJobScheduler).GetField("_taskSyncJobs", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .GetValue(kernel.Get<IExchangeJobScheduler>()))[employee] as TaskSyncJob)?.IsJobCurrentlyRunning == false, "the first run to end");
+            // Both renamed in Outlook; their importance (High, Low) is left as it was.
+            foreach (var link in new[] { "OTCall-" + call, "OTToDo-" + todo })
+            {
+                var task = Find<Task>(mailbox, WellKnownFolderName.Tasks, link);
+                task.Subject += " (renamed)";
+                task.Update(ConflictResolutionMode.AlwaysOverwrite);
+            }
+            var scheduler = kernel.Get<IExchangeJobScheduler>();
+            scheduler.StopTaskSyncJob(employee);
+            scheduler.StartNewTaskSyncJob(employee);
+            AlroLorService.WaitFor(() => (string)service.Scalar("SELECT fldToDoSubject FROM tblToDos WHERE fldToDoID = @id", ("@id", todo)) == "FYI filing (renamed)"
+                && (string)service.Scalar("SELECT fldSubject FROM tblCalls WHERE fldCallID = @id", ("@id", call)) == "Urgent call (renamed)", "the new subjects");
+            Assert.Equal((1, 5), ((int)service.Scalar("SELECT fldPriority FROM tblCalls WHERE fldCallID = @id", ("@id", call)),
+                (int)service.Scalar("SELECT fldToDoPriority FROM tblToDos WHERE fldToDoID = @id", ("@id", todo))));
         }
         finally { module.Uninitialize(); }
     }

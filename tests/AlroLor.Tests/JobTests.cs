@@ -223,10 +223,10 @@ public class JobTests
     {
         int employee = service.AddEmployee(out var login, calendarSettings: "<Settings><SyncEnabled>True</SyncEnabled><Folder>calendar</Folder>"
             + "<Add>True</Add><Update>True</Update><Delete>True</Delete><SyncFrom>2000-01-01T00:00:00</SyncFrom></Settings>");
-        // Exchange's endless monthly series: the 10th, 15:00 to 15:45, from two months ago.
+        // Exchange's endless monthly series: the 10th, 15:00 to 15:50, from two months ago.
         var mailbox = service.Mailbox(login);
         var first = new DateTime(DateTime.Today.AddMonths(-2).Year, DateTime.Today.AddMonths(-2).Month, 10, 15, 0, 0);
-        var close = new Appointment(mailbox) { Subject = "Monthly close", Start = first, End = first.AddMinutes(45) };
+        var close = new Appointment(mailbox) { Subject = "Monthly close", Start = first, End = first.AddMinutes(50) };
         close.Recurrence = new Recurrence.MonthlyPattern(first.Date, 1, 10);
         close.Save(WellKnownFolderName.Calendar);
         const string last = "FROM tblSchedule WHERE fldScheduleID = (SELECT MAX(fldScheduleID) FROM tblSchedule WHERE fldDisplayAs = 'Monthly close')";
@@ -247,7 +247,7 @@ public class JobTests
             scheduler.StartNewCalendarSyncJob(employee);
             AlroLorService.WaitFor(() => rows() == count, "the series topped up");
             var begin = (DateTime)service.Scalar("SELECT fldScheduleBegin " + last);
-            Assert.Equal((first.TimeOfDay, first.AddMinutes(45).TimeOfDay), (begin.TimeOfDay, ((DateTime)service.Scalar("SELECT fldScheduleEnd " + last)) - begin.Date));
+            Assert.Equal((first.TimeOfDay, first.AddMinutes(50).TimeOfDay), (begin.TimeOfDay, ((DateTime)service.Scalar("SELECT fldScheduleEnd " + last)) - begin.Date));
         }
         finally { module.Uninitialize(); }
     }
