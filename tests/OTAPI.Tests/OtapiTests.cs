@@ -175,6 +175,7 @@ public class OtapiTests
         listed["ModifiedDate"] = Modified;
         Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "Id"] = id, [member] = listed }).Status);
         Assert.Equal(new TimeSpan(15, 45, 0), ((DateTime)host.Sql($"SELECT {column}Time FROM {table} WHERE {column}ID = @p0", id)).TimeOfDay);
+        Assert.Equal(new DateTime(2024, 3, 7), (DateTime)host.Sql($"SELECT {column}Date FROM {table} WHERE {column}ID = @p0", id));   // the date alone, as the reports print it
         Assert.Equal(2, Convert.ToInt32(host.Sql($"SELECT {column}ProjectID FROM {table} WHERE {column}ID = @p0", id)));
     }
 

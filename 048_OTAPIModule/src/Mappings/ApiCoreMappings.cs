@@ -406,7 +406,7 @@ namespace OTAPI.Module.Mappings
                 row.fldTaskList = y.AddtoActivityList;
                 row.fldCallActivityValue = y.AddToActivityListValue;
                 row.fldCallActivityUnit = y.AddToActivityListUnitType;
-                row.fldCallDate = y.DueDate;
+                row.fldCallDate = y.DueDate.Date;
                 row.fldCallTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
                 row.fldCallProjectID = y.ProjectId;
                 row.fldCallPopup = y.PopUpReminder;
@@ -504,7 +504,7 @@ namespace OTAPI.Module.Mappings
                 row.fldToDoReminderOn = y.AddToActivityList;
                 row.fldActivityValue = y.AddToActivityListValue;
                 row.fldActivityUnit = y.AddToActivityListUnitType;
-                row.fldToDoDate = y.DueDate;
+                row.fldToDoDate = y.DueDate.Date;
                 row.fldToDoTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
                 row.fldToDoProjectID = y.ProjectId;
                 row.fldBudgetHours = y.BudgetHours;
