@@ -180,6 +180,24 @@ public class OtapiTests
     }
 
     [Fact]
+    public void ACallsPopupReminderIsKeptAtItsValueAndUnitBeforeTheCall()
+    {
+        var token = host.Login();
+        var call = new JObject { ["ContactExtId"] = NewContact(token, "Remind Co"), ["EmployeeId"] = 1, ["DueDate"] = "2024-03-07T10:20:00", ["PopUpReminder"] = true, ["PopUpReminderValue"] = 1, ["PopUpReminderUnitType"] = 2, ["CreatedDate"] = Created };
+        var id = (int)JObject.Parse(host.Call("POST", "calls", token, new JObject { ["Call"] = call }).Body)["Id"];
+        // where the desktop program and 051's task sync read the reminder
+        DateTime Remind() => (DateTime)host.Sql("SELECT fldRemind FROM tblCalls WHERE fldCallID = @p0", id);
+        Assert.Equal(new DateTime(2024, 3, 7, 9, 20, 0), Remind());
+
+        call["DueDate"] = "2024-03-29T16:05:00";
+        call["PopUpReminderValue"] = 2;
+        call["PopUpReminderUnitType"] = 3;
+        call["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "calls/" + id, token, new JObject { ["CallId"] = id, ["Call"] = call }).Status);
+        Assert.Equal(new DateTime(2024, 3, 27, 16, 5, 0), Remind());
+    }
+
+    [Fact]
     public void TimeCardsWithoutStartAndEndTimesAreListedFromTheirDate()
     {
         // as the desktop program enters hours only

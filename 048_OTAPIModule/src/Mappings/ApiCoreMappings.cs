@@ -412,6 +412,17 @@ namespace OTAPI.Module.Mappings
                 row.fldCallPopup = y.PopUpReminder;
                 row.fldCallReminderValue = y.PopUpReminderValue;
                 row.fldCallReminderUnit = y.PopUpReminderUnitType;
+                // the reminder's time, as the desktop program keeps it beside its value and unit (1 minutes, 2 hours, 3 days, 4 weeks, 5 months)
+                if (y.PopUpReminder)
+                    row.fldRemind = y.PopUpReminderUnitType switch
+                    {
+                        1 => y.DueDate.AddMinutes(-y.PopUpReminderValue),
+                        2 => y.DueDate.AddHours(-y.PopUpReminderValue),
+                        3 => y.DueDate.AddDays(-y.PopUpReminderValue),
+                        4 => y.DueDate.AddDays(-7 * y.PopUpReminderValue),
+                        5 => y.DueDate.AddMonths(-y.PopUpReminderValue),
+                        _ => y.DueDate
+                    };
                 row.fldBudgetHours = y.BudgetHours;
                 row.fldActualHours = y.ActualHours;
                 row.fldPriority = y.PriorityType;
