@@ -156,6 +156,11 @@ public class OtapiTests
         var id = (int)JObject.Parse(host.Call("POST", "appointments", token, new JObject { ["Appointment"] = posted }).Body)["Id"];
         // where 051's calendar sync and 054 look for the appointment's staff
         Assert.Equal(3, Convert.ToInt32(host.Sql("SELECT m.fldStaffID FROM tblSchedule s JOIN tblScheduleMultipleStaff m ON m.fldScheduleMultipleID = s.fldScheduleMultipleID WHERE s.fldScheduleID = @p0", id)));
+
+        // an update refused for its missing ModifiedDate leaves the group as it was
+        posted["AssociatedEmployeeIds"] = new JArray(1, 2);
+        Assert.Equal(HttpStatusCode.BadRequest, host.Call("PUT", "appointments/" + id, token, new JObject { ["AppointmentId"] = id, ["Appointment"] = posted }).Status);
+        Assert.Equal(new[] { 3 }, List(token, "appointments").Single(x => (int)x["Id"] == id)["AssociatedEmployeeIds"].Select(x => (int)x));
     }
 
     [Theory]

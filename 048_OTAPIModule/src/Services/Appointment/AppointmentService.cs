@@ -105,16 +105,16 @@ namespace OTAPI.Module.Services.Appointment
                 appointmentDetails = SetInternalIdsForAppointment(appointmentDetails);
 
                 _mapper.Map(appointmentDetails, appointment);
-                if (appointmentDetails.AssociatedEmployeeIds != null && appointmentDetails.AssociatedEmployeeIds.Count > 0)
-                {
-                    appointment.AssociatedEmployees = appointmentDetails.AssociatedEmployeeIds;
-                }
 
                 if (appointment.IsAllDay)
                 {
                     appointment.SetBeginEndTime(appointment.ScheduleBegin, appointment.ScheduleBegin, true);
                 }
                 appointment._otApiModifedDate = appointmentDetails.ModifiedDate.Value;
+                if (appointmentDetails.AssociatedEmployeeIds != null && appointmentDetails.AssociatedEmployeeIds.Count > 0)
+                {
+                    appointment.AssociatedEmployees = appointmentDetails.AssociatedEmployeeIds;
+                }
                 schedulingRep.Save(appointment);
             }
         }
