@@ -22,8 +22,10 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.Contac
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.ContactInformation') AND name = 'LinkedInPageLink') ALTER TABLE dbo.ContactInformation ADD LinkedInPageLink nvarchar(255) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.ContactInformation') AND name = 'FacebookPageLink') ALTER TABLE dbo.ContactInformation ADD FacebookPageLink nvarchar(255) NULL;
 
--- Alternate contacts and dependants.
+-- Alternate contacts and dependants: the mobile app's key as contacts get theirs (a new GUID on every row, rows already there too).
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldExternalIdentifier') ALTER TABLE dbo.tblAltContacts ADD fldExternalIdentifier uniqueidentifier NULL;
+IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'tblAltContacts' AND COLUMN_NAME = 'fldExternalIdentifier' AND COLUMN_DEFAULT IS NOT NULL) ALTER TABLE dbo.tblAltContacts ADD CONSTRAINT DF_tblAltContacts_fldExternalIdentifier DEFAULT (newid()) FOR fldExternalIdentifier;
+UPDATE dbo.tblAltContacts SET fldExternalIdentifier = newid() WHERE fldExternalIdentifier IS NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldTitle') ALTER TABLE dbo.tblAltContacts ADD fldTitle nvarchar(50) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldEmailAddress') ALTER TABLE dbo.tblAltContacts ADD fldEmailAddress nvarchar(255) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldWorkPhone') ALTER TABLE dbo.tblAltContacts ADD fldWorkPhone nvarchar(30) NULL;
@@ -40,6 +42,8 @@ IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAlt
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'CreatedDate') ALTER TABLE dbo.tblAltContacts ADD CreatedDate datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblAltContacts') AND name = 'fldModifiedDate') ALTER TABLE dbo.tblAltContacts ADD fldModifiedDate datetime NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldExternalIdentifier') ALTER TABLE dbo.tblFamilyInfo ADD fldExternalIdentifier uniqueidentifier NULL;
+IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'tblFamilyInfo' AND COLUMN_NAME = 'fldExternalIdentifier' AND COLUMN_DEFAULT IS NOT NULL) ALTER TABLE dbo.tblFamilyInfo ADD CONSTRAINT DF_tblFamilyInfo_fldExternalIdentifier DEFAULT (newid()) FOR fldExternalIdentifier;
+UPDATE dbo.tblFamilyInfo SET fldExternalIdentifier = newid() WHERE fldExternalIdentifier IS NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldEmail') ALTER TABLE dbo.tblFamilyInfo ADD fldEmail nvarchar(255) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldHomePhone') ALTER TABLE dbo.tblFamilyInfo ADD fldHomePhone nvarchar(30) NULL;
 IF NOT EXISTS (SELECT * FROM sys.columns WHERE object_id = OBJECT_ID('dbo.tblFamilyInfo') AND name = 'fldWorkPhone') ALTER TABLE dbo.tblFamilyInfo ADD fldWorkPhone nvarchar(30) NULL;

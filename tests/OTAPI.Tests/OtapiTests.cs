@@ -110,6 +110,22 @@ public class OtapiTests
     }
 
     [Theory]
+    [InlineData("alternates", "AltContact", "tblAltContacts")]
+    [InlineData("dependents", "Dependent", "tblFamilyInfo")]
+    public void AlternatesAndDependentsMadeInTheDesktopProgramHaveTheirOwnIdentifier(string route, string member, string table)
+    {
+        // as the desktop program adds them: no external identifier given
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Desk Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        host.Sql($"INSERT INTO {table} (fldContactID, fldFirstName) VALUES (@p0, @p1)", contact, route + " desk");
+        var token = host.Login();
+        var listed = List(token, route).Single(x => (string)x["FirstName"] == route + " desk");
+        var id = (string)listed["ExternalIdentifier"];
+        Assert.NotEqual(Guid.Empty, Guid.Parse(id));
+        listed["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "ExtId"] = id, [member] = listed }).Status);
+    }
+
+    [Theory]
     [InlineData("appointments", "Appointment", "AppointmentId", "Subject", "{BeginDateTime:'2024-03-07T10:00:00',EndDateTime:'2024-03-07T11:00:00'}")]
     [InlineData("calls", "Call", "CallId", "Subject", "{DueDate:'2024-03-07T10:00:00'}")]
     [InlineData("notes", "Note", "NoteId", "Subject", "{Date:'2024-03-07T10:00:00'}")]
