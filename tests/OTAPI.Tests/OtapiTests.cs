@@ -110,6 +110,22 @@ public class OtapiTests
     }
 
     [Theory]
+    [InlineData("alternates", "AltContact", "tblAltContacts")]
+    [InlineData("dependents", "Dependent", "tblFamilyInfo")]
+    public void AlternatesAndDependentsMadeInTheDesktopProgramHaveTheirOwnIdentifier(string route, string member, string table)
+    {
+        // as the desktop program adds them: no external identifier given
+        var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Desk Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+        host.Sql($"INSERT INTO {table} (fldContactID, fldFirstName) VALUES (@p0, @p1)", contact, route + " desk");
+        var token = host.Login();
+        var listed = List(token, route).Single(x => (string)x["FirstName"] == route + " desk");
+        var id = (string)listed["ExternalIdentifier"];
+        Assert.NotEqual(Guid.Empty, Guid.Parse(id));
+        listed["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "ExtId"] = id, [member] = listed }).Status);
+    }
+
+    [Theory]
     [InlineData("appointments", "Appointment", "AppointmentId", "Subject", "{BeginDateTime:'2024-03-07T10:00:00',EndDateTime:'2024-03-07T11:00:00'}")]
     [InlineData("calls", "Call", "CallId", "Subject", "{DueDate:'2024-03-07T10:00:00'}")]
     [InlineData("notes", "Note", "NoteId", "Subject", "{Date:'2024-03-07T10:00:00'}")]
@@ -156,6 +172,11 @@ public class OtapiTests
         var id = (int)JObject.Parse(host.Call("POST", "appointments", token, new JObject { ["Appointment"] = posted }).Body)["Id"];
         // where 051's calendar sync and 054 look for the appointment's staff
         Assert.Equal(3, Convert.ToInt32(host.Sql("SELECT m.fldStaffID FROM tblSchedule s JOIN tblScheduleMultipleStaff m ON m.fldScheduleMultipleID = s.fldScheduleMultipleID WHERE s.fldScheduleID = @p0", id)));
+
+        // an update refused for its missing ModifiedDate leaves the group as it was
+        posted["AssociatedEmployeeIds"] = new JArray(1, 2);
+        Assert.Equal(HttpStatusCode.BadRequest, host.Call("PUT", "appointments/" + id, token, new JObject { ["AppointmentId"] = id, ["Appointment"] = posted }).Status);
+        Assert.Equal(new[] { 3 }, List(token, "appointments").Single(x => (int)x["Id"] == id)["AssociatedEmployeeIds"].Select(x => (int)x));
     }
 
     [Theory]
@@ -175,7 +196,26 @@ public class OtapiTests
         listed["ModifiedDate"] = Modified;
         Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "Id"] = id, [member] = listed }).Status);
         Assert.Equal(new TimeSpan(15, 45, 0), ((DateTime)host.Sql($"SELECT {column}Time FROM {table} WHERE {column}ID = @p0", id)).TimeOfDay);
+        Assert.Equal(new DateTime(2024, 3, 7), (DateTime)host.Sql($"SELECT {column}Date FROM {table} WHERE {column}ID = @p0", id));   // the date alone, as the reports print it
         Assert.Equal(2, Convert.ToInt32(host.Sql($"SELECT {column}ProjectID FROM {table} WHERE {column}ID = @p0", id)));
+    }
+
+    [Fact]
+    public void ACallsPopupReminderIsKeptAtItsValueAndUnitBeforeTheCall()
+    {
+        var token = host.Login();
+        var call = new JObject { ["ContactExtId"] = NewContact(token, "Remind Co"), ["EmployeeId"] = 1, ["DueDate"] = "2024-03-07T10:20:00", ["PopUpReminder"] = true, ["PopUpReminderValue"] = 1, ["PopUpReminderUnitType"] = 2, ["CreatedDate"] = Created };
+        var id = (int)JObject.Parse(host.Call("POST", "calls", token, new JObject { ["Call"] = call }).Body)["Id"];
+        // where the desktop program and 051's task sync read the reminder
+        DateTime Remind() => (DateTime)host.Sql("SELECT fldRemind FROM tblCalls WHERE fldCallID = @p0", id);
+        Assert.Equal(new DateTime(2024, 3, 7, 9, 20, 0), Remind());
+
+        call["DueDate"] = "2024-03-29T16:05:00";
+        call["PopUpReminderValue"] = 2;
+        call["PopUpReminderUnitType"] = 3;
+        call["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", "calls/" + id, token, new JObject { ["CallId"] = id, ["Call"] = call }).Status);
+        Assert.Equal(new DateTime(2024, 3, 27, 16, 5, 0), Remind());
     }
 
     [Fact]

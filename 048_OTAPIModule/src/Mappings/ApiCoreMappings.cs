@@ -406,12 +406,23 @@ namespace OTAPI.Module.Mappings
                 row.fldTaskList = y.AddtoActivityList;
                 row.fldCallActivityValue = y.AddToActivityListValue;
                 row.fldCallActivityUnit = y.AddToActivityListUnitType;
-                row.fldCallDate = y.DueDate;
+                row.fldCallDate = y.DueDate.Date;
                 row.fldCallTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
                 row.fldCallProjectID = y.ProjectId;
                 row.fldCallPopup = y.PopUpReminder;
                 row.fldCallReminderValue = y.PopUpReminderValue;
                 row.fldCallReminderUnit = y.PopUpReminderUnitType;
+                // the reminder's time, as the desktop program keeps it beside its value and unit (1 minutes, 2 hours, 3 days, 4 weeks, 5 months)
+                if (y.PopUpReminder)
+                    row.fldRemind = y.PopUpReminderUnitType switch
+                    {
+                        1 => y.DueDate.AddMinutes(-y.PopUpReminderValue),
+                        2 => y.DueDate.AddHours(-y.PopUpReminderValue),
+                        3 => y.DueDate.AddDays(-y.PopUpReminderValue),
+                        4 => y.DueDate.AddDays(-7 * y.PopUpReminderValue),
+                        5 => y.DueDate.AddMonths(-y.PopUpReminderValue),
+                        _ => y.DueDate
+                    };
                 row.fldBudgetHours = y.BudgetHours;
                 row.fldActualHours = y.ActualHours;
                 row.fldPriority = y.PriorityType;
@@ -504,7 +515,7 @@ namespace OTAPI.Module.Mappings
                 row.fldToDoReminderOn = y.AddToActivityList;
                 row.fldActivityValue = y.AddToActivityListValue;
                 row.fldActivityUnit = y.AddToActivityListUnitType;
-                row.fldToDoDate = y.DueDate;
+                row.fldToDoDate = y.DueDate.Date;
                 row.fldToDoTime = new DateTime(1899, 12, 30) + y.DueDate.TimeOfDay;
                 row.fldToDoProjectID = y.ProjectId;
                 row.fldBudgetHours = y.BudgetHours;
