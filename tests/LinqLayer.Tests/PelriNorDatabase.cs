@@ -48,6 +48,7 @@ public sealed class PelriNorDatabase : IDisposable
     public void Dispose()
     {
         Kernel.Dispose();
+        System.Data.SqlClient.SqlConnection.ClearAllPools();
         server.Dispose();
         Directory.Delete(Folder, true);
     }
