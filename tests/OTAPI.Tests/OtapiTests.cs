@@ -218,6 +218,24 @@ public class OtapiTests
         Assert.Equal(new DateTime(2024, 3, 27, 16, 5, 0), Remind());
     }
 
+    [Theory]
+    [InlineData("calls", "Call", "PriorityType", "SELECT fldPriority FROM tblCalls WHERE fldCallID = @p0")]
+    [InlineData("todos", "ToDo", "Priority", "SELECT fldToDoPriority FROM tblToDos WHERE fldToDoID = @p0")]
+    public void CallsAndToDosSentWithoutAPriorityAreStoredWithoutOne(string route, string member, string priority, string select)
+    {
+        var token = host.Login();
+        var item = new JObject { ["ContactExtId"] = NewContact(token, route + " Priority Co"), ["EmployeeId"] = 1, ["DueDate"] = "2024-03-07T10:20:00", ["CreatedDate"] = Created };
+        var id = (int)JObject.Parse(host.Call("POST", route, token, new JObject { [member] = item }).Body)["Id"];
+        // no priority, as the desktop program's rows without one (051 gives those Normal importance, 0 would be High)
+        Assert.Equal(DBNull.Value, host.Sql(select, id));
+        Assert.Equal(0, (int)List(token, route).Single(x => (int)x["Id"] == id)[priority]);
+
+        item[priority] = 5;
+        item["ModifiedDate"] = Modified;
+        Assert.Equal(HttpStatusCode.OK, host.Call("PUT", route + "/" + id, token, new JObject { [member + "Id"] = id, [member] = item }).Status);
+        Assert.Equal(5, Convert.ToInt32(host.Sql(select, id)));
+    }
+
     [Fact]
     public void TimeCardsWithoutStartAndEndTimesAreListedFromTheirDate()
     {

@@ -425,7 +425,7 @@ namespace OTAPI.Module.Mappings
                     };
                 row.fldBudgetHours = y.BudgetHours;
                 row.fldActualHours = y.ActualHours;
-                row.fldPriority = y.PriorityType;
+                row.fldPriority = y.PriorityType == 0 ? (int?)null : y.PriorityType;
                 row.fldCompleted = y.Completed;
                 row.fldCallDateCompleted = y.CompletedDate;
             });
@@ -520,7 +520,7 @@ namespace OTAPI.Module.Mappings
                 row.fldToDoProjectID = y.ProjectId;
                 row.fldBudgetHours = y.BudgetHours;
                 row.fldActualHours = y.ActualHours;
-                row.fldToDoPriority = y.Priority;
+                row.fldToDoPriority = y.Priority == 0 ? (int?)null : y.Priority;
                 row.fldToDoCompleted = y.Completed;
                 row.fldToDoDateCompleted = y.CompletedDate;
             });
