@@ -50,4 +50,12 @@ public class HttpServiceTests
         Assert.Equal("DELETE /relay/otapi/todos/42", seen[0]);
         Assert.Equal("GET /relay/otapi/todos?$filter=((ContactId%20eq%207)%20and%20(FileAs%20ne%20null))", seen[1]);
     }
+
+    [Fact]
+    public void FilterWritesStringMethodsAndMemberPathsWithTheirValues()
+    {
+        string name = "Ja";
+        var query = new ODataQuery<ToDoModel>().Where(x => x.FileAs.StartsWith(name) && x.Subject.Contains("K-1") && x.PhoneNumber.Number != null);
+        Assert.Equal("$filter=((startswith(FileAs, 'Ja') and substringof('K-1', Subject)) and (PhoneNumber/Number ne null))", query.ToString());
+    }
 }

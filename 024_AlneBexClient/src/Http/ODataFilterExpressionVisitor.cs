@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq.Expressions;
 using System.Text;
 
@@ -103,9 +104,14 @@ namespace AlneBex.Client.Http
                         throw new NotSupportedException(string.Format("The constant for '{0}' is not supported", node.Value));
 
                     default:
-                        // Numbers and dates are appended with the current culture's ToString, so
-                        // formatting follows the thread culture.
-                        builder.Append(node.Value);
+                        // Numbers are appended in invariant form, enums as their underlying number and
+                        // dates as datetime literals, so formatting does not follow the thread culture.
+                        if (node.Value is Enum)
+                            builder.Append(Convert.ToString(Convert.ChangeType(node.Value, Enum.GetUnderlyingType(node.Value.GetType())), CultureInfo.InvariantCulture));
+                        else if (node.Value is DateTime)
+                            builder.Append("datetime'" + ((DateTime)node.Value).ToString("yyyy-MM-ddTHH:mm:ss.fffffff", CultureInfo.InvariantCulture) + "'");
+                        else
+                            builder.Append(Convert.ToString(node.Value, CultureInfo.InvariantCulture));
                         break;
                 }
             }
@@ -115,9 +121,9 @@ namespace AlneBex.Client.Http
 
         protected override Expression VisitMember(MemberExpression node)
         {
-            // Members not declared on T, such as captured locals or fields of a closure, are
-            // evaluated now by compiling and invoking a lambda, and emitted as constants.
-            if (node.Member.DeclaringType != typeof(T))
+            // Members not reached from the lambda parameter, such as captured locals or fields of a
+            // closure, are evaluated now by compiling and invoking a lambda, and emitted as constants.
+            if (!IsRootedAtParameter(node))
             {
                
                 var valueAsObject = Expression.Lambda<Func<object>>(Expression.Convert(node, typeof(object))).Compile()();
@@ -125,11 +131,24 @@ namespace AlneBex.Client.Http
             }
             else
             {
-                // Only the member name is written, so nested paths like x.A.B emit just B.
+                // Nested paths like x.A.B are written as A/B.
+                if (node.Expression is MemberExpression)
+                {
+                    Visit(node.Expression);
+                    builder.Append("/");
+                }
                 builder.Append(node.Member.Name);
             }
             
             return node;
+        }
+
+        private static bool IsRootedAtParameter(MemberExpression node)
+        {
+            Expression current = node.Expression;
+            while (current is MemberExpression)
+                current = ((MemberExpression)current).Expression;
+            return current is ParameterExpression;
         }
 
         /// <summary>
@@ -143,15 +162,22 @@ namespace AlneBex.Client.Http
                 {
                     case "EndsWith":
                     case "StartsWith":
-                        // Only the lowercased method name is written; the target and arguments are
-                        // not visited.
-                        builder.Append(node.Method.Name.ToLower());
+                        // The lowercased method name is written with the target and argument
+                        // visited inside it.
+                        builder.Append(node.Method.Name.ToLower() + "(");
+                        Visit(node.Object);
+                        builder.Append(", ");
+                        Visit(node.Arguments[0]);
+                        builder.Append(")");
                         break;
                     case "Contains":
-                        // Arguments and target are inserted with the expression's ToString, not
-                        // visited, so the text is the expression form rather than an evaluated
-                        // value.
-                        builder.Append(string.Format("substringof('{0}', {1})", node.Arguments[0] ,node.Object));
+                        // The argument and target are visited, so values and property names are
+                        // emitted.
+                        builder.Append("substringof(");
+                        Visit(node.Arguments[0]);
+                        builder.Append(", ");
+                        Visit(node.Object);
+                        builder.Append(")");
                         break;
                     default:
                         throw new NotSupportedException("The method '" + node.Method.Name + "' is not supported");

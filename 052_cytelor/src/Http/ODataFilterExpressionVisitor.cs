@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq.Expressions;
 using System.Text;
 
@@ -25,14 +26,18 @@ namespace cytelor.Http
                 {
                     case "EndsWith":
                     case "StartsWith":
-                        builder.Append(node.Method.Name.ToLower());
+                        builder.Append(node.Method.Name.ToLower() + "(");
+                        Visit(node.Object);
+                        builder.Append(", ");
+                        Visit(node.Arguments[0]);
+                        builder.Append(")");
                         break;
                     // The argument is written first and the instance second, matching OData's
                     // substringof(needle, haystack) order.
                     case "Contains":
-                        builder.Append("substringof('");
+                        builder.Append("substringof(");
                         Visit(node.Arguments[0]);
-                        builder.Append("', ");
+                        builder.Append(", ");
                         Visit(node.Object);
                         builder.Append(")");
                         break;
@@ -115,8 +120,14 @@ namespace cytelor.Http
                     case TypeCode.Object:
                         throw new NotSupportedException(string.Format("The constant for '{0}' is not supported", node.Value));
                     default:
-                        // Numbers and dates use their ToString under the current culture.
-                        builder.Append(node.Value);
+                        // Numbers are appended in invariant form, enums as their underlying number and
+                        // dates as datetime literals, so formatting does not follow the thread culture.
+                        if (node.Value is Enum)
+                            builder.Append(Convert.ToString(Convert.ChangeType(node.Value, Enum.GetUnderlyingType(node.Value.GetType())), CultureInfo.InvariantCulture));
+                        else if (node.Value is DateTime)
+                            builder.Append("datetime'" + ((DateTime)node.Value).ToString("yyyy-MM-ddTHH:mm:ss.fffffff", CultureInfo.InvariantCulture) + "'");
+                        else
+                            builder.Append(Convert.ToString(node.Value, CultureInfo.InvariantCulture));
                         break;
                 }
             }
@@ -125,12 +136,13 @@ namespace cytelor.Http
         }
 
         /// <summary>
-        /// Only members declared on T itself are written as field names. Any other member, such as
-        /// a captured local, is compiled and evaluated now, and its value is emitted as a constant.
+        /// Only members reached from the lambda parameter are written as field names, a nested path
+        /// x.A.B as A/B. Any other member, such as a captured local, is compiled and evaluated now,
+        /// and its value is emitted as a constant.
         /// </summary>
         protected override Expression VisitMember(MemberExpression node)
         {
-            if (node.Member.DeclaringType != typeof(T))
+            if (!IsRootedAtParameter(node))
             {
                 var convert = Expression.Convert(node, typeof(object));
                 var lambda = Expression.Lambda<Func<object>>(convert);
@@ -140,9 +152,24 @@ namespace cytelor.Http
                 VisitConstant(Expression.Constant(result));
             }
             else
+            {
+                if (node.Expression is MemberExpression)
+                {
+                    Visit(node.Expression);
+                    builder.Append("/");
+                }
                 builder.Append(node.Member.Name);
+            }
             
             return node;      
+        }
+
+        private static bool IsRootedAtParameter(MemberExpression node)
+        {
+            Expression current = node.Expression;
+            while (current is MemberExpression)
+                current = ((MemberExpression)current).Expression;
+            return current is ParameterExpression;
         }
     }
 }
