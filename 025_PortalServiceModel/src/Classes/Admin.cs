@@ -8,9 +8,8 @@ namespace PortalServiceModel.Classes
         private string _email;
         public string Email 
         { 
-            // The getter throws when no email has been set, because ToLower is called on null. The
-            // setter also throws on null.
-            get { return _email.ToLower(); }
+            // The getter returns null while no email is set; the setter throws on null.
+            get { return _email?.ToLower(); }
             set { _email = value.ToLower(); }
         }
         public string FullName { get; set; }

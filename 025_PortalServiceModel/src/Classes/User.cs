@@ -11,11 +11,11 @@ namespace PortalServiceModel.Classes
         private string _email;
         /// <summary>
         /// Stored and returned in lower case, so address comparisons ignore case. A null email
-        /// throws in both the getter and the setter.
+        /// throws in the setter; the getter returns null while no email is set.
         /// </summary>
         public string Email
         {
-            get { return _email.ToLower(); }
+            get { return _email?.ToLower(); }
             set { _email = value.ToLower(); }
         }
 
