@@ -36,7 +36,16 @@ namespace otpnetFileSystem
             {
                 Utility.Log("Starting File Transfer to: " + transfer.SendTo, ErrorLevel.Info);
 
-                string filePath = Path.Combine(Utility.GetServerDestinationFolder(transfer.sqlConnectionString), transfer.encryptedName);
+                string filePath;
+                try
+                {
+                    filePath = Path.Combine(Utility.GetServerDestinationFolder(transfer.sqlConnectionString), transfer.encryptedName);
+                }
+                catch (Exception ex)
+                {
+                    Utility.Log("Could not resolve the folder for " + transfer.encryptedName + ". \n\nError: " + ex, ErrorLevel.Error);
+                    return;
+                }
 
                 if (File.Exists(filePath))
                 {
