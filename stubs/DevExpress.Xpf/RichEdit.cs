@@ -85,9 +85,14 @@ namespace DevExpress.Xpf.RichEdit
         /// <summary>length characters from the start-th (both cut to the document's end).</summary>
         public DocumentRange CreateRange(int start, int length) => new DocumentRange(start, length);
 
+        public DocumentPosition CreatePosition(int start) => new DocumentPosition(start);
+
+        /// <summary>The whole document.</summary>
+        public DocumentRange Range => CreateRange(0, Offset(box.Document.ContentEnd));
+
         public string GetRtfText(DocumentRange range)
         {
-            var text = new TextRange(Pointer(range.Start.ToInt()), Pointer(range.End));
+            var text = new TextRange(Pointer(range.Start.ToInt()), Pointer(range.End.ToInt()));
             using (var stream = new MemoryStream())
             {
                 text.Save(stream, DataFormats.Rtf);
@@ -134,7 +139,7 @@ namespace DevExpress.Xpf.RichEdit
 
         public DocumentPosition Start { get; }
         public int Length { get; }
-        internal int End => (int)Math.Min((long)Start.ToInt() + Length, int.MaxValue);
+        public DocumentPosition End => new DocumentPosition((int)Math.Min((long)Start.ToInt() + Length, int.MaxValue));
     }
 
     public class Section

@@ -92,11 +92,11 @@ namespace SolroNor.Controls
             // For example, "ab\r\ncd" counts 5, not 6.
             if (string.Join(" ", Regex.Split(richControl.Text, @"(?:\r\n|\n|\r)")).Length > MAX_POSITION)
             {
-                var position = richControl.Document.CaretPosition;
+                var position = richControl.Document.CaretPosition.ToInt();
                 // Keeps the first 1000 document positions as RTF, so formatting survives the cut.
                 var richTextString = richControl.Document.GetRtfText(richControl.Document.CreateRange(0, MAX_POSITION));
                 richControl.RtfText = richTextString;
-                richControl.Document.CaretPosition = position;
+                richControl.Document.CaretPosition = richControl.Document.CreatePosition(Math.Min(position, richControl.Document.Range.End.ToInt()));
 
                 TextLimitPopupIsOpen = true;
             }
