@@ -35,18 +35,23 @@ namespace com.intuit.talredex.applications.adg.ADGCore.AOP
             if (!Authenticated(invocation))
                 throw new ADGSecurityException(invocation.Method, (ICredentials) Authentication.SavedCredentials, null);
 
-            SetupAuthenticationForRestRequest(invocation);
-
-            try
+            // Calls on one gateway share its template, so each call holds the gateway while its
+            // interceptors are attached.
+            lock (invocation.Target)
             {
+                SetupAuthenticationForRestRequest(invocation);
 
-                return invocation.Proceed();
-            }
-            finally
-            {
-                // Removing in finally keeps the interceptors off the shared template for later
-                // calls, whether this call returns or throws.
-                RemoveAuthenticationRequestInterceptors(invocation);
+                try
+                {
+
+                    return invocation.Proceed();
+                }
+                finally
+                {
+                    // Removing in finally keeps the interceptors off the shared template for later
+                    // calls, whether this call returns or throws.
+                    RemoveAuthenticationRequestInterceptors(invocation);
+                }
             }
 
         }
