@@ -3,11 +3,11 @@ namespace com.intuit.talredex.applications.adg.RESTGateway.FIDO.Implementation
     using com.intuit.talredex.applications.adg.RESTGateway.FIDO.Interface;
 
     /// <summary>
-    /// All factory instances share one gateway, created without a lock, so concurrent first calls
-    /// may each construct one.
+    /// Each thread gets its own gateway, shared by all factory instances on that thread.
     /// </summary>
     public class FIDOGatewayFactory
     {
+        [System.ThreadStatic]
         private static IFIDOGateway instance;
 
         public IFIDOGateway GetGateway()
