@@ -110,8 +110,9 @@ namespace com.intuit.talredex.applications.adg.RESTGateway.WorkflowService.Imple
         {
             get
             {
-                    // The indexer throws KeyNotFoundException when the key was never set.
-                    return contentDictionary["sourceDocumentUrl"];
+                    // Returns null when the key was never set.
+                    string url;
+                    return contentDictionary.TryGetValue("sourceDocumentUrl", out url) ? url : null;
             }
             set
             {
@@ -123,7 +124,8 @@ namespace com.intuit.talredex.applications.adg.RESTGateway.WorkflowService.Imple
         {
             get
             {
-                return contentDictionary["extractedDocumentUrl"];
+                string url;
+                return contentDictionary.TryGetValue("extractedDocumentUrl", out url) ? url : null;
             }
             set
             {
