@@ -193,6 +193,7 @@ namespace TaxData.Tests
             service.RetrieveClientAccess().AddClient("30");
             var report = (DBRepairReport)service.GetDBRepairAccess().ExecuteVacuumCommand();
             Assert.Equal("success", report.First().Value);
+            File.WriteAllText(Path.Combine(_folder, "tax_clone.db_tmp"), "");   // a clone left by an earlier run
             report = (DBRepairReport)service.GetDBRepairAccess().ExecuteCloneCommand();
             Assert.Equal("clonecommandsuccess", report.Single().Key);
             Assert.Equal("30", Open(Db, "I").RetrieveClientAccess().GetClientInfo("30").ClientNum);

@@ -41,6 +41,8 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
 
             try
             {
+                if (File.Exists(cloneFilePath))
+                    File.Delete(cloneFilePath);
                 RunCloneCommand(DBFileName, cloneFilePath, timeout);
             }
             catch (System.Exception e)
