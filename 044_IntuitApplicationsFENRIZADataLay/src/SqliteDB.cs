@@ -201,11 +201,14 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities
                         GC.WaitForPendingFinalizers();
                         string dbFilePathBupWithOldDBUserVersion = $"{_DBFilePath}_v{dbUserVersion}.copy";
                         // An existing backup with the same version suffix is never overwritten. In
-                        // that case the failed file stays in place and CreateNewDatabaseFile opens
-                        // it again.
+                        // that case the failed file is set aside under a time-stamped name instead.
                         if (!File.Exists(dbFilePathBupWithOldDBUserVersion))
                         {
                             File.Move(_DBFilePath, dbFilePathBupWithOldDBUserVersion);
+                        }
+                        else
+                        {
+                            File.Move(_DBFilePath, $"{_DBFilePath}_v{dbUserVersion}_{DateTime.UtcNow.Ticks}.copy");
                         }
                         CreateNewDatabaseFile();
                         // No further patches are attempted after a failure.
