@@ -30,7 +30,7 @@ namespace OTAPI.Module.Mappings
             // Each phone member becomes a tuple of kind, number and extension. Records with no
             // extension column put null in the third slot.
             CreateMap<Db.Employee, service.Employee.Responses.EmployeeResponse>()
-                .ForMember(dest => dest.BussinessPhone, opt => opt.MapFrom(y => new Tuple<api.Enums.PhoneType, string, string>(api.Enums.PhoneType.HomePhone, y.HomePhone, null)))
+                .ForMember(dest => dest.BussinessPhone, opt => opt.MapFrom(y => new Tuple<api.Enums.PhoneType, string, string>(api.Enums.PhoneType.WorkPhone, y.WorkPhone, null)))
                 .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(y => new Tuple<api.Enums.PhoneType, string, string>(api.Enums.PhoneType.MobilePhone, y.MobilePhone, null)))
                 .ForMember(dest => dest.FaxNo, opt => opt.MapFrom(y => new Tuple<api.Enums.PhoneType, string, string>(api.Enums.PhoneType.FaxPhone, y.WorkPhone, null)))
                 .ForMember(dest => dest.YourInfo, opt => opt.MapFrom(y => new Tuple<int, string, string, Guid, int>(y.EmployeeID, y.EmailAddress, y.Password, y.TokenKey, y.CompanyID)));
