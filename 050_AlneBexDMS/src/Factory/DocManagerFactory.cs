@@ -10,8 +10,8 @@ namespace AlneBex.DMS.Factory
     {
         /// <summary>
         /// Static, so every factory instance shares it and managers live for the process.
-        /// Dictionary is not thread-safe; concurrent first calls for one id can make Add throw on a
-        /// duplicate key.
+        /// Dictionary is not thread-safe, so every access to it is made under a lock on the
+        /// dictionary itself.
         /// </summary>
         private static readonly Dictionary<int, IDocManager> cache = new Dictionary<int, IDocManager>();
         private readonly Func<IDocManager> docManagerFactory;
@@ -23,14 +23,17 @@ namespace AlneBex.DMS.Factory
 
         public IDocManager GetOrCreate(int companyId)
         {
-            if (!cache.ContainsKey(companyId))
+            lock (cache)
             {
-                var docManager = docManagerFactory();
-                docManager.Initialize(companyId);
-                cache.Add(companyId, docManager);
-            }
+                if (!cache.ContainsKey(companyId))
+                {
+                    var docManager = docManagerFactory();
+                    docManager.Initialize(companyId);
+                    cache.Add(companyId, docManager);
+                }
 
-            return cache[companyId];
+                return cache[companyId];
+            }
         }
     }
 }
