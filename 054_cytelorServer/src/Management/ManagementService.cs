@@ -21,7 +21,10 @@ namespace cytelor.Server.Management
         /// </summary>
         public static void CloseCallbackChannels()
         {
-            foreach (var cb in CallbackChannels)
+            List<IManagementCallback> channels;
+            lock (channelLock)
+                channels = CallbackChannels.ToList();
+            foreach (var cb in channels)
                 ((ICommunicationObject)cb).Close();
         }
 
@@ -69,8 +72,11 @@ namespace cytelor.Server.Management
             {
                 var channel = OperationContext.Current.GetCallbackChannel<IManagementCallback>();
                 ((ICommunicationObject)channel).Faulted += ManagementService_Faulted;
-                if (!CallbackChannels.Contains(channel))
-                    CallbackChannels.Add(channel);
+                lock (channelLock)
+                {
+                    if (!CallbackChannels.Contains(channel))
+                        CallbackChannels.Add(channel);
+                }
 
                 return true;
             }
@@ -85,7 +91,8 @@ namespace cytelor.Server.Management
         /// </summary>
         private void ManagementService_Faulted(object sender, EventArgs e)
         {
-            CallbackChannels.Remove((IManagementCallback)sender);
+            lock (channelLock)
+                CallbackChannels.Remove((IManagementCallback)sender);
             ((ICommunicationObject)sender).Faulted -= ManagementService_Faulted;
         }
 
@@ -97,8 +104,11 @@ namespace cytelor.Server.Management
             try
             {
                 var channel = OperationContext.Current.GetCallbackChannel<IManagementCallback>();
-                if (CallbackChannels.Contains(channel))
-                    CallbackChannels.Remove(channel);
+                lock (channelLock)
+                {
+                    if (CallbackChannels.Contains(channel))
+                        CallbackChannels.Remove(channel);
+                }
 
                 return true;
             }
@@ -237,13 +247,19 @@ namespace cytelor.Server.Management
         /// </summary>
         public static void Log(string message, string error = "")
         {
-            foreach (var cb in CallbackChannels)
+            List<IManagementCallback> channels;
+            lock (channelLock)
+                channels = CallbackChannels.ToList();
+            foreach (var cb in channels)
                 cb.CallbackSafe(c => c.Log(message, error));
         }
 
         public static void StatusChanged(string name, ConfigStatus status)
         {
-            foreach (var cb in CallbackChannels)
+            List<IManagementCallback> channels;
+            lock (channelLock)
+                channels = CallbackChannels.ToList();
+            foreach (var cb in channels)
                 cb.CallbackSafe(c => c.StatusChanged(name, status));
         }
 
