@@ -125,8 +125,10 @@ namespace cytelor.Server.Messaging
       var userId = (int)AssistantObject.user_id;
 
       using (var scope = this.db.BeginWork()) {
-        // A contact that is not found gives null here, and the next line then throws.
+        // A contact that is not found gives null here, and the event is then a no-op.
         var contact = scope.GetContactByPortalID(userId);
+        if (contact == null)
+          return;
         contact.APXPayerID  = (string)payerId;
         scope.SaveChanges();
       }
