@@ -28,6 +28,7 @@ namespace cytelor.Server
         private readonly IWorkerQueue workerQueue;
         private readonly ILog logger;
         private bool restartRequested = false;
+        private readonly ManualResetEvent stopEvent = new ManualResetEvent(false);
 
         public PortalHub Hub { get; set; }
 
@@ -110,6 +111,7 @@ namespace cytelor.Server
 
         public void Dispose()
         {
+            stopEvent.Set();
             // Job dispatching stops before the kernel and its singletons are disposed.
             workerQueue.JobDispatchThreadStop();
             kernel.Dispose();
@@ -165,13 +167,13 @@ namespace cytelor.Server
                         DateTime requestedTime = new DateTime(now.Year, now.Month, now.Day, 2, 0, 0).AddDays(1);
                         var ts = requestedTime - now; //time away from now
                         logger.Info(String.Format("New connection will be obtained at {0}", requestedTime.ToString()));
-                        Thread.Sleep(ts);
+                        if (stopEvent.WaitOne(ts)) return;
                     }
                     else
                     {
                         // Later reconnects start 24 hours after the previous one finished, so
                         // retry time pushes the schedule later.
-                        Thread.Sleep(TimeSpan.FromHours(24));
+                        if (stopEvent.WaitOne(TimeSpan.FromHours(24))) return;
                     }
                     logger.Info("Obtaining new Portal Hub connection...");
                     bool tryHubReconnect = true;
@@ -188,12 +190,12 @@ namespace cytelor.Server
                         catch (Exception e)
                         {
                             logger.Error("Could not reconnect to service bus... Retrying in 30 seconds...", e);
-                            Thread.Sleep(TimeSpan.FromSeconds(30));
+                            if (stopEvent.WaitOne(TimeSpan.FromSeconds(30))) return;
                         }
                     }
                     logger.Info("New Portal Hub connection obtained.");
                 }
-            }) { Name = "Portal Hub Initialization Monitor" };
+            }) { Name = "Portal Hub Initialization Monitor", IsBackground = true };
             t.Start();
         }
 
@@ -201,7 +203,7 @@ namespace cytelor.Server
         public void UpdateChecker()
         {
             // Reports the highest fldProgramVersion every five minutes. A failure is logged, and
-            // the loop carries on. The thread is a foreground thread with no exit.
+            // the loop carries on. The thread is a background thread that ends on Dispose.
             var t = new Thread(() =>
             {
                 while (true)
@@ -214,9 +216,9 @@ namespace cytelor.Server
                         Program.PostDatabaseUpdatedNotification(programVersion);
                     }
                     catch(Exception) { Program.LogMessage("Info", "Could not retrieve dbversion"); }
-                    Thread.Sleep(TimeSpan.FromMinutes(5));
+                    if (stopEvent.WaitOne(TimeSpan.FromMinutes(5))) return;
                 }
-            }) { Name = "DBUpdate Checker Thread" };
+            }) { Name = "DBUpdate Checker Thread", IsBackground = true };
             t.Start();
         }
     }
