@@ -89,7 +89,7 @@ Public Class ReportJobTests
         Assert.DoesNotContain("Date", PdfLines(pdf).First(Function(l) l.Contains("Name")))   ' its rows have no date (the staff sheet's have)
     End Sub
 
-    ' Wrong values on good input (issue 40): dates and per-contact totals as the billing and contact reports print them.
+    ' Wrong values on good input: dates and per-contact totals as the billing and contact reports print them.
 
     <Fact>
     Public Sub BillingReconciliationPrintsTransactionDatesAsDates()

@@ -1,8 +1,8 @@
 Imports ReportsGenerator
 Imports ReportsGenerator.ReportGenerator
 
-''' <summary>Layouts print what their loaders hand them (issue 44), subreport rows under their own row (issue 50), invoice totals,
-''' headings, letterhead and footer and the partial due date report's checklists (issue 58).</summary>
+''' <summary>Layouts print what their loaders hand them, subreport rows under their own row, invoice totals,
+''' headings, letterhead and footer and the partial due date report's checklists.</summary>
 <Collection("Reports")>
 Public Class ReportLayoutTests
     Private ReadOnly db As ReportsDatabase
@@ -64,7 +64,7 @@ Public Class ReportLayoutTests
 
     <Fact>
     Public Sub InvoiceTotalsHeadingsAndFirstPageFooterPrintWhereTheyBelong()
-        ' Issue 58: billing detail totals (time cards, then all rows), partial headings, letterhead paper and the first page footer.
+        ' Billing detail totals (time cards, then all rows), partial headings, letterhead paper and the first page footer.
         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
             conn.Open()
             Dim run = Sub(sql As String, value As Object)
