@@ -29,9 +29,9 @@ namespace AutoReminderEngine.Classes
             get { return _stopRequest; }
             set
             {
-                // The event is toggled on the old value, before it is replaced, so the reset or
-                // set reflects the previous state rather than the one being assigned.
-                if (_stopRequest)
+                // The event is reset when a stop is requested and set when it is lifted, so the
+                // reset or set reflects the state being assigned.
+                if (value)
                 {
                     mre.Reset();
                 }
@@ -522,9 +522,10 @@ namespace AutoReminderEngine.Classes
         private void WriteToEventViewer(String errorMessage = "")
         {
             EventLogEntryType myType = EventLogEntryType.Information;
-            // LogString is not cleared after writing, so each entry in a run repeats everything
-            // logged earlier in that run.
+            // LogString is cleared once taken, so each entry holds only what was logged since the
+            // previous entry.
             var MyCleanedString = LogString;
+            LogString = "";
 
             if (errorMessage.Length > 0)
             {
