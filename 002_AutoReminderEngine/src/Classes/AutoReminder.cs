@@ -128,8 +128,8 @@ namespace AutoReminderEngine.Classes
             DateTime futureDay = MaxDate(currentDay, intervalType, intervalAmount);
 
             // Day, week and month intervals look at the whole target day, e.g. 3 Day(s) from 10
-            // May gives 13 May 00:00:00 to 13 May 23:59:59; Hour(s) keeps today and shifts the
-            // time instead.
+            // May gives 13 May 00:00:00 to 13 May 23:59:59; Hour(s) shifts the time instead and
+            // moves the day only when the shift passes midnight.
             if (intervalType != "Hour(s)")
             {
                 currentDay = futureDay;
@@ -137,9 +137,12 @@ namespace AutoReminderEngine.Classes
             }
             else
             {
-                // Adding hours can pass midnight, which moves the pinned date to 31 Dec 1899 while
-                // the day stays today.
-                currentTime = currentTime.AddHours(intervalAmount);
+                // Adding hours can pass midnight, so the day follows the shifted time while the
+                // time stays pinned to 30 Dec 1899.
+                DateTime shifted = currentDate.AddHours(intervalAmount);
+                currentDay = new DateTime(shifted.Year, shifted.Month, shifted.Day);
+                futureDay = currentDay;
+                currentTime = new DateTime(1899, 12, 30, shifted.Hour, shifted.Minute, 0);
             }
 
             // The window covers one fifteen-minute slot, e.g. 10:30:00 to 10:44:59, matching the
