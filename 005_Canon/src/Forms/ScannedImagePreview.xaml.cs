@@ -242,6 +242,7 @@ namespace Canon.Forms
                             //PROGRESSBAR - Check if the ProgressBar has been Canceled by the user. 
                             if (previewProgressBar.ReturnProgress(_progressBarValue, _progressBarMaximum))
                             {
+                                this.canceled = true;
                                 return;    // Quit the loop. 
                             }
 
@@ -609,8 +610,9 @@ namespace Canon.Forms
             {
                 // The entry is ignored when it already names the current page or is above the page
                 // count. The regex has already ruled out values below 1.
-                if ((CurrentPage + 1) != int.Parse(CurrentPageIndex.Text)
-                    && (int.Parse(CurrentPageIndex.Text) <= PDFPages))
+                int enteredPage;
+                if (int.TryParse(CurrentPageIndex.Text, out enteredPage) && (CurrentPage + 1) != enteredPage
+                    && (enteredPage <= PDFPages))
                 {
                     //make current thumbnail -> border transparent
                     MakeBorderTransparent(CurrentPage);
@@ -650,8 +652,9 @@ namespace Canon.Forms
             {
                 if (!(IsLoading) && (IsValidNumericalEntry(CurrentPageIndex.Text)))
                 {
-                    if ((CurrentPage + 1) != int.Parse(CurrentPageIndex.Text)
-                        && (int.Parse(CurrentPageIndex.Text) <= PDFPages))
+                    int enteredPage;
+                    if (int.TryParse(CurrentPageIndex.Text, out enteredPage) && (CurrentPage + 1) != enteredPage
+                        && (enteredPage <= PDFPages))
                     {
                         //make current thumbnail -> border transparent
                         MakeBorderTransparent(CurrentPage);
