@@ -196,10 +196,15 @@ namespace Renbevia.DotNetDSI.DataEngine
 				else
 				{
 					ulong returnValueAsULong = 0;
+					// A double at or above 2^64 (UInt64.MaxValue as a double) cannot be held by ulong.
+					if (returnValue >= UInt64.MaxValue)
+					{
+						throw;
+					}
 					returnValueAsULong = (ulong)returnValue;
 					if (System.Convert.ToDouble(returnValueAsULong) != returnValue) //conversion got truncated
 					{
-						// The range and special-value tests sit inside the truncation branch.
+						// The remaining range and special-value tests sit inside the truncation branch.
 						// Negative values, NaN, infinities and values too large for ulong rethrow
 						// the parse exception. A small negative fraction such as -0.5 also lands
 						// here, because returnValue < 0.
