@@ -325,9 +325,9 @@ namespace Renbevia.DotNetDSI.DataEngine
                 "yyyy-MM-dd",
                 "MM/dd/yyyy"
                 };
-            // A null provider means the current culture is used. Any other layout throws
+            // The invariant culture keeps the slash as the date separator. Any other layout throws
             // FormatException, which is not caught here.
-            return DateTime.ParseExact(originalString, criticalFormats, null, System.Globalization.DateTimeStyles.None);
+            return DateTime.ParseExact(originalString, criticalFormats, CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None);
         }
         #endregion // Conversions from Dates and Timestamps
 
@@ -383,7 +383,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                         //eliminate "." and postfix '0's
                         returnStr = returnStr.Substring(0, returnStr.Length - originalDecimal.Scale - 1);
                         // Avoid returning mormal integers as empty string, which later may cause unexpected error in QE.
-                        if (string.IsNullOrEmpty(returnStr))
+                        if (string.IsNullOrEmpty(returnStr) || "-".Equals(returnStr))
                         {
                             return "0";
                         }
