@@ -180,7 +180,9 @@ namespace Renbevia.DotNetDSI.DataEngine
             DSIMonthSpan span = (DSIMonthSpan)source;
             // Years are expressed as months, so 3 years becomes 36 months. The sign is copied
             // unchanged.
-            return new DSIMonthSpan(0, span.Year * 12) { IsNegative = span.IsNegative };
+            DSIMonthSpan mInterval = new DSIMonthSpan(0, span.Year * 12) { IsNegative = span.IsNegative };
+            CheckLeadingMonth(mInterval, targetMetadata);
+            return mInterval;
         }
 
         private static object YearIntervalToString(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener)
