@@ -863,12 +863,13 @@ namespace Renbevia.DotNetDSI.DataEngine
                     throw;
 
                 // When the cast changed the value, a zero result from a value above 1 is rethrown.
-                // So are negatives, NaN and infinities. Any other mismatch is reported as
-                // truncation.
+                // So are values above the type maximum, negatives, NaN and infinities. Any other
+                // mismatch is reported as truncation.
                 uint returnValue = (uint)doubleValue;
                 if (doubleValue != (double)returnValue)
                 {
                     if ((0 == returnValue && 1 < doubleValue)
+                        || ((double)uint.MaxValue < doubleValue)
                         || (0 > doubleValue)
                         || double.IsNaN(doubleValue)
                         || double.IsPositiveInfinity(doubleValue)
