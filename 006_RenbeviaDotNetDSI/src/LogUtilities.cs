@@ -432,7 +432,7 @@ namespace Renbevia.DotNetDSI
         {
             // An empty LogNamespace matches every namespace, because IndexOf with an empty string
             // returns 0.
-            return namespaceStr.IndexOf(logger.LogNamespace, StringComparison.OrdinalIgnoreCase) == 0;
+            return (namespaceStr ?? "").IndexOf(logger.LogNamespace, StringComparison.OrdinalIgnoreCase) == 0;
         }
         #endregion
 
