@@ -15,8 +15,8 @@ namespace Renbevia.DotNetDSI
 
         private static string s_BrandedRegistryKey;
         /// <summary>
-        /// These keys stay null until SetConfigurationBranding runs; until then
-        /// GetDriverRegistryValue passes null to OpenSubKey.
+        /// These keys stay null until SetConfigurationBranding runs; if they are still
+        /// unset, GetDriverRegistryValue builds them from the current branding.
         /// </summary>
         private static string s_BrandedRegistryKey32;
         private static string s_BrandedServerRegistryKey;
@@ -188,6 +188,10 @@ namespace Renbevia.DotNetDSI
         public static object GetDriverRegistryValue(string keyName)
         {
             NullCheck("keyName", keyName);
+            if (null == s_BrandedRegistryKey)
+            {
+                SetConfigurationBranding(s_Branding);
+            }
 
             // On 64-bit machines, we need to look in both the 64-bit and 32-bit branches
             object value = null;
