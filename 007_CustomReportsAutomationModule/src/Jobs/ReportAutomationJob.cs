@@ -156,6 +156,8 @@ namespace CustomReportsAutomation.Module.Jobs
             // stops its job here instead of sending.
             if(customReport.AutomationEnabled)
             {
+                try
+                {
                 _logger.Trace(string.Format("[Report Automation] [{0}] Generating report.", _syncJobName));
                 string reportFilePath = _customReportAutomationModule.GenerateReport(customReport);
                 if(!ReportGenerator.IsNullOrEmpty(reportFilePath))
@@ -173,7 +175,9 @@ namespace CustomReportsAutomation.Module.Jobs
                     // address passed is null.
                     _emailService.SendErrorEmail(customReport.SelectedStaffEmails.FirstOrDefault());
                 }
-
+                }
+                finally
+                {
                 _logger.Trace(string.Format("[Report Automation] [{0}] Calculating next run date.", _syncJobName));
                 // The next date is worked out and saved whether or not the report was built, so
                 // one failed build does not make the job repeat at once.
@@ -186,6 +190,7 @@ namespace CustomReportsAutomation.Module.Jobs
                 // Taken from the saved report; if this time is not later than now, the condition
                 // is true again at once and the report runs again.
                 _nextJobRunTime = customReport.NextAutomationRunTime;
+                }
             }
             else
             {
