@@ -68,6 +68,7 @@ namespace CustomReportsAutomation.Module.Jobs
                 _reportAutomationJobs = new ThreadSafeDictionary<int, ReportAutomationJob>();
             }
 
+            var reportAutomationJobs = _reportAutomationJobs;
             var syncThread = new  Thread(()=>
                 {
                     // Only reports with automation enabled get a job; each starts waiting for that
@@ -75,8 +76,13 @@ namespace CustomReportsAutomation.Module.Jobs
                     foreach (CustomReports customReport in _customReportsService.GetCustomReports(x => x.AutomationEnabled))
                     {                                          
                         var reportAutomationJob = new ReportAutomationJob(_loggerFactory, _jobFactory, _customReportsService, _customReportAutomationModule, _emailService, customReport.CustomReportID, customReport.NextAutomationRunTime);
-                        _reportAutomationJobs.AddToCollection(customReport.CustomReportID, reportAutomationJob);
-                        _reportAutomationJobs[customReport.CustomReportID].Start();
+                        reportAutomationJobs.AddToCollection(customReport.CustomReportID, reportAutomationJob);
+                        reportAutomationJobs[customReport.CustomReportID].Start();
+                        if (_reportAutomationJobs != reportAutomationJobs)
+                        {
+                            reportAutomationJob.Stop();
+                            break;
+                        }
                     }
                 });
             syncThread.Start();
@@ -89,6 +95,10 @@ namespace CustomReportsAutomation.Module.Jobs
             {
                 // The checker's first pass waits for the jobs above, else it starts a second job for each report.
                 syncThread.Join();
+                if (_reportAutomationJobs != reportAutomationJobs)
+                {
+                    return;
+                }
                 _checkReportJobs = new CheckReportJobsJob(_loggerFactory, _jobFactory, _customReportsService, this);
                 _checkReportJobs.Start();
             });
@@ -99,7 +109,7 @@ namespace CustomReportsAutomation.Module.Jobs
 
         /// <summary>
         /// Builds the job on a background thread from the report's stored NextAutomationRunTime. If
-        /// no report has this ID, FirstOrDefault gives null and the thread throws.
+        /// no report has this ID, no job is created.
         /// </summary>
         public void StartNewReportAutomationJob(int customReportID)
         {
@@ -108,6 +118,10 @@ namespace CustomReportsAutomation.Module.Jobs
             var syncThread = new Thread(()=>
             {
                 CustomReports customReport = _customReportsService.GetCustomReports(x => x.CustomReportID == customReportID).FirstOrDefault();
+                if (customReport == null)
+                {
+                    return;
+                }
                 var reportAutomationJob = new ReportAutomationJob(_loggerFactory, _jobFactory, _customReportsService, _customReportAutomationModule, _emailService, customReportID, customReport.NextAutomationRunTime);
                 _reportAutomationJobs.AddToCollection(customReportID, reportAutomationJob);
                 _reportAutomationJobs[customReportID].Start();
@@ -139,14 +153,19 @@ namespace CustomReportsAutomation.Module.Jobs
         {
             _logger.Trace("[Report Automation] [Job Scheduler] Canceling all sync jobs.");
 
-            foreach (ReportAutomationJob syncJob in _reportAutomationJobs.Values)
+            var reportAutomationJobs = _reportAutomationJobs;
+            _reportAutomationJobs = null;
+
+            foreach (ReportAutomationJob syncJob in reportAutomationJobs.Values)
             {
                 syncJob.Stop();
             }
 
-            _checkReportJobs.Stop();
+            if (_checkReportJobs != null)
+            {
+                _checkReportJobs.Stop();
+            }
 
-            _reportAutomationJobs = null;
             _checkReportJobs = null;
         }
 
