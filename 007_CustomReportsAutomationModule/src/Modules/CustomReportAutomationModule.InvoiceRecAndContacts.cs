@@ -55,11 +55,11 @@ namespace CustomReportsAutomation.Module.Modules
             {
                 _logger.Trace("[Report Automation Module] Generating invoice reconciliation full detail report.");
 
-                // The office argument is a count, 0 when OfficeIDs is empty, and it is passed
-                // separately from the office company ID string offIDs.
+                // The office argument is a count, 0 when OfficeCompanyIDs is empty, and it is passed
+                // together with the office company ID string offIDs.
                 var reportDataHolder = ReportsGenerator.ReportGenerator.LoadInvoiceRecFull(customReport.ReportingPeriodPriorDate,
                         customReport.ReportingPeriodForwardDate, customReport.SortPrimaryText, amIDs, bmIDs, conIDs,
-                        customReport.OfficeIDs.Any() ? customReport.OfficeIDs.Count() : 0, offIDs, stsIDs, offGIDs,
+                        customReport.OfficeCompanyIDs.Any() ? customReport.OfficeCompanyIDs.Count() : 0, offIDs, stsIDs, offGIDs,
                         customReport.GroupByAccountManager, customReport.InvoiceReconShowNotes,
                         ReportsGenerator.ReportGenerator.GetMyCompanyName(), ReportUtility.REPORT_VERSION_STRING,
                         ReportsGenerator.ReportGenerator.GetMyCompanyNameByID(companyID), customReport.TitlePerPage,
