@@ -539,7 +539,7 @@ namespace calneZa.Cloud.Extensions
     {
         /// <summary>
         /// Returns the first page, counting from 1, whose cumulative bottom reaches `top`. Past the
-        /// last page's end, this never stops.
+        /// last page's end, this returns the last page.
         /// </summary>
         public static int PDFPageNumber(this double top, PDFPageData pageData)
         {
@@ -548,7 +548,7 @@ namespace calneZa.Cloud.Extensions
             do
             {
                 temp = top;
-            } while (temp > pageData.PageSize.Take(++pageNum).Sum(x => x.HeightThis));
+            } while (pageNum < pageData.PageSize.Count() && temp > pageData.PageSize.Take(++pageNum).Sum(x => x.HeightThis));
 
 
             return pageNum;
