@@ -17,6 +17,7 @@ namespace calneZa.Containers
     public class DragContainer : Border, IDisposable
     {
         private SolidColorBrush backgroundBrush = new SolidColorBrush(Color.FromArgb(204, 253, 255, 181));
+        private Point gestureStartInCanvas;
 
         #region Properties
         List<ESignContact> ComboBoxContents { get; set; }
@@ -587,9 +588,10 @@ namespace calneZa.Containers
                 DragParemeters.Dragging = true;
             else if (ResizeParameters.AllowSize)
                 ResizeParameters.Resizing = true;
-            // DragPoint is recorded for resizes too. MovedEventTrigger compares against it to
-            // decide whether anything moved.
+            // DragPoint is recorded for resizes too. MovedEventTrigger compares the canvas start
+            // position against the end position to decide whether anything moved.
             DragParemeters.DragPoint = e.GetPosition(this);
+            gestureStartInCanvas = e.GetPosition(MainCanvas);
             // Mouse capture keeps move and button-up events arriving when the cursor leaves the
             // box mid-gesture.
             this.CaptureMouse();
@@ -624,8 +626,8 @@ namespace calneZa.Containers
 
         private void MovedEventTrigger(MouseButtonEventArgs e)
         {
-            Point endPosition = e.GetPosition(this);
-            if (endPosition.X != DragParemeters.DragPoint.X || endPosition.Y != DragParemeters.DragPoint.Y)
+            Point endPosition = e.GetPosition(MainCanvas);
+            if (endPosition.X != gestureStartInCanvas.X || endPosition.Y != gestureStartInCanvas.Y)
                 MoveHandler.Invoke(this, null);
             // PlaceHolderCoords is the centre of the container. With left 100, top 40 and a 92 by
             // 42 control (a 100 by 50 container), the centre is (150, 65).
