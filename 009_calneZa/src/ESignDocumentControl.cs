@@ -256,6 +256,7 @@ namespace calneZa
 
                 // Reset main render area
                 this.ClearMainCanvas();
+                this.Placements.Clear();
 
                 this.ThumbnailScrView.ScrollToTop();
 
@@ -626,6 +627,7 @@ namespace calneZa
                 lock (syncLock)
                 {
                     IsLoading = true;
+                    UserCancelled = false;
 
                     this.Mode = mode;
 
@@ -652,7 +654,7 @@ namespace calneZa
 
         private void BeginPDFProcessing(string filePath, bool IsFirst = false)
         {
-            using (FileStream stream = new FileStream(filePath, FileMode.Open))
+            using (FileStream stream = new FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             {
                 this.StartProgressControl();
 
