@@ -160,14 +160,20 @@ namespace DatabaseMigrator.SqlDataClasses
 				switch (col.DataType)
 				{
 					case "nvarchar":
-					case "varbinary":
+					case "nchar":
 						// Halved to characters, e.g. nvarchar max_length 100 gives size 50;
-						// varbinary is halved the same way.
+						// varbinary, varchar and char keep the byte length.
 						short val = (short) row[2];
 						if (val == -1)
 							col.DataSize = "max";
 						else
 							col.DataSize = ((int)(val/2)).ToString();
+						break;
+					case "varbinary":
+					case "varchar":
+					case "char":
+						short len = (short) row[2];
+						col.DataSize = len == -1 ? "max" : len.ToString();
 						break;
 					case "ssma_timestamp":
 						col.DataSize = "";
