@@ -109,8 +109,9 @@ namespace DatabaseMigrator
 					string indexName = (string) index["IndexName"];
 					// The create script must be captured before the drop, since the definition is
 					// read from the live index.
-					indexCreateQueries.Add(SqlAccess.GetField<string>(Resources.GetSQLCreateIndexQuery.Fill(indexName.EscapeSqlLiteral())));
+					string createIndexQuery = SqlAccess.GetField<string>(Resources.GetSQLCreateIndexQuery.Fill(indexName.EscapeSqlLiteral()));
 					SqlAccess.RunSQL(dropIndex.Fill(indexName.QuoteSqlIdentifier(), action.Table));
+					indexCreateQueries.Add(createIndexQuery);
 				}
 
 				SqlAccess.RunSQL(query);
