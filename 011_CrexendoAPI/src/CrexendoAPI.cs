@@ -287,8 +287,8 @@ namespace CrexendoAPI
             // is active, Start does nothing.
             if (crexendoTask == null)
             {
-                // _Init is async void, so this task finishes at the first await, and the
-                // continuation can run before the retry loop ends.
+                // _Init runs synchronously on this task, so the continuation runs only after
+                // the retry loop ends.
                 crexendoTask = new Task(_Init);
                 crexendoTask.ContinueWith((t) => { crexendoTask.Dispose(); crexendoTask = null; });
                 crexendoTask.Start();
@@ -562,7 +562,7 @@ namespace CrexendoAPI
             {
                 if (wait)
                 {
-                    await Task.Delay(3000);
+                    Task.Delay(3000).Wait();
                     wait = false;
                 }
                 if (!HasToken)
@@ -577,7 +577,7 @@ namespace CrexendoAPI
                         // The anonymous type property names become the JSON keys accountNum,
                         // companyName and email.
                         string arr = JsonConvert.SerializeObject(new { accountNum, companyName, email });
-                        var data = Encoding.ASCII.GetBytes(arr);
+                        var data = Encoding.UTF8.GetBytes(arr);
                         using (var stream = req.GetRequestStream())
                         {
                             stream.Write(data, 0, data.Length);
@@ -766,8 +766,8 @@ namespace CrexendoAPI
         private bool disposedValue = false; // To detect redundant calls
 
         /// <summary>
-        /// Clears the credentials and drops the socket reference without disconnecting it; set
-        /// Enabled to false first to close it.
+        /// Clears the credentials and disables the client, which closes the socket and removes
+        /// its listeners.
         /// </summary>
         protected virtual void Dispose(bool disposing)
         {
@@ -775,6 +775,7 @@ namespace CrexendoAPI
             {
                 if (disposing)
                 {
+                    Enabled = false;
                     crexToken = null;
                     token = null;
                     companyName = null;
