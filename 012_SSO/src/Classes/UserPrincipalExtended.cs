@@ -119,10 +119,22 @@ namespace SSO.Classes
         {
             get
             {
-                var container = DistinguishedName.Split(',')[0];
+                var container = DistinguishedName.Substring(0, FirstRdnEnd(DistinguishedName));
                 container += ",";
                 return DistinguishedName.Replace(container, string.Empty);
             }
+        }
+
+        private static int FirstRdnEnd(string dn)
+        {
+            for (var i = 0; i < dn.Length; i++)
+            {
+                if (dn[i] == '\\')
+                    i++;
+                else if (dn[i] == ',')
+                    return i;
+            }
+            return dn.Length;
         }
 
         /// <summary>
