@@ -360,6 +360,8 @@ namespace otpnet
 
                     var handlers = new List<Task>();
 
+                    try
+                    {
                     // Accept a connection from each notified client
 
                     while (handlers.Count < total)
@@ -396,6 +398,14 @@ namespace otpnet
 
                     // Wait for all clients to finish downloading
                     Task.WaitAll(handlers.ToArray());
+                    }
+                    finally
+                    {
+                        if (listener != null)
+                        {
+                            listener.Dispose();
+                        }
+                    }
                 });
             }
 
