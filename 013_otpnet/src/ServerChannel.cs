@@ -499,6 +499,7 @@ namespace otpnet
     {
         lock (SyncRoot)
         {
+            bool droppedLocal = Connected;
             if (ConnectedToRemote)
             {
                 // We are already connected to a server.
@@ -543,7 +544,15 @@ namespace otpnet
             // rolls this connect back.
             if (Do<bool>(service =>
             {
-                service.Connect(Domain, Application, EmployeeID);
+                try
+                {
+                    service.Connect(Domain, Application, EmployeeID);
+                }
+                catch (FaultException)
+                {
+                    // Do rethrows service faults; a refused registration rolls back like a failed one.
+                    return false;
+                }
                 return true;
             }, 1))
             {
@@ -589,6 +598,15 @@ namespace otpnet
 
             Proxy = oldProxy;
             Endpoint = oldEndpoint;
+
+            if (droppedLocal)
+            {
+                // The local link was closed above; bring it back in the background.
+                Poll(() =>
+                {
+                    return Reconnect();
+                });
+            }
 
             return false;
         }
@@ -695,16 +713,17 @@ namespace otpnet
                 }
                 catch (Exception ex)
                 {
-                    channel.Abort();
-
                     if (
+                        !(ex is FaultException) && (
                         ex is EndpointNotFoundException ||
                         ex is TimeoutException ||
                         ex is ChannelTerminatedException ||
                         ex is CommunicationObjectFaultedException ||
                         ex is ProtocolException ||
-                        ex is CommunicationException)
+                        ex is CommunicationException))
                     {
+                        channel.Abort();
+
                         // Server cannot be reached. Wait, and then retry.
                         Network.Log(
                             LogLevel.Trace,
@@ -721,7 +740,10 @@ namespace otpnet
                         {
                             // No timeout: the retry waits until something pulses SyncRoot, such as
                             // a new connection or Destroy.
-                            Monitor.Wait(SyncRoot);
+                            if (Channel == channel)
+                            {
+                                Monitor.Wait(SyncRoot);
+                            }
                         }
                     }
                     else
