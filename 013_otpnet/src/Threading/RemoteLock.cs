@@ -119,6 +119,7 @@ namespace otpnet.Threading
                         throw new SynchronizationLockException();
                     }
                     Release(client);
+                    Monitor.PulseAll(own);
                 }
                 Monitor.Pulse(wait);
             }
@@ -137,6 +138,7 @@ namespace otpnet.Threading
                         throw new SynchronizationLockException();
                     }
                     Release(client);
+                    Monitor.PulseAll(own);
                 }
                 Monitor.PulseAll(wait);
             }
@@ -213,10 +215,13 @@ namespace otpnet.Threading
                 {
                     Monitor.Wait(own);
                 }
-                // Acquires even when the client has closed, unlike Enter.
-                Acquire(client, thread);
+                // Acquires only while the client is still open, like Enter.
+                if (IsOpen(client))
+                {
+                    Acquire(client, thread);
 
-                taken = holds;
+                    taken = holds;
+                }
             }
         }
         public Boolean Wait(ClientChannel client, Int32 thread, Int32 timeout)
@@ -256,9 +261,12 @@ namespace otpnet.Threading
                                     return false;
                                 }
                             }
-                            Acquire(client, thread);
+                            if (IsOpen(client))
+                            {
+                                Acquire(client, thread);
 
-                            taken = holds;
+                                taken = holds;
+                            }
 
                             Monitor.Exit(own);
                             return true;
