@@ -22,7 +22,7 @@ namespace com.intuit.talredex.applications.adg.OIIGateway.Domain
         [DataMember(Name="address2")]
         public string Address2 { get; set;}
 
-        [DataMember(Name = "addaddress3ress")]
+        [DataMember(Name = "address3")]
         public string Address3 { get; set; }
 
         [DataMember(Name="city")]
