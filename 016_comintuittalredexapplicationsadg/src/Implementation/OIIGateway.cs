@@ -203,7 +203,7 @@ namespace com.intuit.talredex.applications.adg.OIIGateway.Implementation
             return CreateRealmForAuthenticatedUser(CompanyName, realmAttributes);
         }
 
-        [LogCall, HandleException, Authenticate(AuthenticationModeType.IAM_TICKET)]
+        [LogCall, HandleException, Authenticate(AuthenticationModeType.NONE)]
         public OIIIAMTicket SignIn(OIILogin login)
         {
             // The login is posted to create a ticket. A failed sign-in surfaces as an
