@@ -208,7 +208,7 @@ namespace CP3APIDotNet
         /// 화일의 확장명이 .jpg, .jpe, .jpeg 이면 jpg, .bmp 이면 bitmap, .tif 이면 tiff 로 저장한다.
         /// compType = 1(무압축), 2(비손실압축), 3(손실압축), 9(bitmap)
         /// </summary>
-        [DllImport(lib_Path, EntryPoint = "CPAPICompImageW")]
+        [DllImport(lib_Path, EntryPoint = "CPAPICompImageW", CharSet = CharSet.Unicode)]
         internal static extern int CPAPICompImage(ref CPAPIIMAGEINFO pInfoW, ref IntPtr pBuffer, ref int size, byte CompType, string lpszFileName);
         /// <summary>
         /// CP3API가 지정된 메모리를 해제한다.
