@@ -42,8 +42,6 @@ namespace AlneBex.Service
         {
             if (!this.booted)
             {
-                this.booted = true;
-
                 this.kernel = AlneBexBootstrapper.Initialize();
                 this.listener = this.kernel.Get<IHttpRelayListener>();
                 this.queue = this.kernel.Get<IServiceBusQueue>();
@@ -52,6 +50,7 @@ namespace AlneBex.Service
                 this.logger = this.kernel.Get<ILoggerFactoryAdapter>().GetLogger(this.GetType());
                 this.killSwitch = this.kernel.Get<IHttpKillSwitch>();
                 this.killSwitch.KillEvent += KillEvent;
+                this.booted = true;
             }
         }
         /// <summary>
@@ -74,10 +73,10 @@ namespace AlneBex.Service
         /// </summary>
         private void RunIXTEVEX()
         {
-            this.InitOnce();
-
             try
             {
+                this.InitOnce();
+
                 if (this.logger.IsDebugEnabled)
                 {
                     this.logger.Debug("[SERVICE] Starting IXTEVEX...");
@@ -110,7 +109,7 @@ namespace AlneBex.Service
             }
             catch (Exception e)
             {
-                if (this.logger.IsDebugEnabled)
+                if (this.logger != null && this.logger.IsDebugEnabled)
                 {
                     this.logger.Debug("[SERVICE] Startup Failed! Unexpected Exception Thrown.", e);
                 }
@@ -230,10 +229,20 @@ namespace AlneBex.Service
         {
             // The 30000 ms limit covers all modules together. Modules still running after it are
             // not waited for, and the list is cleared either way.
-            Task.WaitAll(this.initializers.Select(module => Task.Run(()=> 
+            try
             {
-                module.Uninitialize();
-            })).ToArray(), 30000); //you have up to 30 seconds to shut down
+                Task.WaitAll(this.initializers.Select(module => Task.Run(()=> 
+                {
+                    module.Uninitialize();
+                })).ToArray(), 30000); //you have up to 30 seconds to shut down
+            }
+            catch (AggregateException e)
+            {
+                if (this.logger != null && this.logger.IsDebugEnabled)
+                {
+                    this.logger.Debug("[SERVICE] Module shutdown failed.", e);
+                }
+            }
 
             this.initializers.Clear();
         }
