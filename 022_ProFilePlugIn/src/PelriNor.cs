@@ -215,7 +215,6 @@ namespace ProFilePlugIn
             advanced.ShowDialog();
             advanced.Dispose();
 
-            pfServices = null;
             GC.Collect();
         }
 
