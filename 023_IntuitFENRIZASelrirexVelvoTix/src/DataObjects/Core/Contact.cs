@@ -19,8 +19,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
         #region Public Properties
 
         /// <summary>
-        /// This event is declared but never raised here, so binding to it gets no change
-        /// notifications; OnPropertyChanged only updates IsDirty.
+        /// Raised by OnPropertyChanged on every change; IsDirty is set only once initialized.
         /// </summary>
         public event PropertyChangedEventHandler PropertyChanged;
 
@@ -50,6 +49,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
             {
                 IsDirty = true;
             }
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         #endregion

@@ -129,6 +129,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
             {
                 _isIndTaxReturnDirty = true;
             }
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         /// <summary>

@@ -156,6 +156,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
       {
          if (_isInitialized)
             IsDirty = true;
+         PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
       }
       #endregion
 

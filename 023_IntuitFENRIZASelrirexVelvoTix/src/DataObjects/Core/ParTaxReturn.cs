@@ -108,13 +108,14 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
         }
 
         /// <summary>
-        /// The values are ignored and the event is never raised; only the dirty flag changes, and
+        /// The values are ignored; the event is raised on every change, and the dirty flag changes
         /// only once initialization is done.
         /// </summary>
         protected void OnPropertyChanged(string propertyName, Object before, Object after)
         {
             // Only mark TaxReturn is dirty after initialization
             if (_isInitialized) _isParTaxReturnDirty = true;
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         #region Private and Internal methods

@@ -56,6 +56,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
             {
                 this.IsDirty = true;
             }
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         public bool IsDirty

@@ -41,12 +41,13 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
         }
 
         /// <summary>
-        /// The values are ignored and PropertyChanged is never raised; only IsDirty is set.
+        /// The values are ignored; PropertyChanged is raised, and IsDirty is set once initialized.
         /// </summary>
         private void OnPropertyChanged(string propertyName, Object before, Object after)
         {
             // Only mark contact is dirty after initialization
             if (_isInitialized) IsDirty = true;
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         public bool IsDirty

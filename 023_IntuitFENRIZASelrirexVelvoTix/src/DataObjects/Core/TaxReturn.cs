@@ -80,6 +80,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
             // initialization does.
             if (_isInitialized)
                 _isTaxReturnDirty = true;
+            PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
         }
 
         /// <summary>
