@@ -30,6 +30,12 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
         /// </summary>
         private bool _isParTaxReturnDirty;
         private long? _organisationID;
+        private string _principalProduct;
+        private string _taxShelterRegNumber;
+        private string _typeofEntity;
+        private string _taxMattersPartnerNumber;
+        private string _partnersCapitalAccounts;
+        private string _k1ExportTo1040;
 
         // PAR Services
         private IPARTaxReturnService _parTaxReturnService;
@@ -46,15 +52,35 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
         /// <summary>
         /// Principal Product Serial number on Form 1
         /// </summary>
-        public string PrincipalProduct { get; set; }
+        public string PrincipalProduct
+        {
+            get { return _principalProduct; }
+            set { if (_principalProduct == value) return; OnPropertyChanged("PrincipalProduct", _principalProduct, value); _principalProduct = value; }
+        }
 
-        public string TaxShelterRegNumber { get; set; }
+        public string TaxShelterRegNumber
+        {
+            get { return _taxShelterRegNumber; }
+            set { if (_taxShelterRegNumber == value) return; OnPropertyChanged("TaxShelterRegNumber", _taxShelterRegNumber, value); _taxShelterRegNumber = value; }
+        }
 
-        public string TypeofEntity { get; set; }
+        public string TypeofEntity
+        {
+            get { return _typeofEntity; }
+            set { if (_typeofEntity == value) return; OnPropertyChanged("TypeofEntity", _typeofEntity, value); _typeofEntity = value; }
+        }
 
-        public string TaxMattersPartnerNumber { get; set; }
+        public string TaxMattersPartnerNumber
+        {
+            get { return _taxMattersPartnerNumber; }
+            set { if (_taxMattersPartnerNumber == value) return; OnPropertyChanged("TaxMattersPartnerNumber", _taxMattersPartnerNumber, value); _taxMattersPartnerNumber = value; }
+        }
 
-        public string PartnersCapitalAccounts { get; set; }
+        public string PartnersCapitalAccounts
+        {
+            get { return _partnersCapitalAccounts; }
+            set { if (_partnersCapitalAccounts == value) return; OnPropertyChanged("PartnersCapitalAccounts", _partnersCapitalAccounts, value); _partnersCapitalAccounts = value; }
+        }
 
         public long? OrganisationID
         {
@@ -73,7 +99,11 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.Core
                 OnPropertyChanged("OrganisationID", before, after);
             }
         }
-        public string K1ExportTo1040 { get; set; }
+        public string K1ExportTo1040
+        {
+            get { return _k1ExportTo1040; }
+            set { if (_k1ExportTo1040 == value) return; OnPropertyChanged("K1ExportTo1040", _k1ExportTo1040, value); _k1ExportTo1040 = value; }
+        }
 
         /// <summary>
         /// Created lazily, so it is never null; with the parameterless constructor it is built with
