@@ -359,9 +359,9 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
 
         /// <summary>
         /// Records are keyed by Rectype, or by "Rectype_InstanceId" when an instance is present. A
-        /// second record with a key already seen is deleted only when some record's Rectype equals
-        /// that key, which is the last such type found. Otherwise it is kept and Add throws on the
-        /// duplicate key.
+        /// second record with a key already seen is deleted only when some record has the same
+        /// Rectype and instance, from the filing type of the last such record found. Otherwise it
+        /// is kept and Add throws on the duplicate key.
         /// </summary>
         private void CheckAndRepairDatabase(string clientNum, long efilableClientId, IEnumerable<EfilingRecType> efRecList)
         {
@@ -382,7 +382,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
                     {
                         foreach (EfilingRecType recTypeElement in dataLayer.GetEfilingRecTypeByEfilingTypeId(filingElement.Id))
                         {
-                            if (recTypeElement.Rectype.Equals(efRecName))
+                            if (recTypeElement.Rectype.Equals(efRec.Rectype) && string.Equals(recTypeElement.Instanceid ?? string.Empty, instanceId))
                             {
                                 efilingTypeId = filingElement.Id;
                             }

@@ -46,9 +46,10 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
         {
             using (Entities context = this.SqliteDB.GetEntities())
             {
-                // Removes every rec type of the given type whose Rectype matches, not only one
-                // row; only Rectype is read from the passed object.
-                this.DeleteEfilingRecTypes(context, context.EfilingRecTypes.Where(e => e.Efilingtype == efilingTypeId && e.Rectype == efilingRecType.Rectype));
+                // Removes every rec type of the given type whose Rectype and instance match, not
+                // only one row; a null instance counts as empty, so other instances are kept.
+                string instanceId = efilingRecType.Instanceid ?? "";
+                this.DeleteEfilingRecTypes(context, context.EfilingRecTypes.Where(e => e.Efilingtype == efilingTypeId && e.Rectype == efilingRecType.Rectype && (e.Instanceid ?? "") == instanceId));
                 context.SaveChanges();
             }
         }
