@@ -306,9 +306,9 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
             string key = GetKey(clientNumber, moduleChar);
 
             // Lower-cased so keys match without regard to case. For example, data path "C:\Data",
-            // client "AB1" and module "I" give "c:\dataab1.i". The path and key are joined with no
-            // separator.
-            key = (_dataPath + key).ToLower();
+            // client "AB1" and module "I" give "c:\data|ab1.i". The path and key are joined with
+            // '|', which cannot occur in a path.
+            key = (_dataPath + "|" + key).ToLower();
 
             return key;
         }
@@ -383,14 +383,23 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix
 
             lock (_locker)
             {
+                if (_taxReturnDict.TryGetValue(key, out taxReturn))
+                {
+                    return taxReturn;
+                }
+
                 // The return is taken from the cache or the database and then removed from the
                 // cache. From here on it lives only in the open dictionary, so the cache expiry
                 // callback can no longer save it on its own.
                 taxReturn = GetTaxReturnByClientNumber(clientNumber, moduleChar);
+                if (taxReturn == null)
+                {
+                    return null;
+                }
 
                 RemoveTaxReturnFromMemoryCache(clientNumber, moduleChar);
-                // TryAdd fails only if the key is already present. The fast path above ran outside
-                // the lock, so the key is not checked again here.
+                // TryAdd fails only if the key is already present. The key was checked again
+                // under the lock above.
                 if (!_taxReturnDict.TryAdd(key, taxReturn))
                 {
                     throw new Exception("Failed to open the tax return");
