@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Threading;
 using System.Threading.Tasks;
 using AlneBex.Client.Configuration;
 
@@ -11,6 +12,7 @@ namespace AlneBex.Client.Authentication
 	public class AuthenticationCache : Dictionary<string, IAuthClient>, IAuthenticationCache
 	{
 		private readonly object SyncRoot = new object ();
+		private readonly SemaphoreSlim authLock = new SemaphoreSlim (1, 1);
 		private readonly Func<IAuthClient> authClientFactory;
 
 		public AuthenticationCache (Func<IAuthClient> authClientFactory)
@@ -23,19 +25,27 @@ namespace AlneBex.Client.Authentication
 			// A name containing "~" can produce the same key as another name and CId pair.
 			string key = companyConfig.CompanyName + "~" + companyConfig.CId;
 
+			IAuthClient ret;
 			lock (SyncRoot) {
 				if (!ContainsKey (key)) {
 					var client = authClientFactory.Invoke ();
 					client.Initialize (companyConfig);
 					this.Add (key, client);
 				}
+				ret = this[key];
 			}
 
-			// This read and the authentication run outside the lock, so two callers can
-			// authenticate the same client concurrently.
-			IAuthClient ret = this[key];
+			// Authentication is serialized so that one client is not authenticated
+			// by two callers concurrently.
 			if (!ret.IsAuthenticated) {
-				await ret.AuthenticateAsync ();
+				await authLock.WaitAsync ();
+				try {
+					if (!ret.IsAuthenticated) {
+						await ret.AuthenticateAsync ();
+					}
+				} finally {
+					authLock.Release ();
+				}
 			}
 			return ret;
 		}
