@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Net.Http;
@@ -284,9 +285,9 @@ namespace AlneBex.Client.Http
 
                     // Only placeholders written in lower case can match, because the property name
                     // is lowered before the search; "{OrderId}" in a route is left as it is. A
-                    // null property value throws here. EscapeUriString leaves "/", "?" and "&" as
-                    // they are, so a value holding them changes the path or query.
-                    resourceUri = resourceUri.Replace(placeHolder, Uri.EscapeUriString(value.ToString()));
+                    // null property value throws here. EscapeDataString also escapes "/", "?" and
+                    // "&", so a value holding them stays within its own segment.
+                    resourceUri = resourceUri.Replace(placeHolder, Uri.EscapeDataString(value.ToString()));
                 }
             }
 
@@ -295,7 +296,8 @@ namespace AlneBex.Client.Http
 
         /// <summary>
         /// Turns a reply body into TResponse. Strings are returned unchanged. The listed numeric,
-        /// bool and DateTime types are parsed as plain text with the current culture, so a quoted
+        /// bool and DateTime types are parsed as plain text with the current culture (double and decimal use
+        /// the invariant culture), so a quoted
         /// JSON number such as "\"5\"" throws FormatException. Every other type, including char,
         /// float and nullable types, goes to Json.NET.
         /// </summary>
@@ -333,11 +335,11 @@ namespace AlneBex.Client.Http
             }
             else if (responseType == typeof(double))
             {
-                return (TResponse)(object)Convert.ToDouble(response);
+                return (TResponse)(object)Convert.ToDouble(response, CultureInfo.InvariantCulture);
             }
             else if (responseType == typeof(decimal))
             {
-                return (TResponse)(object)Convert.ToDecimal(response);
+                return (TResponse)(object)Convert.ToDecimal(response, CultureInfo.InvariantCulture);
             }
             else if (responseType == typeof(bool))
             {
