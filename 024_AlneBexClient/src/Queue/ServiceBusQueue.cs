@@ -176,6 +176,11 @@ namespace AlneBex.Client.Queue
                 {
                     queueClient?.Close();
                 }
+
+                if (!queueClient?.MessagingFactory?.IsClosed ?? false)
+                {
+                    queueClient?.MessagingFactory?.Close();
+                }
             }
             catch (UnauthorizedAccessException)
             {
@@ -279,6 +284,7 @@ namespace AlneBex.Client.Queue
                              azureResources.AuthenticateAsync().GetAwaiter().GetResult();
                              // Credentials were renewed, so the client is rebuilt with the new
                              // token.
+                             CloseQueueClient();
                              TryCreateNewQueueClient();
                          }
 
