@@ -17,8 +17,8 @@ namespace AlneBex.Client.Relay.Factory
         private readonly Func<IHttpRelayClient> clientFactory;
         private readonly Func<Azure.IAzureResources> resourceFactory;
         /// <summary>
-        /// Static, so it is shared by all factory instances; the check-then-add is not locked, and
-        /// two concurrent first calls for one key make Add throw on a duplicate key.
+        /// Static, so it is shared by all factory instances; every read and add is done under a lock
+        /// on it, and the first client stored for a key is the one handed back.
         /// </summary>
         private static Dictionary<string, IHttpRelayClient> cache = new Dictionary<string, IHttpRelayClient>();
 
@@ -34,18 +34,32 @@ namespace AlneBex.Client.Relay.Factory
             // Example: company "Acme" and id 7 give the key "Acme~7".
             var key = config.CompanyName + "~" + config.CId;
 
-            if (!cache.ContainsKey(key))
+            IHttpRelayClient cached;
+            lock (cache)
             {
-                var authClient = await authCache.GetClientAsync(config);
-                var resources = resourceFactory();
-                resources.Initialize(authClient);
-                await resources.AuthenticateAsync();
-                var client = clientFactory();
-                client.Initialize(resources);
-                cache.Add(key, client);
+                if (cache.TryGetValue(key, out cached))
+                {
+                    return cached;
+                }
             }
 
-            return cache[key];
+            var authClient = await authCache.GetClientAsync(config);
+            var resources = resourceFactory();
+            resources.Initialize(authClient);
+            await resources.AuthenticateAsync();
+            var client = clientFactory();
+            client.Initialize(resources);
+
+            lock (cache)
+            {
+                if (!cache.TryGetValue(key, out cached))
+                {
+                    cached = client;
+                    cache.Add(key, client);
+                }
+            }
+
+            return cached;
         }
     }
 }
