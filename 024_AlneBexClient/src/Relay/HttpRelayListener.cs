@@ -95,6 +95,7 @@ namespace AlneBex.Client.Relay
                 {
                     WebServiceHost host = null;
                     ConnectionStatusBehavior connectionStatusBehavior = null;
+                    bool lockTaken = false;
                     // Runs before the mutex wait, so a rapid restart sleeps here rather than
                     // holding the lock.
                     EnforceRetryTimeout();
@@ -103,7 +104,8 @@ namespace AlneBex.Client.Relay
                     {
                         // If another listener thread still holds the mutex, this thread leaves;
                         // the finally block still runs.
-                        if (!listenerLock.WaitOne(10))
+                        lockTaken = listenerLock.WaitOne(10);
+                        if (!lockTaken)
                         {
                             return;
                         }
@@ -123,7 +125,10 @@ namespace AlneBex.Client.Relay
                         // Written outside the lock, unlike the other writes to this flag.
                         isStarted = false;
                         ListenerThread_Cleanup(host, connectionStatusBehavior);
-                        listenerLock.ReleaseMutex();
+                        if (lockTaken)
+                        {
+                            listenerLock.ReleaseMutex();
+                        }
                     }
                 });
 
