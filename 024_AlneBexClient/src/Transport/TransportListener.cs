@@ -242,14 +242,15 @@ namespace AlneBex.Client.Transport
                 while (conn.HasUnreadPackets)
                 {
                     var packet = conn.Dequeue();
-                    taskList.Add(
-                        Task.Run(
+                    var task = new Task(
                             () =>
                                 {
                                     HandlePacket(
                                         conn,
                                         packet);
-                                }));
+                                });
+                    task.RunSynchronously();
+                    taskList.Add(task);
                 }
 
                 Task.WaitAll(taskList.ToArray());
