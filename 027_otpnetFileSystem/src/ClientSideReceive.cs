@@ -93,6 +93,7 @@ namespace otpnetFileSystem
             catch (Exception e)
             {
                 Utility.LogError("Could not start Receive Server", e, ErrorLevel.Error);
+                KeepListening = false;
             }
 
             //If KeepListening is True, Listen for TCP connections
@@ -152,7 +153,22 @@ namespace otpnetFileSystem
                     IFormatter formatter = new BinaryFormatter();
                     formatter.Binder = new FileWrapperBinder();
 
-                    FileWrapper fsWrap = (FileWrapper) formatter.Deserialize(netstream);
+                    FileWrapper fsWrap;
+                    try
+                    {
+                        fsWrap = (FileWrapper) formatter.Deserialize(netstream);
+                    }
+                    catch (Exception e)
+                    {
+                        Utility.LogError("Could not read file transfer data:", e, ErrorLevel.Error);
+                        Connections.Remove(Con);
+                        if (Connections.Count() == 0)
+                        {
+                            StopServerListening();
+                        }
+                        DownloadThreads.Remove(Thread.CurrentThread.ManagedThreadId);
+                        return;
+                    }
 
                     DLID++;
 
