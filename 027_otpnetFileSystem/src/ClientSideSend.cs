@@ -176,13 +176,15 @@ namespace otpnetFileSystem
 
         private void RaisePercentUpdated(object sender, PercentUpdatedEventArgs args)
         {
-            PercentUpdated(sender, args);
+            var handler = PercentUpdated;
+            if (handler != null) handler(sender, args);
         }
 
 
         private void RaiseOperationCompleted(object sender, OperationCompleteEventArgs args)
         {
-            OperationComplete(sender, args);
+            var handler = OperationComplete;
+            if (handler != null) handler(sender, args);
         }
 
         #endregion
