@@ -49,8 +49,8 @@ namespace otpnetFileSystem
                             )
                         {
                             //buffer encryption
-                            var bytesLenght = (int) oFilestream.Length;
-                            var byteProcessed = 0;
+                            var bytesLenght = oFilestream.Length;
+                            long byteProcessed = 0;
                             double lastPC = 0;
 
                             while (bytesLenght > 0)
@@ -93,7 +93,10 @@ namespace otpnetFileSystem
                                         ThreadID = System.Threading.Thread.CurrentThread.ManagedThreadId
                                     };
 
-                                    PercentUpdated(this, args);
+                                    if (PercentUpdated != null)
+                                    {
+                                        PercentUpdated(this, args);
+                                    }
                                 }
                             }
                             Utility.Log("Encrypting File Completed", ErrorLevel.Info);
