@@ -94,10 +94,11 @@ namespace otpnetFileSystem
                     var netstream = Client.GetStream();
                     Utility.Log("Acquired Connection " + Client.Client.RemoteEndPoint.ToString(), ErrorLevel.Trivial );
                     IFormatter formatter = new BinaryFormatter();
+                    formatter.Binder = new FileWrapperBinder();
 
                     FileWrapper w = (FileWrapper)formatter.Deserialize(netstream);
 
-                    using (FileStream Fs = new FileStream(Path.Combine(Utility.GetServerDestinationFolder(w.Domain), w.Name), FileMode.OpenOrCreate, FileAccess.Write))
+                    using (FileStream Fs = new FileStream(Path.Combine(Utility.GetServerDestinationFolder(w.Domain), Path.GetFileName(w.Name)), FileMode.OpenOrCreate, FileAccess.Write))
                     {
                         if (w.Name != String.Empty)
                         {
