@@ -68,6 +68,8 @@ namespace otpnetFileSystem
             catch (Exception e)
             {
                 Utility.Log("Could not start Recieve Server", ErrorLevel.Error);
+                KeepListening = false;
+                return;
             }
 
             //If KeepListening is True, Listen for TCP connections
@@ -83,12 +85,12 @@ namespace otpnetFileSystem
 
                     tcpConn.Client = listener.AcceptTcpClient(); //Accept the Request
 
-                    Connections.Add(tcpConn); //Add the connection to a TCPConnection object
+                    lock (Connections) Connections.Add(tcpConn); //Add the connection to a TCPConnection object
 
                     Utility.Log("Found Connection On Port: " + port, ErrorLevel.Info);
 
                     //Start Reading Data from TCP Client
-                    ProcessData(tcpConn);
+                    new Thread(ProcessData) {IsBackground = true}.Start(tcpConn);
                 }
                 else
                 {
@@ -96,6 +98,8 @@ namespace otpnetFileSystem
                     Thread.Sleep(500);
                 }
             }
+
+            listener.Stop();
         }
 
         private void ProcessData(object tcpConn)
@@ -115,16 +119,16 @@ namespace otpnetFileSystem
 
                     Utility.Log("Awaiting File Transfer", ErrorLevel.Info);
 
-                    //Prepare for reading data from the stream.
-                    fsWrap = (FileWrapper) formatter.Deserialize(netstream);
-
                     try
                     {
+                        //Prepare for reading data from the stream.
+                        fsWrap = (FileWrapper) formatter.Deserialize(netstream);
+
                         var DestinationFilePath = GetTempFilePath(fsWrap.Name);
 
                         Utility.Log("Initializing File Transfer: " + DestinationFilePath, ErrorLevel.Info);
                         //Open Temp FileStream for writing.
-                        using (var Fs = new FileStream(DestinationFilePath, FileMode.OpenOrCreate, FileAccess.Write))
+                        using (var Fs = new FileStream(DestinationFilePath, FileMode.Create, FileAccess.Write))
                         {
                             try
                             {
@@ -189,7 +193,7 @@ namespace otpnetFileSystem
                     Utility.Log("Network Stream Closed", ErrorLevel.Info);
                 }
                 //clean up
-                Connections.Remove(Con);
+                lock (Connections) Connections.Remove(Con);
             }
         }
 
@@ -208,21 +212,24 @@ namespace otpnetFileSystem
         {
             KeepListening = false;
 
-            var connected = Connections.Where(x => x.Client.Connected).Count() > 0;
-            while (connected)
+            lock (Connections)
             {
-                foreach (var con in Connections)
+                var connected = Connections.Where(x => x.Client.Connected).Count() > 0;
+                while (connected)
                 {
-                    try
+                    foreach (var con in Connections)
                     {
-                        con.Client.Close();
+                        try
+                        {
+                            con.Client.Close();
+                        }
+                        catch (Exception e)
+                        {
+                        }
                     }
-                    catch (Exception e)
-                    {
-                    }
-                }
 
-                connected = Connections.Where(x => x.Client.Connected).Count() > 0;
+                    connected = Connections.Where(x => x.Client.Connected).Count() > 0;
+                }
             }
         }
 
