@@ -108,7 +108,7 @@ namespace otpnetFileSystem
             osjwrap.Name = Path.GetFileName(ServerFilePath);
             osjwrap.MessageID = messageId;
             osjwrap.UnencryptedName = unencryptedName;
-            osjwrap.Domain = sqlConnectionString;
+            osjwrap.Domain = string.Empty;
             osjwrap.fileSize = fs.Length;
             osjwrap.Offset = 0;
             osjwrap.isSilent = silent;
