@@ -82,7 +82,7 @@ namespace BribeBex.SharedInterfaces.Helpers.Logging
             {
                 message = GetFormattedMessage(message, memberName, filePath);
                 // The exception goes to NLog separately from the message text.
-                _logger.Error(message, ex);
+                _logger.Error(ex, message);
             }
         }
         public void Debug(string message, [CallerMemberName]string memberName = "", [CallerFilePath]string filePath = "")
@@ -129,7 +129,7 @@ namespace BribeBex.SharedInterfaces.Helpers.Logging
             // user has a log of their own.
             var fileName = directory + "BribeBex.log";
             // Rolls over to numbered archives once the file passes 10240000 bytes, about 10 MB.
-            var logfile = new FileTarget() { FileName = fileName, ArchiveNumbering = NLog.Targets.ArchiveNumberingMode.Rolling, ArchiveAboveSize = 10240000, Layout = "${longdate} | ${level:uppercase=true} | ${message}" };
+            var logfile = new FileTarget() { FileName = fileName, ArchiveNumbering = NLog.Targets.ArchiveNumberingMode.Rolling, ArchiveAboveSize = 10240000, Layout = "${longdate} | ${level:uppercase=true} | ${message}${onexception:${newline}${exception:format=tostring}}" };
             config.AddTarget("logfile", logfile);
 
             // Read once at type load, so changing the variable needs a process restart.
