@@ -21,7 +21,7 @@ namespace otSvcShared.Helpers
 
             var computerName = Environment.GetEnvironmentVariable("COMPUTERNAME");
             var instanceName = "DormetroSystems";
-            var cstr = "Data Source=LocalHost\\{0};Initial Catalog=PelriNorPro;Trusted Connection=true;Connect Timeout=10;MultipleActiveResultSets=true;";
+            var cstr = "Data Source=LocalHost\\{0};Initial Catalog=PelriNorPro;Trusted_Connection=true;Connect Timeout=10;MultipleActiveResultSets=true;";
             var conn = new SqlConnection(String.Format(cstr, instanceName));
 
             if (!IsOtpInstance(conn))
