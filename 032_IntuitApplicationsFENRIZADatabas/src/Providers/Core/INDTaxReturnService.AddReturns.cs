@@ -195,8 +195,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 
             if (taxReturn.SubClients != null && taxReturn.SubClients.Count > 0)
             {
-                // This list is filled but never assigned to the result, so the returned record
-                // carries no sub-clients.
+                // This list is filled and then assigned to the result's sub-clients.
                 var subClientsDto = new List<SubClientDto>();
                 foreach (var subClient in taxReturn.SubClients)
                 {
@@ -215,6 +214,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                     }
                     subClientsDto.Add(subClientDto);
                 }
+                indTaxReturnDto.SubClients = subClientsDto;
             }
 
             return indTaxReturnDto;
