@@ -72,11 +72,19 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
 
             foreach (var statusTransactionDto in statusTransactionDtos)
             {
+                var existing = _statusTransactionRepository.SingleOrDefault(x => x.TaxReturnID == statusTransactionDto.TaxReturnID && x.StatusLookup.StatusName == statusTransactionDto.StatusName);
                 var statusTransaction = BuildStatusTransaction(statusTransactionDto);
 
-                statusTransactions.Add(statusTransaction);
+                if (existing == null)
+                {
+                    statusTransactions.Add(statusTransaction);
+                }
+                else
+                {
+                    _statusTransactionRepository.Update(statusTransaction);
+                }
             }
-            // All rows are handed over in one AddRange call, after every DTO has been resolved.
+            // All new rows are handed over in one AddRange call, after every DTO has been resolved.
             _statusTransactionRepository.AddRange(statusTransactions);
         }
 
@@ -87,21 +95,24 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
             // One bad DTO then stops the whole batch before AddRange runs.
             StatusTransactionDto existingStatus = BuildStatusTransactionDto(statusTransactionDto.TaxReturnID, statusTransactionDto.StatusName, Convert.ToInt32(statusTransactionDto.StatusValue));
 
-            // When a row already exists, it is returned as found. The DTO's value and date are not
-            // applied to it.
+            // When a row already exists, the DTO's value and date are applied to it.
             if (status == null)
             {
                 status = BuildTransaction(statusTransactionDto.TaxReturnID, existingStatus.StatusID, existingStatus.StatusValueID);
-                // A missing StatusDate falls back to the current UTC time. A given date is kept,
-                // so imported history keeps its original time.
-                if (statusTransactionDto.StatusDate == null)
-                {
-                    status.StatusDate = DateTime.UtcNow;
-                }
-                else
-                {
-                    status.StatusDate = statusTransactionDto.StatusDate;
-                }
+            }
+            else
+            {
+                status.StatusValueID = existingStatus.StatusValueID;
+            }
+            // A missing StatusDate falls back to the current UTC time. A given date is kept,
+            // so imported history keeps its original time.
+            if (statusTransactionDto.StatusDate == null)
+            {
+                status.StatusDate = DateTime.UtcNow;
+            }
+            else
+            {
+                status.StatusDate = statusTransactionDto.StatusDate;
             }
             return status;
         }
