@@ -75,7 +75,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                             person.PersonID = 0;
                             person.ContactID = null;
                             person.Contact = null;
-                            subClient.SubClientPersonID = person.PersonID;
+                            subClient.Person = person;
                         }
 
                         if (organisation != null)
@@ -84,7 +84,7 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
                             // reason, so no row is reused from the source data.
                             organisation.OrganisationID = 0;
                             organisation.ContactID = 0;
-                            subClient.SubClientOrganisationID = organisation.OrganisationID;
+                            subClient.Organisation = organisation;
                         }
 
                         unitOfWork.SubClientRepository.Add(subClient);
