@@ -78,10 +78,10 @@ namespace Intuit.Applications.FENRIZA.DatabaseService.Providers.Core
         /// </summary>
         public bool AddOrUpdateTaxLawTransactionsByTaxReturnID(Guid taxReturnID, int moduleID, List<TaxLawTransactionDto> taxLawTransactionDtos)
         {
-            // Keyed by FieldIdentifier across every transaction of the return, whatever its
-            // module, so a return holding two rows with the same identifier (for example in two
-            // modules) makes ToDictionary throw ArgumentException before anything is written.
-            var transactionsByReturnId = _taxLawTransactionRepository.GetAll(x => x.Where(t => t.TaxReturnID == taxReturnID).
+            // Keyed by FieldIdentifier across the return's transactions in this module only, so
+            // the same identifier used by another module does not collide here.
+            var transactionsByReturnId = _taxLawTransactionRepository.GetAll(x => x.Where(t => t.TaxReturnID == taxReturnID &&
+                                                                                            t.TaxLawLookup.ModuleID == (long)moduleID).
                                                         Select(t => new TaxLawTransactionDto()
                                                         {
                                                             TaxLawID = t.TaxLawID,
