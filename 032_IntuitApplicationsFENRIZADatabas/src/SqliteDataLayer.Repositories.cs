@@ -54,7 +54,15 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
             {
                 // Remove needs the entity to belong to, or be attachable to, this same context. An
                 // entity still tracked by another live context makes Entity Framework throw.
+                if (entities == null)
+                {
+                    dbSet(entities2).Attach(taxModule);
+                }
                 dbSet(entities2).Remove(taxModule);
+                if (entities == null)
+                {
+                    entities2.SaveChanges();
+                }
             }
             finally
             {
