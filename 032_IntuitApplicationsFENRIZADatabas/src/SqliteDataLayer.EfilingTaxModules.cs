@@ -43,12 +43,13 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
         /// </summary>
         public List<EfilingType> GetEfilingTypesWithFilter(int clientID)
         {
-            // FirstOrDefault gives null for an unknown id. The null client is then read inside the
-            // query below, so an unknown id does not fall back to the professional list.
+            // FirstOrDefault gives null for an unknown id. The client type is then null, so the
+            // query below finds no rows and an unknown id falls back to the professional list.
             Client efilableUserType = _context.Client.FirstOrDefault(f => f.ClientId == clientID);
+            var clientType = efilableUserType?.ClientType;
 
             IQueryable<EfilingType> efilingTypes = _context.EfilingType
-                                          .Where(type => type.UserType == efilableUserType.ClientType)
+                                          .Where(type => type.UserType == clientType)
                                           .OrderBy(t => t.EfilingId);
 
             // Any() runs one query, and ToList() below runs a second one. The fallback is chosen
@@ -86,9 +87,10 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
         public List<EfilingType> GetEfilingTypes(long efilableClientId)
         {
             Client efilableUserType = _context.Client.FirstOrDefault(f => f.ClientId == efilableClientId);
+            var clientType = efilableUserType?.ClientType;
 
             IQueryable<EfilingType> efilingTypes = _context.EfilingType
-                                          .Where(type => type.UserType == efilableUserType.ClientType)
+                                          .Where(type => type.UserType == clientType)
                                           .OrderBy(t => t.EfilingId);
 
             if (!efilingTypes.Any())
@@ -114,8 +116,9 @@ namespace Intuit.Applications.FENRIZA.DatabaseService
 
             Client efilableUserType = _context.Client.FirstOrDefault(f => f.ClientId == clientID);
 
+            var clientType = efilableUserType?.ClientType;
             IQueryable<EfilingRecType> efilingRecTypes = _context.EfilingRecType
-                                                         .Where(type => type.UserType == efilableUserType.ClientType)
+                                                         .Where(type => type.UserType == clientType)
                                                          .OrderBy(t => t.EfilingId);
 
             if (!efilingRecTypes.Any())
