@@ -29,13 +29,13 @@ namespace SolroNor.Controls
         /// </summary>
         public static readonly DependencyProperty ViewModelProperty
             = DependencyProperty.Register("ViewModel", typeof(SolroNor.ViewModels.PieGraphViewModel), typeof(PieGraphControl),
-                new FrameworkPropertyMetadata(new PieGraphViewModel()));
+                new FrameworkPropertyMetadata(new PieGraphViewModel(), OnViewModelChanged));
 
         public SolroNor.ViewModels.PieGraphViewModel ViewModel
         {
             get { return (SolroNor.ViewModels.PieGraphViewModel)GetValue(ViewModelProperty); }
-            // Only this CLR setter toggles the chart's visibility. A binding or a direct SetValue
-            // skips it. Null or empty data collapses the chart.
+            // The chart's visibility follows the assigned view model, whether set here, by a binding
+            // or by a direct SetValue. Null or empty data collapses the chart.
             set 
             { 
                 SetValue(ViewModelProperty, value);
@@ -55,6 +55,16 @@ namespace SolroNor.Controls
         {
             InitializeComponent();
             ViewModel = viewModel;
+        }
+
+        private static void OnViewModelChanged(DependencyObject d, DependencyPropertyChangedEventArgs e)
+        {
+            PieGraphControl control = (PieGraphControl)d;
+            PieGraphViewModel value = (PieGraphViewModel)e.NewValue;
+            if(value?.Data.Count > 0)
+                control.pieControl.Visibility = Visibility.Visible;
+            else
+                control.pieControl.Visibility = Visibility.Collapsed;
         }
 
         /// <summary>
