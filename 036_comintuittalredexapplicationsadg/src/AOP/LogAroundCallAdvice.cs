@@ -62,8 +62,12 @@ namespace com.intuit.talredex.applications.adg.ADGCore.AOP
             string Args = String.Empty;
             if (invocation.Arguments != null && invocation.Arguments.Length > 0)
             {
-                // Arguments are rendered with ToString and joined with single spaces.
-                Args = String.Join(" ", invocation.Arguments);
+                // Arguments are rendered with ToString, password parameters masked, and joined with single spaces.
+                ParameterInfo[] parms = invocation.Method.GetParameters();
+                Args = String.Join(" ", invocation.Arguments.Select((a, i) =>
+                    i < parms.Length && parms[i].Name != null && parms[i].Name.IndexOf("password", StringComparison.OrdinalIgnoreCase) >= 0
+                        ? "****"
+                        : (a == null ? String.Empty : a.ToString())));
             }
 
             string logMsg = String.Format("Begin method call {0} with the following arguments: {1}", invocation.Method.Name, Args);            
