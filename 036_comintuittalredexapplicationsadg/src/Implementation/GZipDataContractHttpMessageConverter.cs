@@ -71,9 +71,10 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
                 }
                 else
                 {
-                    // Rewinds in case the body was already read. This needs a seekable stream, and
-                    // a failure here surfaces as ADGConversionException.
-                    message.Body.Position = 0;
+                    // Rewinds in case the body was already read, when the stream is seekable. A
+                    // failure here surfaces as ADGConversionException.
+                    if (message.Body.CanSeek)
+                        message.Body.Position = 0;
                     
                     return ReadInternalXml<T>(message.Body, settings);
                 }
@@ -107,37 +108,37 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
                 settings.Encoding = charset;
 
 
-                // Serializing happens inside the body callback when the request is sent. The
-                // output is buffered first so its size is known before choosing whether to
-                // compress.
+                // Serializing happens before the body callback is set, so the headers are in
+                // place before the request is sent. The output is buffered first so its size is
+                // known before choosing whether to compress.
+                MemoryStream buffStream = new MemoryStream();
+
+                using (XmlWriter xmlWriter = XmlWriter.Create(buffStream, settings))
+                {
+                    WriteXml(xmlWriter, content);
+                }
+
+                byte[] writeoutput;
+
+                // With the default threshold of 1024, a 900-byte document goes out plain with
+                // no encoding headers.
+                if (buffStream.Length >= MinCompressionSize)
+                {
+                    writeoutput = Utilities.Compress(buffStream.ToArray());
+
+                    message.Headers.Add("Accept-Encoding", "gzip,deflate");
+                    message.Headers.Add("Content-Encoding", "gzip");
+                }
+                else
+                {
+                    writeoutput = buffStream.ToArray();
+                }
+
+                buffStream.Close();
+
                 message.Body = delegate (Stream stream)
                 {
-                    MemoryStream buffStream = new MemoryStream();
-
-                    using (XmlWriter xmlWriter = XmlWriter.Create(buffStream, settings))
-                    {
-                        WriteXml(xmlWriter, content);
-                    }
-
-                    byte[] writeoutput;
-
-                    // With the default threshold of 1024, a 900-byte document goes out plain with
-                    // no encoding headers.
-                    if (buffStream.Length >= MinCompressionSize)
-                    {
-                        writeoutput = Utilities.Compress(buffStream.ToArray());
-
-                        message.Headers.Add("Accept-Encoding", "gzip,deflate");
-                        message.Headers.Add("Content-Encoding", "gzip");
-                    }
-                    else
-                    {
-                        writeoutput = buffStream.ToArray();
-                    }
-
                     stream.Write(writeoutput, 0, writeoutput.Length);
-                    buffStream.Close();
-
                 };
 
 

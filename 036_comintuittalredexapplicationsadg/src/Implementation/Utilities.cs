@@ -106,9 +106,10 @@ namespace com.intuit.talredex.applications.adg.ADGCore.Implementation
         /// <returns></returns>
         public static MemoryStream DecompressStream(Stream compressed)
         {
-            // The input must be seekable; decompression always starts at position 0 whatever the
-            // caller's position was.
-            compressed.Position = 0;
+            // A seekable input is rewound, so decompression starts at position 0 whatever the
+            // caller's position was; a network stream is read from where it stands.
+            if (compressed.CanSeek)
+                compressed.Position = 0;
             
             // leaveOpen keeps the caller's stream open; disposing it stays the caller's job.
             using (var zip = new GZipStream(compressed, CompressionMode.Decompress, true))
