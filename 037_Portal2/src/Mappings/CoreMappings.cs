@@ -57,12 +57,12 @@ namespace Portal2.Mappings
                 .ForMember(dest => dest.Facebook, opt => opt.MapFrom(src => src.FacebookPage))
                 .ForMember(dest => dest.LinkedIn, opt => opt.MapFrom(src => src.LinkedInPage))
                 .ForMember(dest => dest.Twitter, opt => opt.MapFrom(src => src.TwitterPage))
-                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1, @"[^0-9+]", "")))
-                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone, @"[^0-9+]", "")))
+                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1 ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone ?? "", @"[^0-9+]", "")))
                 .ForMember(dest => dest.APXSurchargeClient, opt => opt.MapFrom(src => src.ContactTable.APXSurchargeClient));
             // The update map keeps the same field rules as the create map but sends TaxEntityID as
             // ID and has no Firm_AccountNumber member; the two phone blocks must be kept in step.
@@ -80,12 +80,12 @@ namespace Portal2.Mappings
                 .ForMember(dest => dest.Twitter, opt => opt.MapFrom(src => src.TwitterPage))
                 //We sanitized the phone numbers throughout the system to make sure only numbers and a leading + are passed
                 //To be passed to the APX Phone Parser  
-                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1, @"[^0-9+]", "")))
-                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone, @"[^0-9+]", "")))
+                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1 ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone ?? "", @"[^0-9+]", "")))
                 .ForMember(dest => dest.APXSurchargeClient, opt => opt.MapFrom(src => src.ContactTable.APXSurchargeClient));
                 
             //Portal2 Mappings for Documents, Invoices, and Payments
