@@ -307,12 +307,14 @@ namespace Portal2.Services
                         {
                             throw new Exception("Failed to update or create payment application.");
                         }
+
+                        pfManager.Save();
                     }
                 }
 
-                // Saving once after the loop stores the portal IDs assigned by
-                // CreatePaymentApplication. If an item fails, nothing is saved, even for items
-                // already uploaded.
+                // Saving after each uploaded item and once after the loop stores the portal IDs
+                // assigned by CreatePaymentApplication. If an item fails, items already uploaded
+                // keep their saved portal IDs.
                 pfManager.Save();
 
                 return true;
