@@ -264,8 +264,7 @@ namespace Portal2.Services
 				}
 
 				// This writes into the cached firm before sending; if the request fails the cache
-				// still holds the new value, so a retry with the same value returns true without
-				// sending anything.
+				// is dropped, so a retry fetches the portal's copy again.
 				Firm.APXSurchargeClient = surchargeClient;
 				// The whole cached firm is sent, so any other stale fields in it overwrite the
 				// portal's copy.
@@ -284,6 +283,7 @@ namespace Portal2.Services
 			catch (Exception ex)
 			{
 				logger.Debug("Failed to update APXSurchargeClient.", ex);
+				or_FirmDTO = null;
 				return false;
 			}
 		}
