@@ -52,6 +52,10 @@ namespace com.intuit.talredex.applications.adg.RESTGateway
             {
                 // An HTTP error status arrives as a WebException. Its response is read the same
                 // way, so 4xx and 5xx bodies reach the caller with their code.
+                if (ex.Response == null)
+                {
+                    throw;
+                }
                 return GetResponse((HttpWebResponse)ex.Response, out statusCode);
             }
         }
