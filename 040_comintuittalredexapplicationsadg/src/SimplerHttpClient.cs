@@ -30,6 +30,8 @@ namespace com.intuit.talredex.applications.adg.RESTGateway
 
         private const string MultipartBoundary = "gc0p4Jq0M2Yt08jU534c0p";
 
+        private static readonly HttpClientHandler SharedHandler = new HttpClientHandler { UseCookies = false };
+
         public SimplerHttpClient()
         {
             Timeout = TimeSpan.MinValue;    // Indicates HttpClient should use default Timeout
@@ -349,7 +351,7 @@ namespace com.intuit.talredex.applications.adg.RESTGateway
         /// </summary>
         private HttpClient NewHttpClient()
         {
-            HttpClient client = new HttpClient();
+            HttpClient client = new HttpClient(SharedHandler, false);
 
             if (Timeout != TimeSpan.MinValue)
             {
