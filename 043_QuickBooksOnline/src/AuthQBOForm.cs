@@ -56,7 +56,10 @@ namespace QuickBooksOnline
             {
                 List<OidcScopes> scopes = new List<Intuit.Ipp.OAuth2PlatformClient.OidcScopes>() { OidcScopes.Accounting };
                 string authorizationUrl = auth2Client.GetAuthorizationURL(scopes);
-                web.CoreWebView2.Navigate(authorizationUrl);
+                if (web.CoreWebView2 != null)
+                    web.CoreWebView2.Navigate(authorizationUrl);
+                else
+                    web.CoreWebView2InitializationCompleted += (s, args) => { if (args.IsSuccess) web.CoreWebView2.Navigate(authorizationUrl); };
             }
             else
             {
