@@ -194,9 +194,8 @@ namespace QuickBooksOnline.Controllers
                 ExpenseCodeManager expenseCodeMgt = new ExpenseCodeManager(false);
                 ExpenseCode expenseCode = expenseCodeMgt.Get(expenseLineItem.ExpenseCodeID);
 
-                // A null QBOId is not equal to String.Empty, so it is passed on as the item
-                // reference value.
-                if (expenseCode.QBOId != String.Empty)
+                // A null or empty QBOId falls back to the default expense item.
+                if (!String.IsNullOrEmpty(expenseCode.QBOId))
                 {
                     Name = expenseCode.Description;
                     Value = expenseCode.QBOId;
@@ -272,7 +271,7 @@ namespace QuickBooksOnline.Controllers
                 foreach (Line line in QBOinv.Line)
                 {
                     // The null-conditional check means a line with no TaxCodeRef at all passes.
-                    if (line.AnyIntuitObject.AsType<SalesItemLineDetail>().TaxCodeRef?.Value.IsNullOrEmpty() == true)
+                    if ((line.AnyIntuitObject as SalesItemLineDetail)?.TaxCodeRef?.Value.IsNullOrEmpty() == true)
                     {
                         throw new Exception("Invoice is using a tax region that is not syncd with QuickBooks Online");
                     }
