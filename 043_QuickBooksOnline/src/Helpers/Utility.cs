@@ -83,9 +83,10 @@ namespace QuickBooksOnline.Helpers
             StringBuilder messageBox = new StringBuilder();
             if (exception.InnerExceptions != null)
             {
-                // The details are read from the inner exception, not from the exception that was
-                // passed in, so the inner exception must itself be an IdsException.
-                foreach (var ex in ((IdsException)exception.InnerException).InnerExceptions.ToList())
+                // The details are read from the inner exception when it is an IdsException that
+                // carries them; otherwise they are read from the exception that was passed in.
+                var details = (exception.InnerException as IdsException)?.InnerExceptions ?? exception.InnerExceptions;
+                foreach (var ex in details.ToList())
                 {
                     string text = CheckErrorCodes(ex.ErrorCode);
 
