@@ -197,9 +197,8 @@ namespace QuickBooksOnline.Mappings
                 if (company.MyCompany2.QBOCanadaEdition)
                 {
                     // Only the first linked time card decides taxability for the whole line;
-                    // FirstOrDefault returns null when the line has no time cards, so the
-                    // IsTaxable read throws in that case.
-                    if (y.AssociatedTimeCards.FirstOrDefault().IsTaxable)
+                    // a line with no time cards takes the non-taxable code.
+                    if (y.AssociatedTimeCards.FirstOrDefault()?.IsTaxable == true)
                     {
                         // TaxRegionID.Value throws when the contact has no tax region, so a
                         // taxable line in the Canada edition needs one set.
@@ -209,7 +208,8 @@ namespace QuickBooksOnline.Mappings
                     else
                     {
                         var accountSettings = Newtonsoft.Json.JsonConvert.DeserializeObject<AccountSettingsDTO>(company.MyCompany2.QBOAccountSettings);
-                        det.TaxCodeRef = new ReferenceType { Value = accountSettings.DefaultNonTaxableItem.Value };
+                        if (accountSettings != null)
+                            det.TaxCodeRef = new ReferenceType { Value = accountSettings.DefaultNonTaxableItem.Value };
 
                     }
                 }
