@@ -56,8 +56,8 @@ namespace QuickBooksOnline.Services
         {
             return await Task.Factory.StartNew(() =>
             {
-                // Passing false means an inactive customer comes back as null.
-                Customer qboCustomer = GetContactAsync(customer.Id, false).Result;
+                // Passing true returns the customer even when it is inactive.
+                Customer qboCustomer = GetContactAsync(customer.Id, true).Result;
 
                 if (qboCustomer != null)
                 {
