@@ -41,6 +41,10 @@ namespace QuickBooksOnline.Services.Implementations
       {
         // Single quotes are escaped so a name such as O'Neil stays inside the quoted string
         // literal of the query.
+        if (employee.DisplayName == null)
+        {
+          return null;
+        }
         string name = employee.DisplayName.Replace("'", @"\'");
         var resultEmployee = _queryService.ExecuteIdsQuery($"SELECT * FROM Employee WHERE DisplayName='{name}' AND Active={!deleted}").FirstOrDefault();
         return resultEmployee;
@@ -75,9 +79,9 @@ namespace QuickBooksOnline.Services.Implementations
     {
       return await Task.Factory.StartNew(() =>
       {
-        // Looks the employee up by display name among active records only, so an inactive one is
-        // not found and its SyncToken is left as passed in.
-        var existingEmployee = GetEmployeeAsync(employee).Result;
+        // Looks the employee up by display name among active records first, then among inactive
+        // ones.
+        var existingEmployee = GetEmployeeAsync(employee).Result ?? GetEmployeeAsync(employee, true).Result;
 
         if (existingEmployee != null)
         {
