@@ -35,7 +35,22 @@ namespace QuickBooksOnline.Services.Implementations
 
             string query = $"SELECT * FROM Payment {dateRange}";
 
-            return _paymentQueryService.ExecuteIdsQuery(query).ToList();
+            var payments = new List<Payment>();
+            int startPosition = 1;
+
+            while (true)
+            {
+                var page = _paymentQueryService.ExecuteIdsQuery($"{query} STARTPOSITION {startPosition}").ToList();
+                if (page.Count == 0)
+                {
+                    break;
+                }
+
+                payments.AddRange(page);
+                startPosition += page.Count;
+            }
+
+            return payments;
         }
 
         public Payment Create(Payment payment)
@@ -65,7 +80,7 @@ namespace QuickBooksOnline.Services.Implementations
 
             // Every linked document on every line must carry a TxnId, otherwise creation stops
             // before any call is made.
-            foreach (var lineItem in transaction.Line)
+            foreach (var lineItem in transaction.Line ?? Enumerable.Empty<Line>())
             {
                 foreach (var link in lineItem.LinkedTxn)
                 {
