@@ -291,9 +291,8 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
             var context = new ValidationContext(entity);
             var results = new List<ValidationResult>();
 
-            // Without validateAllProperties, only Required attributes are checked, not other
-            // attributes such as ranges or lengths.
-            return Validator.TryValidateObject(entity, context, results);
+            // With validateAllProperties, all attributes are checked, not only Required ones.
+            return Validator.TryValidateObject(entity, context, results, true);
         }
 
 

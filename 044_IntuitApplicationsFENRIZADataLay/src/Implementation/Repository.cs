@@ -398,12 +398,12 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.Implementation
         /// <returns>true- success, false- failure</returns>
         private bool ValidateEntity(TEntity entity)
         {
-            // Only data annotation attributes on the entity's own properties are checked, because
-            // TryValidateObject is called without validateAllProperties.
+            // All data annotation attributes on the entity's own properties are checked, because
+            // TryValidateObject is called with validateAllProperties.
             var context = new ValidationContext(entity, null, null);
             var results = new List<ValidationResult>();
 
-            return Validator.TryValidateObject(entity, context, results);
+            return Validator.TryValidateObject(entity, context, results, true);
         }
         #endregion
 
