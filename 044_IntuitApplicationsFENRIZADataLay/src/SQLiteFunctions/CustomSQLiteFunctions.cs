@@ -19,7 +19,9 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.SQLiteFunctions
             public override object Invoke(object[] args)
             {
                 // Convert.ToDateTime on a null argument gives DateTime.MinValue, so null input
-                // yields a date rather than null.
+                // yields a date rather than null. A database NULL argument yields null.
+                if (args[0] is DBNull)
+                    return null;
                 return (DateTime?)Convert.ToDateTime(args[0]).Date;
             }
         }
@@ -35,6 +37,8 @@ namespace Intuit.Applications.FENRIZA.DataLayer.SqliteEntities.SQLiteFunctions
                 // Argument order is from, to, then value. Only the date parts are compared, and
                 // both ends are inclusive. For example, a value of 5 March 23:59 lies within 1 to
                 // 5 March.
+                if (args[0] is DBNull || args[1] is DBNull || args[2] is DBNull)
+                    return false;
                 DateTime fromDate = Convert.ToDateTime(args[0]);
                 DateTime toDate = Convert.ToDateTime(args[1]);
                 DateTime dateValue = Convert.ToDateTime(args[2]);
