@@ -38,9 +38,10 @@ namespace AlneBex.DAL.Repositories.MyCompany
 
         public LinqLayer.MyCompany.MyCompanyInfo2 Create()
         {
-            var newItem = new LinqLayer.MyCompany.MyCompanyInfo2(new LinqLayer.tblMyCompanyInfo2());
-            // The new item is cached only; neither Save here adds it to a table, so it reaches the
-            // database only if the context already tracks its row.
+            var newRow = new LinqLayer.tblMyCompanyInfo2();
+            this.Db.GetTable<LinqLayer.tblMyCompanyInfo2>().InsertOnSubmit(newRow);
+            var newItem = new LinqLayer.MyCompany.MyCompanyInfo2(newRow);
+            // The new row is queued for insert on the context and the item is cached.
             this.Cache.Add(newItem);
 
             return newItem;
