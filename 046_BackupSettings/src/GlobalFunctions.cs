@@ -42,7 +42,7 @@ namespace BackupSettings
     public static void SaveSettings( XElement xSettings )
     {
       Uri Loc = new Uri(AppDomain.CurrentDomain.BaseDirectory + "backupSettings.xml");
-      xSettings.Save(Loc.ToString(), SaveOptions.None);
+      xSettings.Save(Loc.LocalPath, SaveOptions.None);
     }
 
     public static void SaveSettings( XElement xSettings, string Path )
