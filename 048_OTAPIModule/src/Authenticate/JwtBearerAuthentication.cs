@@ -93,9 +93,7 @@ namespace OTAPI.Module.Authenticate
     {
       var token = FetchFromHeader(context);
 
-      context.CurrentUser = GetUserIdentity(token);
-
-      var user = context.CurrentUser as UserEntity;
+      var user = GetUserIdentity(token);
 
       var key = new SymmetricSecurityKey(Encoding.UTF8.GetBytes(user.TokenKey.ToString()));
 
@@ -114,6 +112,7 @@ namespace OTAPI.Module.Authenticate
       try
       {
         var principal = _tokenHandler.ValidateToken(token, _tokenValidationParams, out SecurityToken t);
+        context.CurrentUser = user;
         Thread.CurrentPrincipal = principal;
         return principal;
       }
