@@ -49,7 +49,7 @@ namespace OTAPI.Module.Services.Settings
             // These projections pass the same _optimization profile into every repository Get call
             // below. Any column read from these entities later has to be listed here as well.
             _optimization.Optimize<tblMyCompanyInfo>(x => x.fldCompanyID, x => x.fldProjectRequire);
-            _optimization.Optimize<tblMyCompanyInfo2>(x => x.fldCompanyID, x => x.RequireProjectOnlyIfExists, x => x.AutoPopulateProjects);
+            _optimization.Optimize<tblMyCompanyInfo2>(x => x.fldCompanyID, x => x.RequireProjectOnlyIfExists, x => x.AutoPopulateProjects, x => x.RoundActualTime);
             _optimization.Optimize<tblEmployee>(x => x.fldEmployeeWCDefaultID, x => x.fldDefaultToDoWorkCodeID, x => x.fldDefaultCallWorkCodeID, x => x.fldDefaultApptWorkCodeID);
         }
         public SettingsModel GetSettings(NancyContext context)
