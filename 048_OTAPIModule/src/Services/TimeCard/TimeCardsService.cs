@@ -168,6 +168,7 @@ namespace OTAPI.Module.Services.TimeCard
             using (var dbContext = _dbFactory())
             {
                 var contact = dbContext.Get(x => x.tblContacts.Where(y => y.fldContactID == timeCard.ContactId)).FirstOrDefault();
+                if (contact == null) { return timeCard; }
                 timeCard.ContactExtId = contact.fldExternalIdentifier;
                 timeCard.FileAs = contact.fldCompanyName;
                 return timeCard;
