@@ -78,7 +78,7 @@ namespace AlneBex.Bootstrapper
             {
                 var config = new LoggingConfiguration();
 
-                var layout = @"${longdate} [${level:uppercase=true}] ${logger}: ${message}${onexception:inner= ${exception:format=ToString}";
+                var layout = @"${longdate} [${level:uppercase=true}] ${logger}: ${message}${onexception:inner= ${exception:format=ToString}}";
                 var consoleTarget = new NLog.Targets.DebuggerTarget
                 {
                     Layout = layout
@@ -199,7 +199,7 @@ namespace AlneBex.Bootstrapper
                 .Select(a => a.Location)
                 .ToArray();
 
-            // Every DLL in the base folder that is not already loaded gets loaded. Paths are
+            // Every managed DLL in the base folder that is not already loaded gets loaded. Paths are
             // compared ignoring case, as Windows paths are.
             Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.dll")
             .Where(reference => !paths.Contains(
@@ -208,9 +208,16 @@ namespace AlneBex.Bootstrapper
                                     .ToList()
                                     .ForEach(path =>
                                         {
-                                            assemblies.Add(
-                                                AppDomain.CurrentDomain.Load(
-                                                    AssemblyName.GetAssemblyName(path)));
+                                            try
+                                            {
+                                                assemblies.Add(
+                                                    AppDomain.CurrentDomain.Load(
+                                                        AssemblyName.GetAssemblyName(path)));
+                                            }
+                                            catch (BadImageFormatException)
+                                            {
+                                                // Native DLLs have no assembly name and are skipped.
+                                            }
                                         });
         }
     }
