@@ -127,8 +127,7 @@ namespace AlroLor.Module
     }
 
     /// <summary>
-    /// Only the *Collection methods take the lock; the inherited Dictionary members, and
-    /// ListCollection, do not.
+    /// Only the *Collection methods take the lock; the inherited Dictionary members do not.
     /// </summary>
     public class ThreadSafeDictionary<Key, Value> : Dictionary<Key, Value>
     {
@@ -199,7 +198,10 @@ namespace AlroLor.Module
         {
             // Cast<V> throws InvalidCastException when a value is not a V. The Select returns each
             // element unchanged.
-            return Values.Cast<V>().Select(value => { return value; }).ToList();
+            lock (lockObject)
+            {
+                return Values.Cast<V>().Select(value => { return value; }).ToList();
+            }
         }
     }
 }
