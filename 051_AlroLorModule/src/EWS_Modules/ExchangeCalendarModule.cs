@@ -60,8 +60,8 @@ namespace AlroLor.Module.EWS_Modules
             {
                 // On failure the subscription is reset to an empty watermark and missed changes
                 // are pulled by search instead. The event history is not replayed.
-                employee.ExchangeContactSyncWatermark = string.Empty;
-                _logger.Debug($"[OMX] [Calendar Module] Failed to create pull subscription with current watermark for employee with id = {employee.EmployeeID}. Watermark has been reset. Getting appointments since {employee.ExchangeContactLastSyncDate}.", ex);
+                employee.ExchangeCalendarSyncWaterMark = string.Empty;
+                _logger.Debug($"[OMX] [Calendar Module] Failed to create pull subscription with current watermark for employee with id = {employee.EmployeeID}. Watermark has been reset. Getting appointments since {employee.ExchangeAppointmentLastSyncDate}.", ex);
                 ImportAppointmentsSinceLastSync(employee, syncAppointmentsFrom, exchangeService, calendarFolderToSync, ref processedEWSAppointmentUniqueIDs, ref deletedIDs);
             }
 
@@ -930,6 +930,8 @@ namespace AlroLor.Module.EWS_Modules
         private AppointmentModel FindOTAppointmentMatchWithExternalID(string otLinkID)
         {
             int appointmentID = OMXUtility.GetOTIDFromLinkID(otLinkID);
+            if (otLinkID != null && otLinkID.Contains("OTRpeatApt-"))
+                return _appointmentService.GetAppointment(x => x.ScheduleRepeatID == appointmentID);
             return _appointmentService.GetAppointment(x => x.ScheduleID == appointmentID);
         }
 
