@@ -1852,6 +1852,11 @@ namespace AlroLor.Module.EWS_Modules
         {
             object contactMatch = null;
 
+            if (string.IsNullOrWhiteSpace(otLinkID))
+            {
+                return contactMatch;
+            }
+
             int contactID = OMXUtility.GetOTIDFromLinkID(otLinkID);
 
             //Exchange contact has a OT contact id, find it and return it
