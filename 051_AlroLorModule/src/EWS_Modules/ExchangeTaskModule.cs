@@ -393,7 +393,9 @@ namespace AlroLor.Module.EWS_Modules
                     // Takes the later of the two dates. Example: a sync-from date of the 1st and a
                     // last sync on the 10th give the 10th. Swapped, they still give the 10th.
                     DateTime syncDate = employee.ExchangeSyncTasksFromDate > employee.ExchangeTaskLastSyncDate ? employee.ExchangeSyncTasksFromDate : employee.ExchangeTaskLastSyncDate;
-                    SearchFilter filter = new SearchFilter.IsGreaterThanOrEqualTo(TaskSchema.StartDate, syncDate);
+                    SearchFilter filter = new SearchFilter.SearchFilterCollection(LogicalOperator.And,
+                        new SearchFilter.IsGreaterThanOrEqualTo(TaskSchema.StartDate, employee.ExchangeSyncTasksFromDate),
+                        new SearchFilter.IsGreaterThanOrEqualTo(ItemSchema.LastModifiedTime, employee.ExchangeTaskLastSyncDate));
                     List<EWSTaskModel> ewsTasks = _ewsService.GetEWSTasks(exchangeService, employee.ExchangeTaskFolderToSync, filter);
                     totalProcessedCount += ewsTasks.Count();
 
@@ -1416,9 +1418,10 @@ namespace AlroLor.Module.EWS_Modules
             }
 
             _logger.Trace("[Task Module] Checking if any OT task match the EWS task's subject, start date, associated contact, and type.");
-            // Exact comparisons: the subject is compared as stored, not relaxed, and the date must
-            // equal the task's start date, including time of day.
-            return !taskCache.Any(x => x.Subject == ewsTask.Subject && x.Date == ewsTask.StartDate && x.ContactID == contactID && x.Type == taskType);
+            // Exact comparisons: the subject is compared without its type prefix and contact, not
+            // relaxed, and the date must equal the task's start date, including time of day.
+            string ewsSubject = OMXUtility.GetTaskDetails(ewsTask.Subject).Subject;
+            return !taskCache.Any(x => x.Subject == ewsSubject && x.Date == ewsTask.StartDate && x.ContactID == contactID && x.Type == taskType);
         }
 
         #region Classes
