@@ -90,7 +90,7 @@ public static class Extensions
             return "'" + ((string)value).Replace("'", "''") + "'";
 
         if (value is Double)
-            return ((double)value).ToString();
+            return ((double)value).ToString(System.Globalization.CultureInfo.InvariantCulture);
 
         if (value is XElement)
 			return "CONVERT(xml, '" + value.ToString().Replace("'", "''") + "')";
