@@ -284,7 +284,7 @@ namespace AlroLor.Module.Jobs
                         allUnsyncedOTContactModels.RemoveAll(x => deletedMainOTContacts.Contains(x.ContactID));
 
                         List<int> deletedAltOTContacts = processedOTLinkIDs.Where(x => x.Contains("OTAlt-")).Select(x => x.GetOTIDFromLinkID()).ToList();
-                        allUnsyncedAlternateModels.RemoveAll(x => deletedAltOTContacts.Contains(x.ContactID));
+                        allUnsyncedAlternateModels.RemoveAll(x => deletedAltOTContacts.Contains(x.AltContactID));
 
                         List<int> deletedDepOTContacts = processedOTLinkIDs.Where(x => x.Contains("OTDep-")).Select(x => x.GetOTIDFromLinkID()).ToList();
                         allUnsyncedDependentModels.RemoveAll(x => deletedDepOTContacts.Contains(x.FamilyInfoID));
