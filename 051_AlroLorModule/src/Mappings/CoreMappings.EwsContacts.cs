@@ -272,7 +272,7 @@ namespace AlroLor.Module.Mappings
                     // that differs from the "Last, First" form is treated as a real company and
                     // used as the display name. Example: LastName "Smith", FirstName "Ann" and
                     // CompanyName "Smith, Ann" fall through to the person form below.
-                    if (dest.CompanyName != $"{dest.LastName}, {dest.FirstName}".Trim())
+                    if (dest.CompanyName.Trim() != $"{dest.LastName}, {dest.FirstName}".Trim())
                     {
                         dest.PrintAs = dest.CompanyName;
                     }
