@@ -94,7 +94,7 @@ namespace AlroLor.Module.Mappings
             CreateMap<Appointment, EWSAppointmentModel>()
                 .ForMember(opt => opt.Id, (config) => config.MapFrom(src => src.Id.UniqueId))
                 .ForMember(opt => opt.BodyText, (config) => config.MapFrom(src => src.Body.Text))
-                .ForMember(opt => opt.Duration, (config) => config.MapFrom(src => (src.Duration.Hours * 60) + (int)src.Duration.Minutes))
+                .ForMember(opt => opt.Duration, (config) => config.MapFrom(src => (int)src.Duration.TotalMinutes))
                 .ForMember(opt => opt.Recurrence, (config) => config.MapFrom(src => src.Recurrence))
                 .ForMember(opt => opt.OTLinkID, (config) => config.Ignore())
                 .AfterMap((src, dest) =>
