@@ -37,22 +37,22 @@ namespace AlroLor.Module.Mappings
                         dest.IsAllDay = false;
                     }
 
-                    //EWS Reminder Time is in Minutes. Same must be now stored in Days
+                    //EWS Reminder Time is in Minutes. Same is stored in Minutes; the schedule mapping derives Days
                     if (src.ReminderMinutesBeforeStart % 1440 == 0)
                     {
-                        //Convert Minutes to Days
-                        dest.ReminderMinutes = (src.ReminderMinutesBeforeStart / 1440);
+                        //Keep Minutes for whole Days
+                        dest.ReminderMinutes = src.ReminderMinutesBeforeStart;
                     }
-                    //EWS Reminder Time is in Minutes. Same must be now stored in Hours
+                    //EWS Reminder Time is in Minutes. Same is stored in Minutes; the schedule mapping derives Hours
                     else if (src.ReminderMinutesBeforeStart % 60 == 0)
                     {
-                        //Convert Minutes to Hours
-                        dest.ReminderMinutes = (src.ReminderMinutesBeforeStart / 60);
+                        //Keep Minutes for whole Hours
+                        dest.ReminderMinutes = src.ReminderMinutesBeforeStart;
                     }
                     else
                     {
-                        // Reminder keeps the largest whole unit: 2880 becomes 2 (days), 120
-                        // becomes 2 (hours), 45 stays 45. Zero matches the day branch and gives 0.
+                        // Reminder is kept in minutes: 2880 stays 2880, 120 stays 120, 45 stays
+                        // 45. Zero matches the day branch and gives 0.
                         dest.ReminderMinutes = src.ReminderMinutesBeforeStart;
                     }
 
@@ -187,10 +187,10 @@ namespace AlroLor.Module.Mappings
                 .ForMember(m => m.DueDate, opt => opt.MapFrom(src => Extensions.Time(src.CallDate, src.CallTime)))
                 .AfterMap((src, dest) =>
                 {
-                    // Hours are truncated to whole hours before converting to minutes: 1.5 becomes
-                    // 60, not 90. Zero or negative hours keep the task's existing work value.
-                    dest.ActualWork = src.ActualHours > 0 ? (int?)((int)src.ActualHours * 60) : dest.ActualWork;
-                    dest.TotalWork = src.BudgetHours > 0 ? (int?)((int)src.BudgetHours * 60) : dest.TotalWork;
+                    // Hours are converted to whole minutes: 1.5 becomes 90. Zero or negative hours
+                    // keep the task's existing work value.
+                    dest.ActualWork = src.ActualHours > 0 ? (int?)Math.Round(src.ActualHours * 60) : dest.ActualWork;
+                    dest.TotalWork = src.BudgetHours > 0 ? (int?)Math.Round(src.BudgetHours * 60) : dest.TotalWork;
 
                     if (src.Popup)
                         dest.ReminderDueBy = src.ReminderDateTime;
@@ -298,8 +298,8 @@ namespace AlroLor.Module.Mappings
                 .ForMember(m => m.DueDate, opt => opt.MapFrom(src => Extensions.Time(src.ToDoDate, src.ToDoTime)))
                 .AfterMap((src, dest) =>
                 {
-                    dest.ActualWork = src.ActualHours > 0 ? (int?)((int)src.ActualHours * 60) : dest.ActualWork;
-                    dest.TotalWork = src.BudgetHours > 0 ? (int?)((int)src.BudgetHours * 60) : dest.TotalWork;
+                    dest.ActualWork = src.ActualHours > 0 ? (int?)Math.Round(src.ActualHours * 60) : dest.ActualWork;
+                    dest.TotalWork = src.BudgetHours > 0 ? (int?)Math.Round(src.BudgetHours * 60) : dest.TotalWork;
 
                     if (src.Popup)
                         dest.ReminderDueBy = src.ReminderDateTime;
