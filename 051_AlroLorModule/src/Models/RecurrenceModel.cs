@@ -316,11 +316,11 @@ namespace AlroLor.Module.Models
                     return GetMasterEvent(events, (x) => { return true; });
                 case RecurrenceType.Monthly:
                     // Day 31 stands for the last day of each month, so a month shorter than 31
-                    // days matches on its last day. Any other day value accepts every date here,
-                    // and the generator clamps it later.
-                    return GetMasterEvent(events, (x) => { return x.Day == (Day == 31 ? DateTime.DaysInMonth(x.Year, x.Month) : x.Day); });
+                    // days matches on its last day. Any other day value is clamped the same way,
+                    // as the generator does.
+                    return GetMasterEvent(events, (x) => { return x.Day == Math.Min(Day, DateTime.DaysInMonth(x.Year, x.Month)); });
                 case RecurrenceType.MonthNth:
-                    return GetMasterEvent(events, (x) => { return x.DayOfWeek == GetDayOfWeek(WeekDays) && _dateHelper.GetInstance(x) == Instance; });
+                    return GetMasterEvent(events, (x) => { return (IsOnlyWeekdaysMask(WeekDays) || IsOnlyWeekendsMask(WeekDays)) ? x.Date == GetNthMaskDay(x) : x.DayOfWeek == GetDayOfWeek(WeekDays) && _dateHelper.GetInstance(x) == Instance; });
                 case RecurrenceType.Weekly:
                     return GetMasterEvent(events, (x) => { return WeekDays.HasFlag(GetOlDayOfWeek(x.DayOfWeek)); });
                 case RecurrenceType.Yearly:
@@ -349,6 +349,18 @@ namespace AlroLor.Module.Models
 
             date = date.Time(time);
             return new Event { Start = date, Duration = duration };
+        }
+
+        private DateTime GetNthMaskDay(DateTime date)
+        {
+            bool last = Instance == 5;
+            DateTime day = new DateTime(date.Year, date.Month, last ? DateTime.DaysInMonth(date.Year, date.Month) : 1);
+            int count = 0;
+            while (true)
+            {
+                if (WeekDays.HasFlag(GetOlDayOfWeek(day.DayOfWeek)) && ++count >= (last ? 1 : Instance)) return day;
+                day = day.AddDays(last ? -1 : 1);
+            }
         }
 
         /// <summary>
