@@ -746,7 +746,7 @@ namespace AlroLor.Module
 
             // Initialize it to start where the first occurrence begins
             DateTime originalFirstOccurrenceStart = ewsFirstOccurrence.OriginalStart;
-            int ewsDuration = (int) ( originalFirstOccurrenceStart.TimeOfDay ).Duration().TotalMinutes;
+            int ewsDuration = (int) ( ewsFirstOccurrence.End - ewsFirstOccurrence.Start ).Duration().TotalMinutes;
 
             // The pattern start date is combined with the time of day of the first occurrence's
             // original start, not its possibly moved start.
@@ -1109,8 +1109,8 @@ namespace AlroLor.Module
                     string processedLine = line.Trim();
                     // A checked line is an optional "[", an "x", "X" or CHECKED, an optional "]",
                     // then whitespace.
-                    string checkedRegex = "\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
-                    string uncheckedRegex = "\\[?\\s*\\]?\\s+";
+                    string checkedRegex = "^\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
+                    string uncheckedRegex = "^\\[?\\s*{0}?\\]?\\s+".Fill( UNCHECKED );
 
                     if( System.Text.RegularExpressions.Regex.IsMatch( processedLine, checkedRegex ) )
                     {
@@ -1185,8 +1185,8 @@ namespace AlroLor.Module
                 {
                     string processedLine = line.Trim();
                     // Same checkbox parsing as in ExtractCallDetailsFromEWSBody.
-                    string checkedRegex = "\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
-                    string uncheckedRegex = "\\[?\\s*\\]?\\s+";
+                    string checkedRegex = "^\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
+                    string uncheckedRegex = "^\\[?\\s*{0}?\\]?\\s+".Fill( UNCHECKED );
 
                     if( System.Text.RegularExpressions.Regex.IsMatch( processedLine, checkedRegex ) )
                     {
@@ -1240,8 +1240,8 @@ namespace AlroLor.Module
                 {
                     string processedLine = line.Trim();
                     // Same checkbox parsing as in ExtractCallDetailsFromEWSBody.
-                    string checkedRegex = "\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
-                    string uncheckedRegex = "\\[?\\s*\\]?\\s+";
+                    string checkedRegex = "^\\[?\\s*(x|X|{0})\\]?\\s+".Fill( CHECKED );
+                    string uncheckedRegex = "^\\[?\\s*{0}?\\]?\\s+".Fill( UNCHECKED );
 
                     if( System.Text.RegularExpressions.Regex.IsMatch( processedLine, checkedRegex ) )
                     {
