@@ -228,10 +228,9 @@ namespace AlroLor.Module
                     return GetCommonInterval(sortedDates,
                         (prev, next) =>
                         {
-                            // && binds tighter than ||. The test therefore reads: month differs,
-                            // OR (weekday differs AND day differs), OR GetInstance differs. Any of
-                            // these returns 0 and skips the pair.
-                            if (next.Month != prev.Month || next.DayOfWeek != prev.DayOfWeek && next.Day != prev.Day || _dateHelper.GetInstance(next) != _dateHelper.GetInstance(prev))
+                            // The test reads: month differs OR day of month differs. Either
+                            // returns 0 and skips the pair.
+                            if (next.Month != prev.Month || next.Day != prev.Day)
                                 return 0;
                             return next.Year - prev.Year;
                         });
@@ -240,8 +239,8 @@ namespace AlroLor.Module
                     return GetCommonInterval(sortedDates,
                         (prev, next) =>
                         {
-                            // This check matches the Yearly case exactly, so both types produce
-                            // the same interval for the same dates.
+                            // Unlike the Yearly case, this check also accepts pairs that share
+                            // the weekday and instance but fall on different day numbers.
                             if (next.Month != prev.Month || next.DayOfWeek != prev.DayOfWeek && next.Day != prev.Day || _dateHelper.GetInstance(next) != _dateHelper.GetInstance(prev))
                                 return 0;
                             return next.Year - prev.Year;
