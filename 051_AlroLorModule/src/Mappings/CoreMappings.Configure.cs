@@ -700,7 +700,7 @@ namespace AlroLor.Module.Mappings
             //Convert Exchange Email to Reporting Services Mail
             CreateMap<global::Microsoft.Exchange.WebServices.Data.EmailMessage, EWSEmailModel>().ForMember(x => x.UniqueID, p => p.MapFrom(q => q.Id.UniqueId))
                 .ForMember(x => x.Outgoing, p => p.MapFrom(q => q.ReceivedBy == null || q.ReceivedBy.Address == q.From.Address))
-                .ForMember(x => x.Email, p => p.MapFrom(q => q.ReceivedBy == null || q.ReceivedBy.Address == q.From.Address ? q.ToRecipients[0].Address : q.ReceivedBy.Address));
+                .ForMember(x => x.Email, p => p.MapFrom(q => q.ReceivedBy == null || q.ReceivedBy.Address == q.From.Address ? q.ToRecipients.Select(r => r.Address).FirstOrDefault() : q.ReceivedBy.Address));
             // A same-type map, used to copy one EWSEmailModel onto another.
             CreateMap<EWSEmailModel, EWSEmailModel>();
 

@@ -375,12 +375,12 @@ namespace AlroLor.Module.Services
                 {
                     // With one occurrence in the series, an exception here can only be a
                     // modification, so its appointment is used. With no exceptions, the first
-                    // occurrence is looked up by its date.
+                    // occurrence is looked up by its start.
                     remainingAppointment = orderedExceptions.Select(x => x.Appointment).FirstOrDefault();
 
                     //If we only have one exception, then it is impossible for it to be deleted
                     if (remainingAppointment == null)
-                        remainingAppointment = GetEWSAppointmentOccurence(exchangeService, calendarFolderToSync, ewsMaster.FirstOccurrence.OriginalStart.Date, ewsMaster.UniqueID);
+                        remainingAppointment = GetEWSAppointmentOccurence(exchangeService, calendarFolderToSync, ewsMaster.FirstOccurrence.OriginalStart, ewsMaster.UniqueID);
                 }
                 else
                 {
@@ -410,7 +410,7 @@ namespace AlroLor.Module.Services
                             }
 
                             //If we found an occurrence date that has not been deleted, then we get that occurrence and map it
-                            remainingAppointment = GetEWSAppointmentOccurence(exchangeService, calendarFolderToSync, dateToExamine.Date, ewsMaster.UniqueID);
+                            remainingAppointment = GetEWSAppointmentOccurence(exchangeService, calendarFolderToSync, dateToExamine.Date.Add(ewsMaster.FirstOccurrence.OriginalStart.TimeOfDay), ewsMaster.UniqueID);
                             break;
                         }
 
@@ -453,7 +453,7 @@ namespace AlroLor.Module.Services
                         DateTime endDate = ewsMasterAppointment.Recurrence.EndDate.Value.AddDays(1);
 
                         List<Appointment> allRecurringItems = GetEWSRecurringAppointmentsWithinRange(startDate, endDate, exchangeService, calendarFolderToSync);
-                        allRecurringItems = allRecurringItems.Any() ? allRecurringItems.Where(x => x.AppointmentType == AppointmentType.Occurrence).ToList()
+                        allRecurringItems = allRecurringItems.Any() ? allRecurringItems.Where(x => x.AppointmentType == AppointmentType.Occurrence || x.AppointmentType == AppointmentType.Exception).ToList()
                                                                     : new List<Appointment>();
                         foreach (Appointment app in allRecurringItems)
                         {
@@ -592,7 +592,7 @@ namespace AlroLor.Module.Services
                             {
                                 var outgoingEmail = _mapper.Map<EWSEmailModel>(item);
                                 outgoingEmail.Outgoing = true;
-                                outgoingEmail.Email = item.ReceivedBy.Address;
+                                outgoingEmail.Email = item.ReceivedBy?.Address;
 
                                 outgoingEmails.Add(outgoingEmail);
                             }
@@ -1029,7 +1029,7 @@ namespace AlroLor.Module.Services
                     UpdateEWSExceptions(exchangeService, calendarFolderToSync, otRepeatingGroup, originalEwsExceptions, originalDuration, ewsMasterAppointment.Id.UniqueId);
                 }
 
-                List<EWSRecurrenceException> ewsExceptions = GetEWSRecurrenceExceptions(exchangeService, ewsMasterAppointment);
+                List<EWSRecurrenceException> ewsExceptions = GetEWSRecurrenceExceptionsWithUniqueID(exchangeService, ewsMasterAppointment.Id.UniqueId);
                 List<RecurrenceExceptionModel> otExceptions = OMXUtility.GetOTRecurrenceExceptions(otRepeatingGroup);
                 _logger.Trace($"[OMX] [EWS Service] Copying Exceptions to EWS from OT, if any.");
                 // An OT exception is copied only when Exchange has no exception on the same date,
@@ -1106,7 +1106,9 @@ namespace AlroLor.Module.Services
 
                     _logger.Trace("[EWS Service] Copying the original EWS exception to Exchange.");
                     conflict = currentDate;
-                    CopyOriginalEWSExceptionsToEWS(exchangeService, calendarFolderToSync, exception, ewsMasterUniqueID);
+                    CopyOriginalEWSExceptionsToEWS(exchangeService, calendarFolderToSync, exception.IsDeleted
+                        ? new EWSRecurrenceException(currentDate.Time(otReapeatAppointment.Master.Start), exception.IsDeleted)
+                        : new EWSRecurrenceException(currentDate.Time(otReapeatAppointment.Master.Start), exception.IsDeleted, exception.Appointment), ewsMasterUniqueID);
                 }
             }
             catch (Exception e)
@@ -1505,10 +1507,9 @@ namespace AlroLor.Module.Services
                     }
 
                     // The next window starts the day after the latest occurrence found, or the day
-                    // after the current window's end when nothing has been found at all. Because
-                    // of this, a window that returns nothing after earlier results starts again
-                    // from the same last occurrence each pass.
-                    view.StartDate = !conflicts.Any() ? view.EndDate
+                    // after the current window's end when no occurrence found so far lies in the
+                    // current window.
+                    view.StartDate = !conflicts.Any() || conflicts.Max(x => x.Start).Date < view.StartDate ? view.EndDate
                                                       : conflicts.OrderBy(x => x.Start).LastOrDefault().Start.Date;
 
                     view.StartDate = view.StartDate.AddDays(1);
