@@ -39,7 +39,7 @@ namespace AlroLor.Module.Transport
 
         /// <summary>
         /// Returns true as soon as a label matches, before the work has run. An exception inside
-        /// the started task is never observed here, and no reply is sent for it. A label that
+        /// the started task is not rethrown here, and no reply is sent for it. A label that
         /// matches nothing returns false, which leaves the message for another handler.
         /// </summary>
         public bool Handle(TransportMessage message, ITransportQueue transportQueue)
@@ -55,7 +55,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting auth status to Exchange for the requested employees.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetExchangeConnectionStatusForAllEmployeesMessage(message as TransportMessage<GetEmployeesStatusConnectionToExchangeMessage>, transportQueue));
+                Task.Run(() => HandleGetExchangeConnectionStatusForAllEmployeesMessage(message as TransportMessage<GetEmployeesStatusConnectionToExchangeMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting auth status to Exchange for the requested employees failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 // Claims the message even though the reply is only queued after the task finishes.
                 return true;
             }
@@ -66,7 +67,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Testing connection to Exchange for requested employee.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetExchangeConnectionStatusForSpecificEmployeeMessage(message as TransportMessage<TestEmployeeConnectionToExchangeMessage>, transportQueue));
+                Task.Run(() => HandleGetExchangeConnectionStatusForSpecificEmployeeMessage(message as TransportMessage<TestEmployeeConnectionToExchangeMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Testing connection to Exchange for requested employee failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -76,7 +78,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting auth status to Exchange for requested employee.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetExchangeConnectionStatusForSpecificEmployeeMessageOnHomeLoad(message as TransportMessage<GetSpecficEmployeeStatusConnectionToExchangeForHomeLoadMessage>, transportQueue));
+                Task.Run(() => HandleGetExchangeConnectionStatusForSpecificEmployeeMessageOnHomeLoad(message as TransportMessage<GetSpecficEmployeeStatusConnectionToExchangeForHomeLoadMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting auth status to Exchange for requested employee failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -86,7 +89,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting all contact folders.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetAllContactFoldersMessage(message as TransportMessage<GetAllContactFoldersMessage>, transportQueue));
+                Task.Run(() => HandleGetAllContactFoldersMessage(message as TransportMessage<GetAllContactFoldersMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting all contact folders failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -96,7 +100,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting all calendar folders.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetAllCalendarFoldersMessage(message as TransportMessage<GetAllCalendarFoldersMessage>, transportQueue));
+                Task.Run(() => HandleGetAllCalendarFoldersMessage(message as TransportMessage<GetAllCalendarFoldersMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting all calendar folders failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -106,7 +111,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting all mail folders.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetAllMailFoldersMessage(message as TransportMessage<GetAllMailFoldersMessage>, transportQueue));
+                Task.Run(() => HandleGetAllMailFoldersMessage(message as TransportMessage<GetAllMailFoldersMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting all mail folders failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -116,7 +122,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Getting all task folders.");
 
                 // Run the operation on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleGetAllTaskFoldersMessage(message as TransportMessage<GetAllTaskFoldersMessage>, transportQueue));
+                Task.Run(() => HandleGetAllTaskFoldersMessage(message as TransportMessage<GetAllTaskFoldersMessage>, transportQueue))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Getting all task folders failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -128,7 +135,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Toggling contact sync status.");
 
                 // Run the task on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleToggleContactSyncMessage(message as TransportMessage<ToggleContactSyncMessage>));
+                Task.Run(() => HandleToggleContactSyncMessage(message as TransportMessage<ToggleContactSyncMessage>))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Toggling contact sync status failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -138,7 +146,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Toggling calendar sync status.");
 
                 // Run the task on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleToggleCalendarSyncMessage(message as TransportMessage<ToggleCalendarSyncMessage>));
+                Task.Run(() => HandleToggleCalendarSyncMessage(message as TransportMessage<ToggleCalendarSyncMessage>))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Toggling calendar sync status failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -148,7 +157,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Toggling mail sync status.");
 
                 // Run the task on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleToggleMailSyncMessage(message as TransportMessage<ToggleMailSyncMessage>));
+                Task.Run(() => HandleToggleMailSyncMessage(message as TransportMessage<ToggleMailSyncMessage>))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Toggling mail sync status failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -158,7 +168,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Toggling task sync status.");
 
                 // Run the task on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleToggleTaskSyncMessage(message as TransportMessage<ToggleTaskSyncMessage>));
+                Task.Run(() => HandleToggleTaskSyncMessage(message as TransportMessage<ToggleTaskSyncMessage>))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Toggling task sync status failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
@@ -170,7 +181,8 @@ namespace AlroLor.Module.Transport
                 _logger.Trace("[OMX Transport Message Handler] Message is for OMX. Stopping all jobs for requested employee.");
 
                 // Run the task on a different thread as to not clog the main queue thread.
-                Task.Run(() => HandleStopAllJobsForCertainEmployeeMessage(message as TransportMessage<StopAllJobsForCertainEmployeeMessage>));
+                Task.Run(() => HandleStopAllJobsForCertainEmployeeMessage(message as TransportMessage<StopAllJobsForCertainEmployeeMessage>))
+                    .ContinueWith(t => _logger.Error("[OMX Transport Message Handler] Stopping all jobs for requested employee failed.", t.Exception), TaskContinuationOptions.OnlyOnFaulted);
                 return true;
             }
 
