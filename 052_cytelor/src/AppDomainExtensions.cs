@@ -38,7 +38,8 @@ namespace cytelor
         {
             try
             {
-                domain.DoCallBack(new CrossAppDomainDelegate(new AppDomainDelegateWrapper(domain, func).Invoke));
+                var wrapper = (AppDomainDelegateWrapper)domain.CreateInstanceAndUnwrap(typeof(AppDomainDelegateWrapper).Assembly.FullName, typeof(AppDomainDelegateWrapper).FullName, false, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public, null, new object[] { domain, func }, null, null);
+                wrapper.Invoke();
                 // The cast throws when the delegate returned a value that is not a T.
                 return (T)domain.GetData("result");
             }
@@ -49,8 +50,10 @@ namespace cytelor
 
         public static void RunInAppDomain(this AppDomain domain, Action func)
         {
-            // Wraps the action in a function that returns 0, so the generic path can be used.
-            domain.RunInAppDomain<int>(() => { func.Invoke(); return 0; });
+            // The action itself goes to the target domain: a wrapping lambda would capture it in
+            // a closure that cannot be serialized there.
+            var wrapper = (AppDomainDelegateWrapper)domain.CreateInstanceAndUnwrap(typeof(AppDomainDelegateWrapper).Assembly.FullName, typeof(AppDomainDelegateWrapper).FullName, false, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public, null, new object[] { domain, func }, null, null);
+            wrapper.Invoke();
         }
     }
 }
