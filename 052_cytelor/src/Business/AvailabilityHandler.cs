@@ -85,15 +85,14 @@ namespace cytelor.Business
 
         /// <summary>
         /// Lazy, unbounded stream: ends only when PatternEndDate is passed, so a series with no end
-        /// date needs the caller to stop enumerating. Occurrences at or before the current UTC
-        /// minute are never yielded.
+        /// date needs the caller to stop enumerating. Apart from today's still-running slot, which
+        /// is trimmed to start now, occurrences at or before the current UTC minute are never yielded.
         /// </summary>
         public IEnumerable<AvailabilityTime> GetOccurrenceStream(IAvailability series, LocalDate start)
         {
-            // The result is not used below; iteration starts from series.StartDate, not from the
-            // start argument.
+            // Iteration starts from the first occurrence on or after the start argument.
             start = GetNextOccurrenceDate(series, start);
-            var myDate = new LocalDate(series.StartDate.Year, series.StartDate.Month, series.StartDate.Day);
+            var myDate = start;
 
             // Now is taken once per enumeration, in UTC, truncated to the minute.
             var currentDate = new LocalDate(DateTime.UtcNow.Year, DateTime.UtcNow.Month, DateTime.UtcNow.Day);
@@ -171,7 +170,7 @@ namespace cytelor.Business
                         else
                         {
 
-                            if (start1 > zonedDateTimeNow.InUtc().ToInstant())
+                            if (start1 >= zonedDateTimeNow.InUtc().ToInstant() && end > zonedDateTimeNow.InUtc().ToInstant())
                             {
                                 yield return new AvailabilityTime
                                 {
@@ -334,9 +333,9 @@ namespace cytelor.Business
                     }
                     return firstOccurrence;
                 case RecurrenceType.Yearly:
-                    // Throws if DayOfMonth does not exist in that month, e.g. 29 February in a
-                    // non-leap year; unlike the monthly case there is no clamping here.
-                    firstOccurrence = new LocalDate(series.PatternStartDate.Year, series.MonthOfYear, series.DayOfMonth);
+                    // GetDay clamps DayOfMonth to the month length, e.g. 29 February in a
+                    // non-leap year becomes the 28th.
+                    firstOccurrence = GetDay(new LocalDate(series.PatternStartDate.Year, series.MonthOfYear, 1), series.DayOfMonth);
                     if (firstOccurrence < series.PatternStartDate)
                         firstOccurrence = firstOccurrence.PlusYears(1);
                     return firstOccurrence;
