@@ -131,9 +131,12 @@ namespace cytelor.Business
             http.Put(request);
             var input = new TemplateData();
             input.Add("contact_id", contact.ContactID);
-            var emailData =
-                db.BeginWork().GetEmailData(contact.ContactID, "contact_id", TemplateTypes.ChangeEmail, input);
-            EmailHandler.AddToEmailQueue(emailData);
+            using (var emailWork = db.BeginWork())
+            {
+                var emailData =
+                    emailWork.GetEmailData(contact.ContactID, "contact_id", TemplateTypes.ChangeEmail, input);
+                EmailHandler.AddToEmailQueue(emailData);
+            }
         }
 
         [Obsolete("This will no longer be used due to OTP-3739")]
@@ -220,25 +223,28 @@ namespace cytelor.Business
                 var templateData = new TemplateData();
                 // The password is passed as a placeholder token, not a real password.
                 templateData.Add("password", "@PortalPassword");
-                var emailData =
-                    db.BeginWork()
-                        .GetEmailData(contact.ContactID, "contact_id", TemplateTypes.NewClient, templateData);
-                var s = new TemplateData(emailData.Data.ToDictionary());
-                var clientWelcome = TemplateGeneratorManager.CreateEmail(emailData.ID, emailData.ID_TYPE,
-                    emailData.TemplateType, s, true);
-                var request = mapper.Map<CreateUserRequestV2>(contact);
-                request.NewClientEmailTo = clientWelcome.EmailTo;
-                request.NewClientEmailFrom = clientWelcome.EmailFrom;
-                request.NewClientEmailFromDisplayAs = clientWelcome.EmailFromDisplay;
-                request.NewClientEmailSubject = clientWelcome.Subject;
-                request.NewClientEmailHTMLBody = clientWelcome.HTMLBody;
-                request.NewClientEmailTextBody = clientWelcome.TextBody;
-                var response = http.Post<CreateUserResponse>(request);
+                using (var emailWork = db.BeginWork())
+                {
+                    var emailData =
+                        emailWork
+                            .GetEmailData(contact.ContactID, "contact_id", TemplateTypes.NewClient, templateData);
+                    var s = new TemplateData(emailData.Data.ToDictionary());
+                    var clientWelcome = TemplateGeneratorManager.CreateEmail(emailData.ID, emailData.ID_TYPE,
+                        emailData.TemplateType, s, true);
+                    var request = mapper.Map<CreateUserRequestV2>(contact);
+                    request.NewClientEmailTo = clientWelcome.EmailTo;
+                    request.NewClientEmailFrom = clientWelcome.EmailFrom;
+                    request.NewClientEmailFromDisplayAs = clientWelcome.EmailFromDisplay;
+                    request.NewClientEmailSubject = clientWelcome.Subject;
+                    request.NewClientEmailHTMLBody = clientWelcome.HTMLBody;
+                    request.NewClientEmailTextBody = clientWelcome.TextBody;
+                    var response = http.Post<CreateUserResponse>(request);
 
-                // The portal user ID is written only to the contact passed in; saving it is left
-                // to the caller.
-                contact.PortalUserID = response.user.id;
-                return mapper.Map<UserObject>(response.user);
+                    // The portal user ID is written only to the contact passed in; saving it is left
+                    // to the caller.
+                    contact.PortalUserID = response.user.id;
+                    return mapper.Map<UserObject>(response.user);
+                }
             }
             catch (HttpException ex)
             {
