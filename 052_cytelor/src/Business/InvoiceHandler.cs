@@ -38,8 +38,9 @@ namespace cytelor.Business
             });
 
             // The PDF is sent as a separate PUT against the new id; if it throws, the portal
-            // invoice already exists and no email is queued.
-            http.Put( new UpdateInvoiceObjectRequest { id = result.id }, new StreamContent( pdf ) );
+            // invoice already exists and no email is queued. A null pdf sends no PDF.
+            if (pdf != null)
+                http.Put( new UpdateInvoiceObjectRequest { id = result.id }, new StreamContent( pdf ) );
             
             // The email is queued on a background task, so a failure there never reaches the
             // caller and the upload still returns the id.

@@ -135,7 +135,7 @@ namespace cytelor.Business
             // A PortalID of 0 means the invoice has never been uploaded.
             if(invoice.PortalID == 0)
             {
-                invoice.PortalID = invoiceHandler.Upload(invoice, InvoicePDFStream.Invoke(invoice));
+                invoice.PortalID = invoiceHandler.Upload(invoice, InvoicePDFStream == null ? null : InvoicePDFStream.Invoke(invoice));
                 db.SaveChanges();
             }
             else
@@ -152,7 +152,7 @@ namespace cytelor.Business
                     // id is saved.
                     if(httpex.StatusCode == HttpStatusCode.NotFound)
                     {
-                        invoice.PortalID = invoiceHandler.Upload(invoice, InvoicePDFStream.Invoke(invoice));
+                        invoice.PortalID = invoiceHandler.Upload(invoice, InvoicePDFStream == null ? null : InvoicePDFStream.Invoke(invoice));
                         db.SaveChanges();
                     }
                     else
