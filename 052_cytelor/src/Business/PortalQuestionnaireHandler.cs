@@ -101,8 +101,8 @@ namespace cytelor.Business
                     LinkedQuestionnaireIDs.Add(link.LinkedQuestionnaireID);
                 }
 
-                // A missing questionnaire is skipped with no entry, which can leave a trailing
-                // comma when it is the last id.
+                // A missing questionnaire is skipped with no entry; a trailing comma left by
+                // this is removed after the loop.
                 var questionnaire = questionnaires.Where(x => x.ID == qid).FirstOrDefault();
                 IEnumerable<QuestionObject> Questions = null;
                 IEnumerable<ChoiceObject> Choices = null;
@@ -125,6 +125,8 @@ namespace cytelor.Business
                         data.Append(",");
                 }
             }
+            if (data[data.Length - 1] == ',')
+                data.Length--;
             data.Append("]}");
             return data.ToString();
         }
