@@ -81,6 +81,7 @@ namespace cytelor
         internal static void AddToEmailQueue(IEmailData emailData)
         {
             int count = 0;
+            bool saved;
             lock (IOLock)
             {
                 var tempEmails = EmailQueue;
@@ -90,17 +91,18 @@ namespace cytelor
                 // The cast throws when the argument implements IEmailData but is not an EmailData.
                 tempEmails.Add((EmailData)emailData);
                 count = tempEmails.Count;
-                SaveEmailQueue(tempEmails);
+                saved = SaveEmailQueue(tempEmails);
             }
             // This is raised outside the lock, so handlers can read or change the queue without
-            // blocking other writers.
-            if (EmailAdded != null) { EmailAdded(count, emailData); }
+            // blocking other writers. An item that was not saved raises nothing.
+            if (saved && EmailAdded != null) { EmailAdded(count, emailData); }
         }
 
         public static void DeleteQueueData(double identity)
         {
-            // The load, remove and save happen without holding IOLock as one step, so an add in
-            // another thread between the load and the save can be overwritten.
+            // The load, remove and save happen while holding IOLock as one step.
+            lock (IOLock)
+            {
             var tempEmails = EmailQueue;
             var email = tempEmails.Where(x => x.Identifier == identity).FirstOrDefault();
             if (email != null)
@@ -108,21 +110,23 @@ namespace cytelor
                 tempEmails.Remove(email);
                 SaveEmailQueue(tempEmails);
             }
+            }
         }
 
-        internal static void SaveEmailQueue(PortalEmailQueue queue)
+        internal static bool SaveEmailQueue(PortalEmailQueue queue)
         {
             lock (IOLock)
             {
                 try
                 {
                     OtpXMLSerializer.SaveXml(queue, QueueFileLocation);
+                    return true;
                 }
                 catch (Exception ex)
                 {
-                    // A failed save is only written to the console, and the caller cannot tell
-                    // that the item was not saved.
+                    // A failed save is written to the console and reported to the caller as false.
                     Console.WriteLine(ex.ToString());
+                    return false;
                 }
             }
         }
