@@ -8,6 +8,7 @@ namespace cytelor.Http
     {
         private readonly ILog logger;
         private readonly IHttpAuthenticator auth;
+        private string addedToken;
 
         public BearerTokenAuthenticationInterceptor(ILoggerFactoryAdapter loggerFactory, IHttpAuthenticator auth)
         {
@@ -17,7 +18,7 @@ namespace cytelor.Http
 
         /// <summary>
         /// A token is added only for contracts that require authorization, and an Authorization
-        /// header already present is never replaced.
+        /// header already present is replaced only when it carries a token added here.
         /// </summary>
         public IHttpRequest HandleRequest(IHttpRequest request)
         {
@@ -26,8 +27,15 @@ namespace cytelor.Http
                 var token = GetToken();
 
                 // With no token the request still goes out, just without the header.
+                if (!string.IsNullOrEmpty(token) && addedToken != null && request.Headers.ContainsKey("Authorization")
+                    && Equals(request.Headers["Authorization"], "Bearer " + addedToken))
+                    request.Headers.Remove("Authorization");
+
                 if (!string.IsNullOrEmpty(token) && !request.Headers.ContainsKey("Authorization"))
+                {
                     request.Headers.Add("Authorization", "Bearer " + token);
+                    addedToken = token;
+                }
             }
             
             return request;
