@@ -48,12 +48,12 @@ namespace cytelor.Http
             request.Method = Method;
 
             // Restricted headers such as Accept cannot go through request.Headers, so they are set
-            // by reflection on the property of the same name. The key must equal that property
-            // name.
+            // by reflection on the property of the same name. The key without its hyphens must
+            // equal that property name.
             foreach (var header in Headers)
                 if (WebHeaderCollection.IsRestricted(header.Key))
                     request.GetType()
-                        .GetProperty(header.Key)
+                        .GetProperty(header.Key.Replace("-", ""))
                         .SetValue(request, header.Value, null);
                 else
                     request.Headers.Set(header.Key, header.Value);
