@@ -54,7 +54,7 @@ namespace cytelor.Http
                 throw new ArgumentNullException("message");
 
             var contract = GetContract(message.GetType());
-            var routeTemplate = new Dictionary<string, object>();
+            var routeTemplate = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
             var routeTemplateParsed = ParseRouteTemplate(contract.RouteTemplate, routeTemplate);
             var uri = routeTemplateParsed;
             var parameters = message.GetType().GetProperties();
@@ -80,6 +80,10 @@ namespace cytelor.Http
                             // Only the placeholder is removed, so "users/{id}" becomes "users/".
                             uri = Regex.Replace(uri, variable, "", RegexOptions.IgnoreCase);
                         }
+                        else
+                        {
+                            uri = Regex.Replace(uri, variable, Uri.EscapeDataString(value.ToString()), RegexOptions.IgnoreCase);
+                        }
                     }
                     else
                     {
@@ -90,7 +94,7 @@ namespace cytelor.Http
                         if (string.IsNullOrEmpty((string)value))
                             throw new InvalidOperationException(string.Format("Request parameter '{0}' is required.", parameter.Name));
                             
-                        uri = Regex.Replace(uri, variable, (string)value, RegexOptions.IgnoreCase);
+                        uri = Regex.Replace(uri, variable, Uri.EscapeDataString((string)value), RegexOptions.IgnoreCase);
                     }
                 }
             }
