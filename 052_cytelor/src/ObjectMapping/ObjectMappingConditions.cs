@@ -11,7 +11,7 @@ namespace cytelor.ObjectMapping
         /// </summary>
         public static readonly Func<ResolutionContext, bool> SourceNotNullOrNotMergeOp = x => 
             x.Options.Items.ContainsKey("merge") &&
-                (!x.SourceType.IsValueType || x.SourceValue.Equals(Activator.CreateInstance(x.SourceType))) ? 
+                (!x.SourceType.IsValueType || Equals(x.SourceValue, Activator.CreateInstance(x.SourceType))) ? 
                     !x.SourceType.IsValueType && !x.IsSourceValueNull 
                     : true;
     }
