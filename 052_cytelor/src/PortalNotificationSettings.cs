@@ -49,6 +49,11 @@ namespace cytelor
                     var subset = conn.GetCurrentEmployees().Where(x => x.PortalID == notify_id.id || employeeIDs.Contains(x.EmployeeID)).Select(x => x.EmailAddress);
                     emails.AddRange(subset);
                 }
+            if (!response.Any())
+                using (var conn = db.BeginWork())
+                {
+                    emails.AddRange(conn.GetCurrentEmployees().Where(x => employeeIDs.Contains(x.EmployeeID)).Select(x => x.EmailAddress));
+                }
             return emails.Distinct().ToArray();
         }
     }
