@@ -193,7 +193,7 @@ namespace cytelor.Server.Manager
             if (displayName.Contains("ManagementService") && !displayName.Contains("mex"))
             {
                 ControlPanelGrid.IsEnabled = false;
-                if (Service.State == CommunicationState.Opened)
+                if (Service != null && Service.State == CommunicationState.Opened)
                 {
                     try
                     {
@@ -270,15 +270,17 @@ namespace cytelor.Server.Manager
                 try
                 {
                     SQLConfig[] configs = Serializer.LoadXML<SQLConfig[]>(ofd.FileName);
-                    Task.Factory.StartNew(() => {
+                    var importTask = Task.Factory.StartNew(() => {
                         SafetyNet(Service).SetSqlConfigurations(configs.ToList());
-                    }).ContinueWith(x => {
+                    });
+                    importTask.ContinueWith(x => {
                         LogMessage("Configuration import failed");
                         SafetyNet(Service).SetSqlConfigurations(collection.ToList());
                     }, TaskContinuationOptions.OnlyOnFaulted).ContinueWith(x => {
                         LoadConfigurations();
                     }).ContinueWith(x => {
-                        LogMessage("Configuration Successfully imported");
+                        if (!importTask.IsFaulted)
+                            LogMessage("Configuration Successfully imported");
                     }, TaskContinuationOptions.OnlyOnRanToCompletion);                    
                 }
                 catch (Exception ex)
@@ -339,7 +341,7 @@ namespace cytelor.Server.Manager
 
         private void btnReload_Click(object sender, RoutedEventArgs e)
         {
-            LoadConfigurations();
+            Task.Factory.StartNew(() => LoadConfigurations());
         }
 
         private void cmdClear_Click(object sender, RoutedEventArgs e)
