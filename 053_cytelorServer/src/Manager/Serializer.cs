@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Text;
 using System.Xml;
@@ -9,6 +10,7 @@ namespace cytelor.Server.Manager
     public static class Serializer
     {
         static object IOLock = new object();
+        static Dictionary<string, XmlSerializer> Serializers = new Dictionary<string, XmlSerializer>();
 
         public static void SaveXML(this object obj, string path, Type[] Types = null)
         {
@@ -21,7 +23,7 @@ namespace cytelor.Server.Manager
                     if (Types == null)
                         serializer = new XmlSerializer(obj.GetType());
                     else
-                        serializer = new XmlSerializer(obj.GetType(), Types);
+                        serializer = GetSerializer(obj.GetType(), Types);
                     serializer.Serialize(writer, obj);
                 }
             }
@@ -40,12 +42,27 @@ namespace cytelor.Server.Manager
                         if (Types == null)
                             serializer = new XmlSerializer(typeof(T));
                         else
-                            serializer = new XmlSerializer(typeof(T), Types);
+                            serializer = GetSerializer(typeof(T), Types);
                         obj = (T)serializer.Deserialize(sr);
                     }
                 }
                 return obj;
             }
+        }
+
+        private static XmlSerializer GetSerializer(Type type, Type[] Types)
+        {
+            StringBuilder key = new StringBuilder(type.AssemblyQualifiedName);
+            foreach (Type t in Types)
+                key.Append('|').Append(t == null ? "" : t.AssemblyQualifiedName);
+            string k = key.ToString();
+            XmlSerializer serializer;
+            if (!Serializers.TryGetValue(k, out serializer))
+            {
+                serializer = new XmlSerializer(type, Types);
+                Serializers[k] = serializer;
+            }
+            return serializer;
         }
 
         private static XmlWriter GetXMLWriter(Stream output, bool StandAlone = true)
