@@ -128,6 +128,9 @@ namespace cytelor.Server.Api
         {
             using (var work = util.BeginWork(Context))
             {
+                if (!work.IsAuthorizedStaff)
+                    return HttpStatusCode.Forbidden;
+
                 var model = this.Request.Body.ReadAsJson<CreateContactResource>();
                 var dbContact = work.Db.CreateNewContact();
                 mapper.Map(model, dbContact);
