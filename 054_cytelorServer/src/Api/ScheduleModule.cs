@@ -235,11 +235,11 @@ namespace cytelor.Server.Api
                 // An event with no end time matches whenever it begins at or after the lower
                 // limit, with no upper bound. Cancelled events are always excluded.
                 var events = c.Db.GetScheduleEvents(db => db.tblSchedules
-                                 .Where(x => ((!x.fldScheduleEnd.HasValue && x.fldScheduleBegin >= lowerLimit)
+                                 .Where(x => (((!x.fldScheduleEnd.HasValue && x.fldScheduleBegin >= lowerLimit)
                                           || (x.fldScheduleEnd.HasValue
                                               && ((x.fldScheduleBegin >= lowerLimit && x.fldScheduleBegin <= upperLimit)
                                                  || (x.fldScheduleEnd >= lowerLimit && x.fldScheduleEnd <= upperLimit)
-                                                 || (x.fldScheduleBegin <= lowerLimit && x.fldScheduleEnd >= upperLimit)))
+                                                 || (x.fldScheduleBegin <= lowerLimit && x.fldScheduleEnd >= upperLimit))))
                                           && !x.fldScheduleCancelled)));
                 return c.Query.Apply(events.Select(x => mapper.Map<ScheduleResource>(x)).AsQueryable());
             }
