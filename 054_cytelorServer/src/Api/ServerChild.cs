@@ -54,6 +54,7 @@ namespace cytelor.Server.Api
                 events = events.Where(appointment => !appointment.Cancelled).ToList();
 
                 var allDayEvents = GetAllDayEvents(employeeID, context, localStart, localEnd, contacts);
+                allDayEvents = allDayEvents.Where(appointment => !appointment.Cancelled).ToList();
 
                 CombineEvents(events, allDayEvents);
                 var appointments = blockoutHandler.Convert(events);
