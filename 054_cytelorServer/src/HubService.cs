@@ -27,6 +27,7 @@ namespace cytelor.Server {
 		private HubConnection conn;
 		private IHubProxy hub;
         private bool HubConnected = false;
+        private int ConnectQueued = 0;
 
 
 
@@ -86,6 +87,21 @@ namespace cytelor.Server {
             } finally {
                 ConnectLock.Release();
             }
+        }
+
+        /// <summary>
+        /// Starts a background Connect unless one started from here is already queued or running.
+        /// </summary>
+        private void QueueConnect() {
+            if(Interlocked.CompareExchange(ref ConnectQueued, 1, 0) != 0) return;
+            Task.Factory.StartNew(() => {
+                try {
+                    Connect();
+                } finally {
+                    Interlocked.Exchange(ref ConnectQueued, 0);
+                    if(!HubConnected && conn != null) QueueConnect();
+                }
+            });
         }
 
         void Auth_TokenRenewed(object sender, EventArgs e) {
@@ -156,7 +172,7 @@ namespace cytelor.Server {
                 // calls Stop.
                 case ConnectionState.Disconnected:
                     HubConnected = false;
-                    Task.Factory.StartNew(() => Connect());
+                    QueueConnect();
                     break;
             }
 		}
