@@ -54,10 +54,10 @@ namespace cytelor.Server.Messaging
                 {
                     case "Portal.AppointmentCancelled":
                         var email = ctx.GetEmailData(schedule.ScheduleID, "schedule_id", LinqLayer.TemplateTypes.AppointmentCancelledNotification, data);
-                        // The time shown comes from ScheduleEnd, not ScheduleBegin, so the text
-                        // pairs the start date with the end time.
+                        // The time shown comes from ScheduleBegin, so the text
+                        // pairs the start date with the start time.
                         string msg = string.Format("The appointment '{0}' at {1} {2} has been cancelled.",
-                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleEnd.ToShortTimeString());
+                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleBegin.ToShortTimeString());
                         return new NotificationInfo()
                         {
                             aimiTitle = "Appointment Canceled",
@@ -68,7 +68,7 @@ namespace cytelor.Server.Messaging
                     case "Portal.ScheduleRequestConfirmed":
                         email = ctx.GetEmailData(schedule.ScheduleID, "schedule_id", LinqLayer.TemplateTypes.ClientConfirmedScheduleRequestNotification, data);
                         msg = string.Format("The client has confirmed the meeting request '{0}', {1} {2}.",
-                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleEnd.ToShortTimeString());
+                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleBegin.ToShortTimeString());
                         return new NotificationInfo()
                         {
                             aimiTitle = "Appointment Request Confirmed",
@@ -82,7 +82,7 @@ namespace cytelor.Server.Messaging
                         // a null contact would throw here.
                         var contact = ctx.GetContact(schedule.ContactID);
                         msg = string.Format("{0} has requested a new appointment '{1}' at {2} {3}.",
-                            contact.CompanyName, schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleEnd.ToShortTimeString());
+                            contact.CompanyName, schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleBegin.ToShortTimeString());
                         return new NotificationInfo()
                         {
                             aimiTitle = "New Appointment Request",
@@ -93,7 +93,7 @@ namespace cytelor.Server.Messaging
                     case "Portal.ScheduleRequestUpdated":
                         email = ctx.GetEmailData(schedule.ScheduleID, "schedule_id", LinqLayer.TemplateTypes.ClientUpdatedScheduleRequestNotification, data);
                         msg = string.Format("The client has updated the meeting request '{0}', {1} {2}.",
-                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleEnd.ToShortTimeString());
+                            schedule.DisplayAs, schedule.ScheduleBegin.ToShortDateString(), schedule.ScheduleBegin.ToShortTimeString());
                         return new NotificationInfo()
                         {
                             aimiTitle = "Appointment Request Updated",
