@@ -82,13 +82,13 @@ namespace cytelor.Server.Messaging
                 lock (currentNotificationTaskListSyncRoot)
                 {
                     //Get the tasks that completed successfully
-                    var retryTasks = currentNotificationTaskList.Where(x => x.Value.IsCompleted && x.Value.Result).ToList();
+                    var retryTasks = currentNotificationTaskList.Where(x => x.Value.Status == TaskStatus.RanToCompletion && x.Value.Result).ToList();
 
                     //Get the backlog
                     var queuedTasks = currentNotificationTaskList.Where(x => !x.Value.IsCompleted && x.Value.Status == TaskStatus.Created).ToList();
 
                     //Get the failed tasks to retry
-                    var retryTasksWork = currentNotificationTaskList.Where(x => x.Value.IsCompleted && x.Value.Result == false).ToList();
+                    var retryTasksWork = currentNotificationTaskList.Where(x => x.Value.IsCompleted && (x.Value.Status != TaskStatus.RanToCompletion || x.Value.Result == false)).ToList();
 
                     foreach (var currNotification in queuedTasks)
                     {
