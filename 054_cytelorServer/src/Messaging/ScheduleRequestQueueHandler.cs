@@ -149,6 +149,7 @@ namespace cytelor.Server.Messaging
                         // The new event is removed if the portal link fails. Rethrowing leaves the
                         // message unsettled, so it can be delivered again and retried.
                         work.Delete(scheduleEvent);
+                        work.SaveChanges();
                         throw;
                     }
 
