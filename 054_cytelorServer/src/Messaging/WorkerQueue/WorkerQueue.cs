@@ -73,9 +73,11 @@ namespace cytelor.Server.Messaging.WorkerQueue {
         private void WorkerLoop() {
             net.CytelorWorkerRoom.MessageReceived += CytelorWorkerRoom_MessageReceived;
             while (CurrentlyWorking) {
+                List<Job> jobs;
                 lock (jobLock) {
-                    var jobs = JobsFromQueueFile;
+                    jobs = JobsFromQueueFile;
                     jobs.RemoveAll(x => JobIsOnLease(x));
+                }
                     if (jobs.Count() > 0) {
                         logger.Info(String.Format("There is {0} job(s) pending.",jobs.Count()));
                         if (!net.Connected) {
@@ -86,7 +88,9 @@ namespace cytelor.Server.Messaging.WorkerQueue {
                         var workers = RequestWorkers(3);
 						if (workers.Count() == 0) workers = RequestWorkers();
                         logger.Info(String.Format("There are {0} worker(s) available.", workers.Count()));
-						if (workers.Count() > 0) {
+						if (workers.Count() > 0) lock (jobLock) {
+							jobs = JobsFromQueueFile;
+							jobs.RemoveAll(x => JobIsOnLease(x));
 							foreach (var job in jobs) {
 								lock (workerLock) {
 									List<int> AvailableWorkers = new List<int>();
@@ -98,7 +102,6 @@ namespace cytelor.Server.Messaging.WorkerQueue {
 							}
 						}
                     }
-                }
                 reset.WaitOne(TimeSpan.FromSeconds(5));
             }
             net.CytelorWorkerRoom.MessageReceived -= CytelorWorkerRoom_MessageReceived;
@@ -159,6 +162,7 @@ namespace cytelor.Server.Messaging.WorkerQueue {
 								}
 								break;
 							case JobStatus.Failed:
+								lock (jobLock) {
 								if (!JobFailedCount.ContainsKey(result.ID))JobFailedCount.Add(result.ID, 0);
 								JobFailedCount[result.ID]++;
 								logger.Error(String.Format("Job:{0} Failed ({1} attempts): {2}", result.ID, JobFailedCount[result.ID], result.Error));
@@ -177,6 +181,7 @@ namespace cytelor.Server.Messaging.WorkerQueue {
 										job.JobStatus = JobStatus.Failed;
 									}
 									JobsFromQueueFile = jobs;
+								}
 								}
 								break;
 							default:
