@@ -46,7 +46,7 @@ namespace cytelor.Server.ObjectMapping
                {
                    // A missing fiscal year end maps to DateTime.MinValue instead of null, so the
                    // target always receives a date.
-                   if (y.fiscal_year_end == null)
+                   if (string.IsNullOrEmpty(y.fiscal_year_end))
                        return DateTime.MinValue;
                     
                         // The year is fixed so that only month and day carry meaning when fiscal
@@ -95,7 +95,7 @@ namespace cytelor.Server.ObjectMapping
                .ForMember(x => x.FEIN, x => x.MapFrom(y => y.federal_employment_number))
                .ForMember(x => x.FYEnding, x => x.ResolveUsing(y =>
                {
-                   if (y.fiscal_year_end == null)
+                   if (string.IsNullOrEmpty(y.fiscal_year_end))
                        return DateTime.MinValue;
 
                         int year = 2012;
