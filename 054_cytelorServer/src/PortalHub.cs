@@ -35,6 +35,7 @@ namespace cytelor.Server
         private readonly IHttpRetry retry;
         private WebServiceHost host;
         private QueueClient queueClient;
+        private MessagingFactory messagingFactory;
         
         public PortalHub(ILoggerFactoryAdapter loggerFactory, NancyWcfGenericService service, INetworkService net, IHttpClient http, IClock clock, IHttpRetry retry)
         {
@@ -89,7 +90,7 @@ namespace cytelor.Server
                 host.Faulted += Host_Faulted;
                 host.Closed += Host_Closed;
 
-                var factory = MessagingFactory.Create(ServiceBusEnvironment.CreateServiceUri("sb", endpoint.queue_ns, string.Empty), CreateSASTokenProviderForQueue());
+                var factory = messagingFactory = MessagingFactory.Create(ServiceBusEnvironment.CreateServiceUri("sb", endpoint.queue_ns, string.Empty), CreateSASTokenProviderForQueue());
                 queueClient = factory.CreateQueueClient(endpoint.queue);
                 // AutoComplete is off, so this class never completes a message itself. Settling is
                 // left to the handlers, and queueClient_OnMessage only dead-letters.
@@ -164,6 +165,20 @@ namespace cytelor.Server
                     queueClient.Abort();
                 }
                 queueClient = null;
+            }
+
+            if (messagingFactory != null)
+            {
+                try
+                {
+                    messagingFactory.Close();
+                }
+                catch (Exception ex)
+                {
+                    logger.Error("Failed to close messaging factory. Aborting.", ex);
+                    messagingFactory.Abort();
+                }
+                messagingFactory = null;
             }
         }
 
