@@ -284,6 +284,8 @@ namespace cytelor.Server
 
                     if (upd != null)
                         lib.DoUpdate(upd);
+                    else
+                        isUpdating = false;
                 }
             }
         }
