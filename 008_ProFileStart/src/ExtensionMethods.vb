@@ -712,7 +712,7 @@ Module ExtensionMethods
             For i = 0 To dt.Columns.Count - 1 Step 1
                 ' Values that IsNumeric accepts are written bare. All others, including empty
                 ' values, are wrapped in double quotes. Header names are written unquoted.
-                sb.Append(If(IsNumeric(row(i).ToString()), row(i).ToString(), String.Format("""{0}""", row(i).ToString)))
+                sb.Append(If(IsNumeric(row(i).ToString()), row(i).ToString(), String.Format("""{0}""", row(i).ToString.Replace("""", """"""))))
                 sb.Append(If(i = dt.Columns.Count - 1, System.Environment.NewLine, ","))
             Next i
         Next
@@ -758,7 +758,7 @@ Module ExtensionMethods
     <Extension()>
     Public Sub Kill(ByVal t As Threading.Thread)
         Try
-            If (t IsNot Nothing) AndAlso t.IsAlive AndAlso (t.ManagedThreadId = Threading.Thread.CurrentThread.ManagedThreadId) Then
+            If (t IsNot Nothing) AndAlso t.IsAlive AndAlso (t.ManagedThreadId <> Threading.Thread.CurrentThread.ManagedThreadId) Then
                 t.Abort()
                 t.Join()
                 t = Nothing
