@@ -751,6 +751,8 @@ Public Class IntegrationForm
         Dim currentItem As Integer = 0
         Dim hasSucceeded As Boolean = False
         pfInterop.ProFileFieldCode.addedList = New List(Of String)
+        pfInterop.ProFileFieldCode.errorCompanyName = ""
+        pfInterop.ProFileFieldCode.errorMessage = ""
         For Each c As LinqLayer.ContactName In lstSelectedContacts.Items
             Dim dir As String = ""
             Dim year As Integer = Date.Now.Year
@@ -1021,6 +1023,7 @@ Public Class IntegrationForm
                             ' that still resolves to a contact. Single quotes in the name are
                             ' doubled to keep the SQL string literal intact. Hidden files still
                             ' advance totalCount so the progress bar reaches the end.
+                            pf.closeProFileFile(True)
                             totalCount += 1
                             'update status bar
                             Utility.DisplayProgress("Getting ProFile clients...", fileCount, totalCount, True, True)
@@ -1030,6 +1033,7 @@ Public Class IntegrationForm
                             Using c As New ContactNameManager(pf.ContactId)
                                 If c IsNot Nothing Then
                                     If c.Count > 0 Then
+                                        pf.closeProFileFile(True)
                                         totalCount += 1
                                         'update status bar
                                         Utility.DisplayProgress("Getting ProFile clients...", fileCount, totalCount, True, True)
@@ -1044,6 +1048,7 @@ Public Class IntegrationForm
                         'check to see imported clients
                         If Utility.nz(pf.ContactId, 0) = 0 Then
                             'this is a new client.  don't show it
+                            pf.closeProFileFile(True)
                             totalCount += 1
                             'update status bar
                             Utility.DisplayProgress("Getting ProFile clients...", fileCount, totalCount, True, True)
@@ -1054,6 +1059,7 @@ Public Class IntegrationForm
                             Using c As New ContactNameManager(pf.ContactId)
                                 If c Is Nothing OrElse c.Count = 0 Then
                                     'this is NOT an exported client.  it's a new client.  don't show it
+                                    pf.closeProFileFile(True)
                                     totalCount += 1
                                     'update status bar
                                     Utility.DisplayProgress("Getting ProFile clients...", fileCount, totalCount, True, True)
