@@ -77,7 +77,8 @@ Public Class LinkContacts
 
                 MsgBox("Contacts Linked!")
             Catch ex As Exception
-
+                pfccSelectedITem.closeProFileFile(True)
+                MsgBox(ex.Message)
             End Try ' associate the proper guid with contactid
         Else
             MsgBox("No contacts selected for ProFile, please get the list of contacts by selecting 'Get All ProFile clients'")
@@ -102,7 +103,7 @@ Public Class LinkContacts
                         ' filter or the non-sync'd option narrows matching. The first match in
                         ' list order wins.
                         Dim matchedContacts = From x As ContactName In lstPelriNorContacts.Items
-                                Where Strip(x.Name) = Strip(pfccSelectedITem.CompanyName) Or x.ContactID = pfccSelectedITem.ContactId
+                                Where (pfccSelectedITem.CompanyName IsNot Nothing AndAlso Strip(x.Name) = Strip(pfccSelectedITem.CompanyName)) Or x.ContactID = pfccSelectedITem.ContactId
                         If matchedContacts.Count > 0 Then
                             contactID = matchedContacts(0).ContactID
                             linked = True
@@ -114,7 +115,7 @@ Public Class LinkContacts
                         ' VB's And binds tighter than Or, so this reads as (first and last name
                         ' both match) Or the file already holds this ContactID.
                         Dim matchedContacts = From x As ContactName In lstPelriNorContacts.Items
-                               Where Strip(x.FirstName) = Strip(pfccSelectedITem.FirstName) And Strip(x.LastName) = Strip(pfccSelectedITem.LastName) Or x.ContactID = pfccSelectedITem.ContactId
+                               Where (x.FirstName IsNot Nothing AndAlso x.LastName IsNot Nothing AndAlso pfccSelectedITem.FirstName IsNot Nothing AndAlso pfccSelectedITem.LastName IsNot Nothing AndAlso Strip(x.FirstName) = Strip(pfccSelectedITem.FirstName) AndAlso Strip(x.LastName) = Strip(pfccSelectedITem.LastName)) Or x.ContactID = pfccSelectedITem.ContactId
                         If matchedContacts.Count > 0 Then
                             contactID = matchedContacts(0).ContactID
                             linked = True
@@ -429,9 +430,10 @@ Public Class LinkContacts
                 End If
                 If newClients Then
                     'we need to try to find this client in pelrinor - if it is there, skip to the next item.
-                    If Utility.DCount("*", "tblContacts", "LOWER(fldCompanyName) = '" & pfccItem.CompanyName.ToLower.Replace("'", "''") & "'") > 0 Then
+                    If Utility.DCount("*", "tblContacts", "LOWER(fldCompanyName) = '" & If(pfccItem.CompanyName, "").ToLower.Replace("'", "''") & "'") > 0 Then
                         ' Continue For skips the progress call at the end of the loop, so progress
                         ' is reported here first.
+                        pfccItem.closeProFileFile(True)
                         clientCount += 1
                         Utility.DisplayProgress("Getting ProFile clients...", fileCount, clientCount, True, True)
                         Continue For
@@ -442,6 +444,7 @@ Public Class LinkContacts
                         Dim contacts As New ContactManager(pfccItem.ContactId, LinqLayer.ContactManager.ID_Type.ContactID, Utility.CompanyID)
                         If contacts IsNot Nothing Then
                             If contacts.Count > 0 Then
+                                pfccItem.closeProFileFile(True)
                                 clientCount += 1
                                 Utility.DisplayProgress("Getting ProFile clients...", fileCount, clientCount, True, True)
                                 Continue For
