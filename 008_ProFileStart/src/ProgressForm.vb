@@ -54,10 +54,10 @@ Public Class ProgressForm
             Dim tsRemaining = TimeSpan.FromSeconds(avg * barsleft)
 
             Dim str As String = ""
-            If tsRemaining.Hours = 0 Then
+            If tsRemaining.TotalHours < 1 Then
                 str = String.Format("Time Remaining : {0} minutes {1} seconds", tsRemaining.Minutes, tsRemaining.Seconds)
             Else
-                str = String.Format("Time Remaining : {0} hours {1} minutes {2} seconds", tsRemaining.Hours, tsRemaining.Minutes, tsRemaining.Seconds)
+                str = String.Format("Time Remaining : {0} hours {1} minutes {2} seconds", Math.Floor(tsRemaining.TotalHours), tsRemaining.Minutes, tsRemaining.Seconds)
             End If
 
             lblTime.Text = str
