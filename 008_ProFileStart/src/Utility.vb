@@ -48,8 +48,11 @@ Public Class Utility
             Return _empID
         End Get
         Set(value As Integer)
-            ' The cached Employee is dropped only when the ID actually changes.
-            If value <> _empID Then _Employee = Nothing
+            ' The cached Employee and company ID are dropped only when the ID actually changes.
+            If value <> _empID Then
+                _Employee = Nothing
+                _coID = -1
+            End If
             _empID = value
             ' Writing the registry too keeps the once-a-minute recheck in the getter from
             ' reverting to the previous ID.
@@ -217,31 +220,35 @@ Public Class Utility
     ''' </summary>
     Private Shared Sub CreateDefaultKeys()
         If Not RegistryKeyExists("Software") Then
-            My.Computer.Registry.CurrentUser.CreateSubKey("Software")
+            My.Computer.Registry.CurrentUser.CreateSubKey("Software").Close()
         End If
         Dim Software As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
-        If Not RegistryKeyExists("Software\Dormetro") Then
-            Software.CreateSubKey("Dormetro")
-        End If
-        If Not RegistryKeyExists("Software\Dormetro\SecAttr") Then
-            Software.CreateSubKey("Dormetro\SecAttr")
-        End If
-        Dim SecAttr As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro\SecAttr", True)
-        If Not RegistryValueExists("Software\Dormetro\SecAttr", "Database") Then
-            SecAttr.SetValue("Database", "PelriNorPro")
-        End If
-        If Not RegistryValueExists("Software\Dormetro\SecAttr", "Instance") Then
-            SecAttr.SetValue("Instance", "DormetroSystems")
-        End If
-        If Not RegistryValueExists("Software\Dormetro\SecAttr", "SQLServer") Then
-            SecAttr.SetValue("SQLServer", "LocalHost")
-        End If
-        If Not RegistryValueExists("Software\Dormetro\SecAttr", "OverrideDNSWithIP") Then
-            ' SetValue stores a Boolean as the string "False", so readers get a string back.
-            SecAttr.SetValue("OverrideDNSWithIP", False)
-        End If
-        SecAttr.Close()
-        Software.Close()
+        Dim SecAttr As Microsoft.Win32.RegistryKey = Nothing
+        Try
+            If Not RegistryKeyExists("Software\Dormetro") Then
+                Software.CreateSubKey("Dormetro").Close()
+            End If
+            If Not RegistryKeyExists("Software\Dormetro\SecAttr") Then
+                Software.CreateSubKey("Dormetro\SecAttr").Close()
+            End If
+            SecAttr = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro\SecAttr", True)
+            If Not RegistryValueExists("Software\Dormetro\SecAttr", "Database") Then
+                SecAttr.SetValue("Database", "PelriNorPro")
+            End If
+            If Not RegistryValueExists("Software\Dormetro\SecAttr", "Instance") Then
+                SecAttr.SetValue("Instance", "DormetroSystems")
+            End If
+            If Not RegistryValueExists("Software\Dormetro\SecAttr", "SQLServer") Then
+                SecAttr.SetValue("SQLServer", "LocalHost")
+            End If
+            If Not RegistryValueExists("Software\Dormetro\SecAttr", "OverrideDNSWithIP") Then
+                ' SetValue stores a Boolean as the string "False", so readers get a string back.
+                SecAttr.SetValue("OverrideDNSWithIP", False)
+            End If
+        Finally
+            If SecAttr IsNot Nothing Then SecAttr.Close()
+            If Software IsNot Nothing Then Software.Close()
+        End Try
 
     End Sub
     ''' <summary>
