@@ -510,7 +510,7 @@ Public Class MainFormTS
         If Not m_bShowWindows Then
             ' In silent mode the driver goes into a subfolder of the given install directory. The
             ' GUI path from the folder page is used as entered.
-            szInstallDir &= "\PelriNor PDF Driver TS\"
+            szInstallDir &= "PelriNor PDF Driver TS\"
             WriteIntoLogFile(DateTime.Now.ToString & " - In the Install()")
             WriteIntoLogFile(DateTime.Now.ToString & " - TargetDir value: " & szInstallDir)
             WriteIntoLogFile(DateTime.Now.ToString & " - Printer Driver Output Directory value: " & szImgDir)
@@ -1080,11 +1080,11 @@ Public Class MainFormTS
         ' deletes. Uninstall finds the install folder only through this key. Value type 1 is
         ' REG_SZ.
         If RegCreateKeyA(HKEY_LOCAL_MACHINE, "Software\Microsoft\Windows\CurrentVersion\Uninstall\{0DCA83A2-70CC-4C60-BFE4-600AA16DF2B0}", hKey) = 0 Then
-            ret = RegSetValueExA(hKey, "UninstallString", 0, 1, m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\Setup.exe", 255)
+            ret = RegSetValueExA(hKey, "UninstallString", 0, 1, m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\Setup.exe", Len(m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\Setup.exe") + 1)
 
             ' The icon path points to display.ico, copied to the system directory earlier.
-            ret = RegSetValueExA(hKey, "DisplayIcon", 0, 1, m_szSystemDir & "\display.ico", 255)
-            ret = RegSetValueExA(hKey, "DisplayName", 0, 1, UNINSTALL_FOLDER, 255)
+            ret = RegSetValueExA(hKey, "DisplayIcon", 0, 1, m_szSystemDir & "\display.ico", Len(m_szSystemDir & "\display.ico") + 1)
+            ret = RegSetValueExA(hKey, "DisplayName", 0, 1, UNINSTALL_FOLDER, Len(UNINSTALL_FOLDER) + 1)
 
             ' The trailing backslash is dropped before the path is stored as the key's default
             ' value, e.g. "D:\Apps\PelriNor PDF Driver TS\" is stored as "D:\Apps\PelriNor PDF
@@ -1092,8 +1092,8 @@ Public Class MainFormTS
             ' contents.
             szInstallDir = Microsoft.VisualBasic.Left(szInstallDir, Len(szInstallDir) - 1)
             ' The key's default value (empty value name) holds the install directory. Here the
-            ' byte count passed is the length of the string.
-            ret = RegSetValueExA(hKey, "", 0, 1, szInstallDir, Len(szInstallDir))
+            ' byte count passed is the length of the string plus its terminating null.
+            ret = RegSetValueExA(hKey, "", 0, 1, szInstallDir, Len(szInstallDir) + 1)
         End If
 #End Region
 
@@ -1163,6 +1163,7 @@ Public Class MainFormTS
 
             ' The counter is stored as text, e.g. a count of 1 is written as "1".
             lResult = RegSetValueExA(hkResult, "Black Ice Printer Drivers", 0, 1, CStr(dwValue), 2)
+            RegCloseKey(hkResult)
 
         End If
     End Sub
@@ -1193,6 +1194,7 @@ Public Class MainFormTS
             lResult = RegDeleteValueA(lhPrinterKey, "Black Ice Printer Drivers")
         End If
 
+        If lhPrinterKey <> 0 Then RegCloseKey(lhPrinterKey)
         Return CInt(lpData)
 
     End Function
@@ -1218,7 +1220,7 @@ Public Class MainFormTS
 
         If Not m_bShowWindows Then
             ' Silent mode uses the same subfolder as Install.
-            szInstallDir &= "\PelriNor PDF Driver TS\"
+            szInstallDir &= "PelriNor PDF Driver TS\"
             WriteIntoLogFile(DateTime.Now.ToString & " - In the Install_1()")
             WriteIntoLogFile(DateTime.Now.ToString & " - Checking that driver files, install.dll, del.bat and dewmode.dll are exist.")
         End If
@@ -1602,6 +1604,7 @@ Public Class MainFormTS
         ' already holds run before the ones added here. The writer stays open until the end of
         ' this method.
         Dim batchFile As StreamWriter = System.IO.File.AppendText(m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\del.bat")
+        Try
 
         ' A line holding only the drive, e.g. "C:", switches the batch to the boot drive. The
         ' following CD and the relative "del64.exe" calls then resolve inside the setup folder.
@@ -1821,7 +1824,7 @@ Public Class MainFormTS
             ' del.bat is registered under RunOnce, named after the driver, so Windows runs it once
             ' and then drops the entry. The quotes are needed because the path contains spaces.
             ' The batch line for the UI DLL in "\3\" is added only when this key could be created.
-            RegSetValueExA(hKey, DRIVER_NAME, 0, 1, Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\del.bat" & Chr(34), 255)
+            RegSetValueExA(hKey, DRIVER_NAME, 0, 1, Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\del.bat" & Chr(34), Len(Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\del.bat" & Chr(34)) + 1)
             'command line that added to the del.bat file for del USER_INTERFACE_NAME from the folder
             batchFile.WriteLine("del64.exe " & Chr(34) & m_szPrinterDrvDir & "\3\" & USER_INTERFACE_NAME & Chr(34))
         End If
@@ -1877,7 +1880,7 @@ Public Class MainFormTS
 
         ' Deletes the install folder and everything in it, including the Distribution copies,
         ' using the path read from the uninstall key.
-        Directory.Delete(lpString, True)
+        If Directory.Exists(lpString) Then Directory.Delete(lpString, True)
         Progress = 180
 
         If Not m_bShowWindows Then
@@ -1906,9 +1909,9 @@ Public Class MainFormTS
         ' The spooler is restarted after all del64.exe lines, which need it stopped. del64.exe is
         ' deleted just before this because nothing after this point calls it.
         batchFile.WriteLine("net start spooler")
-        batchFile.WriteLine("del " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer\del.bat" & Chr(34))
+        batchFile.WriteLine("CD \")
 
-        batchFile.WriteLine("deltree " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer" & Chr(34))
+        batchFile.WriteLine("rd /s /q " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\PelriNor TS PDF Printer" & Chr(34))
         ' Closing flushes the batch to disk. Lines written before this may exist only in the
         ' writer's buffer until then.
         batchFile.Close()
@@ -1944,6 +1947,9 @@ Public Class MainFormTS
 
             WriteIntoLogFile(DateTime.Now.ToString & " - *** UNINSTALL FINISHED SUCCESSFULLY ***")
         End If
+        Finally
+            batchFile.Close()
+        End Try
     End Sub
 
     ''' <summary>
