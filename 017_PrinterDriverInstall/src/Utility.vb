@@ -43,6 +43,7 @@ Friend Class Utility
     Private Declare Function LookupPrivilegeValue Lib "advapi32.dll" Alias "LookupPrivilegeValueA" (ByVal lpSystemName As String, ByVal lpName As String, ByRef lpLuid As LARGE_INTEGER) As Integer
     Private Declare Function AdjustTokenPrivileges Lib "advapi32.dll" (ByVal TokenHandle As Integer, ByVal DisableAllPrivileges As Integer, ByRef NewState As TOKEN_PRIVILEGES, ByVal BufferLength As Integer, ByRef PreviousState As TOKEN_PRIVILEGES, ByRef ReturnLength As Integer) As Integer
     Private Declare Function ExitWindowsEx Lib "user32" (ByVal uFlags As Integer, ByVal dwReserved As Integer) As Integer
+    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
 
     Public Const HKEY_LOCAL_MACHINE As Integer = &H80000002
     Public Const KEY_READ As Integer = &H20019
@@ -174,7 +175,7 @@ Friend Class Utility
 
     Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
 
-    Public Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Long
+    Public Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Integer
 
     ''' <summary>
     ''' On input, lpcbData must hold the size in bytes of the lpData buffer. On return, it receives
@@ -343,6 +344,7 @@ Friend Class Utility
                 'Enable the shutdown privilege in the access token of this process
 
                 bln = AdjustTokenPrivileges(hdlTokenHandle, 0, tkp, Marshal.SizeOf(tkpNewButIgnored), tkpNewButIgnored, rs)
+                CloseHandle(hdlTokenHandle)
             End If
         End If
 
