@@ -236,7 +236,7 @@ Public Class Form1
 
         ' Projects are filtered by year only when one is selected. Otherwise the (ContactID, True)
         ' constructor is used.
-        If Not cboYear.SelectedItem Is Nothing Then
+        If Not cboYear.SelectedItem Is Nothing AndAlso CStr(cboYear.SelectedItem) <> " " Then
             Dim contactId As Integer = lastContact.ContactID
             Dim year As Integer = CInt(cboYear.SelectedItem)
             _projectManager = New ProjectManager(contactId, year)
@@ -523,16 +523,16 @@ Public Class Form1
     ''' </summary>
     Private Sub CreateDefaultKeys()
         If Not RegistryKeyExists("Software") Then
-            My.Computer.Registry.CurrentUser.CreateSubKey("Software")
+            My.Computer.Registry.CurrentUser.CreateSubKey("Software").Close()
         End If
         Dim hklmSoftware As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
         ' Create the registry keys.
         If Not RegistryKeyExists("Software\Dormetro") Then
-            hklmSoftware.CreateSubKey("Dormetro")
+            hklmSoftware.CreateSubKey("Dormetro").Close()
         End If
 
         If Not RegistryKeyExists("Software\Dormetro\SecAttr") Then
-            hklmSoftware.CreateSubKey("Dormetro\SecAttr")
+            hklmSoftware.CreateSubKey("Dormetro\SecAttr").Close()
         End If
 
         ' Insert some data into the subkey.
