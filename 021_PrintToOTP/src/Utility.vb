@@ -12,7 +12,7 @@ Friend Module Utility
     Function GetSQLConnectionString() As String
 
         'Read from Registry
-        Dim regPelriNorKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro\SecAttr")
+        Using regPelriNorKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Dormetro\SecAttr")
 
         Dim strDBServer As String
         ' An empty or missing Instance gives "Data Source=server;". Otherwise the result is
@@ -26,6 +26,7 @@ Friend Module Utility
         ' Uses SQL Server authentication with the user and password read from the same key.
         Dim strAuthentication As String = String.Format("User ID={0};Password={1};", regPelriNorKey.GetValue("SQLUser", "sa"), regPelriNorKey.GetValue("SQLPass", "YOUR_SQL_PASSWORD"))
         Return String.Format("{0}{1}{2}", strDBServer, strDatabase, strAuthentication)
+        End Using
 
     End Function
 
