@@ -13,6 +13,7 @@ Public Class frmGetProjNamePrintToOTP
         Dim SQLCnx As SqlConnection
 
         SQLCnx = New SqlConnection(GetSQLConnectionString)
+        Try
         SQLCnx.Open()
 
         ' Matches the description exactly. The typed text is passed as a parameter, not joined
@@ -43,7 +44,9 @@ Public Class frmGetProjNamePrintToOTP
                 End If
         End Select
 
-        SQLCnx.Close()
+        Finally
+            SQLCnx.Close()
+        End Try
 
         Me.Hide()
     End Sub
