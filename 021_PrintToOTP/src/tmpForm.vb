@@ -31,6 +31,7 @@ Public Class tmpForm
     Else
       MsgBox("The " & szGroupFileName & " group file is either missing or damaged!", MsgBoxStyle.Critical, "Save As Dialog VB Sample")
 
+      Me.Close()
       Exit Sub
     End If
     ' A single multi-page output file is listed only under Page 1, so the loop then checks just
@@ -101,15 +102,16 @@ Public Class tmpForm
 
   End Sub
   Private Function SaveAs(ByVal szFileName As String, ByVal szGroupFileName As String) As Boolean
-    Dim f1 As New Form1(szFileName)
-    f1._groupFilePath = szGroupFileName
-    ' Only OK counts as a save; any other result moves on to the next file.
-    If f1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-      Utility.WriteToFile("Returned True in SaveAs in tmpForm.vb")
-      Return True
-    Else
-      Utility.WriteToFile("Returned False in SaveAs in tmpForm.vb")
-      Return False
-    End If
+    Using f1 As New Form1(szFileName)
+      f1._groupFilePath = szGroupFileName
+      ' Only OK counts as a save; any other result moves on to the next file.
+      If f1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        Utility.WriteToFile("Returned True in SaveAs in tmpForm.vb")
+        Return True
+      Else
+        Utility.WriteToFile("Returned False in SaveAs in tmpForm.vb")
+        Return False
+      End If
+    End Using
   End Function
 End Class
