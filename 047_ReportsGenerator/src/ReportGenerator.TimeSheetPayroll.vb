@@ -199,10 +199,10 @@ Partial Public Module ReportGenerator
     Public Function CalculatePayPeriodBeginning(dtDate As Date, companyID As Integer) As Date
         ' Dates before 1900 are returned unchanged, with no lookup.
         If dtDate.Year < 1900 Then Return dtDate
-        Dim dataRow = LinqLayer.ScalarConnection.DRow("SELECT fldPayPeriodID, fldPayRollEndDate, fldMileageRate, fldPeriodEndingWeekDay, fldPeriod1stBegin, fldPeriod2ndBegin FROM tblMyCompanyInfo WHERE fldCompanyID = @p0", New SqlParameter("@p0", companyID))
+        Dim dataRow = LinqLayer.ScalarConnection.DRow("SELECT nullif(fldPayPeriodID, 0) AS fldPayPeriodID, fldPayRollEndDate, fldMileageRate, IsNull(fldPeriodEndingWeekDay, 0) AS fldPeriodEndingWeekDay, fldPeriod1stBegin, fldPeriod2ndBegin FROM tblMyCompanyInfo WHERE fldCompanyID = @p0", New SqlParameter("@p0", companyID))
         ' Bi-weekly (2) and monthly (3) schedules count from the stored period ending date, so
         ' they cannot go on without one. 1/1/1970 counts as no date.
-        If (nz(dataRow.Item("fldPayRollEndDate"), #1/1/1970#) = #1/1/1970#) And (dataRow.Item("fldPayPeriodID") = 2 Or dataRow.Item("fldPayPeriodID") = 3) Then
+        If (nz(dataRow.Item("fldPayRollEndDate"), #1/1/1970#) = #1/1/1970#) And (nz(dataRow.Item("fldPayPeriodID"), 2) = 2 Or nz(dataRow.Item("fldPayPeriodID"), 2) = 3) Then
             Throw New Exception("You must enter a period ending date under Company Info before proceeding")
         End If
 
@@ -222,7 +222,7 @@ Partial Public Module ReportGenerator
         End If
 
         Dim dtPe As Date = dataRow.Item("fldPayRollEndDate")
-        Dim d As Integer = dataRow.Item("fldPayPeriodID")
+        Dim d As Integer = nz(dataRow.Item("fldPayPeriodID"), 2)
         Select Case d
             Case 1
                 Return DateAdd(DateInterval.Day, -6, dtPeFri)
