@@ -110,7 +110,7 @@ Partial Public Module ReportGenerator
             $" FROM tblTimeCard TC" &
             $" INNER JOIN valTblWorkCodes WC ON WC.fldWorkCodeID = TC.fldTimeCardWorkCodeID" &
             $" WHERE WC.fldPaidTimeOff = 1" &
-            $" AND fldTimeCardDate >= '{PeriodBegin}' AND fldTimeCardDate <= '{PeriodEnd}'" &
+            $" AND fldTimeCardDate >= '{Extentions.ToSQLShortDateFormat(PeriodBegin)}' AND fldTimeCardDate <= '{Extentions.ToSQLShortDateFormat(PeriodEnd)}'" &
             $" order by fldTimeCardEmployeeID, fldTimeCardDate"
         LinqLayer.ScalarConnection.DTable(sql, ds.PTODetails)
         Return ds
@@ -125,7 +125,7 @@ Partial Public Module ReportGenerator
             $" FROM tblTimeCard TC" &
             $" INNER JOIN valTblWorkCodes WC ON WC.fldWorkCodeID = TC.fldTimeCardWorkCodeID" &
             $" WHERE WC.fldPaidTimeOff = 1" &
-            $" AND fldTimeCardDate >= '{PeriodBegin}' AND fldTimeCardDate <= '{PeriodEnd}'" &
+            $" AND fldTimeCardDate >= '{Extentions.ToSQLShortDateFormat(PeriodBegin)}' AND fldTimeCardDate <= '{Extentions.ToSQLShortDateFormat(PeriodEnd)}'" &
             $" AND fldTimeCardEmployeeID = {EmployeeID}" &
             $" order by fldTimeCardEmployeeID, fldTimeCardDate"
         LinqLayer.ScalarConnection.DTable(sql, ds.PTODetails)
