@@ -45,8 +45,11 @@ Partial Public Module ReportGenerator
         ElseIf inv.PrintOnLetterhead And inv.UseLetterheadGraphic Then
             Dim imageAsBytes As Byte() = nz(dtInvoiceSettings(0)("Graphic"), New Byte() {})
             If imageAsBytes.Length > 0 Then
-                Dim newImage As Image = Image.FromStream(New IO.MemoryStream(imageAsBytes))
-                ds.InvoiceData(0)("fldLetterHeadGraphic") = Utility.ConvertImageToByte(newImage)
+                Using letterheadStream As New IO.MemoryStream(imageAsBytes)
+                    Using newImage As Image = Image.FromStream(letterheadStream)
+                        ds.InvoiceData(0)("fldLetterHeadGraphic") = Utility.ConvertImageToByte(newImage)
+                    End Using
+                End Using
             End If
         Else
             ds.InvoiceData(0)("fldLetterHeadGraphic") = Utility.CreateLetterheadBytesFromText(inv.ContactCompanyID, 2130, 576)
