@@ -341,13 +341,13 @@ Partial Module ReportGenerator
             Case 25
                 ' Adds the time of day from CE.fldTime to A.Date before comparing, so the bounds
                 ' apply to the event's full date and time.
-                retstring &= " AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) >= '" & contactBeginDate.ToString("MM-dd-yyyy") & "' AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) <= '" & contactEndDate.ToString("MM-dd-yyyy") & "'"
+                retstring &= " AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) >= '" & contactBeginDate.ToString("MM-dd-yyyy") & "' AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) < '" & contactEndDate.AddDays(1).ToString("MM-dd-yyyy") & "'"
         End Select
         Return retstring
     End Function
 
     Private Function FormatFEIN(FEIN As Object) As String
-        FEIN = StripNumber(FEIN)
+        FEIN = StripNumber(nz(FEIN, String.Empty))
         ' Only a 9-digit value gets a dash after the second digit. Example: "12 345-6789" gives
         ' "12-3456789". Other lengths come back as bare digits.
         Return If(Len(FEIN) = 9, If(nz(FEIN, String.Empty) > String.Empty, String.Format("{0}-{1}", FEIN.ToString().Substring(0, 2), FEIN.ToString().Substring(2)), nz(FEIN, String.Empty)), nz(FEIN, String.Empty))
