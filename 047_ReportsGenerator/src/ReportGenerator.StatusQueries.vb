@@ -54,9 +54,9 @@ Partial Public Module ReportGenerator
             completedWhere = " AND (" & completedWhere.Substring(3) & ")"
         End If
 
-        WhereClause &= completedWhere
-
         If WhereClause <> String.Empty Then WhereClause = " AND (" & WhereClause.Substring(3) & ")"
+
+        WhereClause &= completedWhere
 
         Return WhereClause
 
@@ -132,7 +132,7 @@ Partial Public Module ReportGenerator
 
         ' date range or as of today
         If asOfToday Then
-            projectWhere &= " AND ((ISNULL(PS.fldStatusBeginDate, '" & DateTime.Today.AddDays(1) & "') <= '" & DateTime.Today & "' " _
+            projectWhere &= " AND ((ISNULL(PS.fldStatusBeginDate, '" & DateTime.Today.AddDays(1).ToString("yyyyMMdd") & "') <= '" & DateTime.Today.ToString("yyyyMMdd") & "' " _
                               & "OR (PS.fldStatusBeginDate IS NULL)) "
         Else
             projectWhere &= " AND (((PS.fldStatusBeginDate >= '" & beginDate.Date.ToString("MM-dd-yyyy") & "'" _
