@@ -258,7 +258,7 @@ Partial Public Module ReportGenerator
                 p.AddNew("SecondarySort", "Date", "")
                 holder.SetColumnOrder(New String() {"Date", "Desc", "Staff"}, 600, 120, Nothing)
             Case "Staff"
-                p.AddNew("SortPreset", primarySortByText & "," & subgroupstring & ", Staff", "")
+                p.AddNew("SortPreset", primarySortByText & "," & subgroupstring & " Staff", "")
                 p.AddNew("SecondarySort", "Staff", "")
                 holder.SetColumnOrder(New String() {"Staff", "Desc", "Date"}, 600, 120, Nothing)
             Case "Work Code"
