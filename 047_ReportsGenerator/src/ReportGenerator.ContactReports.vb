@@ -609,6 +609,8 @@ Partial Public Module ReportGenerator
                 orderByClause &= "fldCompanyName"
             Case 1
                 orderByClause &= "isnull(fldAccountNumber, 9999999)"
+            Case Else
+                orderByClause = orderByClause.TrimEnd(" "c, ","c)
         End Select
 
         'Add order by to the SQL if there are criteria
