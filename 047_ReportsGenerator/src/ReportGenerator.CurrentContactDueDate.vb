@@ -43,7 +43,9 @@ Partial Public Module ReportGenerator
 
             row("fldFEIN") = FormatFEIN(row("fldFEIN"))
             ' Social security numbers are formatted using the "USA" setting.
-            row("fldSocialSecurityNum") = FormatSocialSecNumber(CStr(row("fldSocialSecurityNum")), "USA")
+            If Not IsDBNull(row("fldSocialSecurityNum")) Then
+                row("fldSocialSecurityNum") = FormatSocialSecNumber(CStr(row("fldSocialSecurityNum")), "USA")
+            End If
         Next
 
         Dim report As New rptFullContactReport()
@@ -72,7 +74,9 @@ Partial Public Module ReportGenerator
                     row("fldEmail") = emailAddress.Substring(0, emailAddress.IndexOf("#"))
                 End If
             End If
-            row("fldSocialSecurityNum") = FormatSocialSecNumber(CStr(row("fldSocialSecurityNum")), "USA")
+            If Not IsDBNull(row("fldSocialSecurityNum")) Then
+                row("fldSocialSecurityNum") = FormatSocialSecNumber(CStr(row("fldSocialSecurityNum")), "USA")
+            End If
         Next
         holder.SetSubReportDataSource("rptFullContactReportDepSub.rpt", ds)
 
