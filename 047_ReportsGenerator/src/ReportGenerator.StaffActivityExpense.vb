@@ -118,6 +118,7 @@ Partial Public Module ReportGenerator
                         splitList.Add(parseStr.Substring(startIndex, m.Index - startIndex))
                         startIndex += splitList.Last.Length + m.Length
                     Next
+                    If startIndex < parseStr.Length Then splitList.Add(parseStr.Substring(startIndex))
 
                     Dim newList As New List(Of String)
                     For Each item As String In splitList
@@ -141,7 +142,7 @@ Partial Public Module ReportGenerator
                     'have notes which match the search criteria and should display that note not the recent note ( aka has nothing to do with notes but it is what it is)
                     '1/30/2013 - ticket #13-01-28-1778
                     If searchNotes AndAlso searchNotesForText <> String.Empty Then
-                        If Not createdOn.Note.Contains(searchNotesForText) Then
+                        If createdOn.Note.IndexOf(searchNotesForText, StringComparison.OrdinalIgnoreCase) < 0 Then
                             removeThese.Add(r)
                         End If
                     Else
