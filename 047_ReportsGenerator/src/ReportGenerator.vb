@@ -225,9 +225,10 @@ Partial Public Module ReportGenerator
         whereStr += contactSQLWhere
         whereStr += officeIDSQLWhere
 
-        orderBy = " order by " & sortByAmountOrderText
+        orderBy = " order by "
         orderBy = If(grpByAcctMgr, orderBy + " isnull( E.fldSortOrder, 999999 ), E.FullName, E.fldEmployeeID, ", orderBy)
         orderBy = If(grpByBillMgr, orderBy + " isnull(bm.fldSortOrder, 999999), bm.fullname, bm.fldemployeeid, ", orderBy)
+        orderBy += sortByAmountOrderText
 
         If primarySortByText = "Account Number" Then
             orderBy += "isnull(nullif( fldAccountNumber, '' ), 'zzzzzz' ), fldCompanyName, "
