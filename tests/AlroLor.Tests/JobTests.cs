@@ -156,6 +156,30 @@ public class JobTests
     }
 
     [Fact]
+    public void SentMailWithOnlyCcRecipientsLeavesTheOtherMailImported()
+    {
+        string documents = System.IO.Path.Combine(service.Store, "..", "documents");
+        System.IO.Directory.CreateDirectory(documents);
+        service.Scalar("UPDATE tblMyCompanyInfo SET fldDocumentManageFoldersPath = @path WHERE fldCompanyID = 0", ("@path", System.IO.Path.GetFullPath(documents)));
+        int contact = (int)service.Scalar("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldCompanyName, fldPrintAs, fldEmailAddress) VALUES (0, 1, 'Cleo', 'Copy', 'Copy Client Ltd', 'Copy Client Ltd', 'cleo@copy.test'); SELECT CAST(SCOPE_IDENTITY() AS int)");
+        service.AddEmployee(out var login, mailSettings: "<Settings><SyncEnabled>True</SyncEnabled><InboxFolders>inbox</InboxFolders><SentFolders>sentitems</SentFolders><ImportUnread>True</ImportUnread></Settings>");
+        var mailbox = service.Mailbox(login);
+        var copy = new EmailMessage(mailbox) { Subject = "For your files", From = login, Body = "A copy only." };
+        copy.CcRecipients.Add("files@elsewhere.test");
+        copy.SendAndSaveCopy();
+        var sent = new EmailMessage(mailbox) { Subject = "Fee note", From = login, Body = "The fee is due." };
+        sent.ToRecipients.Add("cleo@copy.test");
+        sent.SendAndSaveCopy();
+
+        var module = Start();
+        try
+        {
+            AlroLorService.WaitFor(() => (int)service.Scalar("SELECT COUNT(*) FROM tblDocuments WHERE fldDocumentCompanyID = @id AND fldDocumentNote = 'Fee note'", ("@id", contact)) == 1, "the fee note under the contact");
+        }
+        finally { module.Uninitialize(); }
+    }
+
+    [Fact]
     public void TaskSyncCarriesTasksBothWays()
     {
         int employee = service.AddEmployee(out var login, taskSettings: "<Settings><SyncEnabled>True</SyncEnabled><Folder>tasks</Folder><Calls>True</Calls><ToDos>True</ToDos>"
