@@ -362,6 +362,17 @@ public class JobTests
         Assert.Equal(2, groups[5].Events.Count);
     }
 
+    [Fact]
+    public void RepeatGroupOnTheSameNthWeekdayEachYearIsReadAsThatWeekday()
+    {
+        var events = new[] { new DateTime(2030, 3, 12, 10, 0, 0), new DateTime(2031, 3, 11, 10, 0, 0), new DateTime(2032, 3, 9, 10, 0, 0), new DateTime(2033, 3, 8, 10, 0, 0) } // the second Tuesday of March
+            .Select(b => new AlroLor.Module.Models.AppointmentModel { ScheduleRepeatID = 1, ScheduleBegin = b, ScheduleEnd = b.AddHours(1), Duration = 60 }).ToList();
+
+        var groups = kernel.Get<IRecurrenceEngine>().GetRepeatingGroups(events);
+        var yearly = Assert.IsType<Recurrence.RelativeYearlyPattern>(kernel.Get<AutoMapper.IMappingEngine>().Map(groups[1].RecurrenceModel, new Appointment(new ExchangeService(ExchangeVersion.Exchange2007_SP1))).Recurrence);
+        Assert.Equal((Month.March, DayOfTheWeek.Tuesday, DayOfTheWeekIndex.Second), (yearly.Month, yearly.DayOfTheWeek, yearly.DayOfTheWeekIndex));
+    }
+
     private sealed class Replies : ITransportQueue
     {
         public readonly System.Collections.Concurrent.BlockingCollection<TransportMessage> Messages = new System.Collections.Concurrent.BlockingCollection<TransportMessage>();
