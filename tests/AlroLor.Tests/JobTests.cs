@@ -373,6 +373,17 @@ public class JobTests
         Assert.Equal((Month.March, DayOfTheWeek.Tuesday, DayOfTheWeekIndex.Second), (yearly.Month, yearly.DayOfTheWeek, yearly.DayOfTheWeekIndex));
     }
 
+    [Fact]
+    public void MonthlyRepeatGroupWhoseFirstEventMovedStartsOnItsDay()
+    {
+        var events = new[] { new DateTime(2030, 1, 10, 9, 0, 0), new DateTime(2030, 2, 15, 9, 0, 0), new DateTime(2030, 3, 15, 9, 0, 0), new DateTime(2030, 4, 15, 9, 0, 0), new DateTime(2030, 5, 15, 9, 0, 0) } // the 15th, the first moved to the 10th
+            .Select(b => new AlroLor.Module.Models.AppointmentModel { ScheduleRepeatID = 1, ScheduleBegin = b, ScheduleEnd = b.AddHours(1), Duration = 60 }).ToList();
+
+        var model = kernel.Get<IRecurrenceEngine>().GetRepeatingGroups(events)[1].RecurrenceModel;
+        var monthly = Assert.IsType<Recurrence.MonthlyPattern>(kernel.Get<AutoMapper.IMappingEngine>().Map(model, new Appointment(new ExchangeService(ExchangeVersion.Exchange2007_SP1))).Recurrence);
+        Assert.Equal((15, new DateTime(2030, 1, 15)), (monthly.DayOfMonth, model.PatternStart));
+    }
+
     private sealed class Replies : ITransportQueue
     {
         public readonly System.Collections.Concurrent.BlockingCollection<TransportMessage> Messages = new System.Collections.Concurrent.BlockingCollection<TransportMessage>();
