@@ -91,6 +91,20 @@ public class PortalManagerTests
         Assert.Equal(signed, copy.ToArray());
     }
 
+    [Fact]
+    public void Payment_WithoutAPdfFunction_PutsItsInvoiceOnThePortal()
+    {
+        var portal = SignedIn();
+        var invoiceID = Insert("INSERT INTO tblInvoice (fldContactID, fldInvoiceDate, fldInvoiceAmount) VALUES (1, @p0, 80)", new DateTime(2026, 11, 2));
+        var paymentID = Insert("INSERT INTO tblPayment (fldPaymentContactID, fldPaymentDate, fldPaymentAmount) VALUES (1, @p0, 80)", new DateTime(2026, 11, 20));
+        Insert("INSERT INTO tblPaymentInvoice (fldPIPaymentID, fldPIInvoiceID, fldPIAmount) VALUES (@p0, @p1, 80)", paymentID, invoiceID);
+
+        portal.UploadPayment(new PaymentManager(false).First(x => x.PaymentID == paymentID), "Desktop", null);
+
+        var portalInvoice = Convert.ToInt32(system.Scalar("SELECT fldPortalID FROM tblInvoice WHERE fldInvoiceID = @p0", invoiceID));
+        Assert.Equal("2", Json.Get(system.Firm.Get("invoices", portalInvoice), "user_id"));
+    }
+
     private IPortalManager SignedIn()
     {
         PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;
