@@ -18,7 +18,7 @@ Partial Public Module ReportGenerator
                                         ByVal newCompanyName As String, ByVal titleInFooter As Boolean, ByVal oneAcctMgrPerPage As Boolean,
                                         ByVal customName As String) As ReportDataHolder
 
-        Dim sql As String = String.Format(ReportsGenerator.GetReportSQLScript("ARRealizationSummaryReport.sql"), beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), primarySortByText)
+        Dim sql As String = String.Format(ReportsGenerator.GetReportSQLScript("ARRealizationSummaryReport.sql"), beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), primarySortByText)
 
         Dim where As String = " where 1 = 1 "
         If accountMgrSelectedCount > 0 Then
@@ -86,7 +86,7 @@ Partial Public Module ReportGenerator
                                         ByVal newCompanyName As String, ByVal titleInFooter As Boolean, ByVal oneAcctMgrPerPage As Boolean,
                                         ByVal customName As String) As ReportDataHolder
 
-        Dim sql As String = String.Format(ReportsGenerator.GetReportSQLScript("ARRealizationPartialReport.sql"), beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), primarySortByText)
+        Dim sql As String = String.Format(ReportsGenerator.GetReportSQLScript("ARRealizationPartialReport.sql"), beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), primarySortByText)
 
         Dim where As String = " where 1 = 1 "
         If accountMgrSelectedCount > 0 Then
@@ -200,7 +200,7 @@ Partial Public Module ReportGenerator
 
         orderBy &= "C.fldContactID, IsBalFwd desc, TransDate, TransOrder, UniqueID, fldTimeCardDate "
 
-        Return String.Format(ReportsGenerator.GetReportSQLScript("BillingStatementsReport.sql"), aging, bf, beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), Convert.ToInt32(includeRetainer), Convert.ToInt32(ShowAppliedDetail), ContactFilter, If(ContactFilter = "", "--", ""), filterString & orderBy)
+        Return String.Format(ReportsGenerator.GetReportSQLScript("BillingStatementsReport.sql"), aging, bf, beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), Convert.ToInt32(includeRetainer), Convert.ToInt32(ShowAppliedDetail), ContactFilter, If(ContactFilter = "", "--", ""), filterString & orderBy)
 
     End Function
     Public Function LoadWIPSummaryReport(accountMgrIDs As String, billingMgrIDs As String, workCodeIDs As String, departmentIDs As String, staffIDs As String, officeIDs As String, projectTypeIDs As String, contactIDs As String, grpByBillingGrpMembers As Boolean, beginDate As DateTime, endDate As DateTime, companyName As String, version As String, officeIDsSelectedCount As Integer, newCompanyName As String, accountMgrText As String, billingMgrText As String, companyText As String, departmentText As String, staffText As String, workCodeText As String, includeExpenses As Boolean, customName As String, titleInFooter As Boolean) As ReportDataHolder

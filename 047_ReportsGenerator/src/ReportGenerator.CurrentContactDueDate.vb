@@ -159,7 +159,7 @@ Partial Public Module ReportGenerator
         ' The start date is formatted without a time, so it means midnight. EndOfDay stretches the
         ' end date so that items due at any time on the last day are still included.
         whereClause += If(whereClause <> String.Empty, " and ", String.Empty) +
-                       $"dd.Due between '{beginDate.ToString("MM-dd-yyyy")}' and '{EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss")}'"
+                       $"dd.Due between '{beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture)}' and '{EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)}'"
 
         Dim orderText As String = "order by "
         If projGrpByAcctMgr Then

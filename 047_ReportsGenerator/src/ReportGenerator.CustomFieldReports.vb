@@ -12,7 +12,7 @@ Partial Public Module ReportGenerator
                                               sortByText As String, companyName As String, version As String, newCompanyName As String, contactText As String, projectText As String, staffText As String,
                                               assignedByText As String, printNotes As Boolean, customName As String) As ReportDataHolder
 
-        Dim sql As String = String.Format(GetReportSQLScript("ContactActivityReport.sql"), beginDate.ToString("MM-dd-yyyy"), endDate.ToString("MM-dd-yyyy"))
+        Dim sql As String = String.Format(GetReportSQLScript("ContactActivityReport.sql"), beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), endDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture))
         sql = sql & " WHERE c.fldCurrent = 1 "
         sql = sql & contactSQL
         sql = sql & projectSQL

@@ -25,7 +25,7 @@ Partial Public Module ReportGenerator
                                          "c.fldCompanyID", officeIDs, "p.StaffInChargeID", projectLeadIDs, "p.fldProjectEmployeeID", projectMgrIDs, "p.fldPromisedDate", promisedDateBegin,
                                          promisedDateEnd, "p.fldProjectReceivedDate", receivedDateBegin,
                                          receivedDateEnd, "", "", "p.fldProjectDescriptionID", typeIDs, "p.fldProjectYear", years)
-        filterStr &= If(filterStr = String.Empty, String.Empty, " and ") & "dd.Due between '" & beginDate.ToString("MM-dd-yyyy") & "' and '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss") & "'"
+        filterStr &= If(filterStr = String.Empty, String.Empty, " and ") & "dd.Due between '" & beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         Dim orderStr = "order by "
         If projGrpByAcctMgr Then
             orderStr &= "AcctMgr, AcctMgrID, "

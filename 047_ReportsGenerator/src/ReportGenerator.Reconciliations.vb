@@ -56,8 +56,8 @@ Partial Public Module ReportGenerator
         ' EndOfDay and keeps its time. The Booleans reach the script as 1 or 0.
         Dim sql As String = String.Format( _
                 ReportGenerator.GetReportSQLScript("WIPReconciliationSummaryReport.sql"),
-                beginDate.ToString("MM-dd-yyyy"),
-                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"),
+                beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture),
                     Convert.ToInt32(trackAdjustmentsSeparately),
                     sCrit,
                     Convert.ToInt32(includeExpenses)
@@ -146,8 +146,8 @@ Partial Public Module ReportGenerator
 
         Dim sql As String = String.Format(
                 ReportGenerator.GetReportSQLScript("WIPReconciliationPartialReport.sql"),
-                beginDate.ToString("MM-dd-yyyy"),
-                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"),
+                beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture),
                     groupBy,
                     Convert.ToInt32(trackAdjustmentsSeparately),
                     criteria, SqlText(primarySortByText), Convert.ToInt32(grpByAcctMgr), Convert.ToInt32(includeExpenses)
@@ -241,8 +241,8 @@ Partial Public Module ReportGenerator
 
         Dim sql As String = String.Format(
             ReportGenerator.GetReportSQLScript("WIPReconciliationFullReport.sql"),
-            beginDate.ToString("MM-dd-yyyy"),
-            ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"),
+            beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+            ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture),
                     groupBy,
                     Convert.ToInt32(trackAdjustmentsSeparately),
                     criteria, SqlText(primarySortByText), Convert.ToInt32(grpByAcctMgr),
@@ -324,8 +324,8 @@ Partial Public Module ReportGenerator
         ' end inside a clause that accepts more conditions followed by ORDER BY.
         Dim sql As String = String.Format(
                 ReportGenerator.GetReportSQLScript("InvoiceReconciliationSummaryReport.sql"),
-                beginDate.ToString("MM-dd-yyyy"),
-                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"),
+                beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture),
                 SqlText(primarySortByText),
                     If(invoiceStatusIDs <> String.Empty, " and fldInvoiceStatusID in (" & ToIdList(invoiceStatusIDs) & ")", "")
                     )
@@ -412,8 +412,8 @@ Partial Public Module ReportGenerator
         ' must end where "and ..." conditions can follow.
         Dim sql As String = String.Format(
                 ReportGenerator.GetReportSQLScript("InvoiceReconciliationPartialReport.sql"),
-                beginDate.ToString("MM-dd-yyyy"),
-                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), SqlText(primarySortByText)
+                beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), SqlText(primarySortByText)
                     )
 
         If accountMgrIDs <> String.Empty Then
@@ -507,8 +507,8 @@ Partial Public Module ReportGenerator
         ' must end where "and ..." conditions can follow.
         Dim sql As String = String.Format(
                 ReportGenerator.GetReportSQLScript("InvoiceReconciliationFullReport.sql"),
-                beginDate.ToString("MM-dd-yyyy"),
-                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), SqlText(primarySortByText)
+                beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture),
+                ReportGenerator.EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), SqlText(primarySortByText)
                     )
 
         If accountMgrIDs <> String.Empty Then

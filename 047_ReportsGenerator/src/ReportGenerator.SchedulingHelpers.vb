@@ -314,10 +314,10 @@ Partial Module ReportGenerator
         ' The script is a String.Format template: {0} grouping label, {1} begin date, {2} end
         ' bound with time, {3} extra conditions, {4} contact column prefix. Any other brace in the
         ' resource must be doubled.
-        ScalarConnection.DTable(String.Format(script, "Work Code", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), where, contact), ds.summary)
-        ScalarConnection.DTable(String.Format(script, "Work Code Group", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), where, contact), ds.summary)
-        ScalarConnection.DTable(String.Format(script, "Staff", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), where, contact), ds.summary)
-        ScalarConnection.DTable(String.Format(script, "Project", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), where, contact), ds.summary)
+        ScalarConnection.DTable(String.Format(script, "Work Code", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), where, contact), ds.summary)
+        ScalarConnection.DTable(String.Format(script, "Work Code Group", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), where, contact), ds.summary)
+        ScalarConnection.DTable(String.Format(script, "Staff", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), where, contact), ds.summary)
+        ScalarConnection.DTable(String.Format(script, "Project", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), where, contact), ds.summary)
 
     End Sub
 
@@ -341,7 +341,7 @@ Partial Module ReportGenerator
             Case 25
                 ' Adds the time of day from CE.fldTime to A.Date before comparing, so the bounds
                 ' apply to the event's full date and time.
-                retstring &= " AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) >= '" & contactBeginDate.ToString("MM-dd-yyyy") & "' AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) < '" & contactEndDate.AddDays(1).ToString("MM-dd-yyyy") & "'"
+                retstring &= " AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) >= '" & contactBeginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND DATEADD(S, DATEPART(S, CE.fldTime), DATEADD(MI, DATEPART(MI, CE.fldTime), DATEADD(HH, DATEPART(HH, CE.fldTime), A.Date))) < '" & contactEndDate.AddDays(1).ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'"
         End Select
         Return retstring
     End Function

@@ -33,11 +33,11 @@ Partial Public Module ReportGenerator
 
 
         If filterDateBySelectedIndex = 1 Then
-            sql &= String.Format("where dbo.RegexDateMatch(notes, '{0} 00:00:00', '{1}') = 1 ", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"))
+            sql &= String.Format("where dbo.RegexDateMatch(notes, '{0} 00:00:00', '{1}') = 1 ", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
         ElseIf filterDateBySelectedIndex = 2 Then
-            sql &= String.Format("where isnull(completed_date, '1/1/1970') between '{0} 00:00:00' and '{1}'", beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"))
+            sql &= String.Format("where isnull(completed_date, '1/1/1970') between '{0} 00:00:00' and '{1}'", beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
         Else
-            sql &= " where activity_date between '" & beginDate.ToString("MM-dd-yyyy") & " 00:00:00' and '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss") & "' "
+            sql &= " where activity_date between '" & beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00' and '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
         Dim evnt As String = String.Empty
         If staffToDos Then evnt &= " or event_type_id = " & ScheduleEvents.ToDo
@@ -214,7 +214,7 @@ Partial Public Module ReportGenerator
             ByVal employeeIDs As List(Of Integer), ByVal companyID As Integer, ByVal companyName As String, ByVal version As String) As ReportDataHolder
 
         Dim sql As String = String.Format(GetReportSQLScript("ExpenseReportTotals.sql"), _
-            "where " & ToSQL("fldTimeCardEmployeeID", employeeIDs) & " and fldTimeCardDate between '" & beginDate.Date & "' and '" & endDate.Date() & "'")
+            "where " & ToSQL("fldTimeCardEmployeeID", employeeIDs) & " and fldTimeCardDate between '" & Extentions.ToSQLShortDateFormat(beginDate) & "' and '" & Extentions.ToSQLShortDateFormat(endDate) & "'")
 
 
         Dim ds As New dsTimeSheet
@@ -260,8 +260,8 @@ Partial Public Module ReportGenerator
         ByVal hideStartEnd As Boolean, ByVal calculateOverTime As Boolean, ByVal calculateType As Integer, _
         ByVal companyid As Integer, ByVal companyName As String, ByVal version As String) As ReportDataHolder
 
-        Dim sql As String = " declare @beg as datetime set @beg = '" & beginDate.ToString("MM-dd-yyyy") & "'" & _
-            " declare @end as datetime set @end = '" & endDate.ToString("MM-dd-yyyy") & "'" & _
+        Dim sql As String = " declare @beg as datetime set @beg = '" & beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'" & _
+            " declare @end as datetime set @end = '" & endDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'" & _
             " declare @emp as int set @emp = " & employeeID & GetReportSQLScript("TimeSheetReport.sql")
 
         Dim ds As New dsTimeSheet

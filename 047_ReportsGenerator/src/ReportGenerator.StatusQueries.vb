@@ -132,11 +132,11 @@ Partial Public Module ReportGenerator
 
         ' date range or as of today
         If asOfToday Then
-            projectWhere &= " AND ((ISNULL(PS.fldStatusBeginDate, '" & DateTime.Today.AddDays(1).ToString("yyyyMMdd") & "') <= '" & DateTime.Today.ToString("yyyyMMdd") & "' " _
+            projectWhere &= " AND ((ISNULL(PS.fldStatusBeginDate, '" & DateTime.Today.AddDays(1).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "') <= '" & DateTime.Today.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' " _
                               & "OR (PS.fldStatusBeginDate IS NULL)) "
         Else
-            projectWhere &= " AND (((PS.fldStatusBeginDate >= '" & beginDate.Date.ToString("MM-dd-yyyy") & "'" _
-                          & " AND PS.fldStatusBeginDate < '" & endDate.Date.AddDays(1).ToString("MM-dd-yyyy") & "')" _
+            projectWhere &= " AND (((PS.fldStatusBeginDate >= '" & beginDate.Date.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'" _
+                          & " AND PS.fldStatusBeginDate < '" & endDate.Date.AddDays(1).ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "')" _
                           & " OR (PS.fldStatusBeginDate IS NULL)) "
         End If
 

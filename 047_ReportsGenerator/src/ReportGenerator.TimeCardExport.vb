@@ -31,8 +31,8 @@ Partial Public Module ReportGenerator
 
 #Region "TIMESHEET STAFF SUMMARY REPORT"
     Private Sub GetTimeSheetStaffSummaryData(ds As dsTimeSheet, ot As LinqLayer.Tuple(Of Double, Double, Double), employeeID As Int32, beginDate As Date, endDate As Date, includeZeros As Boolean, calculateOvertime As Boolean, overTimeType As Integer)
-        Dim sql As String = $" declare @beg as datetime set @beg = '{beginDate.ToString("MM-dd-yyyy HH:mm:ss")}'" &
-                            $" declare @end as datetime set @end = '{endDate.ToString("MM-dd-yyyy")}'" &
+        Dim sql As String = $" declare @beg as datetime set @beg = '{beginDate.ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)}'" &
+                            $" declare @end as datetime set @end = '{endDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture)}'" &
                             $" declare @emp as int set @emp = {employeeID}" &
                             $" declare @ShowZeroAmts as bit set @ShowZeroAmts =  {Convert.ToInt16(includeZeros)}" +
                             GetReportSQLScript("TimeSheetStaffSummaryReport.sql")

@@ -392,8 +392,8 @@ Partial Public Module ReportGenerator
     End Function
     Private Sub GetTimeSheetAllStaffSummaryData(ds As dsTimeSheet, ot As LinqLayer.Tuple(Of Double, Double, Double), beginDate As DateTime, endDate As DateTime, includeSalary As Boolean, includeHourly As Boolean, includeZeros As Boolean, calculateOvertime As Boolean, overTimeType As Integer)
         ' Only the date part is sent, so times on beginDate and endDate are ignored.
-        Dim sql As String = " declare @beg as datetime set @beg = '" & beginDate.ToString("MM-dd-yyyy") & "'"
-        sql &= " declare @end as datetime set @end = '" & endDate.ToString("MM-dd-yyyy") & "'"
+        Dim sql As String = " declare @beg as datetime set @beg = '" & beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'"
+        sql &= " declare @end as datetime set @end = '" & endDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'"
         sql &= " declare @ShowZeroAmts as bit set @ShowZeroAmts =  " & CInt(Convert.ToInt16(includeZeros))
         ' The script's {0} placeholder takes an extra salary filter. If both includeSalary and
         ' includeHourly are False, only the declarations are run.

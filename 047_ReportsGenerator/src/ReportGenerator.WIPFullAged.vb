@@ -77,7 +77,7 @@ Partial Public Module ReportGenerator
         Dim query = GetReportSQLScript("WIPFullReport.sql")
 
         'where conditions
-        query = String.Format(query, beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), SqlTextLiteral(primarySortByText))
+        query = String.Format(query, beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), SqlTextLiteral(primarySortByText))
 
         Dim where = CStr(GetBillingSQLWhere( _
             "bc.fldAssignedEmpID", accountMgrIDs, _
@@ -200,10 +200,10 @@ Partial Public Module ReportGenerator
 
         ' The history script reads @end, which only this prefix declares. It gets the same
         ' end-of-day value as the main query.
-        ScalarConnection.DTable("declare @end as datetime set @end = '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss") & "' " & GetReportSQLScript("WIPBillingHistory.sql"), ds.BillingHistory)
+        ScalarConnection.DTable("declare @end as datetime set @end = '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' " & GetReportSQLScript("WIPBillingHistory.sql"), ds.BillingHistory)
 
         ' Core_Billings.sql is spliced into the write-up script at its {0} placeholder.
-        ScalarConnection.DTable("declare @end as datetime set @end = '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss") & "' " & String.Format(GetReportSQLScript("WIPWriteUpHistory.sql"), GetReportSQLScript("Core_Billings.sql")), ds.WriteUpHistory)
+        ScalarConnection.DTable("declare @end as datetime set @end = '" & EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' " & String.Format(GetReportSQLScript("WIPWriteUpHistory.sql"), GetReportSQLScript("Core_Billings.sql")), ds.WriteUpHistory)
 
         If showSummaries Then
             LoadWIPSummaryData(ds, 2, accountMgrIDs, billingMgrIDs, workCodeIDs, departmentIDs, staffIDs, officeIDs, projectTypeIDs, contactIDs, grpByBillingGrpMembers, beginDate, endDate)
@@ -389,7 +389,7 @@ Partial Public Module ReportGenerator
 
         ' Placeholders get the begin date, end of day, 1 or 0 for includeExpenses, and the
         ' escaped sort text.
-        Dim query As String = String.Format(GetReportSQLScript("WIPAgedSummaryReport.sql"), beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), Convert.ToInt32(includeExpenses), SqlTextLiteral(primarySortByText))
+        Dim query As String = String.Format(GetReportSQLScript("WIPAgedSummaryReport.sql"), beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), Convert.ToInt32(includeExpenses), SqlTextLiteral(primarySortByText))
 
         If accountMgrIDs <> String.Empty Then
             query &= " and bc.fldAssignedEmpID in (" & accountMgrIDs & ")"
@@ -490,7 +490,7 @@ Partial Public Module ReportGenerator
         officeIDs = NumericIdList(officeIDs)
         contactIDs = NumericIdList(contactIDs)
 
-        Dim query As String = String.Format(GetReportSQLScript("WIPAgedSummaryDetailReport.sql"), beginDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), Convert.ToInt32(includeExpenses), SqlTextLiteral(primarySortByText))
+        Dim query As String = String.Format(GetReportSQLScript("WIPAgedSummaryDetailReport.sql"), beginDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), Convert.ToInt32(includeExpenses), SqlTextLiteral(primarySortByText))
 
         If accountMgrIDs <> String.Empty Then
             query &= " and bc.fldAssignedEmpID in (" & accountMgrIDs & ")"

@@ -238,7 +238,7 @@ Partial Public Module ReportGenerator
 
         orderBy += "trans_date"
 
-        strSQL = String.Format(GetReportSQLScript("ARAgingPartial.sql"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), Convert.ToInt32(includeRetainer), primarySortByText, Convert.ToInt32(showExtendedAging), whereStr + orderBy)
+        strSQL = String.Format(GetReportSQLScript("ARAgingPartial.sql"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), Convert.ToInt32(includeRetainer), primarySortByText, Convert.ToInt32(showExtendedAging), whereStr + orderBy)
 
         ds = New dsARAgingPartial
         ScalarConnection.DTable(strSQL, ds.aging)
@@ -301,7 +301,7 @@ Partial Public Module ReportGenerator
             orderBy += "fldCompanyName, fldContactID"
         End If
 
-        strSQL = String.Format(GetReportSQLScript("ARReconciliationFullReport.sql"), startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), primarySortByText) + whereStrUnion + orderBy
+        strSQL = String.Format(GetReportSQLScript("ARReconciliationFullReport.sql"), startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), primarySortByText) + whereStrUnion + orderBy
 
         Dim ds As New dsARReconciliationFull
         ScalarConnection.DTable(strSQL, ds.data)
@@ -353,7 +353,7 @@ Partial Public Module ReportGenerator
             orderBy += "fldCompanyName"
         End If
 
-        strSQL = String.Format(GetReportSQLScript("ARReconciliationPartialReport.sql"), startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), primarySortByText) + strSQL + orderBy
+        strSQL = String.Format(GetReportSQLScript("ARReconciliationPartialReport.sql"), startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), primarySortByText) + strSQL + orderBy
 
         Dim ds As New dsARReconciliationPartialReport
         ScalarConnection.DTable(strSQL, ds.balances)
@@ -388,7 +388,7 @@ Partial Public Module ReportGenerator
 
     Public Function LoadARReconciliationSummary(ByVal officeIDs As String, ByVal startDate As Date, ByVal endDate As Date, ByVal companyName As String, ByVal version As String, ByVal officeIDsSelectedCount As Integer, ByVal newCompanyName As String, ByVal customName As String, ByVal titleInFooter As Boolean) As ReportDataHolder
 
-        Dim strSQL As String = String.Format(GetReportSQLScript("ARReconciliationSummaryReport.sql"), startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), officeIDs)
+        Dim strSQL As String = String.Format(GetReportSQLScript("ARReconciliationSummaryReport.sql"), startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), officeIDs)
 
         Dim parameters = New CrystalParams(True, True, companyName, version)
 
@@ -419,7 +419,7 @@ Partial Public Module ReportGenerator
         report.SetParams(parameters)
 
         strSQL = String.Format(GetReportSQLScript("ARReconciliationSummaryAppliedPaymentsSubReport.sql"),
-                               startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), officeIDs)
+                               startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), officeIDs)
         Dim ds As New dsARReconciliationSummaryAppliedPaymentsSub
         ScalarConnection.DTable(strSQL, ds.payments)
         report.SetSubReportDataSource("rptARReconciliationSummaryAppliedPaymentsSub.rpt", ds)
@@ -429,7 +429,7 @@ Partial Public Module ReportGenerator
 
     Public Function LoadARReconciliationSummaryHideApplied(ByVal officeIDs As String, ByVal startDate As Date, ByVal endDate As Date, ByVal companyName As String, ByVal version As String, ByVal officeIDsSelectedCount As Integer, ByVal newCompanyName As String, ByVal customName As String, ByVal titleInFooter As Boolean) As ReportDataHolder
 
-        Dim strSQL As String = String.Format(GetReportSQLScript("ARRecSumHideAppliedReport.sql"), startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), officeIDs)
+        Dim strSQL As String = String.Format(GetReportSQLScript("ARRecSumHideAppliedReport.sql"), startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), officeIDs)
         Dim ds As New dsARReconciliationHideApplied
         ScalarConnection.DTable(strSQL, ds.summary)
 
@@ -449,7 +449,7 @@ Partial Public Module ReportGenerator
         Dim report As New ReportDataHolder(ds, rpt)
         report.SetParams(parameters)
 
-        strSQL = String.Format(GetReportSQLScript("ARRecSumPaymentsHideAppliedSubReport.sql"), startDate.ToString("MM-dd-yyyy"), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss"), officeIDs)
+        strSQL = String.Format(GetReportSQLScript("ARRecSumPaymentsHideAppliedSubReport.sql"), startDate.ToString("MM-dd-yyyy", System.Globalization.CultureInfo.InvariantCulture), EndOfDay(endDate).ToString("MM-dd-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture), officeIDs)
         Dim ds2 As New dsARReconciliationSummaryAppliedPaymentsSub
         ScalarConnection.DTable(strSQL, ds2.payments)
 
