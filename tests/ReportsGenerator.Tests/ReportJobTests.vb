@@ -192,4 +192,34 @@ Public Class ReportJobTests
         Assert.DoesNotContain("(Account)", pdf)
         Assert.DoesNotContain("(F8)", pdf)
     End Sub
+
+    <Fact>
+    Public Sub ContactListGroupedByManagerWithoutASortChoiceListsTheContacts()
+        ' Grouped by account manager, no sort chosen (-1): the manager's order alone.
+        Dim pdf = db.Export(LoadContactListReport(1, "", 0, "", 0, "", 0, "", 0, "", 0, "", -1, "", True, False, -1, "Sample Company", "1", "", ""), "contactlistgrouped")
+        Assert.Contains("(Acme Tax LLC)", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub StaffActivityLastTimeStampOnlyKeepsANoteOfOneStampedEntry()
+        ' A call whose note is one stamped entry, as the desktop program writes it; taken out again after.
+        Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString())
+            conn.Open()
+            Using cmd As New Data.SqlClient.SqlCommand("INSERT INTO tblCalls (fldContactID, fldCallDate, fldSubject, fldFor, fldCallAssignedByID, fldNotes, fldPriority) VALUES (1, '2024-03-06', @subject, 1, 2, @notes, 2)", conn)
+                cmd.Parameters.AddWithValue("@subject", "Stamped call")
+                cmd.Parameters.AddWithValue("@notes", "Ann: 3/6/2024 10:15:00 AM Sent K-1")
+                cmd.ExecuteNonQuery()
+            End Using
+            Try
+                Dim pdf = db.Export(LoadStaffActivityReport(False, 0, New Date(2024, 3, 1), New Date(2024, 3, 31), False, True, False, False, False, False, False, False, "1",
+                    "", "", "", "", "", "", "", True, "", "", "", "", False, "", False, "Date", True, "Sample Company", "1", 0, "", "", "", "", "", True, False, False, "", False, False), "staffactivitystamped")
+                Assert.Contains("(Stamped call)", pdf)
+            Finally
+                Using cmd As New Data.SqlClient.SqlCommand("DELETE FROM tblCalls WHERE fldSubject = @subject", conn)
+                    cmd.Parameters.AddWithValue("@subject", "Stamped call")
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Try
+        End Using
+    End Sub
 End Class
