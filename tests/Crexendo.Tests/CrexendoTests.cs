@@ -215,5 +215,15 @@ namespace Crexendo.Tests
             api.Dispose();
             Assert.False(api.HasToken || api.HasCrexendoToken);
         }
+
+        [Fact]
+        public void J8_DisposeWhileConnectedClosesTheConnection()
+        {
+            SignIn();
+            var disconnected = Next<EventArgs>(h => api.OnDisconnected += h);
+            api.Dispose();
+            Result(disconnected);
+            WaitFor(() => relay.Notify(1001, "crexendo.incoming", JObject.Parse("{rd:'',rn:'',loc:'101',call_id:'c-1'}")) == null);
+        }
     }
 }
