@@ -3,9 +3,11 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Threading.Tasks;
 using System.Windows;
 using System.Xml.Linq;
 using calneZa.Cloud;
+using calneZa.Cloud.Extensions;
 using calneZa.Containers;
 using calneZa.eSign;
 using calneZa.Extensions;
@@ -54,6 +56,19 @@ public class ESignTests : IDisposable
         Assert.Equal(new Point(210, 90.5), read[0].ItemPlaceHolderCorrds);
         Assert.Equal(MergeFieldType.City, read[0].MergeFieldType);
         Assert.True(read[1].IsSecondary);
+    }
+
+    [Fact]
+    public void APlaceBelowTheLastPageIsOnTheLastPage()
+    {
+        var pages = new PDFPageData();
+        pages.AddPageDimension(100, 80, 1);
+        pages.AddPageDimension(100, 80, 2);
+
+        var page = Task.Run(() => 250.0.PDFPageNumber(pages));
+
+        Assert.True(page.Wait(5000), "PDFPageNumber did not return");
+        Assert.Equal(2, page.Result);
     }
 
     private static UploadContainer CreateUploadContainer(ESignContainer container, ESignControlMode mode, bool isFormRequest) =>
