@@ -260,6 +260,16 @@ public class OtapiTests
     }
 
     [Fact]
+    public void ATimeCardWithoutAContactIsAnsweredWithTheCardItSaved()
+    {
+        // staff time on no client, as the phone sends it: no ContactExtId
+        var card = new JObject { ["EmployeeId"] = 1, ["WorkCodeId"] = 1, ["BeginDateTime"] = "2024-03-07T13:00:00Z", ["EndDateTime"] = "2024-03-07T14:00:00Z", ["TotalHours"] = 1, ["Note"] = "Staff meeting", ["CreatedDate"] = Created };
+        var answer = host.Call("POST", "timecards", host.Login(), new JObject { ["TimeCard"] = card });
+        Assert.Equal(HttpStatusCode.OK, answer.Status);
+        Assert.Equal("Staff meeting", (string)host.Sql("SELECT fldTimeCardNote FROM tblTimeCard WHERE fldTimeCardID = @p0", (int)JObject.Parse(answer.Body)["Id"]));
+    }
+
+    [Fact]
     public void ACallEnteredOnThePhoneShowsWithItsNoteInItsStaffActivityReport()
     {
         var token = host.Login();
