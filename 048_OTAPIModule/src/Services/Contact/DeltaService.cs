@@ -207,7 +207,7 @@ namespace OTAPI.Module.Services.Contact
             // ms becomes "…14:05:09.250", and the filter has the same resolution as the DateTime
             // values used for Add and Edit.
             var deletedEntriesForEntityType = _auditLogRepository.GetObjectDeletedItemsByAuditDate(
-                auditTable, beginDate.ToString("yyyy-MM-dd HH:mm:ss.fff"), endDate.ToString("yyyy-MM-dd HH:mm:ss.fff"));
+                auditTable, beginDate.ToString("yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture), endDate.ToString("yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture));
 
             // This switch has no default because the first switch has already thrown for any type
             // it does not handle. A new DeltaEntityType needs a case in both switches, or its
