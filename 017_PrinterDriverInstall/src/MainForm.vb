@@ -171,7 +171,7 @@ Public Class MainForm
 
     Private Declare Function RegCloseKey Lib "advapi32" (ByVal hKey As Integer) As Integer
     Private Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
-    Private Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Long
+    Private Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Integer
     Private Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
     Private Declare Function RegCreateKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String, ByRef PHKEY As Integer) As Integer
     Private Declare Function RegSetValueExA Lib "advapi32" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
@@ -391,7 +391,7 @@ Public Class MainForm
         ' Silent mode only: the product subfolder is added to --install-dir, and each stage is
         ' written to the log.
         If (m_bShowWindows = False) Then
-            TargetDir = TargetDir & "\PelriNor PDF Driver\"
+            TargetDir = TargetDir & "PelriNor PDF Driver\"
             WriteIntoLogFile(DateTime.Now.ToString & " - In the Install()")
             WriteIntoLogFile(DateTime.Now.ToString & " - TargetDir value: " & TargetDir)
             WriteIntoLogFile(DateTime.Now.ToString & " - Printer Driver Output Directory value: " & szDir)
@@ -787,20 +787,20 @@ Public Class MainForm
                 0, _
                 1, _
                 m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\printDriverInstall.exe", _
-                255)
+                Len(m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\printDriverInstall.exe") + 1)
 
             Result_ = RegSetValueExA(hKey, _
                 "DisplayIcon", _
                 0, _
                 1, _
-                m_szSystemDir & "\display.ico", 255)
+                m_szSystemDir & "\display.ico", Len(m_szSystemDir & "\display.ico") + 1)
 
             Result_ = RegSetValueExA(hKey, _
                 "DisplayName", _
                 0, _
                 1, _
                 UNINSTALL_FOLDER, _
-                255)
+                Len(UNINSTALL_FOLDER) + 1)
 
             ' The trailing backslash is dropped before the folder is stored as the key's default
             ' value. For example, "D:\Apps\Driver\" becomes "D:\Apps\Driver". Uninstall reads this
@@ -808,7 +808,7 @@ Public Class MainForm
             TargetDir = Strings.Left(TargetDir, Len(TargetDir) - 1)
 
             Result_ = RegSetValueExA(hKey, _
-                    "", 0, 1, TargetDir, Len(TargetDir))
+                    "", 0, 1, TargetDir, Len(TargetDir) + 1)
 
         End If
 
@@ -910,6 +910,7 @@ Public Class MainForm
                 1, _
                 CStr(lpszShared), _
                 2)
+            RegCloseKey(hKey)
 
         End If
 
@@ -960,6 +961,7 @@ Public Class MainForm
 
         End If
 
+        If hKey <> 0 Then RegCloseKey(hKey)
         GetSharing = CInt(szShared)
 
     End Function
@@ -987,7 +989,7 @@ Public Class MainForm
         szDir = If(ImagesFolder.Path.Text.EndsWith("\"), ImagesFolder.Path.Text, ImagesFolder.Path.Text & "\")
 
         If (m_bShowWindows = False) Then
-            TargetDir = TargetDir & "\PelriNor PDF Driver\"
+            TargetDir = TargetDir & "PelriNor PDF Driver\"
             WriteIntoLogFile(DateTime.Now.ToString & " - In the Install_1()")
             WriteIntoLogFile(DateTime.Now.ToString & " - Checking that driver files, install.dll, del.bat and dewmode.dll are exist.")
         End If
@@ -1336,6 +1338,7 @@ Public Class MainForm
         If IsWOW64 AndAlso Wow64DisableWow64FsRedirection(oldWow64) = 0 Then
             MessageBox.Show("Error disabling system32 redirection! Setup will exit!", _
                             "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            m_File.Close()
             Application.Exit()
             Exit Sub
         End If
@@ -1465,7 +1468,7 @@ Public Class MainForm
                                     0, _
                                     1, _
                            """" & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\del.bat" & """", _
-                                    255)
+                                    Len("""" & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\del.bat" & """") + 1)
 
             m_File.WriteLine(String_ & " " & Chr(34) & m_szPrinterDrvDir & "\3\BuPUifNT.dll" & Chr(34))
         End If
@@ -1538,14 +1541,14 @@ Public Class MainForm
         m_File.WriteLine(String_ & " " & Chr(34) & m_szSystemDir & "\BuPMonNT.dll" & Chr(34))
 
         ' These closing lines keep a fixed order. The delete helper goes first, then the spooler
-        ' restarts, then the batch deletes itself, and finally the folder it ran from.
+        ' restarts, then the batch leaves its folder and removes it, itself included.
         m_File.WriteLine("del " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\del64.exe" & Chr(34))
 
         m_File.WriteLine("net start spooler")
 
-        m_File.WriteLine("del " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & "\del.bat" & Chr(34))
+        m_File.WriteLine("CD \")
 
-        m_File.WriteLine("deltree " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & Chr(34))
+        m_File.WriteLine("rd /s /q " & Chr(34) & m_szBootupDrive & "\Program Files\InstallShield Installation Information\" & UNINSTALL_FOLDER & Chr(34))
 
         m_File.Close()
 

@@ -114,7 +114,7 @@ Public Class MainFormTS
 
     Private Declare Function RegCloseKey Lib "advapi32" (ByVal hKey As Integer) As Integer
     Private Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
-    Private Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Long
+    Private Declare Function RegDeleteKeyA Lib "advapi32.dll" (ByVal hKey As Integer, ByVal path As String) As Integer
     ''' <summary>
     ''' The "A" entry points take ANSI strings. lpData is passed ByVal As String, so the caller must
     ''' pass a preallocated buffer with its size in lpcbData.
