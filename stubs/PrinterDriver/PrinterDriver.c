@@ -4,7 +4,7 @@
  * - Mydll_NT/NT32/TS/TS32.dll: the spooler's folders, terminal-server install mode, the printer's install;
  * - BlackIceDEVMODE(TS).dll: the printer's settings (output folder, the program started after a print, messaging);
  * - Bu?Rmv??.dll StartUninstall: the printer's removal;
- * - advapi32 (registry keys, the shutdown privilege), kernel32 (GetCurrentProcess, GetPrivateProfileStringA),
+ * - advapi32 (registry keys, the shutdown privilege), kernel32 (GetCurrentProcess, CloseHandle, GetPrivateProfileStringA),
  *   user32 (ExitWindowsEx: a restart is only recorded);
  * - libcups (cupsGetDefault, cupsGetDests, cupsFreeDests): the printer list that Mono's
  *   PrinterSettings.InstalledPrinters reads, when a copy of this library named libcups.so.2 comes first on
@@ -448,6 +448,7 @@ long RegDeleteKeyA(int hKey, const char *sub)
 
 /* The shutdown privilege: granted to every process here. */
 int GetCurrentProcess(void) { return -1; }
+int CloseHandle(int handle) { return 1; }
 int OpenProcessToken(int process, int access, int *token) { *token = 1; return 1; }
 int LookupPrivilegeValueA(const char *system, const char *name, long long *luid) { *luid = 19; return 1; }
 int AdjustTokenPrivileges(int token, int disableAll, void *newState, int length, void *previous, int *returnLength) { return 1; }
