@@ -52,6 +52,19 @@ namespace Gateways.Tests
         }
 
         [Fact]
+        public void SignsInForATicketWithoutAnEarlierLogin()
+        {
+            IOIIGateway gateway = standIns.Gateway;
+            string name = "si" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            string userId = gateway.CreateNewUser(OIIDomainFactory.CreateUser(name, "Pw-1")).UserId;
+            gateway.Logout();
+
+            OIIIAMTicket ticket = gateway.SignIn(OIIDomainFactory.CreateLogin(name, "Pw-1", null));
+            Assert.False(string.IsNullOrEmpty(ticket.Ticket));
+            Assert.Equal(userId, ticket.UserId);
+        }
+
+        [Fact]
         public void CreatesAndListsRealmsSignsInBindsAndSignsOutTicketsAsksToJoinAndHydrates()
         {
             IOIIGateway gateway = standIns.Gateway;
