@@ -90,6 +90,30 @@ Public Class PrintToOTPTests
     End Sub
 
     <Fact>
+    Public Sub TheBlankYearThenTheContactListsTheContactsProjects()
+        Dim failure As Exception = Nothing
+        Dim projects As New List(Of Integer)
+        Print("Note to Acme.pdf",
+            Sub(dialog)
+                Try
+                    ' The blank year ("no year") is picked, then the contact again.
+                    Dim contact = Control(Of ComboBox)(dialog, "cboContact")
+                    Dim index = contact.SelectedIndex
+                    Control(Of ComboBox)(dialog, "cboYear").SelectedItem = " "
+                    contact.SelectedIndex = -1
+                    contact.SelectedIndex = index
+                    projects.AddRange(Control(Of ComboBox)(dialog, "cboProject").Items.Cast(Of PrintToOTP.Project)().Select(Function(p) p.ProjectID))
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                Control(Of Button)(dialog, "cmdCancel").PerformClick()
+            End Sub)
+
+        Assert.Null(failure)
+        Assert.Contains(world.ProjectID, projects)
+    End Sub
+
+    <Fact>
     Public Sub ACancelledDialogFilesNothingAndRemovesThePrintJob()
         Dim before = CInt(world.Scalar("SELECT COUNT(*) FROM tblDocuments"))
 
