@@ -144,6 +144,30 @@ Public Class ProFileStartTests
     End Sub
 
     <Fact>
+    Public Sub AFailedExportShowsItsOwnErrorNotAnEarlierOne()
+        Dim folder = world.NewFolder("export-failed")
+        SetFolder("T1", 2015, folder)
+        Dim taken = world.AddContact("Tom", "Taken", Nothing, 1)
+        WriteClient(Path.Combine(folder, "Taken, Tom.15T"), "T1", {"T1Info.S[3]", "Tom", "T1Info.S[4]", "Taken"})
+        ' An entity type that no ProFile folder takes: the contact is skipped without an error of its own.
+        Dim untyped = world.AddContact("Uma", "Untyped", Nothing, 99)
+        Dim form = IntegrationFormBehindTheGate()
+
+        Using dialogs As New Dialogs()
+            SetField(form, "selectedContactList", New LinqLayer.ContactNameManager(New List(Of Integer) From {taken}))
+            CallMethod(form, "RefreshContactList")
+            Click(form, "cmdExportToProFile_Click")
+            Assert.Contains("already exists", dialogs.Messages.Last())
+
+            SetField(form, "selectedContactList", New LinqLayer.ContactNameManager(New List(Of Integer) From {untyped}))
+            CallMethod(form, "RefreshContactList")
+            Click(form, "cmdExportToProFile_Click")
+            Assert.Equal("Error Exporting to ProFile", dialogs.Messages.Last())
+        End Using
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub ImportAddsTheClientsAsContactsAndUpdatesThem()
         Dim folder = world.NewFolder("import")
         Dim file = Path.Combine(folder, "White, Walt.15T")
