@@ -99,6 +99,31 @@ Public Class PlugInTests
     End Sub
 
     <Fact>
+    Public Sub CreatePdfAfterTheAdvancedDialogWasClosedFilesThePrintout()
+        Dim contactID, projectID As Integer
+        Dim file = LinkedClient("Cy", "Closed", contactID, projectID)
+        Dim failure As Exception = Nothing
+
+        Dim messages = RunAction(file, "SendPDF",
+                                 Sub(f)
+                                     If TypeOf f Is ProFilePlugIn.Advanced Then
+                                         f.Close()
+                                     Else
+                                         Try
+                                             Control(Of Button)(f, "btnAdvanced").PerformClick()
+                                             Control(Of Button)(f, "btnCreatePDF").PerformClick()
+                                         Catch ex As Exception
+                                             failure = ex
+                                             f.Close()
+                                         End Try
+                                     End If
+                                 End Sub)
+        Assert.Null(failure)
+        Assert.Equal({"Done"}, messages)
+        Assert.EndsWith(Path.Combine("Closed, Cy", "2015", "Closed, Cy.pdf") & "#", CStr(Row("SELECT fldDocumentPath FROM tblDocuments WHERE fldDocumentCompanyID = @c", contactID)(0)))
+    End Sub
+
+    <Fact>
     Public Sub AdvancedSendsAChosenDocumentToTheContact()
         Dim contactID, projectID As Integer
         Dim file = LinkedClient("Al", "Advanced", contactID, projectID)
