@@ -168,6 +168,21 @@ Public Class ProFileStartTests
     End Sub
 
     <Fact>
+    Public Sub TheCompanyFollowsTheStaffMemberSignedIn()
+        world.Run("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldCurrentEmployee, ProFileUse) VALUES (7, 'Otto', 'Other', 1, 1)")
+        Dim other = CInt(world.Scalar("SELECT MAX(fldEmployeeID) FROM tblEmployees"))
+        Try
+            Utility.EmployeeID = world.EmployeeID
+            Assert.Equal(0, Utility.CompanyID)
+            Utility.EmployeeID = other
+            Assert.Equal(7, Utility.CompanyID)
+        Finally
+            Utility.EmployeeID = world.EmployeeID
+        End Try
+        Assert.Equal(0, Utility.CompanyID)
+    End Sub
+
+    <Fact>
     Public Sub ImportAddsTheClientsAsContactsAndUpdatesThem()
         Dim folder = world.NewFolder("import")
         Dim file = Path.Combine(folder, "White, Walt.15T")
