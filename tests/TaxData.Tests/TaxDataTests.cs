@@ -147,6 +147,15 @@ namespace TaxData.Tests
         }
 
         [Fact]
+        public void TaxReturn_OpenedBeforeItIsAdded_OpensOnceAdded()
+        {
+            ITaxReturnAccess returns = Open(Db, "I").GetTaxReturnAccess();
+            Assert.Null(returns.OpenTaxReturn("30", "I"));
+            returns.AddTaxReturn("30", "I", null);
+            Assert.NotNull(returns.OpenTaxReturn("30", "I"));
+        }
+
+        [Fact]
         public void TaxLawRules_AreAddedOrUpdated_AndRaiseTheVersion()
         {
             var taxLaw = Open(Db, "I").GetTaxLawAccess();
