@@ -86,6 +86,22 @@ namespace TaxData.Tests
         }
 
         [Fact]
+        public void EFilings_WithADuplicatedInstance_AreListed_KeepingTheOtherInstances()
+        {
+            IEFDataAccess ef = Open(Db, "I").RetrieveEFDataAccess(null);
+            IEFiling first = ef.GetEFiling("12", "US", "W2", "1", true);
+            ef.GetEFiling("12", "US", "W2", "2", true);
+            using (var connection = new SQLiteConnection($"Data Source=\"{Db}\""))
+            {
+                connection.Open();
+                new SQLiteCommand("INSERT INTO efilingrectype (Efilingtype, Rectype, Instanceid) SELECT Efilingtype, Rectype, Instanceid FROM efilingrectype WHERE Id = " + first.Id, connection).ExecuteNonQuery();
+            }
+
+            var filings = (IEnumerable<IEFiling>)ef.GetEFilings("12");
+            Assert.Contains("W2_2", filings.Select(f => f.EFId + "_" + f.InstanceId));
+        }
+
+        [Fact]
         public void EFileGridViews_ListAllPendingAndAcceptedRecTypes()
         {
             var layer = EFileLookups.Open(Db);
