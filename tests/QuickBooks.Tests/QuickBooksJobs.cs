@@ -107,6 +107,23 @@ public class QuickBooksJobs
     }
 
     [Fact]
+    public void J2_AnInactiveCustomerIsUpdatedAndActiveAgain()
+    {
+        var contact = SyncedContact("Analytical Engines");
+        var service = new AuthService().GetDataService();
+        var stored = service.FindById(new Qbo.Customer { Id = contact.QBOCustomerId });
+        stored.Active = false;
+        stored.sparse = true;
+        stored.sparseSpecified = true;
+        service.Update(stored);
+
+        contact.QBOSyncToken = null;   // the update takes the service's current token
+        var updated = new ContactController().UpdateContact(contact).Result;
+        Assert.Null(updated.Exception);
+        Assert.True(service.FindById(new Qbo.Customer { Id = contact.QBOCustomerId }).Active);
+    }
+
+    [Fact]
     public void J3_EmployeesAreCreatedUpdatedAndFound()
     {
         var staff = new EmployeeController();
