@@ -130,6 +130,28 @@ namespace AutoReminder.Tests
         }
 
         [Fact]
+        public void HourInterval_PastMidnight_FindsTomorrowsAppointment()
+        {
+            // a 3 Hour(s) reminder asked at 22:30 is due for the appointment at 01:30 the next day
+            var asked = DateTime.Today.AddHours(22.5);
+            SqlServer.TdsServer.LoadSchema(sql.Port, "Hours", Schema("PelriNorPro.sql"));
+            SqlServer.TdsServer.LoadSchema(sql.Port, "Hours", Schema("autoreminder.sql"));
+            using (var cn = Open("Hours"))
+            {
+                var cmd = new SqlCommand(
+                    "INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldFirstName, fldLastName, fldEmailAddress) VALUES (0, 1, 'Ann', 'Lee', 'ann@hours.example');" +
+                    "INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleBegin, fldScheduleTypeID) VALUES (1, @a, 1);", cn);
+                cmd.Parameters.AddWithValue("@a", asked.AddHours(3));
+                cmd.ExecuteNonQuery();
+            }
+            var con = "Data Source=127.0.0.1," + sql.Port + ";Initial Catalog=Hours;User ID=sa;Password=sa";
+
+            var due = new AutoReminderEngine.Classes.AutoReminder { sqlCon = con }.GetFilteredSchedule(0, 1, "Hour(s)", 3, asked, 1).ToList();
+
+            Assert.Equal(new DateTime?[] { asked.AddHours(3).Date }, due.Select(x => x.BeginDate));
+        }
+
+        [Fact]
         public void Start_AsksUpdateServiceAndInstallsNewerVersion()
         {
             var installed = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "autoreminder-update.txt");
