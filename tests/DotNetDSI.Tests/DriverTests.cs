@@ -143,6 +143,16 @@ namespace DotNetDSI.Tests
         }
 
         [Fact]
+        public void StringAboveUInt32RangeOverflows()
+        {
+            Program.Load();
+            var warnings = new WarningList();
+            Assert.Throws<OverflowException>(() => DataConverter.Convert("5000000000", TypeMetadataFactory.CreateTypeMetadata(SqlType.Char),
+                TypeMetadataFactory.CreateTypeMetadata(SqlType.Integer, false), warnings));
+            Assert.Empty(warnings.Messages);
+        }
+
+        [Fact]
         public void ErrorsRaiseDSIExceptionWithResourceMessages()
         {
             IConnection connection = Program.Load().CreateEnvironment().CreateConnection();
