@@ -143,6 +143,15 @@ public class ReportAutomationTests
     }
 
     [Fact]
+    public void ReportWhoseBuildThrowsStillSavesItsNextDate()
+    {
+        // filters that are no XML make the report's build throw
+        int id = host.AddReport(0, 1, 3, "not xml", true, Due, "a5@test.example");
+        RunAutomation(() => ReportAutomationHost.WaitFor(() => host.NextDeliveryDate(id) >= DateTime.Today));
+        Assert.True(host.NextDeliveryDate(id) >= DateTime.Today);
+    }
+
+    [Fact]
     public void WatcherStartsTheJobOfAReportSwitchedOnAndStopsTheOneSwitchedOff()
     {
         int id = host.AddReport(0, 1, 3, ARAgingSummary, false, Due, "a3@test.example");
