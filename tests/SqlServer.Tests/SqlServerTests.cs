@@ -272,4 +272,29 @@ GO
             }
         }
     }
+
+    public class CodeContext : DataContext
+    {
+        public static string Connection;
+        public CodeContext() : base(Connection) { }
+        public Table<Code> Codes => GetTable<Code>();
+    }
+
+    [Table(Name = "dbo.Code")]
+    public class Code
+    {
+        [Column(IsPrimaryKey = true, DbType = "Int NOT NULL")] public int ID;
+        [Column(DbType = "VarChar(10)")] public string Tag;
+        [Column(DbType = "VarBinary(100)")] public byte[] Hash;
+    }
+
+    [Fact]
+    public async Task MigratorFindsNothingForVarcharAndVarbinaryColumnsOfTheModelsSize()
+    {
+        using (var db = new Db("CREATE TABLE dbo.Code (ID int NOT NULL PRIMARY KEY, Tag varchar(10) NULL, Hash varbinary(100) NULL)"))
+        {
+            CodeContext.Connection = db.ConnectionString;
+            Assert.Empty(await new Updater(db.ConnectionString).GetDifferences<CodeContext>(null));
+        }
+    }
 }
