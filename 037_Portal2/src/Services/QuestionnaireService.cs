@@ -166,6 +166,8 @@ namespace Portal2.Services
 					}
 				}
 			}
+			if( data[ data.Length - 1] == ',')
+				data.Length--;
 			data.Append( "]}");
 			return data.ToString();
 		}
