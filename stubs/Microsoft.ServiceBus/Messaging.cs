@@ -35,6 +35,11 @@ namespace Microsoft.ServiceBus.Messaging
         {
             return new QueueClient(Path.Combine(folder, Uri.EscapeDataString(path)));
         }
+
+        /// <summary>The factory holds no connection here: its queue clients close themselves.</summary>
+        public void Close() { }
+
+        public void Abort() { }
     }
 
     public class OnMessageOptions
