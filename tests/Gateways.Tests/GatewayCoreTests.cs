@@ -64,6 +64,33 @@ namespace Gateways.Tests
             Assert.Equal("small@example.com", converter.Read<OIIEmail>(small).Address);
         }
 
+        private class NetworkBody : MemoryStream
+        {
+            public NetworkBody(byte[] bytes) : base(bytes) { }
+            public override bool CanSeek => false;
+            public override long Position { get => base.Position; set => throw new NotSupportedException(); }
+        }
+
+        private class Response : IHttpInputMessage
+        {
+            public HttpHeaders Headers { get; } = new HttpHeaders();
+            public Stream Body { get; set; }
+        }
+
+        [Fact]
+        public void XmlConverterReadsPlainAndGzipAnswersFromANetworkStream()
+        {
+            var converter = new GZipDataContractHttpMessageConverter();
+            var sent = new Message();
+            converter.Write(OIIDomainFactory.CreateEmail("plain@example.com", true), null, sent);
+            sent.Body(sent.Stream);
+            Assert.Equal("plain@example.com", converter.Read<OIIEmail>(new Response { Body = new NetworkBody(sent.Stream.ToArray()) }).Address);
+
+            var zipped = new Response { Body = new NetworkBody(Utilities.Compress(sent.Stream.ToArray())) };
+            zipped.Headers["Content-Encoding"] = "gzip";
+            Assert.Equal("plain@example.com", converter.Read<OIIEmail>(zipped).Address);
+        }
+
         [Fact]
         public void FormConverterCompressesLargeFormsOfWebRequests()
         {
