@@ -186,5 +186,19 @@ namespace Gateways.Tests
             Fault("/wms", 500);
             Assert.Throws<RequestServerException>(() => wms.GetJobs(new NameValueCollection(), Auth, AppId));
         }
+
+        [Fact]
+        public void ARefusedConnectionReachesTheCallerAsItsWebException()
+        {
+            var listener = new System.Net.Sockets.TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+            listener.Stop();
+
+            var fido = new FIDOGatewayFactory().GetGateway();
+            RESTError error;
+            var refused = Assert.Throws<WebException>(() => fido.GetJobStatuses("http://127.0.0.1:" + port + "/fido/v1/jobs", Auth, out error));
+            Assert.Equal(WebExceptionStatus.ConnectFailure, refused.Status);
+        }
     }
 }
