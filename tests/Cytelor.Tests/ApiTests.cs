@@ -75,6 +75,25 @@ public class ApiTests
     }
 
     [Fact]
+    public void ContactUpdate_WithAnEmptyFiscalYearEnd_IsQueued()
+    {
+        string answer;
+        Assert.True(HttpStatusCode.NoContent == Call("PUT", "contacts/1", "client", "2", "{\"id\":1,\"company_name\":\"Client Co Ltd\",\"print_as\":\"Client Co Ltd\",\"email\":\"carl@client.example\",\"fiscal_year_end\":\"\"}", out answer), answer);
+        Assert.Equal("Client Co Ltd", system.Scalar("SELECT CompanyName FROM tblContactUpdateQueue WHERE ContactID = 1"));
+    }
+
+    [Fact]
+    public void UpcomingEvents_LeaveOutACancelledEventWithoutAnEnd()
+    {
+        system.Scalar("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldDisplayAs, fldScheduleCancelled) VALUES (1, 1, @p0, 'Open review', 0)", System.DateTime.Now.AddMinutes(10));
+        system.Scalar("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldDisplayAs, fldScheduleCancelled) VALUES (1, 1, @p0, 'Cancelled open review', 1)", System.DateTime.Now.AddMinutes(10));
+        string answer;
+        Assert.True(HttpStatusCode.OK == Call("GET", "schedule/upcoming", "staff", "1", null, out answer), answer);
+        Assert.Contains("\"subject\":\"Open review\"", answer);
+        Assert.DoesNotContain("Cancelled open review", answer);
+    }
+
+    [Fact]
     public void ScheduleEvent_IsConfirmedByItsClientWithPatch_AndNotByAnother()
     {
         system.Execute("INSERT INTO tblSchedule (fldScheduleContactID, fldScheduleEmployeeID, fldScheduleBegin, fldScheduleEnd, fldDisplayAs) VALUES (1, 1, '2031-03-01 10:00:00', '2031-03-01 11:00:00', 'Patched review')");
