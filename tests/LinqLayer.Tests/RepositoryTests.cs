@@ -52,6 +52,22 @@ public class RepositoryTests
     }
 
     [Fact]
+    public void CompanyCreatedInTheSecondCompanyRepositoryIsSaved()
+    {
+        using (var companies = Repository<AlneBex.DAL.Repositories.MyCompany.IMyCompany2Repository>())
+        {
+            var company = companies.Create();
+            company.CompanyID = 41;
+            company.MyCompanyInfo2Table.prodCode = 100041;
+            companies.Save(company);
+        }
+        using (var companies = Repository<AlneBex.DAL.Repositories.MyCompany.IMyCompany2Repository>())
+        {
+            Assert.Equal(100041, companies.Get(x => x.tblMyCompanyInfo2s.Where(y => y.fldCompanyID == 41), null).Single().MyCompanyInfo2Table.prodCode);
+        }
+    }
+
+    [Fact]
     public void AlternateAndDependentAddedToAContactAreSavedThroughTheContactRepository()
     {
         var id = AddContact("Parent");
