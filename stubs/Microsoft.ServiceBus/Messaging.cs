@@ -31,15 +31,16 @@ namespace Microsoft.ServiceBus.Messaging
             return new MessagingFactory(Path.Combine(Path.GetTempPath(), "servicebus", Uri.EscapeDataString(address.Authority)));
         }
 
+        public bool IsClosed { get; private set; }
+
+        public void Close() { IsClosed = true; }
+
+        public void Abort() { IsClosed = true; }
+
         public QueueClient CreateQueueClient(string path)
         {
-            return new QueueClient(Path.Combine(folder, Uri.EscapeDataString(path)));
+            return new QueueClient(Path.Combine(folder, Uri.EscapeDataString(path))) { MessagingFactory = this };
         }
-
-        /// <summary>The factory holds no connection here: its queue clients close themselves.</summary>
-        public void Close() { }
-
-        public void Abort() { }
     }
 
     public class OnMessageOptions
@@ -58,6 +59,8 @@ namespace Microsoft.ServiceBus.Messaging
             Directory.CreateDirectory(Path.Combine(folder, "locked"));
             Directory.CreateDirectory(Path.Combine(folder, "deadletter"));
         }
+
+        public MessagingFactory MessagingFactory { get; internal set; }
 
         public bool IsClosed { get; private set; }
 
