@@ -410,17 +410,20 @@ namespace otpnetFileSystem
 
         private void RaisePercentUpdated(object sender, PercentUpdatedEventArgs args)
         {
-            PercentUpdated(sender, args);
+            var handler = PercentUpdated;
+            if (handler != null) handler(sender, args);
         }
 
         private void RaiseOperationCompleted(object sender, OperationCompleteEventArgs args)
         {
-            OperationComplete(sender, args);
+            var handler = OperationComplete;
+            if (handler != null) handler(sender, args);
         }
 
         private void RaiseSilentOperationCompleted(object sender, OperationCompleteEventArgs args)
         {
-            SilentOperationComplete(sender, args);
+            var handler = SilentOperationComplete;
+            if (handler != null) handler(sender, args);
         }
 
         #endregion
