@@ -39,7 +39,7 @@ namespace otpnetFileSystem
                 string filePath;
                 try
                 {
-                    filePath = Path.Combine(Utility.GetServerDestinationFolder(transfer.sqlConnectionString), transfer.encryptedName);
+                    filePath = Path.Combine(Utility.GetServerDestinationFolder(transfer.sqlConnectionString), Path.GetFileName(transfer.encryptedName));
                 }
                 catch (Exception ex)
                 {
