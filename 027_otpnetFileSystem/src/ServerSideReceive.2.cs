@@ -51,6 +51,7 @@ namespace otpnetFileSystem
             catch (Exception ee)
             {
                 Utility.LogError("Could not start a TCPListener", ee, ErrorLevel.Error);
+                KeepListening = false;
             }
 
             Utility.Log("----====File Server Spool Complete: Ready for Work====----", ErrorLevel.Info);
@@ -98,7 +99,7 @@ namespace otpnetFileSystem
 
                     FileWrapper w = (FileWrapper)formatter.Deserialize(netstream);
 
-                    using (FileStream Fs = new FileStream(Path.Combine(Utility.GetServerDestinationFolder(w.Domain), Path.GetFileName(w.Name)), FileMode.OpenOrCreate, FileAccess.Write))
+                    using (FileStream Fs = new FileStream(Path.Combine(Utility.GetServerDestinationFolder(w.Domain), Path.GetFileName(w.Name)), FileMode.Create, FileAccess.Write))
                     {
                         if (w.Name != String.Empty)
                         {
