@@ -134,6 +134,34 @@ namespace BribeBex.Tests
         }
 
         [Fact]
+        public void LogWrapper_ErrorWritesTheExceptionItIsGiven()
+        {
+            string config = Path.Combine(Path.GetTempPath(), "bbx-log-" + Guid.NewGuid().ToString("N"));
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config);
+            AppDomain domain = AppDomain.CreateDomain("log", null, AppDomain.CurrentDomain.SetupInformation);
+            try
+            {
+                domain.DoCallBack(LogAnException);
+            }
+            finally
+            {
+                AppDomain.Unload(domain);
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", null);
+            }
+            string text = File.ReadAllText(Directory.GetFiles(config, "BribeBex.log", SearchOption.AllDirectories).Single());
+            Directory.Delete(config, true);
+            Assert.Contains("ERROR | BribeBexTests | LogAnException | save failed", text);
+            Assert.Contains("System.IO.IOException: disk full", text);
+        }
+
+        private static void LogAnException()
+        {
+            var log = new LogWrapper();
+            log.Error("save failed", new IOException("disk full"));
+            NLog.LogManager.Shutdown();
+        }
+
+        [Fact]
         public void DmsRows_ReadTheirOleDates()
         {
             const string json = "{\"Data\":[{\"Activity_ID\":4,\"Activity_Type\":1,\"Activity_DateTime\":45306.5625," +
