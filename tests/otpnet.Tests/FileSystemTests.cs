@@ -62,6 +62,13 @@ namespace otpnet.Tests
         }
 
         [Fact]
+        public void UploadWithoutEventHandlersIsStored()
+        {
+            string stored = Upload(false);
+            Assert.True(File.Exists(stored));
+        }
+
+        [Fact]
         public void FileComesBackDecryptedSilently()
         {
             Upload();
@@ -91,7 +98,7 @@ namespace otpnet.Tests
         /// Records messenger message 1 and sends its attachment, as the messenger does; returns
         /// where the file server keeps it, once all of it is there.
         /// </summary>
-        private string Upload()
+        private string Upload(bool handlers = true)
         {
             using (var db = new SqlConnection(connection))
             using (var command = new SqlCommand("INSERT INTO MessengerMessages (fldDateSent) VALUES (@sent)", db))
@@ -103,7 +110,7 @@ namespace otpnet.Tests
 
             string file = Path.Combine(root, Name);
             File.WriteAllBytes(file, original);
-            messenger.Upload(file, connection, Sent, 1);
+            messenger.Upload(file, connection, Sent, 1, handlers);
 
             string stored = Path.Combine(Utility.GetServerDestinationFolder(connection),
                 FileEncryption.GetEncriptedFileName(Name, FileEncryption.GetPassword(connection), FileEncryption.GetSalt(connection), "MD5", FileEncryption.GetIV(Sent), 256));

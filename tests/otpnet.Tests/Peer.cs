@@ -164,11 +164,15 @@ namespace otpnet.Tests
 
         public void Exit(string name) { Lock.Exit(name); }
 
-        public void Upload(string file, string connection, DateTime sent, int messageID)
+        /// <param name="handlers">Subscribe to the sender's progress and completion events.</param>
+        public void Upload(string file, string connection, DateTime sent, int messageID, bool handlers = true)
         {
             var sender = new ClientSideSend();
-            sender.PercentUpdated += (s, e) => { };
-            sender.OperationComplete += (s, e) => { };
+            if (handlers)
+            {
+                sender.PercentUpdated += (s, e) => { };
+                sender.OperationComplete += (s, e) => { };
+            }
             sender.SendFileToServer(IPAddress.Loopback, file, connection, sent, messageID);
         }
 
