@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Net;
 using System.Threading.Tasks;
 using AlneBex.Client.Azure;
@@ -7,6 +8,7 @@ using AlneBex.Client.Http;
 using AlneBex.Client.Relay;
 using AlneBex.ServiceModel.Authentication;
 using AlneBex.ServiceModel.Azure;
+using AlneBex.ServiceModel.Http.Requests;
 using AlneBex.ServiceModel.Http.Requests.OTAPI.ToDo;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.ToDo;
 using Xunit;
@@ -49,6 +51,55 @@ public class HttpServiceTests
 
         Assert.Equal("DELETE /relay/otapi/todos/42", seen[0]);
         Assert.Equal("GET /relay/otapi/todos?$filter=((ContactId%20eq%207)%20and%20(FileAs%20ne%20null))", seen[1]);
+    }
+
+    [RequestRoute("/otapi/rate")]
+    public class GetRateRequest : IGet<double> { }
+
+    [RequestRoute("/otapi/amount")]
+    public class GetAmountRequest : IGet<decimal> { }
+
+    [Fact]
+    public void NumberRepliesAreReadAlikeUnderACommaCulture()
+    {
+        int port = WebServices.Host.FreePort();
+        using (var listener = new HttpListener())
+        {
+            listener.Prefixes.Add($"http://127.0.0.1:{port}/");
+            listener.Start();
+            Task.Run(() =>
+            {
+                while (true)
+                {
+                    var context = listener.GetContext();
+                    WebServices.Host.Reply(context, 200, "application/json", "2.5");
+                }
+            });
+
+            var token = new AuthToken { TokenString = "SharedAccessSignature sig", ExpiresAtUtc = DateTime.UtcNow.AddHours(1) };
+            var client = new HttpRelayClient();
+            client.Initialize(new AzureResources(null)
+            {
+                RelayNamespace = "127.0.0.1:" + port,
+                RelayResources = new List<AzureRelayResource> { new AzureRelayResource { ResourceName = "relay", Token = token } },
+                HybridConnectionResources = new List<AzureRelayResource>(),
+                ServiceBusResources = new List<AzureServiceBusResource>()
+            });
+
+            var culture = CultureInfo.CurrentCulture;
+            var defaultCulture = CultureInfo.DefaultThreadCurrentCulture;
+            CultureInfo.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                Assert.Equal(2.5, client.GetAsync(new GetRateRequest()).Result);
+                Assert.Equal(2.5m, client.GetAsync(new GetAmountRequest()).Result);
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+                CultureInfo.DefaultThreadCurrentCulture = defaultCulture;
+            }
+        }
     }
 
     [Fact]
