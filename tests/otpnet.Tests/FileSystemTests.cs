@@ -2,6 +2,8 @@ using System;
 using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using otpnetFileSystem;
 using Xunit;
 
@@ -66,6 +68,24 @@ namespace otpnet.Tests
         {
             string stored = Upload(false);
             Assert.True(File.Exists(stored));
+        }
+
+        [Fact]
+        public void ReceiverWhosePortIsTakenStopsListening()
+        {
+            var taken = new TcpListener(IPAddress.Any, Utility.ClientReceivePort);
+            taken.Start();
+            try
+            {
+                var receiver = new ClientSideReceive(connection);
+                receiver.StartClientListening();
+                Peer.Until(() => !receiver.IsListening);
+                Assert.False(receiver.IsListening);
+            }
+            finally
+            {
+                taken.Stop();
+            }
         }
 
         [Fact]
