@@ -77,7 +77,7 @@ namespace CustomReportsAutomation.Module
         /// </summary>
         public List<V> ListCollection<V>()
         {
-            return this.Values.Cast<V>().Select(value => value).ToList();
+            return this.Values.Cast<V>().ToList();
         }
     }
 }

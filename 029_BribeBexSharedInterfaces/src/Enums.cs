@@ -20,7 +20,7 @@ namespace BribeBex.SharedInterfaces
             // Matches the name ignoring case under the current culture and returns the Description
             // text, or the bare name when the member has none.
             Type type = typeof(T);
-            string name = Enum.GetNames(type).Where(f => f.Equals(value, StringComparison.CurrentCultureIgnoreCase)).Select(d => d).FirstOrDefault();
+            string name = Enum.GetNames(type).Where(f => f.Equals(value, StringComparison.CurrentCultureIgnoreCase)).FirstOrDefault();
             // An unknown name gives an empty string rather than an exception.
             if (name == null)
             {

@@ -200,7 +200,7 @@ namespace AlroLor.Module
             // element unchanged.
             lock (lockObject)
             {
-                return Values.Cast<V>().Select(value => { return value; }).ToList();
+                return Values.Cast<V>().ToList();
             }
         }
     }
