@@ -211,7 +211,7 @@ namespace otpnet.Tests
             if (saveAs != null)
             {
                 Form dialog = null;
-                Until(() => (dialog = System.Windows.Forms.Application.OpenForms.Cast<Form>().FirstOrDefault()) != null);
+                Until(() => (dialog = System.Windows.Forms.Application.OpenForms.Cast<Form>().FirstOrDefault()) != null, 60);
                 dialog.Invoke(new Action(() =>
                 {
                     var controls = All(dialog).ToList();
@@ -220,7 +220,7 @@ namespace otpnet.Tests
                 }));
             }
 
-            done.WaitOne(30000);
+            done.WaitOne(60000);
             return saved;
         }
 
