@@ -12,6 +12,7 @@ using System.Text;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Employee;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Security;
 using AlneBex.Client.OData;
+using OTAPI.Module.Services.Employee;
 
 namespace OTAPI.Module.Authenticate
 {
@@ -88,14 +89,22 @@ namespace OTAPI.Module.Authenticate
     /// To validate the token Information.
     /// </summary>
     /// <param name="context">The NancyContext.</param>
+    /// <param name="employeeService">Holds the key stored with the employee at sign-in.</param>
     //------------------------------------------------------------------------
-    public static ClaimsPrincipal Validate(NancyContext context)
+    public static ClaimsPrincipal Validate(NancyContext context, IEmployeeService employeeService)
     {
       var token = FetchFromHeader(context);
 
       var user = GetUserIdentity(token);
 
-      var key = new SymmetricSecurityKey(Encoding.UTF8.GetBytes(user.TokenKey.ToString()));
+      // The key is the one stored with the employee at sign-in, never one that the token names.
+      var employee = employeeService.GetEmployees(context).FirstOrDefault(x => x.Id == user.UserId);
+      if (employee == null || employee.Credentials.TokenKey == Guid.Empty)
+      {
+        return null;
+      }
+
+      var key = new SymmetricSecurityKey(Encoding.UTF8.GetBytes(employee.Credentials.TokenKey.ToString()));
 
       TokenValidationParameters _tokenValidationParams = new TokenValidationParameters()
       {

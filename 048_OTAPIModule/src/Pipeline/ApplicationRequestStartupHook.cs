@@ -62,7 +62,7 @@ namespace OTAPI.Module.Pipeline
                 }
 
                 // init authentication token
-                var authInit = JwtBearerAuthentication.Validate(ctx);
+                var authInit = JwtBearerAuthentication.Validate(ctx, _employeeService);
                 if (authInit == null)
                 {
                     return UnautherizedResponse("Invalid Authorization, API requests must be authenticated");
