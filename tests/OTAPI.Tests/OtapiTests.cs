@@ -39,6 +39,22 @@ public class OtapiTests
     }
 
     [Fact]
+    public void TheTokenCarriesNeitherThePasswordNorTheKeyItIsSignedWith()
+    {
+        var token = host.Login();
+        var part = token.Split('.')[1].Replace('-', '+').Replace('_', '/');
+        var payload = Encoding.UTF8.GetString(Convert.FromBase64String(part.PadRight(part.Length + (4 - part.Length % 4) % 4, '=')));
+        var key = host.Sql("SELECT fldTokenKey FROM tblEmployees WHERE fldEmailAddress = @p0", OtapiHost.Email).ToString();
+        Assert.Contains(OtapiHost.Email, payload);
+        Assert.DoesNotContain(OtapiHost.Password, payload);
+        Assert.DoesNotContain(key, payload, StringComparison.OrdinalIgnoreCase);
+        var employees = host.Call("GET", "employees", token).Body;   // nor does the employee list
+        Assert.Contains(OtapiHost.Email, employees);
+        Assert.DoesNotContain("\"" + OtapiHost.Password + "\"", employees);
+        Assert.DoesNotContain(key, employees, StringComparison.OrdinalIgnoreCase);
+    }
+
+    [Fact]
     public void RequestsWithoutOrWithABadTokenAreRefused()
     {
         var token = host.Login();

@@ -1,7 +1,8 @@
 namespace AlneBex.ServiceModel.Constants
 {
     /// <summary>
-    /// Claim names in issued tokens; changing one breaks reading tokens issued with the old name.
+    /// Claim names in issued tokens; changing one breaks reading tokens issued with the old name. JwtId and Pswrd
+    /// are no longer issued: the key and the password stay with the employee on the server.
     /// </summary>
     public class OTAPI_UserClaimType
     {

@@ -47,7 +47,7 @@ namespace OTAPI.Module.Authenticate
                 var currentUser = Context.GetUserIdentityFromJWT();
                 var dynamicEmployee = _employeeService.GetEmployees(Context).FirstOrDefault(x => x.Id == currentUser.UserId);
 
-                return dynamicEmployee == null || dynamicEmployee.Credentials.TokenKey != currentUser.TokenKey
+                return dynamicEmployee == null || JwtBearerAuthentication.Validate(Context, _employeeService) == null
                     ? null
                     : !dynamicEmployee.MobileEnabled || !dynamicEmployee.Current
                         ? null
@@ -58,13 +58,15 @@ namespace OTAPI.Module.Authenticate
             {
                 try
                 {
-                    var currentUser = Context.GetUserIdentityFromJWT();
+                    // The token (expired too) is checked with the stored key; the password is the stored one (the token has none).
+                    if (JwtBearerAuthentication.Validate(Context, _employeeService, false) == null)
+                        throw new InvalidRequestException("Invalid Authorization, Token no longer valid");
 
                     return GetRequestToken(
                         Context,
-                        currentUser.LoginEmail, 
-                        currentUser.Password,
-                        currentUser.AccountNumber);
+                        Context.CurrentUser.GetLoginEmail(), 
+                        Context.CurrentUser.GetLoginPassword(),
+                        Context.CurrentUser.GetAccountNumber());
                 }
                 catch (Exception ex)
                 {

@@ -45,11 +45,9 @@ namespace OTAPI.Module.Authenticate
       var claims = new List<Claim>
       {
         new Claim("Login_Email", authCredentialsModel.Login),
-        new Claim("Pswrd", authCredentialsModel.EncryptedPassword),
         new Claim("User_Id", authCredentialsModel.Id.ToString()),
         new Claim("Company_Id", authCredentialsModel.CompanyId.ToString()),
-        new Claim("Account_Number", accountNumber),
-        new Claim("Jwt_id", authCredentialsModel.TokenKey.ToString())
+        new Claim("Account_Number", accountNumber)
       };
 
       ClaimsIdentity claimsIdentity = new ClaimsIdentity(claims, "Custom");
@@ -90,19 +88,22 @@ namespace OTAPI.Module.Authenticate
     /// </summary>
     /// <param name="context">The NancyContext.</param>
     /// <param name="employeeService">Holds the key stored with the employee at sign-in.</param>
+    /// <param name="checkLifetime">False for a refresh, which takes an expired token too.</param>
     //------------------------------------------------------------------------
-    public static ClaimsPrincipal Validate(NancyContext context, IEmployeeService employeeService)
+    public static ClaimsPrincipal Validate(NancyContext context, IEmployeeService employeeService, bool checkLifetime = true)
     {
       var token = FetchFromHeader(context);
 
       var user = GetUserIdentity(token);
 
-      // The key is the one stored with the employee at sign-in, never one that the token names.
+      // The key (and the password) are the ones stored with the employee at sign-in: the token carries neither.
       var employee = employeeService.GetEmployees(context).FirstOrDefault(x => x.Id == user.UserId);
       if (employee == null || employee.Credentials.TokenKey == Guid.Empty)
       {
         return null;
       }
+      user.TokenKey = employee.Credentials.TokenKey;
+      user.Password = employee.Credentials.EncryptedPassword;
 
       var key = new SymmetricSecurityKey(Encoding.UTF8.GetBytes(employee.Credentials.TokenKey.ToString()));
 
@@ -114,7 +115,7 @@ namespace OTAPI.Module.Authenticate
         RequireSignedTokens = true,
         ValidateLifetime = true,
         ValidateIssuer = true,
-        LifetimeValidator = ValidateLifetime,
+        LifetimeValidator = (notBefore, expires, t, p) => !checkLifetime || ValidateLifetime(notBefore, expires, t, p),
         RequireExpirationTime = true
       };
 
@@ -189,12 +190,10 @@ namespace OTAPI.Module.Authenticate
       JwtSecurityToken jwtSecurityToken = new JwtSecurityToken(token);
       var userId = int.Parse(jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "User_Id").Value);
       var loginEmail = jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "Login_Email").Value;
-      var password = jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "Pswrd").Value;
       var companyId = int.Parse(jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "Company_Id").Value);
-      var tokenKey = System.Guid.Parse(jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "Jwt_id").Value);
       var accountNumber = jwtSecurityToken.Claims.FirstOrDefault(m => m.Type == "Account_Number").Value;
 
-      UserEntity user = new UserEntity() { UserId = userId, LoginEmail = loginEmail, Password = password, CompanyId = companyId, TokenKey = tokenKey, AccountNumber = accountNumber };
+      UserEntity user = new UserEntity() { UserId = userId, LoginEmail = loginEmail, CompanyId = companyId, AccountNumber = accountNumber };
 
       return user;
     }

@@ -17,7 +17,10 @@ namespace OTAPI.Module.Module
             {
                 try
                 {
-                    return _employeeService.GetEmployees(Context);
+                    var employees = _employeeService.GetEmployees(Context);
+                    // The stored password and the key of the current sign-in stay on the server.
+                    employees.Each(x => { x.Credentials.EncryptedPassword = null; x.Credentials.TokenKey = Guid.Empty; });
+                    return employees;
                 }
                 catch (Exception ex)
                 {

@@ -72,7 +72,7 @@ namespace OTAPI.Module.Pipeline
 
                 var employeeModel = _employeeService.GetEmployees(ctx).FirstOrDefault(x=> x.Id == currentUser.UserId);
 
-                if (employeeModel == null || employeeModel.Credentials.TokenKey != currentUser.TokenKey)
+                if (employeeModel == null || employeeModel.Credentials.TokenKey != ctx.CurrentUser.GetTokenKey())
                 {
                     return UnautherizedResponse("Invalid Authorization, Token no longer valid");
                 }

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using LinqLayer;
 using Nancy;
 using AutoMapper;
@@ -392,6 +393,8 @@ namespace OTAPI.Module.Services.Contact
                         deltaData.Edit.Add(_mapper.Map<EmployeeModel>(employee));
                     }
                 });
+                // The stored password and the key of the current sign-in stay on the server.
+                deltaData.Add.Concat(deltaData.Edit).Cast<EmployeeModel>().Each(x => { x.Credentials.EncryptedPassword = null; x.Credentials.TokenKey = Guid.Empty; });
                 return deltaData;
             }
         }
