@@ -379,6 +379,21 @@ public class OtapiTests
     }
 
     [Fact]
+    public void TheEmployeeDeltaGivesOnlyTheEmployeesOfTheCallersCompany()
+    {
+        host.Sql("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldCurrentEmployee, fldModifiedDate) VALUES (0, 'Own', 'Staff', 1, '2024-05-02')");
+        host.Sql("INSERT INTO tblEmployees (fldCompanyID, fldFirstName, fldLastName, fldCurrentEmployee, fldModifiedDate) VALUES (1, 'Other', 'Firm', 1, '2024-05-02')");
+        var token = host.Login();
+        var delta = JObject.Parse(host.Call("POST", "delta", token, new JObject
+        {
+            ["RequestData"] = new JObject { ["EntityType"] = "employee", ["BeginDate"] = "20240501000000000", ["EndDate"] = "20240503000000000" }
+        }).Body);
+        var names = delta["Add"].Concat(delta["Edit"]).Select(x => (string)x["FirstName"]).ToList();
+        Assert.Contains("Own", names);
+        Assert.DoesNotContain("Other", names);
+    }
+
+    [Fact]
     public void PayNowRecordsAPaymentOnlyWhenThePaymentServiceSaysPaid()
     {
         var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Pay Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));

@@ -380,9 +380,7 @@ namespace OTAPI.Module.Services.Contact
         {
             using (var repository = _employeeRepository())
             {
-                // Unlike most types, this query takes no company id, so the rows returned are
-                // whatever the employee service selects for the dates alone.
-                _employeeService.GetDeltaEmployeesFromRepository(repository, beginDate, endDate).Each(employee =>
+                _employeeService.GetDeltaEmployeesFromRepository(repository, beginDate, endDate, _companyId).Each(employee =>
                 {
                     if (employee.CreatedDate >= beginDate && employee.CreatedDate <= endDate)
                     {

@@ -89,10 +89,10 @@ namespace OTAPI.Module.Services.Employee
         /// Inclusive on both ends; an employee created before the range but modified within it is
         /// still returned.
         /// </summary>
-        public IList<LinqLayer.Employee> GetDeltaEmployeesFromRepository(IEmployeeRepository employeeRepository, DateTime deltaBeginDate, DateTime deltaEndDate)
+        public IList<LinqLayer.Employee> GetDeltaEmployeesFromRepository(IEmployeeRepository employeeRepository, DateTime deltaBeginDate, DateTime deltaEndDate, int companyId)
         {
             return employeeRepository.Get(
-                x => x.tblEmployees.Where(y => y.fldModifiedDate >= deltaBeginDate && y.fldModifiedDate <= deltaEndDate || y.fldCreatedDate >= deltaBeginDate && y.fldCreatedDate <= deltaEndDate),
+                x => x.tblEmployees.Where(y => y.fldCompanyID == companyId && (y.fldModifiedDate >= deltaBeginDate && y.fldModifiedDate <= deltaEndDate || y.fldCreatedDate >= deltaBeginDate && y.fldCreatedDate <= deltaEndDate)),
                 null, _optimization);
         }
     }

@@ -10,7 +10,7 @@ namespace OTAPI.Module.Services.Employee
   {
     IList<EmployeeModel> GetEmployees(NancyContext context);
 
-    IList<LinqLayer.Employee> GetDeltaEmployeesFromRepository(IEmployeeRepository employeeRepository, DateTime deltaBeginDate, DateTime deltaEndDate);
+    IList<LinqLayer.Employee> GetDeltaEmployeesFromRepository(IEmployeeRepository employeeRepository, DateTime deltaBeginDate, DateTime deltaEndDate, int companyId);
 
     Guid SaveEmployeeTokenKey(int employeeId);
   }
