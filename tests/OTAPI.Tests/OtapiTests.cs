@@ -394,6 +394,29 @@ public class OtapiTests
     }
 
     [Fact]
+    public void TheDeltaGivesOnlyTheDeletionsOfTheCallersCompany()
+    {
+        // two contacts deleted in the desktop program, as its audit trail keeps them: one of the company, one of another
+        string Deleted(int company)
+        {
+            var id = Guid.NewGuid().ToString();
+            host.Sql("INSERT INTO AuditData (Object, ObjectID, AuditType, AuditedBy, AuditDate, AuditData, ComputerID, ComputerLoginNameID) VALUES ('tblContacts', @p0, 3, -1, '2024-06-02 10:00:00.000', @p1, 0, 0)",
+                9000 + company, $"<b><f n=\"fldCompanyID\"><o>{company}</o><n></n></f><f n=\"fldExternalIdentifier\"><o>{id}</o><n></n></f></b>");
+            return id;
+        }
+        var own = Deleted(0);
+        var other = Deleted(1);
+        var token = host.Login();
+        var delta = JObject.Parse(host.Call("POST", "delta", token, new JObject
+        {
+            ["RequestData"] = new JObject { ["EntityType"] = "contact", ["BeginDate"] = "20240601000000000", ["EndDate"] = "20240603000000000" }
+        }).Body);
+        var deleted = delta["Delete"].Select(x => (string)x["ExternalIdentifier"]).ToList();
+        Assert.Contains(own, deleted);
+        Assert.DoesNotContain(other, deleted);
+    }
+
+    [Fact]
     public void PayNowRecordsAPaymentOnlyWhenThePaymentServiceSaysPaid()
     {
         var contact = Convert.ToInt32(host.Sql("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName) VALUES (0, 1, 'Pay Co'); SELECT CONVERT(int, SCOPE_IDENTITY())"));

@@ -210,6 +210,9 @@ namespace OTAPI.Module.Services.Contact
             var deletedEntriesForEntityType = _auditLogRepository.GetObjectDeletedItemsByAuditDate(
                 auditTable, beginDate.ToString("yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture), endDate.ToString("yyyy-MM-dd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture));
 
+            // The audit log holds the deletions of every company: only the current company's are reported.
+            deletedEntriesForEntityType = deletedEntriesForEntityType.FindAll(IsDeletionOfCompany);
+
             // This switch has no default because the first switch has already thrown for any type
             // it does not handle. A new DeltaEntityType needs a case in both switches, or its
             // deletions are silently left out.
@@ -290,6 +293,59 @@ namespace OTAPI.Module.Services.Contact
             }
 
             return deltaData;
+        }
+
+        /// <summary>
+        /// Whether a deleted row was the current company's: the company it names (contacts, employees), else
+        /// that of its contact (an assignment's: its project's contact), which may itself be deleted (its
+        /// own deletion entry names the company). A row naming neither (a work code) is every company's, as
+        /// in the work code query.
+        /// </summary>
+        private bool IsDeletionOfCompany(AuditCore.AuditHistory.AuditEntry entry)
+        {
+            string OldValue(AuditCore.AuditHistory.AuditEntry item, string field) => item.Fields.Where(y => y.Field == field).Select(y => y.OldValue).FirstOrDefault();
+            AuditCore.AuditHistory.AuditEntry Deleted(string table, string id) => _auditLogRepository.GetObjectDeletedItemsByAuditDate(table, "1753-01-01 00:00:00.000", "9999-12-31 23:59:59.997").FirstOrDefault(y => y.ItemId.ToString() == id);
+
+            var company = OldValue(entry, "fldCompanyID");
+            if (company != null)
+            {
+                return company == _companyId.ToString();
+            }
+
+            var contact = new[] { "fldContactID", "fldToDoContactID", "fldScheduleContactID", "fldTimeCardContactID", "fldProjectContactID" }.Select(y => OldValue(entry, y)).FirstOrDefault(y => y != null);
+            var project = OldValue(entry, "fldProjectID");
+            if (contact == null && project != null)
+            {
+                var projectId = int.Parse(project);
+                using (var repository = _projectRepositoryFactory())
+                {
+                    if (repository.Get(x => x.tblProjects.Where(y => y.fldProjectID == projectId && x.tblContacts.Any(z => z.fldContactID == y.fldProjectContactID && z.fldCompanyID == _companyId)), null, null).Any())
+                    {
+                        return true;
+                    }
+                }
+                var deletedProject = Deleted("tblProject", project);
+                contact = deletedProject == null ? null : OldValue(deletedProject, "fldProjectContactID");
+                if (contact == null)
+                {
+                    return false;
+                }
+            }
+            if (contact == null)
+            {
+                return true;
+            }
+
+            var contactId = int.Parse(contact);
+            using (var repository = _contactRepositoryFactory())
+            {
+                if (repository.Get(x => x.tblContacts.Where(y => y.fldContactID == contactId && y.fldCompanyID == _companyId), null, null).Any())
+                {
+                    return true;
+                }
+            }
+            var deletedContact = Deleted("tblContacts", contact);
+            return deletedContact != null && OldValue(deletedContact, "fldCompanyID") == _companyId.ToString();
         }
 
         private DeltaModel GetDeltaForContacts(DeltaModel deltaData, DateTime beginDate, DateTime endDate)
