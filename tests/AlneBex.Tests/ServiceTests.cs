@@ -110,6 +110,29 @@ public class ServiceTests
         }
     }
 
+    [Fact]
+    public void HubPassesOnlyTransportMessagesAndKeepsRunning()
+    {
+        host.Main.Get("whoami/");
+        using (var velvinix = Connect(TransportClientType.VELVINIX, out var toVelvinix))
+        using (var omx = Connect(TransportClientType.OMX, out var toOmx))
+        {
+            Next(toVelvinix, 1);
+            Next(toOmx, 2);
+
+            // A framework type that is no transport message, sent on to the other client.
+            velvinix.EnqueueMessage(new TransportMessage<Version> { To = TransportClientType.OMX, Message = new Version(1, 2) });
+            System.Threading.Thread.Sleep(3000);
+            omx.EnqueueMessage(new TransportMessage { MessageLabel = "PING", To = TransportClientType.IXTEVEXBackend });
+
+            TransportMessage message;
+            var received = new System.Collections.Generic.List<TransportMessage>();
+            while (toOmx.TryTake(out message, TimeSpan.FromSeconds(5))) received.Add(message);
+            Assert.Contains(received, m => m.MessageLabel == "PONG");
+            Assert.DoesNotContain(received, m => m is TransportMessage<Version>);
+        }
+    }
+
     private static ITransportClient Connect(TransportClientType type, out BlockingCollection<TransportMessage> received)
     {
         var inbox = received = new BlockingCollection<TransportMessage>();

@@ -5,6 +5,7 @@ namespace AlneBex.Client.Transport
     using System.Diagnostics;
     using System.IO;
     using System.Linq;
+    using System.Runtime.Serialization;
     using System.Runtime.Serialization.Formatters.Binary;
     using System.Threading;
     using System.Threading.Tasks;
@@ -34,7 +35,7 @@ namespace AlneBex.Client.Transport
             }
         }
 
-        private readonly BinaryFormatter formatter = new BinaryFormatter();
+        private readonly BinaryFormatter formatter = new BinaryFormatter { Binder = new TransportMessageBinder() };
         private readonly Func<ICancellationTokenSource> cancellationTokenSourceFactory;
                 
         private readonly Stopwatch initializeTime = new Stopwatch();
@@ -309,7 +310,16 @@ namespace AlneBex.Client.Transport
                 var stream = new MemoryStream(
                     packet.Bytes.Skip(8).ToArray()))
             {
-                var message = formatter.Deserialize(stream) as TransportMessage;
+                TransportMessage message;
+                try
+                {
+                    message = formatter.Deserialize(stream) as TransportMessage;
+                }
+                catch (SerializationException)
+                {
+                    // A packet that holds other types, or no whole message, is erroneous too.
+                    message = null;
+                }
 
                 if (message == null
                     || (!conn.Acknowledged && message.MessageLabel != "Transport.Ack"))
