@@ -1,4 +1,5 @@
 using System;
+using System.Data.SqlClient;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
@@ -124,7 +125,10 @@ namespace otpnetFileSystem
             //Ready our FileWrapper
             var osjWrap = new FileWrapper();
             osjWrap.Name = Path.GetFileName(encryptedFilePath);
-            osjWrap.Domain = sqlConnectionString;
+            // The file server needs only the server and the database, which name its folder; the
+            // credentials stay here.
+            var domain = new SqlConnectionStringBuilder(sqlConnectionString);
+            osjWrap.Domain = new SqlConnectionStringBuilder { DataSource = domain.DataSource, InitialCatalog = domain.InitialCatalog }.ConnectionString;
             osjWrap.fileSize = Fs.Length;
             osjWrap.Offset = 0;
 

@@ -71,6 +71,30 @@ namespace otpnet.Tests
         }
 
         [Fact]
+        public void UploadNamesTheDatabaseWithoutItsCredentials()
+        {
+            // The file server's place, as the sender finds it in the settings, taken by a listener of the test's own.
+            var fileServer = new TcpListener(IPAddress.Loopback, 0);
+            fileServer.Start();
+            foreach (var hive in new[] { Microsoft.Win32.Registry.CurrentUser, Microsoft.Win32.Registry.LocalMachine })
+                using (var key = hive.CreateSubKey("Software\\Dormetro\\SecAttr"))
+                    key.SetValue("ServerReceivePort", ((IPEndPoint)fileServer.LocalEndpoint).Port);
+            string file = Path.Combine(root, Name);
+            File.WriteAllBytes(file, new byte[] { 1, 2, 3 });
+            var send = System.Threading.Tasks.Task.Run(() => new ClientSideSend().SendFileToServer(IPAddress.Loopback, file, connection, Sent));
+
+            FileWrapper chunk;
+            using (var client = fileServer.AcceptTcpClient())
+                chunk = (FileWrapper)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(client.GetStream());
+            fileServer.Stop();
+            send.Wait();
+
+            Assert.DoesNotContain("Password", chunk.Domain);
+            Assert.DoesNotContain("User ID", chunk.Domain);
+            Assert.Equal(Utility.GetServerDestinationFolder(connection), Utility.GetServerDestinationFolder(chunk.Domain));
+        }
+
+        [Fact]
         public void ReceiverWhosePortIsTakenStopsListening()
         {
             var taken = new TcpListener(IPAddress.Any, Utility.ClientReceivePort);
