@@ -57,6 +57,16 @@ public class ApiTests
     }
 
     [Fact]
+    public void ContactByPhrase_AnswersStaff_AndNotAClientOrACallerWithoutHeaders()
+    {
+        string answer;
+        Assert.True(HttpStatusCode.OK == Call("GET", "contacts/phrase/carl@client.example", "staff", "1", null, out answer), answer);
+        Assert.Contains("\"company_name\":\"Client Co\"", answer);
+        Assert.Equal(HttpStatusCode.Forbidden, Call("GET", "contacts/phrase/carl@client.example", "client", "2", null, out answer));
+        Assert.Equal(HttpStatusCode.Forbidden, Call("GET", "contacts/phrase/carl@client.example", null, null, null, out answer));
+    }
+
+    [Fact]
     public void Staff_ListsAStaffMemberWhoseAvailabilityHasNoEndDate()
     {
         system.Scalar("INSERT INTO StaffAvailability (EmployeeID, PatternStartDate, PatternEndDate) SELECT fldEmployeeID, @p0, NULL FROM tblEmployees WHERE fldPortalEmailAddress = @p1", new System.DateTime(2020, 1, 1), "ann@firm.example");

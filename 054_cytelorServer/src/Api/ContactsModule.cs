@@ -110,6 +110,9 @@ namespace cytelor.Server.Api
         {
             using (var work = util.BeginWork(Context))
             {
+                if (work.Employee == null)
+                    return HttpStatusCode.Forbidden;
+
                 List<LightContactResource> model = new linq.ContactManager().LoadQuery(d => d.tblContacts)
                     .Where(w => w.EmailAddress == passphrase ||
                         w.SocialSecurityNum.Replace("-", "") == passphrase ||
