@@ -52,7 +52,12 @@ namespace cytelor.Server.Security
                 using (var sha = new HMACSHA256(SecurityKey))
                 {
                     var hashBytes = sha.ComputeHash(util.GetBytes(content));
-                    if (util.Base64Encode(hashBytes) == hash)
+                    // compared in full whatever the first difference, so the time taken does not tell how much matched
+                    var expected = util.Base64Encode(hashBytes);
+                    var diff = expected.Length ^ hash.Length;
+                    for (var i = 0; i < expected.Length && i < hash.Length; i++)
+                        diff |= expected[i] ^ hash[i];
+                    if (diff == 0)
                     {
                         var claims = util.JsonDecode<Dictionary<String, Object>>(util.GetString(util.Base64Decode(content)));
                         if (claims.ContainsKey("exp"))
