@@ -20,7 +20,7 @@ namespace cytelor.Server
             ServiceHost host = new ServiceHost(BehaviorClass, new Uri[] { URI });
 
             NetTcpBinding binding = new NetTcpBinding();
-            binding.Security.Mode = SecurityMode.None;
+            binding.Security.Mode = SecurityMode.Transport;
             binding.Security.Message.ClientCredentialType = MessageCredentialType.None;
 
             host.AddServiceEndpoint(ContractInterface, binding, URI);

@@ -42,7 +42,7 @@ namespace Cytelor.Example
             }
             var host = args.Length > 0 && !IsCommand(args[0]) ? args[0] : "127.0.0.1";
             var rest = args.SkipWhile(x => !IsCommand(x)).ToArray();
-            var binding = new NetTcpBinding(SecurityMode.None);
+            var binding = new NetTcpBinding(SecurityMode.Transport);
             binding.SendTimeout = binding.ReceiveTimeout = TimeSpan.FromMinutes(2);
             var client = new ManagementServiceClient(new InstanceContext(new Callback()), binding, new EndpointAddress(WCFUris.ManagementServiceURI(host)));
             Console.WriteLine("subscribed: " + client.Subscribe());

@@ -44,7 +44,7 @@ public class ManagementTests
     private void Manage()
     {
         var callback = new Callback();
-        var client = new ManagementServiceClient(new InstanceContext(callback), new NetTcpBinding(SecurityMode.None),
+        var client = new ManagementServiceClient(new InstanceContext(callback), new NetTcpBinding(SecurityMode.Transport),
             new EndpointAddress(WCFUris.ManagementServiceURI("127.0.0.1")));
         try
         {

@@ -132,7 +132,7 @@ namespace cytelor.Server.Manager
             binding.CloseTimeout = timeout;
             binding.SendTimeout = timeout;
             binding.ReceiveTimeout = timeout;
-            binding.Security.Mode = SecurityMode.None;
+            binding.Security.Mode = SecurityMode.Transport;
             binding.Security.Message.ClientCredentialType = MessageCredentialType.None;
             EndpointAddress endpoint = new EndpointAddress(WCFUris.ManagementServiceURI(ipaddress));
             if (Service != null)
