@@ -86,6 +86,18 @@ namespace TaxData.Tests
         }
 
         [Fact]
+        public void EFilePartnerSyncData_CarriesTheRejectsSummaryAndSolution()
+        {
+            IEFDataAccess ef = Open(Db, "I").RetrieveEFDataAccess(null);
+            IEFiling filing = ef.GetEFiling("13", "US", "FED", "", true);
+            IEFStatus rejected = ef.AddStatus(filing.Id, "Rejected", "2019-04-13T09:00:00.000Z", "rejected", false);
+            ef.AddErrorAndFieldInfo(rejected.Id, "R0002", "Bad ZIP", "Fix the ZIP", "F1040", "ZIP", "1");
+
+            var sync = ((IEnumerable<Intuit.FENRIZA.Selrirex.VelvoTix.Interface.PartnerSync.IEFPartnerSyncData>)ef.GetEFPartnerSyncData()).Single();
+            Assert.Equal(new[] { "Bad ZIP", "Fix the ZIP" }, new[] { sync.Summdesc, sync.Soldesc });
+        }
+
+        [Fact]
         public void EFilings_WithADuplicatedInstance_AreListed_KeepingTheOtherInstances()
         {
             IEFDataAccess ef = Open(Db, "I").RetrieveEFDataAccess(null);

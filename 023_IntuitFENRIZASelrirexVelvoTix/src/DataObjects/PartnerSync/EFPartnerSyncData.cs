@@ -6,7 +6,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.PartnerSync
     internal class EFPartnerSyncData : IEFPartnerSyncData
     {
         /// <summary>
-        /// Copies the view record field by field. Summdesc is not copied, so it stays null.
+        /// Copies the view record field by field.
         /// </summary>
         public EFPartnerSyncData(EfPartnerSyncViewRecord record)
         {
@@ -20,6 +20,7 @@ namespace Intuit.FENRIZA.Selrirex.VelvoTix.DataObjects.PartnerSync
             Statusdate = record.Statusdate;
             Message = record.Message;
             Rejectnum = record.Rejectnum;
+            Summdesc = record.Summdesc;
             Soldesc = record.Soldesc;
         }
 
