@@ -11,6 +11,10 @@ namespace StaticDependencies
     {
         private static Dictionary<string, Assembly> Cached;
 
+        // The embedded copies loaded so far, by full name; each is loaded once, as types of a second copy would not
+        // match the first's.
+        private static readonly Dictionary<string, Assembly> Loaded = new Dictionary<string, Assembly>();
+
         /// <summary>
         /// Resolves a missing dependency from an embedded copy; e.Name is a display name such as
         /// "PdfSharp, Version=..., Culture=neutral".
@@ -20,13 +24,20 @@ namespace StaticDependencies
             Assembly assembly = null;
             AssemblyName name = new AssemblyName(e.Name);
             string str = name.Name.ToLower();
+            lock (Loaded)
+            {
+                foreach (Assembly loaded in Loaded.Values)
+                {
+                    if (loaded.GetName().Name.ToLower() == str) return loaded;
+                }
+            }
             // Match is on the lowercased simple name only, so version, culture and public key
             // token in e.Name are ignored and any requested version gets the one embedded copy.
             switch (str)
             {
                 case "extendedrichtextbox":
-                    // Each call loads the bytes again and returns a new Assembly instance; nothing
-                    // here keeps or reuses an earlier load.
+                    // A copy loaded before is returned above; Load hands out one Assembly instance
+                    // per embedded DLL.
                     return Load(Resources.ExtendedRichTextBox);
 
                 case "ionic.zip":
@@ -149,7 +160,13 @@ namespace StaticDependencies
         /// </summary>
         private static Assembly Load(byte[] rawAssembly)
         {
-            return rawAssembly == null ? null : Assembly.Load(rawAssembly);
+            if (rawAssembly == null) return null;
+            Assembly assembly = Assembly.Load(rawAssembly);
+            lock (Loaded)
+            {
+                if (!Loaded.ContainsKey(assembly.FullName)) Loaded[assembly.FullName] = assembly;
+                return Loaded[assembly.FullName];
+            }
         }
     }
 }

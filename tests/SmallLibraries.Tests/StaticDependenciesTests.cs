@@ -17,4 +17,13 @@ public class StaticDependenciesTests
         Assert.Null(Dependencies.GetAssembly(new ResolveEventArgs("Telerik.WinControls")));
         Assert.Null(Dependencies.GetAssembly(new ResolveEventArgs("Some.Library")));
     }
+
+    [Fact]
+    public void ResolvingTheSameDependencyAgainGivesTheSameAssembly()
+    {
+        // The runtime raises the resolve event again for each reference that misses; one copy keeps the types alike.
+        var first = Dependencies.GetAssembly(new ResolveEventArgs("MySql.Data"));
+        Assert.Same(first, Dependencies.GetAssembly(new ResolveEventArgs("MySql.Data, Version=6.9.12.0, Culture=neutral, PublicKeyToken=c5687fc88969c44d")));
+        Assert.Same(Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")), Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")));
+    }
 }
