@@ -33,14 +33,14 @@ namespace BribeBex.LibAccess
 
         //Obtains the dll handle by specifying the dll name / path
         [DllImport("kernel32.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi, EntryPoint = "LoadLibrary", SetLastError = true)]
-        private static extern int LoadLibrary([MarshalAs(UnmanagedType.LPStr)] string lpLibFileName);
+        private static extern IntPtr LoadLibrary([MarshalAs(UnmanagedType.LPStr)] string lpLibFileName);
 
         //Obtains the function pointer - first parameter is the handle of the library, second parameter is the function name which is a library function
         [DllImport("kernel32.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi, EntryPoint = "GetProcAddress", SetLastError = false)]
-        private static extern IntPtr GetProcAddress(Int32 hModule, [MarshalAs(UnmanagedType.LPStr)] string lpProcName);
+        private static extern IntPtr GetProcAddress(IntPtr hModule, [MarshalAs(UnmanagedType.LPStr)] string lpProcName);
 
         [DllImport("kernel32.dll", CallingConvention = CallingConvention.StdCall, CharSet = CharSet.Ansi, EntryPoint = "FreeLibrary", SetLastError = false)]
-        private static extern bool FreeLibrary(int hModule);
+        private static extern bool FreeLibrary(IntPtr hModule);
 
         [DllImport(@"shlwapi.dll", CharSet = CharSet.Auto, CallingConvention = CallingConvention.StdCall)]
         private static extern bool PathFindOnPath([In, Out] StringBuilder pszFile, [In] string[] ppszOtherDirs);
@@ -75,7 +75,7 @@ namespace BribeBex.LibAccess
         /// </summary>
         private readonly string functionEncryptStream = "EncryptStream";
         private readonly string functionDecryptStream = "DecryptStream";
-        private int libHandle = 0;
+        private IntPtr libHandle = IntPtr.Zero;
 
         /// <summary>
         /// kernel32 and shlwapi exist only on Windows. Elsewhere the key library is a managed
@@ -163,7 +163,7 @@ namespace BribeBex.LibAccess
             // Load the library
             libHandle = LoadKeyLibrary(dllName);
 
-            if (libHandle == 0)
+            if (libHandle == IntPtr.Zero)
             {
                 // Get "KeyManager32.dll" or "KeyManager64.dll" for Dll name based on current environment is 32 or 64 bit. Will use path env variable to resolve the path
                 dllName = System.Environment.Is64BitProcess ? "KeyManager64.dll" : "KeyManager32.dll";
@@ -177,7 +177,7 @@ namespace BribeBex.LibAccess
             int errorCode = Marshal.GetLastWin32Error();
 
             // Pop up the error if gets error
-            if (libHandle == 0)
+            if (libHandle == IntPtr.Zero)
             {
                 if (System.Environment.Is64BitProcess)
                     MessageBox.Show("KeyManager64.dll could not be found. Please try restarting your system to ensure the latest environment settings from the install have taken effect. If the problem persists, please ensure you have installed the 64 bit BribeBex.",
@@ -196,15 +196,15 @@ namespace BribeBex.LibAccess
         /// LoadLibrary on Windows. Elsewhere the managed key library is loaded from the given path,
         /// or found by name as PathFindOnPath would find it; the handle is then 1.
         /// </summary>
-        private int LoadKeyLibrary(string libFileName)
+        private IntPtr LoadKeyLibrary(string libFileName)
         {
             if (IsWindows)
                 return LibAccessor.LoadLibrary(libFileName);
             StringBuilder path = new StringBuilder(libFileName, MaxPath);
             if (!FindOnPath(path, new string[] { null }))
-                return 0;
+                return IntPtr.Zero;
             keyLibrary = Assembly.LoadFrom(path.ToString());
-            return 1;
+            return new IntPtr(1);
         }
 
         /// <summary>
@@ -254,10 +254,10 @@ namespace BribeBex.LibAccess
 
             // Zeroing the handle means a second Release call, or the finalizer after an explicit
             // release, does not free the library twice.
-            if (libHandle != 0)
+            if (libHandle != IntPtr.Zero)
             {
                 retValue = keyLibrary != null || LibAccessor.FreeLibrary(libHandle);
-                libHandle = 0;
+                libHandle = IntPtr.Zero;
             }
 
             return retValue;
