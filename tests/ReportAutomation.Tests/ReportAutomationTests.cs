@@ -2,12 +2,15 @@ using System;
 using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Text;
 using System.Threading;
 using AlneBex.ServiceModel.Transport;
 using AlneBex.ServiceModel.Transport.Report_Automation.ToService;
 using CustomReportsAutomation.Module;
 using CustomReportsAutomation.Module.Jobs;
+using CustomReportsAutomation.Module.Services;
 using CustomReportsAutomation.Module.Transport;
 using Microsoft.Win32;
 using Ninject;
@@ -126,6 +129,48 @@ public class ReportAutomationTests
             Assert.Single(host.MailsTo("a1@test.example"));
         });
         Assert.True(host.NextDeliveryDate(id) >= DateTime.Today);
+    }
+
+    [Fact]
+    public void ReportMailSignsInToTheRelayWithTheApiKeyOfItsSetting()
+    {
+        // A relay that asks for AUTH LOGIN, as the mail relay does, and keeps the password it is given.
+        var relay = new TcpListener(IPAddress.Loopback, 0);
+        relay.Start();
+        string password = null;
+        new Thread(() =>
+        {
+            using (var client = relay.AcceptTcpClient())
+            using (var reader = new StreamReader(client.GetStream()))
+            using (var writer = new StreamWriter(client.GetStream()) { NewLine = "\r\n", AutoFlush = true })
+            {
+                writer.WriteLine("220 relay");
+                int step = 0;       // 1: the user name comes, 2: the password, 3: the message
+                for (string line; (line = reader.ReadLine()) != null; )
+                {
+                    if (step == 3) { if (line == ".") { step = 0; writer.WriteLine("250 ok"); } }
+                    else if (line.StartsWith("EHLO")) { writer.WriteLine("250-relay"); writer.WriteLine("250 AUTH LOGIN"); }
+                    else if (line.StartsWith("AUTH")) { step = 1; writer.WriteLine("334 VXNlcm5hbWU6"); }
+                    else if (step == 1) { step = 2; writer.WriteLine("334 UGFzc3dvcmQ6"); }
+                    else if (step == 2) { step = 0; password = Encoding.UTF8.GetString(Convert.FromBase64String(line)); writer.WriteLine("235 ok"); }
+                    else if (line == "DATA") { step = 3; writer.WriteLine("354 go on"); }
+                    else if (line == "QUIT") { writer.WriteLine("221 bye"); break; }
+                    else writer.WriteLine("250 ok");
+                }
+            }
+        }) { IsBackground = true }.Start();
+
+        EmailService service;
+        using (var key = Registry.LocalMachine.CreateSubKey(@"Software\Dormetro\SecAttr"))
+        {
+            key.SetValue("SMTPPort", ((IPEndPoint)relay.LocalEndpoint).Port);
+            key.SetValue("SMTPApiKey", "key-of-this-office");
+            try { service = new EmailService(host.Kernel.Get<Common.Logging.ILoggerFactoryAdapter>()); }
+            finally { key.SetValue("SMTPPort", host.Smtp.Port); key.DeleteValue("SMTPApiKey"); }
+        }
+        service.SendEmail("k1@test.example", new System.Net.Mail.Attachment(new MemoryStream(new byte[] { 1 }), "report.pdf"));
+        relay.Stop();
+        Assert.Equal("key-of-this-office", password);
     }
 
     [Fact]

@@ -23,6 +23,8 @@ namespace CustomReportsAutomation.Module.Services
         // The mail server, a setting under Software\Dormetro\SecAttr (defaults: the one the mails went to before).
         private readonly string smtpHost = RegistrySettings.GetRegistryValue("SMTPServer", "smtp.sendgrid.net");
         private readonly int smtpPort = RegistrySettings.GetRegistryValue("SMTPPort", 587);
+        // The relay's API key (the password of its "apikey" user), a setting beside them (default: the one used before).
+        private readonly string smtpApiKey = RegistrySettings.GetRegistryValue("SMTPApiKey", "<SENDGRID_API_KEY>");
 
         public EmailService(ILoggerFactoryAdapter loggerFactory)
         {
@@ -67,7 +69,7 @@ namespace CustomReportsAutomation.Module.Services
                 _logger.Trace("[Email Service] Sending email message.");
                 SmtpClient client = new SmtpClient(smtpHost, smtpPort);
                 string username = "apikey";
-                string password = "<SENDGRID_API_KEY>";
+                string password = smtpApiKey;
                 client.Credentials = new NetworkCredential(username, password);
                 client.Send(emailMessage);
                 _logger.Trace("[Email Service] Email message successfully sent.");
