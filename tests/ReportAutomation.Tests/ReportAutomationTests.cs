@@ -58,6 +58,13 @@ public sealed class ReportAutomationHost : IDisposable
             ("@enabled", enabled), ("@date", nextRun.Date), ("@time", new DateTime(1970, 1, 1) + nextRun.TimeOfDay), ("@id", id));
     }
 
+    /// <summary>Another office of the firm (tblMyCompanyInfo), as the desktop program adds one.</summary>
+    public void AddOffice(int id, string name)
+    {
+        Sql("IF NOT EXISTS (SELECT * FROM dbo.tblMyCompanyInfo WHERE fldCompanyID = @id) INSERT INTO dbo.tblMyCompanyInfo (fldCompanyID, fldCompanyName) VALUES (@id, @name)",
+            ("@id", id), ("@name", name));
+    }
+
     public DateTime NextDeliveryDate(int id) =>
         (DateTime)Sql("SELECT NextDeliveryDate FROM dbo.ReportsCustom WHERE CustomReportID = @id", ("@id", id));
 
@@ -171,6 +178,21 @@ public class ReportAutomationTests
         service.SendEmail("k1@test.example", new System.Net.Mail.Attachment(new MemoryStream(new byte[] { 1 }), "report.pdf"));
         relay.Stop();
         Assert.Equal("key-of-this-office", password);
+    }
+
+    [Fact]
+    public void ReportOfOneOfficeCompanyIsTitledWithThatOffice()
+    {
+        // the settings select office company 1 alone; the separate OfficeIDs list stays empty
+        host.AddOffice(1, "North Office");
+        host.AddReport(0, 1, 3, ARAgingSummary.Replace("</CustomReports>",
+            "<OfficeCompanyIDs><anyType xmlns:xsi=\"http://www.w3.org/2001/XMLSchema-instance\" xmlns:xsd=\"http://www.w3.org/2001/XMLSchema\" xsi:type=\"xsd:int\">1</anyType></OfficeCompanyIDs></CustomReports>"),
+            true, Due, "a6@test.example");
+        RunAutomation(() =>
+        {
+            var mail = Assert.Single(host.WaitForMails("a6@test.example", 1));
+            Assert.Contains("(North Office) Tj", Attachment(mail, ".pdf"));
+        });
     }
 
     [Fact]

@@ -201,9 +201,9 @@ namespace CustomReportsAutomation.Module.Modules
             string staffIds = customReport.staffIDs.Any() ? String.Join(",", (customReport.staffIDs).Select(x => (int)x).ToList()) : string.Empty;
             string projTypeds = customReport.projectTypeIDs.Any() ? String.Join(",", (customReport.projectTypeIDs).Select(x => (int)x).ToList()) : string.Empty;
             string contactIds = customReport.ContactIDs.Any() ? String.Join(",", ((List<object>)customReport.ContactIDs).Select(x => (int)x).ToList()) : string.Empty;
-            // Here the office company list only supplies the company name lookup, using its first
-            // entry or 0. This loader is not given the office company ID string; it takes
-            // BillingOfficeCompanyIDs as stored instead.
+            // Here the office company list supplies the office count and the company name lookup,
+            // using its first entry or 0. This loader is not given the office company ID string; it
+            // takes BillingOfficeCompanyIDs as stored instead.
             int officeCompanyId = customReport.OfficeCompanyIDs.Any() ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
             try
@@ -212,7 +212,7 @@ namespace CustomReportsAutomation.Module.Modules
 
                 // The argument order follows LoadWIPSummaryReport, which takes the ID strings
                 // first and the reporting dates later. This differs from the other loaders in this
-                // file. The office count comes from OfficeIDs, not from OfficeCompanyIDs.
+                // file. The office count comes from OfficeCompanyIDs, as the company name does.
                 var data = ReportsGenerator.ReportGenerator.LoadWIPSummaryReport(acctMgrIds,
                                                                                 billMgrIds,
                                                                                 wcIds,
@@ -226,7 +226,7 @@ namespace CustomReportsAutomation.Module.Modules
                                                                                 customReport.ReportingPeriodForwardDate,
                                                                                 ReportsGenerator.ReportGenerator.GetMyCompanyName(),
                                                                                 ReportUtility.REPORT_VERSION_STRING,
-                                                                                customReport.OfficeIDs.Any() ? customReport.OfficeIDs.Count() : 0,
+                                                                                customReport.OfficeCompanyIDs.Any() ? customReport.OfficeCompanyIDs.Count() : 0,
                                                                                 ReportsGenerator.ReportGenerator.GetMyCompanyNameByID(officeCompanyId),
                                                                                 customReport.AcctMgrText,
                                                                                 customReport.BillMgrText,
@@ -312,7 +312,7 @@ namespace CustomReportsAutomation.Module.Modules
                                                                             customReport.ShowSummaries,
                                                                             ReportsGenerator.ReportGenerator.GetMyCompanyName(),
                                                                             ReportUtility.REPORT_VERSION_STRING,
-                                                                            customReport.OfficeIDs.Any() ? customReport.OfficeIDs.Count() : 0,
+                                                                            customReport.OfficeCompanyIDs.Any() ? customReport.OfficeCompanyIDs.Count() : 0,
                                                                             ReportsGenerator.ReportGenerator.GetMyCompanyNameByID(officeCompanyId),
                                                                             customReport.OneAcctMgrPerPage,
                                                                             customReport.ShowBillingHistory,
@@ -380,16 +380,15 @@ namespace CustomReportsAutomation.Module.Modules
             {
                 _logger.Trace("[Report Automation Module] Generating WIP aged summary report.");
 
-                // The count passed before officeCompanyIds comes from OfficeIDs, not from
-                // OfficeCompanyIDs, so the two values can differ. The argument order must match
-                // LoadWIPAgedSummaryReport.
+                // The count passed before officeCompanyIds comes from OfficeCompanyIDs too, so the
+                // two values agree. The argument order must match LoadWIPAgedSummaryReport.
                 var data = ReportsGenerator.ReportGenerator.LoadWIPAgedSummaryReport(customReport.ReportingPeriodPriorDate,
                                                                                     customReport.ReportingPeriodForwardDate,
                                                                                     customReport.IncludeExpenses,
                                                                                     customReport.SortPrimaryText,
                                                                                     acctMgrIds,
                                                                                     billMgrIds,
-                                                                                    customReport.OfficeIDs.Any() ? customReport.OfficeIDs.Count() : 0,
+                                                                                    customReport.OfficeCompanyIDs.Any() ? customReport.OfficeCompanyIDs.Count() : 0,
                                                                                     officeCompanyIds,
                                                                                     contactIds,
                                                                                     customReport.GroupByAccountManager,
