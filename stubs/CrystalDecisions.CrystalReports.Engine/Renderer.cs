@@ -29,6 +29,8 @@ namespace CrystalDecisions.CrystalReports.Engine
             public ReportObjectKind Kind;
         }
 
+        // PDFsharp's font cache is shared and not safe for two reports drawn at once.
+        private static readonly object DrawGate = new object();
         private readonly ReportDocument report;
         private readonly List<List<Item>> pages = new List<List<Item>>();
         private readonly int pageWidth, pageHeight, left, top, bottom;
@@ -58,7 +60,7 @@ namespace CrystalDecisions.CrystalReports.Engine
             Details(report, 0);
             foreach (var s in Visible(report).Where(s => s.Kind == AreaSectionKind.ReportFooter)) Band(report, s, null, 0);
             ClosePage();
-            Draw(stream);
+            lock (DrawGate) Draw(stream);
         }
 
         private IEnumerable<Section> Visible(ReportDocument r) =>
