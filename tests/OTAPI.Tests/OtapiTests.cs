@@ -391,6 +391,9 @@ public class OtapiTests
         var names = delta["Add"].Concat(delta["Edit"]).Select(x => (string)x["FirstName"]).ToList();
         Assert.Contains("Own", names);
         Assert.DoesNotContain("Other", names);
+        var listed = JArray.Parse(host.Call("GET", "employees", token).Body).Select(x => (string)x["FirstName"]).ToList();   // nor the employee list
+        Assert.Contains("Own", listed);
+        Assert.DoesNotContain("Other", listed);
     }
 
     [Fact]

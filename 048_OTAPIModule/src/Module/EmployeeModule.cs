@@ -1,6 +1,8 @@
 using System;
+using System.Linq;
 using Nancy;
 using AlneBex.ServiceModel.Relay.Models.OTAPIModels.Employee;
+using OTAPI.Module.Security.Extensions;
 using OTAPI.Module.Services.Employee;
 
 namespace OTAPI.Module.Module
@@ -17,7 +19,8 @@ namespace OTAPI.Module.Module
             {
                 try
                 {
-                    var employees = _employeeService.GetEmployees(Context);
+                    // The caller's company's employees, as every other list.
+                    var employees = _employeeService.GetEmployees(Context).Where(x => x.Credentials.CompanyId == Context.CurrentUser.GetCompanyId()).ToList();
                     // The stored password and the key of the current sign-in stay on the server.
                     employees.Each(x => { x.Credentials.EncryptedPassword = null; x.Credentials.TokenKey = Guid.Empty; });
                     return employees;
