@@ -415,11 +415,11 @@ Partial Public Module ReportGenerator
                             "C2.Custom2Count AS [fldEntityTypeID], " &
                             "C5.Custom5Count AS [fldProfessionID] " &
                             "FROM tblContacts C " &
-                            "LEFT JOIN ( SELECT fldCustom1, COUNT(fldCustom1) AS [Custom1Count] FROM tblContacts group BY fldCustom1 " &
+                            "LEFT JOIN ( SELECT fldCustom1, COUNT(fldCustom1) AS [Custom1Count] FROM tblContacts WHERE fldCurrent = 1 group BY fldCustom1 " &
                             ") C1 ON C1.fldCustom1 = C.fldCustom1 " &
-                            "LEFT JOIN ( SELECT fldCustom2, COUNT(fldCustom2) AS [Custom2Count] FROM tblContacts group BY fldCustom2 " &
+                            "LEFT JOIN ( SELECT fldCustom2, COUNT(fldCustom2) AS [Custom2Count] FROM tblContacts WHERE fldCurrent = 1 group BY fldCustom2 " &
                             ") C2 ON C2.fldCustom2 = C.fldCustom2 " &
-                            "LEFT JOIN ( SELECT fldCustom5, COUNT(fldCustom5) AS [Custom5Count] FROM tblContacts group BY fldCustom5 " &
+                            "LEFT JOIN ( SELECT fldCustom5, COUNT(fldCustom5) AS [Custom5Count] FROM tblContacts WHERE fldCurrent = 1 group BY fldCustom5 " &
                             ") C5 ON C5.fldCustom5 = C.fldCustom5 " &
                             "WHERE C.fldCurrent = 1 AND C.[" & Replace(customFieldName, "]", "]]") & "] is not null "
 

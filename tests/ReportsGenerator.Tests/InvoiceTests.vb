@@ -107,8 +107,20 @@ Public Class InvoiceTests
     Public Sub CustomFieldReportsListTheContactsValuesAndEachValuesShare()
         Dim listing = Lines(db.Export(LoadCustomFieldCompanyListingReport(0, "", 0, "", 0, "", "", "", "Sample Company", "1", "", "Referral", "", "", "", ""), "listing"))
         Assert.Contains("Acme Tax Llc 555-0110 Web", listing)
-        Dim percentage = Lines(db.Export(LoadCustomFieldPercentageReport("Sample Company", "1", "", "fldCustom1", "Detail"), "percentage"))
-        Assert.Contains("Birch & Co Referral 1 50.00%", percentage)
-        Assert.Contains("Contacts with a value 2", percentage)
+        ' A former (not current) contact with Birch's value counts in neither the value's count nor the total; removed after.
+        Dim former = Sub(sql As String)
+                         Using conn As New Data.SqlClient.SqlConnection(LinqLayer.Utility.GetSQLConnectionString()), cmd As New Data.SqlClient.SqlCommand(sql, conn)
+                             conn.Open()
+                             cmd.ExecuteNonQuery()
+                         End Using
+                     End Sub
+        former("INSERT INTO tblContacts (fldCompanyID, fldCurrent, fldCompanyName, fldCustom1) VALUES (0, 0, 'Elm Former Client', 'Referral')")
+        Try
+            Dim percentage = Lines(db.Export(LoadCustomFieldPercentageReport("Sample Company", "1", "", "fldCustom1", "Detail"), "percentage"))
+            Assert.Contains("Birch & Co Referral 1 50.00%", percentage)
+            Assert.Contains("Contacts with a value 2", percentage)
+        Finally
+            former("DELETE FROM tblContacts WHERE fldCompanyName = 'Elm Former Client'")
+        End Try
     End Sub
 End Class
