@@ -320,9 +320,9 @@ namespace AlroLor.Module.Services
                             otRecurrenceModel.UpdateDefinition(OMXUtility.GetOTRecurrenceModel(ewsMasterAppointment));
 
                             var time = ewsMasterAppointment.FirstOccurrence.OriginalStart.TimeOfDay;
-                            // The duration here is minutes since midnight of the first start; for
-                            // example, 09:30 gives 570. A value of 1440 is folded to 0.
-                            var duration = (int)time.Duration().TotalMinutes;
+                            // The duration is the first occurrence's length in minutes, as
+                            // GetOTRecurrenceModel takes it. A value of 1440 is folded to 0.
+                            var duration = (int)(ewsMasterAppointment.FirstOccurrence.End - ewsMasterAppointment.FirstOccurrence.Start).Duration().TotalMinutes;
                             duration = duration == 1440 ? 0 : duration;
 
                             otRecurrenceModel.Initialize(ewsMasterAppointment.Recurrence.StartDate.Time(time),
