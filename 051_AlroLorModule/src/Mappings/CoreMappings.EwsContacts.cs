@@ -262,7 +262,7 @@ namespace AlroLor.Module.Mappings
                 .ForMember(d => d.Fax, opt => opt.MapFrom(src => src.BusinessFax.EmptyIfNull()))
                 .ForMember(d => d.HomePhone, opt => opt.MapFrom(src => src.HomePhone.EmptyIfNull()))
                 .ForMember(d => d.MobilPhone, opt => opt.MapFrom(src => src.MobilePhone.EmptyIfNull()))
-                .ForMember(d => d.Ext, opt => opt.MapFrom(src => src.EmailAddress1.EmptyIfNull()))
+                .ForMember(d => d.EmailAddress, opt => opt.MapFrom(src => src.EmailAddress1.EmptyIfNull()))
                 .ForMember(d => d.ContactImage, opt => opt.ResolveUsing(src => src.ContactImageByteArray))
                 .ForMember(d => d.TotalTimeSource, opt => opt.Ignore())
                 .AfterMap((src, dest) =>
