@@ -177,9 +177,8 @@ namespace AlroLor.Module.Services
                 doc.Note = mail.Subject;
                 doc.Year = mail.DateTimeSent.Year;
                 doc.FileType = "Exchange Mail Item";
-                // Outgoing mail is given ExchangeInboxDocumentCategory and incoming mail
-                // ExchangeSentDocumentCategory, which is the opposite of what the names suggest;
-                // check which category callers expect before changing this.
+                // Outgoing mail is given ExchangeSentDocumentCategory and incoming mail
+                // ExchangeInboxDocumentCategory.
                 doc.FileTypeID = mail.Outgoing ? employee.ExchangeSentDocumentCategory : employee.ExchangeInboxDocumentCategory;
                 doc.HasAttachment = mail.HasAttachments;
 
