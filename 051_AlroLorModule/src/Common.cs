@@ -21,6 +21,7 @@ namespace AlroLor.Module
 
         private void RunAction(Func<T> action, ILog logger, int maxAttempts)
         {
+            Exception failure = null;
             for (int attempt = 1; attempt <= maxAttempts; attempt++)
             {
                 logger.Trace(string.Format("[Retry Helper] Attempting to execute action. Attempt = {0}", attempt.ToString()));
@@ -31,6 +32,7 @@ namespace AlroLor.Module
                 }
                 catch (Exception ex)
                 {
+                    failure = ex;
                     // A ServiceVersionException that mentions RecoverableItemsDeletions ends the
                     // loop at once with Value left at its default, because retrying cannot add a
                     // folder the server version lacks. IndexOf > 0 misses a match at index 0.
@@ -56,9 +58,10 @@ namespace AlroLor.Module
                 }
 
             }
-            // Reached on exhaustion or a do-not-retry error; no exception escapes, so callers must
-            // tell failure apart from a default Value themselves.
+            // Reached on exhaustion or a do-not-retry error; the last error goes on to the caller.
             logger.Trace(string.Format("[Retry Helper] Exhausted retries... Attempts = {0}", maxAttempts.ToString()));
+            if (failure != null)
+                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw();
             return;
         }
 

@@ -61,6 +61,13 @@ public class JobTests
     }
 
     [Fact]
+    public void LoginCheckRetryGivesTheCallerTheErrorOfItsLastAttempt()
+    {
+        var error = Assert.Throws<InvalidOperationException>(() => new RetryHelper<int>(() => throw new InvalidOperationException("No server"), LogManager.GetLogger("test"), 1));
+        Assert.Equal("No server", error.Message);
+    }
+
+    [Fact]
     public void SyncWatcherStartsAndStopsTheJobsPerTheEmployeesSettings()
     {
         int employee = service.AddEmployee(out _, contactSettings: ContactSync);
