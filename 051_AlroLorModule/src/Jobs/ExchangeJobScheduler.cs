@@ -143,7 +143,7 @@ namespace AlroLor.Module.Jobs
                     if (e.ExchangeContactSyncEnabled)
                     {
                         //Create a contact sync job if the employee doesn't have one
-                        if (!_contactSyncJobs.IsInCollection(employeeID))
+                        if ((_contactSyncJobs != null) && !_contactSyncJobs.IsInCollection(employeeID))
                         {
                             _logger.Trace($"[Job Scheduler] Creating contact sync job for employee with ID: {employeeID}.");
 
@@ -159,7 +159,7 @@ namespace AlroLor.Module.Jobs
                     if (e.ExchangeCalendarSyncEnabled)
                     {
                         //Create calendar sync job if the employee doesn't have one
-                        if (!_calendarSyncJobs.IsInCollection(employeeID))
+                        if ((_calendarSyncJobs != null) && !_calendarSyncJobs.IsInCollection(employeeID))
                         {
                             _logger.Trace($"[Job Scheduler] Creating calendar sync job for employee with ID: {employeeID}.");
 
@@ -173,7 +173,7 @@ namespace AlroLor.Module.Jobs
                     if (e.ExchangeMailSyncEnabled)
                     {
                         //Create mail sync job if the employee doesn't have one
-                        if (!_mailSyncJobs.IsInCollection(employeeID))
+                        if ((_mailSyncJobs != null) && !_mailSyncJobs.IsInCollection(employeeID))
                         {
                             _logger.Trace($"[Job Scheduler] Creating mail sync job for employee with ID: {employeeID}.");
 
@@ -187,7 +187,7 @@ namespace AlroLor.Module.Jobs
                     if (e.ExchangeTaskSyncEnabled)
                     {
                         //Create task sync job if the employee doesn't have one
-                        if (!_taskSyncJobs.IsInCollection(employeeID))
+                        if ((_taskSyncJobs != null) && !_taskSyncJobs.IsInCollection(employeeID))
                         {
                             _logger.Trace($"[Job Scheduler] Creating task sync job for employee with ID: {employeeID}.");
 
@@ -225,7 +225,8 @@ namespace AlroLor.Module.Jobs
         /// <summary>
         /// The job is created and added on a new thread, after this method returns. That thread
         /// adds none when the employee already has a running one (say, the start-up thread added it
-        /// since); one that stopped itself is replaced.
+        /// since); one that stopped itself is replaced. None is added once StopAllJobs has dropped
+        /// the jobs in the meantime.
         /// </summary>
         public void StartNewContactSyncJob(int employeeID)
         {
@@ -243,7 +244,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_contactSyncJobs.IsInCollection(employeeID) && _contactSyncJobs[employeeID].HasJobStarted) return;
+                    if (_contactSyncJobs == null || (_contactSyncJobs.IsInCollection(employeeID) && _contactSyncJobs[employeeID].HasJobStarted)) return;
                     var contactSyncJob = new ContactSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeContactModule, employeeID);
                     _contactSyncJobs.AddToCollection(employeeID, contactSyncJob);
 
@@ -267,7 +268,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_calendarSyncJobs.IsInCollection(employeeID) && _calendarSyncJobs[employeeID].HasJobStarted) return;
+                    if (_calendarSyncJobs == null || (_calendarSyncJobs.IsInCollection(employeeID) && _calendarSyncJobs[employeeID].HasJobStarted)) return;
                     var calendarSyncJob = new CalendarSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeCalendarModule, employeeID);
                     _calendarSyncJobs.AddToCollection(employeeID, calendarSyncJob);
 
@@ -291,7 +292,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_mailSyncJobs.IsInCollection(employeeID) && _mailSyncJobs[employeeID].HasJobStarted) return;
+                    if (_mailSyncJobs == null || (_mailSyncJobs.IsInCollection(employeeID) && _mailSyncJobs[employeeID].HasJobStarted)) return;
                     var mailSyncJob = new MailSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeEmailModule, employeeID);
                     _mailSyncJobs.AddToCollection(employeeID, mailSyncJob);
 
@@ -315,7 +316,7 @@ namespace AlroLor.Module.Jobs
             {
                 lock (_startLock)
                 {
-                    if (_taskSyncJobs.IsInCollection(employeeID) && _taskSyncJobs[employeeID].HasJobStarted) return;
+                    if (_taskSyncJobs == null || (_taskSyncJobs.IsInCollection(employeeID) && _taskSyncJobs[employeeID].HasJobStarted)) return;
                     var taskSyncJob = new TaskSyncJob(_loggerFactory, _jobFactory, _transportListener, _employeeService, _exchangeServiceManagement, _exchangeTaskModule, employeeID);
                     _taskSyncJobs.AddToCollection(employeeID, taskSyncJob);
 
@@ -344,45 +345,50 @@ namespace AlroLor.Module.Jobs
 
             #endregion
 
-            #region Stop employee-specific jobs
-
-            // Every employee job is stopped before the dictionaries are set to null, so no job is
-            // left running unreferenced.
-            foreach (var job in _contactSyncJobs.Values)
+            // Under the lock that the start threads take, so that none of them adds (or starts) a job
+            // between the stops and the nulling below.
+            lock (_startLock)
             {
-                job.Stop();
+                #region Stop employee-specific jobs
+
+                // Every employee job is stopped before the dictionaries are set to null, so no job is
+                // left running unreferenced.
+                foreach (var job in _contactSyncJobs.Values)
+                {
+                    job.Stop();
+                }
+
+                foreach (var job in _calendarSyncJobs.Values)
+                {
+                    job.Stop();
+                }
+
+                foreach (var job in _mailSyncJobs.Values)
+                {
+                    job.Stop();
+                }
+
+                foreach (var job in _taskSyncJobs.Values)
+                {
+                    job.Stop();
+                }
+
+                #endregion
+
+                #region Null the jobs
+
+                // Once these are null, the IsCheckEmployees... queries report false, and StartAllJobs
+                // builds fresh dictionaries.
+                _checkEmployeesExchangeAuthenticationJob = null;
+                _checkSyncJobs = null;
+
+                _contactSyncJobs = null;
+                _calendarSyncJobs = null;
+                _mailSyncJobs = null;
+                _taskSyncJobs = null;
+
+                #endregion
             }
-
-            foreach (var job in _calendarSyncJobs.Values)
-            {
-                job.Stop();
-            }
-
-            foreach (var job in _mailSyncJobs.Values)
-            {
-                job.Stop();
-            }
-
-            foreach (var job in _taskSyncJobs.Values)
-            {
-                job.Stop();
-            }
-
-            #endregion
-
-            #region Null the jobs
-
-            // Once these are null, the IsCheckEmployees... queries report false, and StartAllJobs
-            // builds fresh dictionaries.
-            _checkEmployeesExchangeAuthenticationJob = null;
-            _checkSyncJobs = null;
-
-            _contactSyncJobs = null;
-            _calendarSyncJobs = null;
-            _mailSyncJobs = null;
-            _taskSyncJobs = null;
-
-            #endregion
         }
 
         /// <summary>
