@@ -23,12 +23,12 @@ namespace StaticDependencies
         {
             Assembly assembly = null;
             AssemblyName name = new AssemblyName(e.Name);
-            string str = name.Name.ToLower();
+            string str = name.Name.ToLowerInvariant();
             lock (Loaded)
             {
                 foreach (Assembly loaded in Loaded.Values)
                 {
-                    if (loaded.GetName().Name.ToLower() == str) return loaded;
+                    if (loaded.GetName().Name.ToLowerInvariant() == str) return loaded;
                 }
             }
             // Match is on the lowercased simple name only, so version, culture and public key

@@ -1,4 +1,6 @@
 using System;
+using System.Globalization;
+using System.Threading;
 using StaticDependencies;
 using Xunit;
 
@@ -25,5 +27,20 @@ public class StaticDependenciesTests
         var first = Dependencies.GetAssembly(new ResolveEventArgs("MySql.Data"));
         Assert.Same(first, Dependencies.GetAssembly(new ResolveEventArgs("MySql.Data, Version=6.9.12.0, Culture=neutral, PublicKeyToken=c5687fc88969c44d")));
         Assert.Same(Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")), Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")));
+    }
+
+    [Fact]
+    public void ResolvesANameWithACapitalIUnderATurkishCulture()
+    {
+        var culture = Thread.CurrentThread.CurrentCulture;
+        Thread.CurrentThread.CurrentCulture = new CultureInfo("tr-TR");
+        try
+        {
+            Assert.NotNull(Dependencies.GetAssembly(new ResolveEventArgs("Ionic.Zip")));
+        }
+        finally
+        {
+            Thread.CurrentThread.CurrentCulture = culture;
+        }
     }
 }
