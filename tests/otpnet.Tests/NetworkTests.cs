@@ -3,7 +3,12 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Runtime.Serialization.Formatters.Binary;
+using System.ServiceModel;
 using System.Threading;
+using System.Threading.Tasks;
 using Xunit;
 
 namespace otpnet.Tests
@@ -141,6 +146,49 @@ namespace otpnet.Tests
             alice.Post("after restart");
             Peer.Until(() => bob.Received.Length == 1, 10);
             Assert.Equal(new[] { "after restart" }, bob.Received);
+        }
+
+        [Fact]
+        public void ServerIsFoundWhenItsReplyComesInTwoSegments()
+        {
+            using (var udp = new UdpClient())
+            {
+                udp.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
+                udp.Client.Bind(new IPEndPoint(IPAddress.Any, Network.DiscoveryPort));
+                udp.JoinMulticastGroup(IPAddress.Parse("239.192.250.250"), IPAddress.Loopback);
+                var locator = Activator.CreateInstance(typeof(Server).Assembly.GetType("otpnet.Discovery.ServerLocator"));
+                var found = Task.Run(() => (EndpointAddress[])locator.GetType().GetMethod("Find").Invoke(locator, new object[] { "Split", IPAddress.Loopback }));
+
+                // A beacon's reply to the probe, its length first, sent in two parts.
+                object probe;
+                do
+                {
+                    IPEndPoint from = null;
+                    probe = new BinaryFormatter().Deserialize(new MemoryStream(udp.Receive(ref from)));
+                }
+                while (Get(probe, "Region") as string != "Split");
+                var endpoint = Get(probe, "ReplyTo");
+                endpoint.GetType().GetProperty("Uri").SetValue(endpoint, "net.tcp://127.0.0.1:1/otpnet");
+                var match = Activator.CreateInstance(typeof(Server).Assembly.GetType("otpnet.Discovery.ProbeMatch"));
+                match.GetType().GetProperty("Endpoint").SetValue(match, endpoint);
+                match.GetType().GetProperty("ProbeID").SetValue(match, Get(probe, "ID"));
+                var data = new MemoryStream();
+                new BinaryFormatter().Serialize(data, match);
+                var reply = BitConverter.GetBytes((int)data.Length).Concat(data.ToArray()).ToArray();
+                using (var tcp = new TcpClient("127.0.0.1", (int)Get(endpoint, "Port")))
+                {
+                    tcp.GetStream().Write(reply, 0, 10);
+                    Thread.Sleep(500);
+                    tcp.GetStream().Write(reply, 10, reply.Length - 10);
+                }
+
+                Assert.Equal(new[] { new Uri("net.tcp://127.0.0.1:1/otpnet") }, found.Result.Select(x => x.Uri));
+            }
+        }
+
+        private static object Get(object value, string property)
+        {
+            return value.GetType().GetProperty(property).GetValue(value);
         }
 
         /// <summary>

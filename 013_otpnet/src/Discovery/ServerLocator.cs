@@ -100,11 +100,10 @@ namespace otpnet.Discovery
                     {
                         using (NetworkStream stream = tcp.GetStream())
                         {
-                            byte[] sizeBuffer = new byte[4];
-                            stream.Read(sizeBuffer, 0, 4);
+                            var reader = new System.IO.BinaryReader(stream);
+                            byte[] sizeBuffer = reader.ReadBytes(4);
                             int size = BitConverter.ToInt32(sizeBuffer, 0);
-                            data = new byte[size];
-                            stream.Read(data, 0, size);
+                            data = reader.ReadBytes(size);
                         }
                     }
                     var match = Helpers.Deserialize(data) as ProbeMatch;
