@@ -29,7 +29,7 @@ namespace otpnet
 
 
         private ServiceHost Host { get; set; }
-        private Beacon Beacon { get; set; }
+        private List<Beacon> Beacons { get; } = new List<Beacon>();
         private bool Running { get; set; }
         private ManualResetEvent LockRestoreController { get; set; }
         private string Protocol { get; set; }
@@ -109,8 +109,9 @@ namespace otpnet
                 {
                     Network.Log(LogLevel.Info, "Server started at {0}.", uri);
 
-                    Beacon = new Beacon(uri, Region);
-                    Beacon.Shine();
+                    var beacon = new Beacon(uri, Region);
+                    Beacons.Add(beacon);
+                    beacon.Shine();
 
                 }
 
@@ -147,8 +148,8 @@ namespace otpnet
 
             if (Host != null)
             {
-                Beacon?.Destroy();
-                Beacon = null;
+                Beacons.ForEach(x => x.Destroy());
+                Beacons.Clear();
 
                 AcceptingClients = false;
 
