@@ -73,6 +73,7 @@ namespace otpnet
 
         public void Dispose()
         {
+            Network.AvailabilityChanged -= NetworkChange_NetworkAvailabilityChanged;
             DestroyServer();
         }
 

@@ -5,6 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Reflection;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.ServiceModel;
 using System.Threading;
@@ -146,6 +147,15 @@ namespace otpnet.Tests
             alice.Post("after restart");
             Peer.Until(() => bob.Received.Length == 1, 10);
             Assert.Equal(new[] { "after restart" }, bob.Received);
+        }
+
+        [Fact]
+        public void DisposedServerNoLongerWatchesTheNetwork()
+        {
+            server.Dispose();
+
+            var watchers = (Delegate)typeof(Network).GetField("AvailabilityChanged", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
+            Assert.DoesNotContain(server, watchers?.GetInvocationList().Select(x => x.Target) ?? new object[0]);
         }
 
         [Fact]
