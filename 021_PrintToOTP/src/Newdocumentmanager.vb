@@ -239,15 +239,15 @@ Public Class NewDocumentManager
             d.DocumentID = newID
             AddDocumentHistoryEntry(newID, DocumentHistoryType.DOCUMENT_ADDED)
 
-        Catch ex As Exception
+        Finally
+            ' A failed insert or ID lookup reaches SaveToDocManagement, which shows it and returns False.
+            If conn.State <> ConnectionState.Closed Then
+                conn.Close()
+            End If
+
+            cmd.Dispose()
+            conn.Dispose()
         End Try
-
-        If conn.State <> ConnectionState.Closed Then
-            conn.Close()
-        End If
-
-        cmd.Dispose()
-        conn.Dispose()
 
     End Sub
     Private Function GetValues(d As Document, ByRef insertString As String) As SqlParameter()

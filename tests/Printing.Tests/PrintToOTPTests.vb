@@ -114,6 +114,34 @@ Public Class PrintToOTPTests
     End Sub
 
     <Fact>
+    Public Sub AnInsertThatFailsIsShownAndNotReportedAsSaved()
+        ' A document without its date: the insert fails (the date is out of SQL Server's range) after the file has moved.
+        Dim pdf = Path.Combine(spool, "Undated.pdf")
+        File.WriteAllText(pdf, "%PDF-1.4")
+        Dim before = CInt(world.Scalar("SELECT COUNT(*) FROM tblDocuments"))
+        Dim shown As New List(Of String)
+        Using timer As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso x.Modal).ToList()
+                        shown.Add(f.Text)
+                        f.Close()
+                    Next
+                End Sub
+            timer.Start()
+            Using manager As New PrintToOTP.NewDocumentManager()
+                Dim document = manager.AddNew()
+                document.DocumentPath = pdf
+                document.FileName = "Undated.pdf"
+                document.ContactID = world.ContactID
+                Assert.False(manager.SaveToDocManagement(document))
+            End Using
+        End Using
+        Assert.Single(shown)
+        Assert.Equal(before, CInt(world.Scalar("SELECT COUNT(*) FROM tblDocuments")))
+    End Sub
+
+    <Fact>
     Public Sub ACancelledDialogFilesNothingAndRemovesThePrintJob()
         Dim before = CInt(world.Scalar("SELECT COUNT(*) FROM tblDocuments"))
 
