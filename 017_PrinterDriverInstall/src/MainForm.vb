@@ -1302,14 +1302,12 @@ Public Class MainForm
         Dim RDResult As Long
 
 
-        ' The delete helper is del64.exe under WOW64 and del.exe otherwise. The chosen name starts
-        ' every queued delete line below.
+        ' The delete helper is del64.exe under WOW64 and cmd's built-in del otherwise (setup
+        ' ships no del.exe). The chosen name starts every queued delete line below.
         String_ = "del"
 
         If IsWOW64 Then
             String_ = String_ & "64.exe"
-        Else
-            String_ = String_ & ".exe"
         End If
 
         ' Appends to the del.bat copied into the uninstall folder during install. Every WriteLine
@@ -1663,8 +1661,6 @@ Public Class MainForm
 
         If IsWOW64 Then
             String_ += "64.exe"
-        Else
-            String_ += ".exe"
         End If
 
         If Not m_bShowWindows Then
@@ -1794,7 +1790,7 @@ Public Class MainForm
 
 #Region "*************************Uninstall32_1***************************************"
     ''' <summary>
-    ''' The non-WOW64 variant. Every queued line uses del.exe.
+    ''' The non-WOW64 variant. Every queued line uses cmd's built-in del.
     ''' </summary>
     Private Sub Uninstall32_1(batchFile As StreamWriter)
 
@@ -1858,15 +1854,15 @@ Public Class MainForm
             Call DeleteFile(m_szPrinterDrvDir & "\BiImgUser.dll")
             Progress = 35
 
-            batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\BiImgUser.dll" & Chr(34))
+            batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\BiImgUser.dll" & Chr(34))
             Progress = 40
 
             If DRIVER_TYPE = PDF_TS Or DRIVER_TYPE = PDF_NT Or DRIVER_TYPE = COLORPLUS_NT Or DRIVER_TYPE = COLORPLUS_TS Then
-                batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\" & "PDF32.dll" & Chr(34))
-                batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\" & "Dib32.dll" & Chr(34))
-                batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\" & "BiPDFInterfaceP.dll" & Chr(34))
-                batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\" & "BiPDFP.dll" & Chr(34))
-                batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\" & "BiPDFResources.dll" & Chr(34))
+                batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\" & "PDF32.dll" & Chr(34))
+                batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\" & "Dib32.dll" & Chr(34))
+                batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\" & "BiPDFInterfaceP.dll" & Chr(34))
+                batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\" & "BiPDFP.dll" & Chr(34))
+                batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\" & "BiPDFResources.dll" & Chr(34))
             End If
         End If
 
@@ -1874,13 +1870,13 @@ Public Class MainForm
             WriteIntoLogFile(DateTime.Now.ToString & " - Start deleting driver files...")
         End If
 
-        batchFile.WriteLine("del.exe " & Chr(34) & m_szPrinterDrvDir & "\3\BuPUifNT1.dll" & Chr(34))
+        batchFile.WriteLine("del " & Chr(34) & m_szPrinterDrvDir & "\3\BuPUifNT1.dll" & Chr(34))
         Progress = 45
 
         Call DeleteFile(m_szPrinterDrvDir & "\BuPUifNT1.dll")
         Progress = 50
 
-        batchFile.WriteLine("del.exe " & Chr(34) & m_szSystemDir & "\BuPRmvNT1.DLL" & Chr(34))
+        batchFile.WriteLine("del " & Chr(34) & m_szSystemDir & "\BuPRmvNT1.DLL" & Chr(34))
         Progress = 55
 
         Call DeleteFile(m_szPrinterDrvDir & "\BuPResNT1.DLL")
@@ -1892,7 +1888,7 @@ Public Class MainForm
         Call DeleteFile(m_szPrinterDrvDir & "\3\BuPResNT1.DLL")
         Progress = 70
 
-        batchFile.WriteLine("del.exe " & Chr(34) & m_szPrinterDrvDir & "\3\BuPMonNT1.dll" & Chr(34))
+        batchFile.WriteLine("del " & Chr(34) & m_szPrinterDrvDir & "\3\BuPMonNT1.dll" & Chr(34))
         Progress = 80
 
         Call DeleteFile(m_szPrinterDrvDir & "\BuPiniNT1.ini")
@@ -1904,10 +1900,10 @@ Public Class MainForm
         Call DeleteFile(m_szPrinterDrvDir & "\BuPDrvNT1.dll")
         Progress = 100
 
-        batchFile.WriteLine("del.exe " & Chr(34) & m_szPrinterDrvDir & "\3\BuPDrvNT1.dll" & Chr(34))
+        batchFile.WriteLine("del " & Chr(34) & m_szPrinterDrvDir & "\3\BuPDrvNT1.dll" & Chr(34))
         Progress = 105
 
-        batchFile.WriteLine("del.exe " & Chr(34) & m_szPrintprocDir & "\BuPProNT1.dll" & Chr(34))
+        batchFile.WriteLine("del " & Chr(34) & m_szPrintprocDir & "\BuPProNT1.dll" & Chr(34))
         Progress = 115
 
         Progress = 180

@@ -75,6 +75,11 @@ Public Class InstallerTests
         Assert.False(removed.ContainsKey("HKLM\Software\Microsoft\Windows\CurrentVersion\Uninstall\" & uninstallKey))
         Assert.False(Directory.Exists(installDir.Replace("\", "/")))
         Assert.EndsWith("del.bat""", removed("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce")(folder))
+        ' Each delete helper that the batch calls at the restart lies beside it.
+        Dim batch = removed("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce")(folder).Trim(""""c).Replace("\", "/")
+        For Each helper In IO.File.ReadAllLines(batch).Select(Function(line) line.Split(" "c)(0)).Where(Function(word) word.EndsWith(".exe")).Distinct()
+            Assert.True(IO.File.Exists(Path.Combine(Path.GetDirectoryName(batch), helper)), helper & " is not beside " & batch)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
