@@ -38,12 +38,13 @@ namespace ProFilePlugIn
             //check custom description for a year
             string modDesc = pfServices.CurrentClient.ProFileFile.ProfileModule.FileDescription;
             string fileYear = "";
-            // A description containing a space must start with a four-digit year, because
-            // Convert.ToInt32 throws on anything else.
+            // A description containing a space starts with its year before the space: two digits
+            // ("15 (T1)" is 2015) or four ("2015 T1").
             if (modDesc.Contains(" ")) //if there is a space in here treat it as if it has '## (l)'
             {
-                fileYear = modDesc.Substring(0, 4);
+                fileYear = modDesc.Substring(0, modDesc.IndexOf(' '));
                 year = Convert.ToInt32(fileYear);
+                if (year < 100) { year += 2000; }
             }
             else
             {

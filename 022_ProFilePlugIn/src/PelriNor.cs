@@ -73,12 +73,16 @@ namespace ProFilePlugIn
             string fileDescription = pfServices.CurrentClient.ProFileFile.ProfileModule.FileDescription;
             string yearStr = "";
             DateTime yearEnd;
-            // A description with a space is read as starting with a four-digit year, so "2015 T1"
-            // gives 2015. Convert throws if those characters are not digits.
+            // A description with a space is read as starting with its year before the space, so
+            // "2015 T1" and "15 (T1)" give 2015. Convert throws if those characters are not digits.
             if (fileDescription.Contains(" "))
             {
-                yearStr = fileDescription.Substring(0, 4);
+                yearStr = fileDescription.Substring(0, fileDescription.IndexOf(' '));
                 year = Convert.ToInt32(yearStr);
+                if (year < 100)
+                {
+                    year += 2000;
+                }
             }
             else
             {

@@ -99,6 +99,25 @@ Public Class PlugInTests
     End Sub
 
     <Fact>
+    Public Sub AClientFileWithATwoDigitYearOpensTheTimeCardAndSendFormsOnThatYearsProject()
+        Dim contactID, projectID As Integer
+        Dim file = LinkedClient("Yan", "Year", contactID, projectID)
+        Dim client = ProFileStartTests.ReadClient(file)
+        client.SetAttributeValue("module", "15 (T1)")
+        client.Save(file)
+
+        For Each action In {"CreateTimeCard", "SendPDF"}
+            Dim projects As New List(Of String)
+            Assert.Empty(RunAction(file, action,
+                                   Sub(f)
+                                       projects.AddRange(Control(Of ComboBox)(f, "cboProjDescs").Items.Cast(Of String)())
+                                       f.Close()
+                                   End Sub))
+            Assert.StartsWith("2015 - ", Assert.Single(projects))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CreatePdfAfterTheAdvancedDialogWasClosedFilesThePrintout()
         Dim contactID, projectID As Integer
         Dim file = LinkedClient("Cy", "Closed", contactID, projectID)
