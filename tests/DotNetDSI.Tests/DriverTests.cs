@@ -143,6 +143,17 @@ namespace DotNetDSI.Tests
         }
 
         [Fact]
+        public void MonthIntervalOverTheTargetsYearPrecisionOverflows()
+        {
+            Program.Load();
+            TypeMetadata months = TypeMetadataFactory.CreateTypeMetadata(SqlType.Interval_Month);
+            months.LengthOrIntervalPrecision = 4;
+            var e = Assert.Throws<DSIException>(() => DataConverter.Convert(new DSIMonthSpan(0, 1200), months,
+                TypeMetadataFactory.CreateTypeMetadata(SqlType.Interval_Year_To_Month), new WarningList()));
+            Assert.Equal(ErrorCode.DIAG_INTERVAL_OVERFLOW, e.ErrorCode);
+        }
+
+        [Fact]
         public void StringAboveUInt32RangeOverflows()
         {
             Program.Load();

@@ -418,7 +418,9 @@ namespace Renbevia.DotNetDSI.DataEngine
 
             // The total is split into whole years and leftover months with no loss, so 27 months
             // becomes 2 years 3 months. The remainder is always 0..11.
-            return new DSIMonthSpan(span.Month / 12, span.Month % 12) { IsNegative = span.IsNegative };
+            DSIMonthSpan ymInterval = new DSIMonthSpan(span.Month / 12, span.Month % 12) { IsNegative = span.IsNegative };
+            CheckLeadingYear(ymInterval, targetMetadata);
+            return ymInterval;
         }
 
         private static object MonthIntervalToString(object source, TypeMetadata sourceMetadata, TypeMetadata targetMetadata, IWarningListener warningListener)
