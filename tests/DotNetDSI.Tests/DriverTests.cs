@@ -148,9 +148,12 @@ namespace DotNetDSI.Tests
             Program.Load();
             TypeMetadata months = TypeMetadataFactory.CreateTypeMetadata(SqlType.Interval_Month);
             months.LengthOrIntervalPrecision = 4;
-            var e = Assert.Throws<DSIException>(() => DataConverter.Convert(new DSIMonthSpan(0, 1200), months,
-                TypeMetadataFactory.CreateTypeMetadata(SqlType.Interval_Year_To_Month), new WarningList()));
-            Assert.Equal(ErrorCode.DIAG_INTERVAL_OVERFLOW, e.ErrorCode);
+            foreach (SqlType target in new[] { SqlType.Interval_Year_To_Month, SqlType.Interval_Year })
+            {
+                var e = Assert.Throws<DSIException>(() => DataConverter.Convert(new DSIMonthSpan(0, 1200), months,
+                    TypeMetadataFactory.CreateTypeMetadata(target), new WarningList()));
+                Assert.Equal(ErrorCode.DIAG_INTERVAL_OVERFLOW, e.ErrorCode);
+            }
         }
 
         [Fact]

@@ -409,6 +409,7 @@ namespace Renbevia.DotNetDSI.DataEngine
                 PostWarningOrError(WarningCode.FRACTIONAL_TRUNC, ErrorCode.DIAG_INTERVAL_OVERFLOW, sourceMetadata, targetMetadata, warningListener,
                      Properties.Resources.FRACTIONAL_TRUNC_NO_VALUE, targetMetadata.Type);
             }
+            CheckLeadingYear(yInterval, targetMetadata);
             return yInterval;
         }
 
