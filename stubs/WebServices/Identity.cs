@@ -274,14 +274,14 @@ namespace WebServices
             call.Reply(201, request);
         }
 
-        /// <summary>The target URL comes as 016 sends it: encoded once more than a query value.</summary>
+        /// <summary>The target URL comes as a query value.</summary>
         private void HydrationUrl(RestCall call)
         {
             XElement user = SignedIn(call);
             Uri target;
             if (user == null)
                 return;
-            if (!Uri.TryCreate(Uri.UnescapeDataString(call.Query["target_url"] ?? ""), UriKind.Absolute, out target))
+            if (!Uri.TryCreate(call.Query["target_url"] ?? "", UriKind.Absolute, out target))
             {
                 Error(call, 400, "INVALID_INPUT", "target_url must be an absolute URL");
                 return;

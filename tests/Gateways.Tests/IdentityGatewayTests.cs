@@ -90,7 +90,12 @@ namespace Gateways.Tests
                 Assert.True(gateway.RequestToJoinRealm(userId, null, other.RealmId, "http://127.0.0.1/admin", "Please add me"));
                 Assert.Contains(Directory.GetFiles(Path.Combine(standIns.Host.DataFolder, "oii", "invitations")).Select(File.ReadAllText),
                     j => j.Contains(other.RealmId) && j.Contains("Please add me") && j.Contains(userId));
-                Assert.StartsWith(standIns.Url + "/oii/v1/hydration/", gateway.GetHydrationURL("http://127.0.0.1/home?a=1"));
+                string hydration = gateway.GetHydrationURL("http://127.0.0.1/home?a=1&b=%2F");
+                Assert.StartsWith(standIns.Url + "/oii/v1/hydration/", hydration);
+                var request = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(hydration);
+                request.AllowAutoRedirect = false;
+                using (var response = request.GetResponse())
+                    Assert.Equal("http://127.0.0.1/home?a=1&b=%2F", response.Headers["Location"]);
             }
             finally
             {

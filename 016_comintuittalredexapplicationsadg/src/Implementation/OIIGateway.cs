@@ -307,10 +307,11 @@ namespace com.intuit.talredex.applications.adg.OIIGateway.Implementation
         [LogCall, HandleException, Authenticate(AuthenticationModeType.IAM_TICKET)]
         public string GetHydrationURL(string targetURL)
         {
-            // The target URL is encoded first because it is itself a query parameter value.
+            // The target URL is itself a query parameter value; the template encodes it when it
+            // expands.
             var urlVariables = new Dictionary<string, object>
             {
-                {"targeturl", HttpUtils.UrlEncode(targetURL)}
+                {"targeturl", targetURL}
             };
 
             OIIHydration hydration = restTemplate.GetForObject<OIIHydration>(
