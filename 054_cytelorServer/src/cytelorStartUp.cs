@@ -1,6 +1,7 @@
 using cytelor.Server.ParentRole;
 using ServiceRegistryHelper;
 using System;
+using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.Diagnostics;
@@ -37,7 +38,7 @@ namespace cytelor.Server {
         /// </summary>
         static object stackLock = new object();
         static Dictionary<String, ChildProcessConfigGroup> ServiceStack = new Dictionary<String, ChildProcessConfigGroup>();
-        static Dictionary<string, ConfigStatus> ServiceStatuses = new Dictionary<string, ConfigStatus>();
+        static ConcurrentDictionary<string, ConfigStatus> ServiceStatuses = new ConcurrentDictionary<string, ConfigStatus>();
         static string pathToDll = Path.Combine(Environment.CurrentDirectory, "cytelor.serverchild.exe");
         static object isWorking = new object();
         
@@ -263,8 +264,7 @@ namespace cytelor.Server {
         /// every status is stopped or every status is started.
         /// </summary>
         internal static void UpdateServiceStatus (string name, ConfigStatus status) {
-            if(ServiceStatuses.ContainsKey(name)) ServiceStatuses[name] = status;
-            else ServiceStatuses.Add(name, status);
+            ServiceStatuses[name] = status;
             LogStuff("info", "{0} : Status Changed: {1}", name, status);
             Management.ManagementService.StatusChanged(name, status);
 
@@ -280,14 +280,14 @@ namespace cytelor.Server {
         /// </summary>
         public static void RemoveConfigStatus (string name) {
             if(ServiceStatuses.ContainsKey(name))
-                ServiceStatuses.Remove(name);
+                ServiceStatuses.TryRemove(name, out _);
         }
 
         /// <summary>
         /// Names never seen report Unknown, which StartSpecificServer treats as startable.
         /// </summary>
         public static ConfigStatus GetConfigStatus (string name) {
-            if(ServiceStatuses.ContainsKey(name)) return ServiceStatuses[name];
+            if(ServiceStatuses.TryGetValue(name, out var status)) return status;
             else return ConfigStatus.Unknown;
         }
         #endregion

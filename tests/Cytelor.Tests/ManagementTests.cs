@@ -41,6 +41,16 @@ public class ManagementTests
         if (failure != null) System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw();
     }
 
+    [Fact]
+    public void StatusesReportedAtTheSameTime_AreAllKept()
+    {
+        // Workers report their statuses over IPC at the same time, each on a thread of its own.
+        var names = Enumerable.Range(0, 2000).Select(i => "parallel" + i).ToList();
+        System.Threading.Tasks.Parallel.ForEach(names, name => new cytelor.Server.ChildRole.ExtendedChildToParentIpc().UpdateChildStatus(name, ConfigStatus.Stopped));
+        Assert.All(names, name => Assert.Equal(ConfigStatus.Stopped, cytelor.Server.cytelorStartUp.GetConfigStatus(name)));
+        names.ForEach(cytelor.Server.cytelorStartUp.RemoveConfigStatus);
+    }
+
     private void Manage()
     {
         var callback = new Callback();
