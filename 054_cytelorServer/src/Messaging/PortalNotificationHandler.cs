@@ -117,21 +117,21 @@ namespace cytelor.Server.Messaging
         /// <summary>
         /// The lists are static and shared by every instance; the lock below guards both.
         /// </summary>
-        private static Dictionary<int, IPortalNotification> currentNotificationTaskObjectList = new Dictionary<int, IPortalNotification>();
-        private static Dictionary<int, Task<bool>> currentNotificationTaskList = new Dictionary<int, Task<bool>>();
+        private static Dictionary<(PortalNotificationType, int), IPortalNotification> currentNotificationTaskObjectList = new Dictionary<(PortalNotificationType, int), IPortalNotification>();
+        private static Dictionary<(PortalNotificationType, int), Task<bool>> currentNotificationTaskList = new Dictionary<(PortalNotificationType, int), Task<bool>>();
         private static readonly object currentNotificationTaskListSyncRoot = new Object();
 
         private void StartTask(IPortalNotification pn)
         {
             lock (currentNotificationTaskListSyncRoot)
             {
-                // Duplicate ids are ignored, so one notification maps to one task.
-                if (currentNotificationTaskList.ContainsKey(pn.Id)) { return; } //Break if the notification already exists in our list
-                currentNotificationTaskObjectList.Add(pn.Id, pn);
+                // Duplicate ids of the same type are ignored, so one notification maps to one task.
+                if (currentNotificationTaskList.ContainsKey((pn.NotificationType, pn.Id))) { return; } //Break if the notification already exists in our list
+                currentNotificationTaskObjectList.Add((pn.NotificationType, pn.Id), pn);
                 Task<bool> createdTask;
                 // The task is created unstarted; the worker starts it on its next pass, and the
                 // Set wakes it.
-                currentNotificationTaskList.Add(pn.Id, createdTask = new Task<bool>(x => DoWork(pn), new CancellationToken(false)));
+                currentNotificationTaskList.Add((pn.NotificationType, pn.Id), createdTask = new Task<bool>(x => DoWork(pn), new CancellationToken(false)));
                 wh.Set();
             }
         }
@@ -159,8 +159,8 @@ namespace cytelor.Server.Messaging
             lock (currentNotificationTaskListSyncRoot)
             {
                 // The check matches both id and type, so a message and a file with the same id do
-                // not block each other; StartTask still keys on id alone.
-                if (currentNotificationTaskObjectList.ContainsKey(id) && currentNotificationTaskObjectList[id].NotificationType == type)
+                // not block each other; StartTask keys on both as well.
+                if (currentNotificationTaskObjectList.ContainsKey((type, id)))
                     proceed = false;
             }
             return proceed;
