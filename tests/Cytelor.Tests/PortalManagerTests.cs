@@ -121,6 +121,34 @@ public class PortalManagerTests
         Assert.Equal("2", Json.Get(system.Firm.Get("invoices", portalInvoice), "user_id"));
     }
 
+    [Fact]
+    public void StoredCredentialsThePortalRefuses_AreNotTriedAgainAtEveryTokenRequest()
+    {
+        var logins = 0;
+        var employee = Fake<cytelor.Data.IEmployee>(x => x.Method.Name == "get_PortalEmailAddress" ? "ann@firm.example" : x.Method.Name == "get_PortalPassword" ? "old password" : null);
+        var context = Fake<cytelor.Data.IDbContext>(x => x.Method.Name == "GetCurrentEmployee" ? employee : null);
+        var db = Fake<cytelor.Data.IDbService>(x => x.Method.Name == "BeginWork" ? context : x.Method.ReturnType.IsValueType ? Activator.CreateInstance(x.Method.ReturnType) : null);
+        var http = Fake<cytelor.Http.IHttpClient>(x => { logins++; throw new System.Net.WebException("401 Unauthorized"); });
+        var auth = new cytelor.Business.UserAuthenticator(db, http, NodaTime.SystemClock.Instance);
+
+        Assert.Throws<System.Net.WebException>(() => auth.GetToken());
+        // Within 5 seconds of a failed login the next requests go without a token.
+        Assert.Equal("", auth.GetToken());
+        Assert.Equal(1, logins);
+    }
+
+    private static T Fake<T>(Func<Castle.DynamicProxy.IInvocation, object> answer) where T : class
+    {
+        return new Castle.DynamicProxy.ProxyGenerator().CreateInterfaceProxyWithoutTarget<T>(new Answer(answer));
+    }
+
+    private class Answer : Castle.DynamicProxy.IInterceptor
+    {
+        private readonly Func<Castle.DynamicProxy.IInvocation, object> answer;
+        public Answer(Func<Castle.DynamicProxy.IInvocation, object> answer) { this.answer = answer; }
+        public void Intercept(Castle.DynamicProxy.IInvocation invocation) { invocation.ReturnValue = answer(invocation); }
+    }
+
     private IPortalManager SignedIn()
     {
         PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;

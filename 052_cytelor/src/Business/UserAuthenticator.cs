@@ -75,8 +75,8 @@ namespace cytelor.Business
 							return token;
 
 						// Authentication runs as the current employee's portal credentials.
-						Authenticate( employee.PortalEmailAddress, employee.PortalPassword );
 						lastAuthCheck = DateTime.Now;
+						Authenticate( employee.PortalEmailAddress, employee.PortalPassword );
 					}
 				}
 				return token;
