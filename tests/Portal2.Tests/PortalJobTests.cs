@@ -216,11 +216,22 @@ public class PortalJobTests
     public void QuestionnairesAreSentWithTheQuestionnairesTheyLinkTo()
     {
         int questionnaire = Portal2.Example.Questionnaires.Save();
+        // The linked questionnaire links back to the first one: its link is sent with it too.
+        using (var links = new QuestionnaireLinkManager(questionnaire, QuestionnaireLinkManager.IDTypes.ParentQuestionnaireID))
+        using (var back = new QuestionnaireLinkManager(0, QuestionnaireLinkManager.IDTypes.ParentQuestionnaireID))
+        {
+            var link = back.AddNew().QuestionnaireLinkTable;
+            link.fldParentQuestionnaireID = links.Single().LinkedQuestionnaireID;
+            link.fldLinkedQuestionnaireID = questionnaire;
+            back.Save();
+        }
         string preview = Portal.CreateQuestionnairePreview(questionnaire);
         string sent = f.Stored("previews", int.Parse(preview.Substring(preview.LastIndexOf('/') + 1)));
         Assert.Contains("Organizer", sent);
         Assert.Contains("Moving", sent);
         Assert.Contains("LinkedQuestionnaireID", sent);
+        var sentQuestionnaires = Newtonsoft.Json.Linq.JObject.Parse((string)Newtonsoft.Json.Linq.JObject.Parse(sent)["SerializedData"])["questionnaires"];
+        Assert.Contains(sentQuestionnaires[1]["links"], x => (int)x["LinkedQuestionnaireID"] == questionnaire);
 
         var requests = Portal.CreateRemoteQuestionnaire(questionnaire, new List<CreateRemoteQuestionnaireRecipientDTO> { new CreateRemoteQuestionnaireRecipientDTO { RecipientName = "Jane Roe", LocalContactID = 4 } });
         var request = Assert.Single(requests);

@@ -120,10 +120,9 @@ namespace Portal2.Services
 			for( int i = 0; i < LinkedQuestionnaireIDs.Count; i++)
 			{
 				int currentQuestionnaireID = LinkedQuestionnaireIDs[ i];
-				// Filtering out IDs already collected keeps cycles from re-adding a questionnaire
-				// and stops the serialized links from pointing back at ones already queued.
+				// Every link is serialized, also to ones already queued; the check below keeps
+				// cycles from re-adding a questionnaire.
 				IEnumerable<QuestionnaireLinkDetails> links = linqlayerDBService.GetQuestionnaireLinks( currentQuestionnaireID)
-				                                                                 .Where( x => !LinkedQuestionnaireIDs.Contains( x.LinkedQuestionnaireID))
 				                                                                 .ToList();
 
 				foreach( QuestionnaireLinkDetails link in links)
