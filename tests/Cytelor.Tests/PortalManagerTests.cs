@@ -97,6 +97,7 @@ public class PortalManagerTests
         var portal = SignedIn();
         var questionnaire = Insert("INSERT INTO tblQuestionnaires (fldQuestionnaireData) VALUES (@p0)", "{\"Name\":\"Organizer 2027\",\"EntityTypeIDs\":[],\"Questions\":[]}");
         system.Scalar("INSERT INTO tblQuestionnaireLinks (fldParentQuestionnaireID, fldOnQuestionID, fldOnAnswerID, fldLinkedQuestionnaireID) VALUES (@p0, 0, 0, @p1)", questionnaire, questionnaire + 1000);
+        system.Scalar("INSERT INTO tblQuestionnaireLinks (fldParentQuestionnaireID, fldOnQuestionID, fldOnAnswerID, fldLinkedQuestionnaireID) VALUES (@p0, 0, 0, @p0)", questionnaire);
 
         var link = portal.SendRemoteQuestionnaire(questionnaire, new List<RemoteQuestionnaireRecipientInformation> {
             new RemoteQuestionnaireRecipientInformation { recipient_name = "Carl Client", reference_id = 1 } }).Single();
@@ -104,7 +105,9 @@ public class PortalManagerTests
         var sent = system.Firm.All("questionnaire_remote").Single(x => link.recipient_url.EndsWith(Json.Get(x, "uuid")));
         // JSON allows no trailing comma (Json.NET reads one anyway).
         Assert.DoesNotContain(",]", Json.Get(sent, "questionnaire"));
-        Assert.Single(Newtonsoft.Json.Linq.JObject.Parse(Json.Get(sent, "questionnaire"))["questionnaires"]);
+        var sentQuestionnaire = Assert.Single(Newtonsoft.Json.Linq.JObject.Parse(Json.Get(sent, "questionnaire"))["questionnaires"]);
+        // The link back to the questionnaire itself is sent too.
+        Assert.Equal(2, sentQuestionnaire["links"].Count());
     }
 
     [Fact]

@@ -89,8 +89,9 @@ namespace cytelor.Business
                     questionnaires = context.GetQuestionnaires();
                     questions = context.GetQuestions();
                     choices = context.GetChoices();
-                    //terminating point for a potentially infinite loop of child questionnaires which contain themselves as a child
-                    links = context.GetQuestionnaireLinks(qid).ToList().Where(x => !LinkedQuestionnaireIDs.Contains(x.LinkedQuestionnaireID)).ToList();
+                    // Every link is serialized, also to ones already listed; the check below keeps
+                    // child questionnaires which contain themselves as a child from being added again.
+                    links = context.GetQuestionnaireLinks(qid).ToList();
                 }
                 //add new child questionnaires to the 'LinkedQuestionnaireIDs'. The for loop will keep going until all children qustionnaires
                 //are processed and then there are no more new questionnaires to add. 
