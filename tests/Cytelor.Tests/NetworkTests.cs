@@ -28,6 +28,8 @@ public class NetworkTests
         var room = new Room("CytelorWorkerRoom");
         try
         {
+            // The worker joins the network on its own after it starts; a signal sent before it is there reaches no one.
+            system.WaitFor(() => Network.GeneralRoom.GetClients().Any(x => x.Application == "cytelor"), "the worker on the company's network");
             PortalManager.Instance.NotifyAvailabilityChanged(1);
             system.WaitFor(() => system.Firm.All("hub_published").Any(x => Json.Get(x, "topic") == "onAvailabilityChange"), "the signal on the hub");
 
