@@ -24,10 +24,10 @@ public class NetworkTests
         // As the desktop program: on the company's network, it signals a change of availability (a first connection that
         // fails is retried after 0.25, 0.5, 1, 2 ... 16 s: on a loaded machine the join can take longer than 30 s).
         PortalConfig.PortalEndpointFunc = () => system.Web.BaseUrl;
-        Assert.True(Network.Join(Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "practice", 1).Wait(TimeSpan.FromSeconds(90)));
         var room = new Room("CytelorWorkerRoom");
         try
         {
+            Assert.True(Network.Join(Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "practice", 1).Wait(TimeSpan.FromSeconds(90)));
             // The worker joins the network on its own after it starts; a signal sent before it is there reaches no one.
             system.WaitFor(() => Network.GeneralRoom.GetClients().Any(x => x.Application == "cytelor"), "the worker on the company's network");
             PortalManager.Instance.NotifyAvailabilityChanged(1);

@@ -60,11 +60,11 @@ public class QueueTests
         system.Execute("INSERT INTO tblNotification (NotificationID, EmployeeID, IsAimiEnabled) VALUES ('Portal.UnreadMessage', 1, 1)",
             "INSERT INTO tblNotification (NotificationID, EmployeeID, IsAimiEnabled) VALUES ('Portal.NewFile', 1, 1)");
         var popups = new System.Collections.Generic.List<string>();
-        Assert.True(otpnet.Network.Join(otpnet.Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "aimi", 1).Wait(TimeSpan.FromSeconds(90)));
         var room = new otpnet.Room("AimiRoom");
         room.MessageReceived += m => { lock (popups) popups.Add(string.Join(" | ", m.GetData<System.Collections.Hashtable>().Values.Cast<object>())); };
         try
         {
+            Assert.True(otpnet.Network.Join(otpnet.Domain.From(LinqLayer.Utility.GetSQLConnectionString()), "aimi", 1).Wait(TimeSpan.FromSeconds(90)));
             Assert.True(room.Join().Wait(TimeSpan.FromSeconds(30)));
             system.Queue("/unread_message/", "{\"id\":7,\"message\":\"Please call me.\",\"sent_to_id\":1,\"sent_from_id\":2,\"reference_object\":\"message\",\"reference_id\":0}");
             system.Queue("/new_file_upload/", "{\"id\":7,\"sent_to_id\":1,\"sent_from_id\":2,\"name\":\"w2.pdf\"}");
