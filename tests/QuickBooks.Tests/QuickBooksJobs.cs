@@ -206,12 +206,13 @@ public class QuickBooksJobs
     public void J7_CreditMemoGetsALateFeeLineAndIsNotSentTwice()
     {
         var contact = SyncedContact("Menabrea");
-        var memo = Desktop.NewInvoice(contact, 9001, DateTime.Today, 0, new[] { System.Tuple.Create(SyncedWorkCode(), 1.0, 50m) }, 0m, 0, 0, -5, 0m);
+        var memo = Desktop.NewInvoice(contact, 9001, new DateTime(2024, 3, 6), 0, new[] { System.Tuple.Create(SyncedWorkCode(), 1.0, 50m) }, 0m, 0, 0, -5, 0m);
         var memos = new CreditMemoController();
 
         var result = memos.CreateCreditMemo(memo, new List<PaymentInvoice>());
         Assert.Null(result.Exception);
         var stored = new AuthService().GetDataService().FindById(new Qbo.CreditMemo { Id = result.QBSyncId });
+        Assert.Equal(new DateTime(2024, 3, 6), stored.TxnDate);
         Assert.Equal(new[] { 50m, 5m }, stored.Line.Select(l => l.Amount));
         Assert.Equal(company.Settings.DefaultLateFeeItem.Value, ((Qbo.SalesItemLineDetail)stored.Line[1].AnyIntuitObject).ItemRef.Value);
         Assert.Equal(-55.0, new ContactController().GetContactDTOAsync(contact.QBOCustomerId).Result.Balance);

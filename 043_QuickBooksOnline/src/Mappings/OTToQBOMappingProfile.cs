@@ -222,8 +222,8 @@ namespace QuickBooksOnline.Mappings
                 return det;
             }));
 
-            // Invoice and credit memo mappings are kept the same apart from BillEmail and
-            // TxnDateSpecified, which only the invoice sets.
+            // Invoice and credit memo mappings are kept the same apart from BillEmail, which only
+            // the invoice sets.
             CreateMap<LinqLayer.Invoice, Intuit.Ipp.Data.Invoice>()
             .ForMember(x => x.CustomerRef, opt => opt.MapFrom(y => y.ContactObject != null ? new QBOReferenceTypeDTO(y.ContactObject.CompanyName, y.ContactObject.QBOCustomerId) : null))
             .ForMember(x => x.Id, opt => opt.MapFrom(y => String.IsNullOrEmpty(y.QBOId) ? null : y.QBOId))
@@ -282,6 +282,7 @@ namespace QuickBooksOnline.Mappings
             .ForMember(x => x.SyncToken, opt => opt.MapFrom(y => String.IsNullOrEmpty(y.QBOSyncToken) ? null : y.QBOSyncToken))
             .ForMember(x => x.DocNumber, opt => opt.MapFrom(y => y.InvoiceNumber))
             .ForMember(x => x.TxnDate, opt => opt.MapFrom(y => y.InvoiceDate))
+            .ForMember(x => x.TxnDateSpecified, opt => opt.MapFrom(y => true))
             .ForMember(x => x.Line, opt => opt.MapFrom(y => y.InvoiceLineItems))
             .ForMember(x => x.BillAddr, opt => opt.ResolveUsing(y =>
             {
