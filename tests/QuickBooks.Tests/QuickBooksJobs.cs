@@ -134,6 +134,7 @@ public class QuickBooksJobs
         employee.WorkPhone = "555-0199";
         employee.PhoneExt = "12";
         Assert.Equal("1", staff.UpdateEmployeeAsync(employee).Result.QBOSyncToken);
+        Assert.Equal(new DateTime(2020, 1, 6), new AuthService().GetDataService().FindById(new Qbo.Employee { Id = hired.QBSyncId }).HiredDate);
 
         Assert.Equal("555-0199", staff.GetEmployeeAsync(hired.QBSyncId).Result.PrimaryPhone);
         Assert.Equal(hired.QBSyncId, staff.GetEmployeeAsync(employee).Result.Id);
@@ -232,6 +233,7 @@ public class QuickBooksJobs
         var result = new PaymentController().CreatePayment(payment.Item1, payment.Item2);
         Assert.Null(result.Exception);
         Assert.Equal(50m, StoredInvoice(invoice.QBOId).Balance);
+        Assert.Equal(new DateTime(2023, 1, 20), new AuthService().GetDataService().FindById(new Qbo.Payment { Id = result.QBSyncId }).TxnDate);
 
         var qbo = new AuthService().GetDataService();   // payments entered in QuickBooks Online
         foreach (var date in new[] { new DateTime(2023, 2, 1), new DateTime(2023, 2, 28), new DateTime(2023, 3, 1) })

@@ -123,7 +123,8 @@ namespace QuickBooksOnline.Mappings
                 CountrySubDivisionCode = Utility.GetSubString(y.State, 255),
                 PostalCode = Utility.GetSubString(y.Zip, 30)
             }))
-            .ForMember(x => x.HiredDate, opt => opt.MapFrom(y => y.EmployeeHireDate));
+            .ForMember(x => x.HiredDate, opt => opt.MapFrom(y => y.EmployeeHireDate))
+            .ForMember(x => x.HiredDateSpecified, opt => opt.MapFrom(y => y.EmployeeHireDate.HasValue));
         }
 
         /// <summary>
@@ -378,6 +379,7 @@ namespace QuickBooksOnline.Mappings
                 return null;
             }))
             .ForMember(x => x.TxnDate, opt => opt.MapFrom(y => y.PaymentDate))
+            .ForMember(x => x.TxnDateSpecified, opt => opt.MapFrom(y => true))
             .ForMember(x => x.PaymentRefNum, opt => opt.MapFrom(y => y.CheckCreditCardNumber))
             .ForMember(x => x.TotalAmt, opt => opt.MapFrom(y => Convert.ToDecimal(y.Amount)))
             .ForMember(x => x.TotalAmtSpecified, opt => opt.MapFrom(y => true));
