@@ -79,6 +79,7 @@ namespace otpnet.Discovery
             using (var client = new UdpClient(AddressFamily.InterNetwork))
             {
                 client.Client.SetSocketOption(SocketOptionLevel.IP, SocketOptionName.MulticastInterface, Network.IPAddresses[0].GetAddressBytes());
+                client.EnableBroadcast = true;
                 // Every otpnet process on a machine listens on the discovery port, and a unicast
                 // datagram reaches only one of them: probes to this machine go to the group instead.
                 if (IPAddress.IsLoopback(address))
