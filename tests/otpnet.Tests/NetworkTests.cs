@@ -150,6 +150,23 @@ namespace otpnet.Tests
         }
 
         [Fact]
+        public void ServerInBroadcastModeStartsAndIsFound()
+        {
+            server.Stop();
+            var broadcast = typeof(Server).Assembly.GetType("otpnet.Discovery.Beacon").GetProperty("UseBroadcast");
+            broadcast.SetValue(null, true);
+            try
+            {
+                server.Start();
+                Assert.True(Start("alice", 7).Connected);
+            }
+            finally
+            {
+                broadcast.SetValue(null, false);
+            }
+        }
+
+        [Fact]
         public void DisposedServerNoLongerWatchesTheNetwork()
         {
             server.Dispose();

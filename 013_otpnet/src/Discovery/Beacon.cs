@@ -205,6 +205,7 @@ namespace otpnet.Discovery
             {
                 // Multicast leaves on the interface the listeners joined the group on.
                 client.Client.SetSocketOption(SocketOptionLevel.IP, SocketOptionName.MulticastInterface, Network.IPAddresses[0].GetAddressBytes());
+                client.EnableBroadcast = true;
                 var buffer = Helpers.Serialize(probe);
                 if (new Uri(UriString).Scheme == "net.pipe")
                 {
