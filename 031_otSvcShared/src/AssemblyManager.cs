@@ -531,6 +531,7 @@ namespace otSvcShared {
         /// <param name="reason">The reason.</param>
         public void Exit(int reason = SHUTDOWN_USER) {
             this.exit = true;
+            whPause.Set();//wake the core, paused or not yet run, so it sees the exit
             LifetimeHelper.CurrentlyManagingLifetime = false;
             TerminateInstances(reason);
             while(core.IsAlive) {
@@ -952,6 +953,7 @@ namespace otSvcShared {
 
                 try {
                     whPause.WaitOne();
+                    if (exit) break;
                     Tick();//orchestrate plugins
 
                     Thread.Sleep(1000);//wait before doing some maintainance

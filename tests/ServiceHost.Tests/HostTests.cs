@@ -126,6 +126,18 @@ namespace ServiceHost.Tests
             WaitFor(() => Directory.Exists(reports) && Directory.GetFiles(reports).Any(f => File.ReadAllText(f).Contains("TestPlugin error")), () => "the error report");
         }
 
+        [Fact]
+        public void Manager_PausedThenStopped_Exits()
+        {
+            var manager = otSvcShared.AssemblyManager.Instance;
+            manager.Run();
+            manager.Pause();
+            Thread.Sleep(2000);//the core ends its round and waits
+            var exit = new Thread(() => manager.Exit()) { IsBackground = true };
+            exit.Start();
+            Assert.True(exit.Join(10000), "Exit did not return");
+        }
+
         public void Dispose()
         {
             if (host != null && !host.HasExited) host.Kill();
