@@ -700,7 +700,8 @@ namespace otSvcShared {
             } else {
                 var compare = FileVersionInfo.GetVersionInfo(f.FullName);
                 var original = FileVersionInfo.GetVersionInfo(match.FullName);
-                retVal = Version.Parse(compare.FileVersion) > Version.Parse(original.FileVersion);
+                // files without a version (a config file) stay as they are
+                retVal = compare.FileVersion != null && original.FileVersion != null && Version.Parse(compare.FileVersion) > Version.Parse(original.FileVersion);
             }
             return retVal;
         }

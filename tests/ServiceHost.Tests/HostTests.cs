@@ -104,6 +104,7 @@ namespace ServiceHost.Tests
             using (var zip = new Ionic.Zip.ZipFile())
             {
                 zip.AddFile(BuildPlugin("1.0.0.1"), "");
+                zip.AddFile(Path.Combine(hostDir, "otSvcHost.exe.config"), "");//a file without a version, already beside the host
                 zip.Save(Path.Combine(package, "TestPlugin-1.0.0.1.zip"));
             }
 
