@@ -905,7 +905,9 @@ namespace otSvcShared {
                 Log.Error(Log.App.ServiceHost, Log.Category.Service, e);
             } finally {
                 if (client != null) {
-                    if (client.State != CommunicationState.Closed && client.State != CommunicationState.Closing) {
+                    if (client.State == CommunicationState.Faulted) {
+                        client.Abort();
+                    } else if (client.State != CommunicationState.Closed && client.State != CommunicationState.Closing) {
                         client.Close();
                     }
                     client = null;
