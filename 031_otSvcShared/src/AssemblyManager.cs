@@ -531,6 +531,7 @@ namespace otSvcShared {
         /// <param name="reason">The reason.</param>
         public void Exit(int reason = SHUTDOWN_USER) {
             this.exit = true;
+            whPause.Set();//wake the core, paused or not yet run, so it sees the exit
             LifetimeHelper.CurrentlyManagingLifetime = false;
             TerminateInstances(reason);
             while(core.IsAlive) {
@@ -699,7 +700,8 @@ namespace otSvcShared {
             } else {
                 var compare = FileVersionInfo.GetVersionInfo(f.FullName);
                 var original = FileVersionInfo.GetVersionInfo(match.FullName);
-                retVal = Version.Parse(compare.FileVersion) > Version.Parse(original.FileVersion);
+                // files without a version (a config file) stay as they are
+                retVal = compare.FileVersion != null && original.FileVersion != null && Version.Parse(compare.FileVersion) > Version.Parse(original.FileVersion);
             }
             return retVal;
         }
@@ -903,7 +905,9 @@ namespace otSvcShared {
                 Log.Error(Log.App.ServiceHost, Log.Category.Service, e);
             } finally {
                 if (client != null) {
-                    if (client.State != CommunicationState.Closed && client.State != CommunicationState.Closing) {
+                    if (client.State == CommunicationState.Faulted) {
+                        client.Abort();
+                    } else if (client.State != CommunicationState.Closed && client.State != CommunicationState.Closing) {
                         client.Close();
                     }
                     client = null;
@@ -952,6 +956,7 @@ namespace otSvcShared {
 
                 try {
                     whPause.WaitOne();
+                    if (exit) break;
                     Tick();//orchestrate plugins
 
                     Thread.Sleep(1000);//wait before doing some maintainance

@@ -104,6 +104,7 @@ namespace ServiceHost.Tests
             using (var zip = new Ionic.Zip.ZipFile())
             {
                 zip.AddFile(BuildPlugin("1.0.0.1"), "");
+                zip.AddFile(Path.Combine(hostDir, "otSvcHost.exe.config"), "");//a file without a version, already beside the host
                 zip.Save(Path.Combine(package, "TestPlugin-1.0.0.1.zip"));
             }
 
@@ -124,6 +125,18 @@ namespace ServiceHost.Tests
             File.WriteAllText(Path.Combine(hostDir, "error"), "");
             var reports = Path.Combine(dir, "data", "errorreports");
             WaitFor(() => Directory.Exists(reports) && Directory.GetFiles(reports).Any(f => File.ReadAllText(f).Contains("TestPlugin error")), () => "the error report");
+        }
+
+        [Fact]
+        public void Manager_PausedThenStopped_Exits()
+        {
+            var manager = otSvcShared.AssemblyManager.Instance;
+            manager.Run();
+            manager.Pause();
+            Thread.Sleep(2000);//the core ends its round and waits
+            var exit = new Thread(() => manager.Exit()) { IsBackground = true };
+            exit.Start();
+            Assert.True(exit.Join(10000), "Exit did not return");
         }
 
         public void Dispose()
