@@ -109,4 +109,11 @@ public class HttpServiceTests
         var query = new ODataQuery<ToDoModel>().Where(x => x.FileAs.StartsWith(name) && x.Subject.Contains("K-1") && x.PhoneNumber.Number != null);
         Assert.Equal("$filter=((startswith(FileAs, 'Ja') and substringof('K-1', Subject)) and (PhoneNumber/Number ne null))", query.ToString());
     }
+
+    [Fact]
+    public void FilterKeepsANegation()
+    {
+        var query = new ODataQuery<ToDoModel>().Where(x => !x.Completed && !(x.ContactId == 7));
+        Assert.Equal("$filter=(not Completed and not (ContactId eq 7))", query.ToString());
+    }
 }
