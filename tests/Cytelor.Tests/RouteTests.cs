@@ -18,4 +18,11 @@ public class RouteTests
         Assert.Equal("/me/invoices", handler.CreateUri(new CreateInvoiceRequest { total = 10 }).ToString());
         Assert.Equal("/me/payments", handler.CreateUri(new CreatePaymentRequest { amount = 10 }).ToString());
     }
+
+    [Fact]
+    public void Filter_KeepsANegation()
+    {
+        var query = new ODataQuery<MessageResponse>().Where(x => !x.read && x.reference_object == "file");
+        Assert.Equal("$filter=(not read and (reference_object eq 'file'))", query.ToString());
+    }
 }

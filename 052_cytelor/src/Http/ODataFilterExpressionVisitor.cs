@@ -101,6 +101,17 @@ namespace cytelor.Http
             return node;
         }
 
+        /// <summary>
+        /// A logical negation is written as not before its operand; other unary nodes, such as
+        /// conversions, write their operand alone.
+        /// </summary>
+        protected override Expression VisitUnary(UnaryExpression node)
+        {
+            if (node.NodeType == ExpressionType.Not)
+                builder.Append("not ");
+            return base.VisitUnary(node);
+        }
+
         protected override Expression VisitConstant(ConstantExpression node)
         {
             if (node.Value == null)
